@@ -1,0 +1,22 @@
+using System;
+
+namespace TelmeVan.Logging
+{
+    /// <summary>
+    /// Values 0 to 10 are explicit; General is 0, the default.
+    /// </summary>
+    public enum Category
+    {
+        General = 0,
+        Debug = 1,
+        Exception = 2,
+        Performance = 3,
+        Printing = 4,
+        Security = 5,
+        Eventing = 6,
+        DataAccess = 7,
+        DataUpdate = 8,
+        HardwareDownload = 9,
+        ServerLog = 10
+    }
+}

@@ -1,0 +1,12 @@
+namespace TelmeVan.Logging
+{
+    /// <summary>
+    /// Values are 1, 5 and 10, so a default 0 is none of them.
+    /// </summary>
+    public enum Priority
+    {
+        Low = 1,
+        Medium = 5,
+        High = 10
+    }
+}

@@ -1,0 +1,16 @@
+namespace TelmeVan.Premisys
+{
+    /// <summary>
+    /// Unknown is 6, not 0, so a default value means MonitorPoint.
+    /// </summary>
+    public enum GlobalGroupType
+    {
+        MonitorPoint = 0,
+        ControlPoint = 1,
+        Elevator = 2,
+        Door = 3,
+        AlarmPointGroup = 4,
+        ElevatorFloorGroup = 5,
+        Unknown = 6
+    }
+}

@@ -1,0 +1,7 @@
+namespace TelmeVan
+{
+    /// <summary>
+    /// Same shape as Action; a method group converts to either type.
+    /// </summary>
+    public delegate void VoidVoidSignatureHandler();
+}

@@ -1,0 +1,24 @@
+namespace TelmeVan.Access.Common;
+
+using System;
+
+[Flags]
+public enum AccessPointStatusType
+{
+    /// <summary>
+    /// Each member is one bit, so a door status can hold several states together.
+    /// </summary>
+    Unlocked = 1,
+    ExitCycleInProgress = 2,
+    ForcedOpen = 4,
+    ForcedOpenMasked = 8,
+    /// <summary>
+    /// Names the case where forced open is both active and masked, value 12.
+    /// </summary>
+    ForcedOpenAndMasked = ForcedOpen | ForcedOpenMasked,
+    HeldOpen = 16,
+    HeldOpenMasked = 32,
+    HeldOpenAndMasked = HeldOpen | HeldOpenMasked,
+    HeldOpenPreAlarm = 64,
+    ExtendedHeldOpen = 128
+}

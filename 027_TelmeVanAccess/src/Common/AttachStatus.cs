@@ -1,0 +1,13 @@
+namespace TelmeVan.Access.Common;
+
+public enum AttachStatus : short
+{
+    NotAttached = 0,
+    AttachedPrimary = 1,
+    AttachedAlternate = 2,
+    /// <summary>
+    /// Value 3 is the bitwise OR of Primary (1) and Alternate (2).
+    /// </summary>
+    AttachedBoth = 3,
+    Unspecified = 4
+}

@@ -1,0 +1,61 @@
+namespace TelmeVan.Access.Common
+{
+    using System.ComponentModel;
+    using TelmeVan;
+    using TelmeVan.Extensions;
+    using System;
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Six shorts in sequential order: panel, door (ACR), floor, strike time, held-open time and
+    /// pre-held-open time.
+    /// </summary>
+    [Serializable, StructLayout(LayoutKind.Sequential, Pack=4)]
+    public struct MERC_CMD_UNLOCK
+    {
+        public short SCP_Number;
+        public short ACRNumber;
+        public short FloorNumber;
+        public short StrikeTime;
+        public short HeldOpenTime;
+        public short PreHeldOpenTime;
+
+        /// <summary>
+        /// Fixed 144-byte argument block, larger than the twelve-byte struct.
+        /// </summary>
+        private const int ARG_ARRAY_SIZE = 144;
+
+        /// <summary>
+        /// ToByteArray converts the instance to a byte array
+        /// </summary>
+        /// <returns></returns>
+        [Localizable(false)]
+        public byte[] ToByteArray()
+        {
+            byte[] byteArray = new byte[ARG_ARRAY_SIZE];
+
+            try
+            {
+                IntPtr unmanagedMemory = IntPtr.Zero;
+                unmanagedMemory = Marshal.AllocHGlobal(ARG_ARRAY_SIZE);
+
+                if (!unmanagedMemory.Equals(IntPtr.Zero))
+                {
+                    Marshal.StructureToPtr(this, unmanagedMemory, true);
+                    // Output keeps two zero bytes at the front, then 142 bytes from the block.
+                    Marshal.Copy(unmanagedMemory, byteArray, 2, ARG_ARRAY_SIZE - 2);
+
+                    // Freed only on the success path; the catch rethrows without freeing.
+                    Marshal.FreeHGlobal(unmanagedMemory);
+                }
+            }
+            catch (Exception ex)
+            {
+                ex.WriteToTrace();
+                throw;
+            }
+
+            return byteArray;
+        }
+    }
+}

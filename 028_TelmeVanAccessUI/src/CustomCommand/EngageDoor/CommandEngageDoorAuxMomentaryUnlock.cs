@@ -1,0 +1,32 @@
+using System;
+using TelmeVan.AccessUI.ActionApiClient;
+using TelmeVan.Common.Security;
+using TelmeVan.Premisys;
+
+namespace TelmeVan.AccessUI.CustomCommand.EngageDoor
+{
+    /// <summary>
+    /// Just calls AuxMomentaryUnlock using the ActionAPI
+    /// </summary>
+    public class CommandEngageDoorAuxMomentaryUnlock : CustomCommandBase
+    {
+        /// <summary>
+        /// Command Execute.
+        /// </summary>
+        public override void Execute()
+        {
+            if (CheckPermission())
+            {
+                var acr = PointBO as ACR;
+                if (acr == null) return;
+                var identity = (IDIdentity)System.Threading.Thread.CurrentPrincipal.Identity;
+                var sysUser = SysUser.Read(identity.Name);
+                var password = sysUser.Password;
+                using (var client = CommandEngageHelper.GetActionApiClient())
+                {
+                    client.ExecuteAction_AuxMomentaryUnlock(identity.Name, password, acr.Node_ID, (short)acr.StrikeMinimumTime, Environment.MachineName);
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,26 @@
+using System.Runtime.Serialization;
+
+namespace TelmeVan.API.Enums
+{
+    /// <summary>
+    /// Codes start at 1; zero is not a defined command.
+    /// </summary>
+    [DataContract]
+    public enum AreaSetCommand : short
+    {
+        [EnumMember]
+        Disable = 1,
+        [EnumMember]
+        Enable = 2,
+        [EnumMember]
+        SetOccupancy = 3,
+        [EnumMember]
+        SetSpecialOccupancy = 4,
+        [EnumMember]
+        ClearOccupancy = 5,
+        [EnumMember]
+        DisableMultiOccupanceRules = 6,
+        [EnumMember]
+        EnableStandardMultiOccupancy = 7
+    }
+}

@@ -1,0 +1,20 @@
+using System.Runtime.Serialization;
+
+namespace TelmeVan.API.Enums
+{
+    [DataContract]
+    public enum ControlPointCommand : short
+    {
+        [EnumMember]
+        Off = 1,
+        [EnumMember]
+        On = 2,
+        /// <summary>
+        /// Implicit values continue from On, so SinglePulse is 3 and RepeatingPulse is 4.
+        /// </summary>
+        [EnumMember]
+        SinglePulse,
+        [EnumMember]
+        RepeatingPulse
+    }
+}

@@ -1,0 +1,22 @@
+using System;
+using System.ServiceModel;
+using TelmeVan.APIClient.TransactionAPI;
+
+namespace TelmeVan.APIClient
+{
+    public class TransactionCallback : ITransactionAPICallback
+    {
+        #region ITransactionAPICallback Members
+
+        public void OnTransactionEvent(TransactionDetails transaction, DateTime timestamp)
+        {
+            TransactionEvent(transaction, timestamp);
+        }
+
+        #endregion
+
+        #region Events
+        public event TransactionEventHandler TransactionEvent;
+        #endregion
+    }
+}

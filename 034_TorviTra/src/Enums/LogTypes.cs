@@ -1,0 +1,9 @@
+namespace TorviTra.Enums
+{
+    public enum LogTypes
+    {
+        Error,
+        Info,
+        Debug
+    }
+}

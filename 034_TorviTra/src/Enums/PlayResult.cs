@@ -1,0 +1,10 @@
+namespace TorviTra.Enums
+{
+    public enum PlayResult
+    {
+        ConnectionFailed,
+        Error,
+        NoReplayVideo,
+        Success
+    }
+}

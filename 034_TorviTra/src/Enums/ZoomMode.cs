@@ -1,0 +1,8 @@
+namespace TorviTra.Enums
+{
+    public enum ZoomMode
+    {
+        Enabled = 0,
+        Disabled
+    }
+}

@@ -1,0 +1,9 @@
+namespace TorviTra.RestClient.Models
+{
+  public class FootageReply
+  {
+    public string StartTimeMs;
+
+    public string DurationMs;
+  }
+}

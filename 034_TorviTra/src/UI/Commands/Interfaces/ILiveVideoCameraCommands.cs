@@ -1,0 +1,11 @@
+using System.Windows.Input;
+
+namespace TorviTra.UI.Commands.Interfaces
+{
+    public interface ILiveVideoCameraCommands
+    {
+        ICommand MoveCommand { get; }
+        ICommand StopMovingCommand { get; }
+        ICommand ZoomCommand { get; }
+    }
+}
