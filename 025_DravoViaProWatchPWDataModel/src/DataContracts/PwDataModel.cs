@@ -18,7 +18,12 @@ namespace DravoVia.ProWatch.PWDataModel.DataContracts
         [EnumMember]
         WAIT = 2,
         [EnumMember]
-        CLEAR = 3
+        CLEAR = 3,
+        // Names used by PWCommon; without EnumMember they stay off the wire.
+        pwReceive = UNACK,
+        pwAck = ACK,
+        pwStillUnackWait = WAIT,
+        pwClear = CLEAR
     }
 
     /// <summary>
