@@ -307,7 +307,7 @@ namespace VelocityDoorGroups.MasterDoors
         /// </summary>
         public IDoorGroupResult Delete(bool bModifyRelatedItems)
         {
-            if (!_Security.CanSave)
+            if (!_Security.CanDelete)
                 throw new VelocityPermissionDeniedException("Access denied: Operator does not have permission to delete master door groups.", 11009);
 
             if (_IsNew)
