@@ -29,25 +29,12 @@ Partial Public Class frmMain
         TIMEZONE_ID = 4
     End Enum
 
-    Public Delegate Sub ActivityCreatedHandlerDelegate(ByVal lstInfo As List(Of Ralvaria.Models.ActivityData))
-    Public Delegate Sub AlarmCreatedHandlerDelegate(ByVal alarmData As Ralvaria.Models.AlarmActivityData)
-    Public Delegate Sub AlarmUpdatedDelegate(ByVal lst As List(Of Ralvaria.Models.AlarmActivityData))
-    Public Delegate Sub DisplayServiceStateDelegate(ByVal oState As Integer, ByVal sErr As String)
-    Public Delegate Sub PrintReportDelegate()
-    Public Delegate Sub ReaderChangeDelegate(ByVal rdr As Ralvaria.Models.ReaderData)
     Public Delegate Sub ReaderDoorChangeDelegate(ByVal rdr As Ralvaria.Models.ReaderData)
-    Public Delegate Sub ReaderStreamDelegate(ByVal rData As Ralvaria.Models.ReaderData)
     Private Delegate Sub RefreshZoneOccupanciesDelegate()
-    Public Delegate Sub ReloadActivityTreeViewDelegate()
     Public Delegate Sub RunReportMenuDelegate()
     Public Delegate Sub RunUpdateDisplayAsyncDelegate(ByVal bForceUpdate As Boolean)
     Private Delegate Sub ServerLogActivityDelegate(ByVal lstLM As List(Of Ralvaria.Utilities.Logging.LogEntry))
-    Public Delegate Sub SetTabPageDelegate(ByVal iTab As Integer)
     Public Delegate Sub SettingsChangedDelegate(ByVal settings As XPressEntry.cSettingsVariables)
-    Public Delegate Sub ShowErrorMessageDelegate(ByVal smsg As String)
-    Public Delegate Sub SyncStatusChangedDelegate(ByVal DMGuid As System.Guid, ByVal st As Ralvaria.Models.modXPEModelDataTypes.SyncType, ByVal bRunning As Boolean, ByVal bupdate As Boolean)
-    Public Delegate Sub UserHistoryClickedDelegate(ByVal sUserId As String)
-    Public Delegate Sub UserZoneChangedHandlerDelegate(ByVal lst As List(Of Ralvaria.Models.UserLastZoneData))
     Private Delegate Sub ZoneOccupanciesChangedDelegate()
 
     ''' <summary>

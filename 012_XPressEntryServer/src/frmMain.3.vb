@@ -32,9 +32,9 @@ Partial Public Class frmMain
         If bLoading Then UpdateSplashStatus(GetLocalizedResource("frmMain_1198_Connecting_to_XPE_Service"))
         Dim APIState As APIServicesState = StartupOrConnectToXPEServices(sResultMessage)
         If APIState = APIServicesState.SomeError Then AddToAppSpecificDatabaseLog(GetLocalizedResource("frmMain_1213_Error_Connecting_to_Service") & sResultMessage, Ralvaria.Utilities.Logging.LOG_TYPE.ltError)
-        DisplayGlobalServiceState(CType(APIState, Integer), sResultMessage)
+        DisplayServiceState(CType(APIState, Integer), sResultMessage)
 
-        g_UDFs = GetListOfUDFs()
+        g_UDFs = GetListOfUDFs(Nothing, Nothing)
 
         If m_bDBContainsAdminUser Then
             AttemptAutoLoginFromSID()
@@ -69,15 +69,15 @@ Partial Public Class frmMain
         Try
             Me.Enabled = False
             Dim sError As String = ""
-            FindOrCreateServerReader(sError:=sError)
+            FindOrCreateServerReader()
 
             If bLoading Then UpdateSplashStatus(GetLocalizedResource("frmMain_992_Converting_Pictures_to_Thumbnails_where_needed"))
             sError = ""
-            modDatabaseXPE.ConvertPicturesToThumbnails(sError, frmSplashScreen.lblProgress, ThumbnailSize:=g_Settings.ThumbnailSize, ThumbnailQuality:=g_Settings.ThumbnailQuality, UpdateFunc:=AddressOf UpdateUI)
+            modDatabaseXPE.ConvertPicturesToThumbnails(sError, frmSplashScreen.lblProgress, iThumbSIZE:=g_Settings.ThumbnailSize, iThumbQuality:=g_Settings.ThumbnailQuality, cbUpdateUI:=AddressOf UpdateUI)
 
             If bLoading Then UpdateSplashStatus(GetLocalizedResource("frmMain_996_Loading_Initial_Datagrid"))
 
-            LoadDataGrid(Nothing, dgvRecentAct, ConvertCboFilterIndexToDate(My.Settings._recent_activity_time_constant), iMaxRecords:=My.Settings._recent_activity_max_records, bDisplayImages:=My.Settings._display_recent_activity_images)
+            LoadDataGrid(Nothing, dgvRecentAct, ConvertCboFilterIndexToDate(My.Settings._recent_activity_time_constant), "", My.Settings._recent_activity_max_records, My.Settings._display_recent_activity_images)
             ' Setting FirstDisplayedScrollingRowIndex on an empty grid throws, so it is guarded by
             ' the row count.
             If dgvRecentAct.Rows.Count > 0 Then dgvRecentAct.FirstDisplayedScrollingRowIndex = 0
@@ -282,7 +282,7 @@ Partial Public Class frmMain
                 ' this is done to try and stop users from opening more than one edit form and possibly enter data into the wrong one
                 If g_frmAddEditInfo Is Nothing Then
                     Dim sError As String = ""
-                    Dim iReaderId As Integer = FindOrCreateServerReader(sError:=sError)
+                    Dim iReaderId As Integer = FindOrCreateServerReader()
                     g_frmAddEditInfo = New frmAddEditInfo(g_cXPEAPIServiceClient, g_Settings.AllVariables, iReaderId, sError, Me, g_UDFs, My.MySettings.Default)
                     AddHandler g_frmAddEditInfo.CloseError, AddressOf AcknowledgeErrorMsg
                 End If
@@ -296,7 +296,7 @@ Partial Public Class frmMain
             If tcMainTabs.SelectedTab Is tabEdit Then
                 If g_frmAddEditInfo Is Nothing Then
                     Dim sError As String = ""
-                    Dim iReaderId As Integer = FindOrCreateServerReader(sError:=sError)
+                    Dim iReaderId As Integer = FindOrCreateServerReader()
                     g_frmAddEditInfo = New frmAddEditInfo(g_cXPEAPIServiceClient, g_Settings.AllVariables, iReaderId, sError, Me, g_UDFs, My.MySettings.Default)
                     AddHandler g_frmAddEditInfo.CloseError, AddressOf AcknowledgeErrorMsg
                 End If
@@ -392,7 +392,7 @@ Partial Public Class frmMain
         End If
 
         ' The state is set to connected (1) without checking the service again.
-        DisplayGlobalServiceState(1, "Service Connected")
+        DisplayServiceState(1, "Service Connected")
         Me.Show()
     End Sub
 

@@ -381,7 +381,7 @@ Partial Public Class frmMain
             ' For a zone node, the view is forced to index 0 first. That change raises
             ' cboFilterView_SelectedIndexChanged, which refills the list itself, so this handler
             ' exits instead of filling twice.
-            If trvZonesDoors.SelectedNode.ImageIndex = When_Wants.enTrvZone Then
+            If trvZonesDoors.SelectedNode.ImageIndex = TREEVIEW_NODE.ZONE Then
                 If cboFilterView.SelectedIndex <> 0 Then
                     cboFilterView.SelectedIndex = 0
                     Exit Sub
@@ -407,7 +407,7 @@ Partial Public Class frmMain
         If e.Button = MouseButtons.Right Then
             Dim TreeNode As TreeNode = trvZonesDoors.GetNodeAt(e.X, e.Y)
             If TreeNode Is Nothing Then Return
-            If TreeNode.ImageIndex = When_Wants.enTrvZone Then
+            If TreeNode.ImageIndex = TREEVIEW_NODE.ZONE Then
                 Dim iZoneId As Integer = Val(TreeNode.Tag)
                 ' Muster zones get no context menu, so occupants cannot be sent outside from one.
                 Dim bIsMusteringZone = GetFieldFromID(iZoneId, "zones", "is_muster_point", CStr(False), Nothing, Nothing, "id", "", True)
