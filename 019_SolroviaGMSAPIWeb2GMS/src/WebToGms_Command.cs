@@ -22,12 +22,12 @@ namespace Solrovia.GMS_API.Web2GMS
     {
         public static string CmdPath()
         {
-            return GMSMonitor.GMSMonitor.GetInstance().ActiveServerSharePath + @"\WEB_INTERFACE\Web2GMS";
+            return GMSMonitor.GetInstance().ActiveServerSharePath + @"\WEB_INTERFACE\Web2GMS";
         }
 
         public static string ResponsePath()
         {
-            return GMSMonitor.GMSMonitor.GetInstance().ActiveServerSharePath + @"\WEB_INTERFACE\GMS2Web";
+            return GMSMonitor.GetInstance().ActiveServerSharePath + @"\WEB_INTERFACE\GMS2Web";
         }
     }
 
@@ -182,9 +182,10 @@ namespace Solrovia.GMS_API.Web2GMS
                 for (int i = 0; i < grgIn.ReaderAccess.Count; ++i)
                 {
                     ReaderAndTimezone reader = new ReaderAndTimezone();
-                    reader.ReaderNo = grgIn.ReaderAccess[i].Reader.ReaderId;
-                    reader.SiteNo = grgIn.ReaderAccess[i].Reader.SiteId;
-                    reader.TimeZoneID = grgIn.ReaderAccess[i].TZonePassport.ID;
+                    CardReaderAndTimezone access = (CardReaderAndTimezone)grgIn.ReaderAccess[i];
+                    reader.ReaderNo = access.Reader.ReaderId;
+                    reader.SiteNo = access.Reader.SiteId;
+                    reader.TimeZoneID = access.TZonePassport.ID;
                     grg.Readers[i] = reader; 
                 }
             }
@@ -238,7 +239,7 @@ namespace Solrovia.GMS_API.Web2GMS
                 gag.Grgs = new long[aGagWithReaders.GrgPassports.Count];
                 for (int i = 0; i < aGagWithReaders.GrgPassports.Count; ++i)
                 {
-                    gag.Grgs[i] = aGagWithReaders.GrgPassports[i].ID;
+                    gag.Grgs[i] = ((Passport)aGagWithReaders.GrgPassports[i]).ID;
                 }
             }
 

@@ -274,9 +274,8 @@ namespace SMS_API_SERVER
 
         public void Dispose()
         {
-            Finalize();
-            // Keeps the runtime from running the finalizer again after Dispose has already called
-            // it.
+            Cleanup();
+            // Keeps the runtime from running the finalizer after Dispose has already cleaned up.
             GC.SuppressFinalize(this);
         }
     }

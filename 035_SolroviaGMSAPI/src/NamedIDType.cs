@@ -23,6 +23,16 @@ namespace Solrovia.GMS_API
         eDepartment,
         ePersonTitle,
         eCardTransactionType,
-        eStaffPosition
+        eStaffPosition,
+
+        // The same kinds under the names other parts use.
+        None = eUnknownType,
+        CardType = eCardType, BOLT_CARD_TYPES = eCardType, NamedIDTypeCardType = eCardType,
+        CardStatus = eCardStatus, CARD_STATUS = eCardStatus,
+        CardUserType = eUserType, CARD_USER_TYPES = eUserType, NamedIDTypeAccessRight = eUserType,
+        Department = eDepartment, CARD_USER_DEPARTMENTS = eDepartment, CARD_DEPARTMENT = eDepartment,
+        Title = ePersonTitle, CARD_USER_TITLES = ePersonTitle,
+        CastType = eCardTransactionType,
+        StaffPosition = eStaffPosition
     }
 }

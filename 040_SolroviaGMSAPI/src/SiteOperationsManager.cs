@@ -15,7 +15,6 @@ using Solrovia.GMS_API.Database.Holidays;
 using Solrovia.GMS_API.Database.Outputs;
 using Solrovia.GMS_API.Database.Common;
 using Solrovia.GMS_API.SiteComm.RawCommands;
-using Solrovia.GMS_API.Location;
 using Solrovia.GMS_API.Database.Staff;
 using Solrovia.GMS_API.Database.KeyHolder;
 using Solrovia.GMS_API.Database.Readers;

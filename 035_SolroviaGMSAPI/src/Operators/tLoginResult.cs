@@ -15,5 +15,13 @@ namespace Solrovia.GMS_API.Operators
         ePASSWORD_EXP, 
         eTRY_AGAIN,
         eUNLICENSED,
+        // Other spellings used by the callers, and the outcomes they add.
+        LoginSuccess = eSUCCESS,
+        LOGIN_RESULT_OK = eSUCCESS,
+        LoginSuccessSecondLogon = 9,
+        AlreadyLoggedOn = 10,
+        LoginUnknownFailure = 11,
+        LOGIN_RESULT_GMS_SERVER_NOT_AVAILABLE = 12,
+        LOGIN_RESULT_DB_ERR = 13
     };
 }

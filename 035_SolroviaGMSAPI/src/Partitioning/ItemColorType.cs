@@ -11,5 +11,7 @@ namespace Solrovia.GMS_API.Partitioning
 	    eGrey,
 	    eBlack,
 	    eNotBlack,
+        // Other spellings used by the callers, and the outcomes they add.
+        tGreen
     }
 }

@@ -41,8 +41,17 @@ namespace Solrovia.GMS_API.GMS_Legacy.Files
 		/// This file may be located anywhere on the GMS server's share
 		/// subfolder has to be specifed in the FileName
 		/// </summary>
-		AnyFile
-	}
+		AnyFile,
+	    // Other spellings used by the callers, and the outcomes they add.
+        GFT_CRYSTAL_REPORT_TEMPLATE = CrystalReportTemplate,
+        GFT_PHOTO = CardholderPhoto,
+        GFT_SIGNATURE = CardholderSignature,
+        GFT_LICENSE_FILE = GMSLicence,
+        GFT_GMS_SERVERS_CONFIG = GMSServersConfig,
+        GFT_GMS_COMMON_INI = GMSCommonIni,
+        GFT_GENERIC_DATA = CDFTemplate,
+        GFT_ANY_FILE = AnyFile
+    }
 
 	/// <summary>
 	/// Reads, saves and lists files on the GMS server's share.

@@ -22,7 +22,8 @@ namespace Solrovia.GMS_API.AccessControl.AccessCard
             eInactiveCard = 0x04,
             eStolenCard = 0x05,
             eLostCard = 0x06,
-            eReplacedCard = 0x07
+            eReplacedCard = 0x07,
+            rstValid = eValidCard     // the name AccessCards uses
         }
     
         // Constructors

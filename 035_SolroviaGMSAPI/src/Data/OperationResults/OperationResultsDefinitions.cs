@@ -20,8 +20,13 @@ namespace Solrovia.GMS_API.Data.OperationResults
         Fail = 1,			///< All operations where sequential multiple configuration settings would/could fail at point of execution, while not currently failing at point of test.
         GeneralFailure,		///< All operations where there was a problem executing the configuration.
         NotEnoughPrivs,		///< All operations that is followed by checking the given operator privileges OR not allowed operation in the Xtended mode.
-        PartitioningBlocked /*! All operations that is blocked due to the partitioning parameters set to true 
+        PartitioningBlocked, /*! All operations that is blocked due to the partitioning parameters set to true 
                              *                                     along with the checking of the operator allowed privileges. */
+        // Other spellings used by the callers, and the outcomes they add.
+        Sucessful = Success,
+        GMS_RESULT__SUCCESS = Success,
+        GMS_RESULT__FAILURE = GeneralFailure,
+        GMS_RESULT__PERMISSION_DENIED = NotEnoughPrivs
     }
 
     /// <summary>
@@ -35,7 +40,11 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// </summary>
         Success = 0,        ///< The command has been successfully executed and the resopnse has been sent out.
         Unknown = 1,        ///< When comming for the statistics from invalid object ID - RTU.
-        GeneralFailure = 2	///<The command has been recieved but there was a general failure during the execution.
+        GeneralFailure = 2,	///<The command has been recieved but there was a general failure during the execution.
+        // Other spellings used by the callers, and the outcomes they add.
+        GmsMetricsRequestResult_Success = Success,
+        GmsMetricsRequestResult_Unknown = Unknown,
+        GmsMetricsRequestResult_GeneralFailure = GeneralFailure
     }
 
     /// <summary>
@@ -55,7 +64,11 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// <summary>
         /// Marked unused; kept so the numbering stays fixed.
         /// </summary>
-        TooMany = 5      	    ///< When the number of operators logged on is larger than the setting in the maximum license. NOT USED
+        TooMany = 5,      	    ///< When the number of operators logged on is larger than the setting in the maximum license. NOT USED
+        // Other spellings used by the callers, and the outcomes they add.
+        SuccessSecondLogon = 6,
+        AlreadyLoggedOn = 7,
+        FailureCommsFailure = 8
     }
 
     /// <summary>
@@ -74,7 +87,11 @@ namespace Solrovia.GMS_API.Data.OperationResults
         InvalidContactRank = 4,     ///< Duplicate handling order found, or handling order outside range.
         NotEnoughPrivs = 5,         ///< Cardholder privilege, or permission on operator profile, or allowed in Xtended mode.
         PartitioningBlocked = 6,    ///< When the partitioning param is set on and the operator is not allocated in any of the KH sites.
-        WrongOperation  = 7         ///< When the operator tries to create a KH staff in the non-KH supporting system
+        WrongOperation  = 7,         ///< When the operator tries to create a KH staff in the non-KH supporting system
+        // Other spellings used by the callers, and the outcomes they add.
+        KeyHolderOperationFailedCommsFailure = 8,
+        GMS_RESULT__SUCCESS = Success,
+        GMS_RESULT__PERMISSION_DENIED = NotEnoughPrivs
     }
 
     /// <summary>
@@ -96,7 +113,13 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// <summary>
         /// The number 127 in the note is a fixed queue limit; going past it gives this code.
         /// </summary>
-        TooManyTasks = 6            ///< When trying to add to the task queue task which cut the protocol requirements (127 tasks)
+        TooManyTasks = 6,            ///< When trying to add to the task queue task which cut the protocol requirements (127 tasks)
+        // Other spellings used by the callers, and the outcomes they add.
+        CardOperationDBCommsfailure = 7,
+        NoRights = NotEnoughPrivs,
+        Failed = GeneralFailure,
+        NoCodeDefined = 8,
+        CannotAccessSomePorts = 9
     }
 
     /// <summary>
@@ -106,7 +129,9 @@ namespace Solrovia.GMS_API.Data.OperationResults
     public enum eFagOperationResult
     {
         Success             = 0,    ///< The command has been successfully executed on the RTU.
-        GeneralFailure      = 1     ///< The command has been recieved but there was a general failure during the execution.
+        GeneralFailure      = 1,     ///< The command has been recieved but there was a general failure during the execution.
+        // Other spellings used by the callers, and the outcomes they add.
+        FagOperationFailedCommsFailure = 2
     }
 
 
@@ -122,7 +147,12 @@ namespace Solrovia.GMS_API.Data.OperationResults
         Success             = 0,    ///< The command has been successfully executed on the RTU.
         GeneralFailure      = 1,    ///< The command has been recieved but there was a general failure during the execution.
         InvalidParameters   = 2,
-        DuplicateConfig     = 3     ///< Already in alarm active queue.
+        DuplicateConfig     = 3,     ///< Already in alarm active queue.
+        // Other spellings used by the callers, and the outcomes they add.
+        GagAccessIDInUse = 4,
+        GagOperationFailedCommsFailure = 5,
+        NEGATIVE = InvalidParameters,
+        DUPLICATELE_NAME = DuplicateConfig
     }
 
     /// <summary>
@@ -138,7 +168,12 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// This suspension code has the same numbers as the acknowledge enum but carries no
         /// description.
         /// </summary>
-        DuplicateConfig     = 3
+        DuplicateConfig     = 3,
+        // Other spellings used by the callers, and the outcomes they add.
+        GrgAccessIDInUse = 4,
+        GrgOperationFailedCommsFailure = 5,
+        NEGATIVE = InvalidParameters,
+        DUPLICATELE_NAME = DuplicateConfig
     }
 
     /// <summary>
@@ -155,7 +190,12 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// <summary>
         /// Marked reserved.
         /// </summary>
-        WrongOperation          = 5     ///< Exceeded card table number. RESERVED
+        WrongOperation          = 5,     ///< Exceeded card table number. RESERVED
+        // Other spellings used by the callers, and the outcomes they add.
+        NoRights = NotEnoughPrivs,
+        Failed = GeneralFailure,
+        CannotAccessSomePorts = 9,
+        CodeMismatch = 10
     }
 
     /// <summary>
@@ -184,6 +224,11 @@ namespace Solrovia.GMS_API.Data.OperationResults
         OK                  = 0,	/// Operation has been successfully executed
 	    FileDoesNotExists   = 1,    /// The required file to opertaion does not exist.
 	    FileSame            = 2,	/// Attempting to open the same file for the same operation, as he current system configuration (export/import)
-	    WriteFailed         = 3		/// File write/read failed.
+	    WriteFailed         = 3,		/// File write/read failed.
+        // Other spellings used by the callers, and the outcomes they add.
+        FileOperationOk = OK,
+        Destination_file_not_found = FileDoesNotExists,
+        Destination_file_is_actual = FileSame,
+        GMS_RESULT__FILE_OPERATION_IS_SUCCESSFULL = OK
     }
 }

@@ -23,7 +23,9 @@ namespace Solrovia.GMS_API.Data.OperationResults
         /// Last member, with value 10; readers can use it as the fallback for states they do not
         /// recognise.
         /// </summary>
-        Unknown         /// Unknown
+        Unknown,         /// Unknown
+        // Other spellings used by the callers, and the outcomes they add.
+        LineStatusUnknown = Unknown
     }
 
     /// <summary>

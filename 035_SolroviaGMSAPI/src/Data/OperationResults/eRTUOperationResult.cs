@@ -11,5 +11,9 @@ namespace Solrovia.GMS_API.Data.OperationResults
         NotEnoughPrivs,
         PartitioningBlocked,
         WrongOperation,
+        // Other spellings used by the callers, and the outcomes they add.
+        RTUOperationFailedModemFailure = 5,
+        PERMISSION_DENIED = NotEnoughPrivs,
+        OPERATOR_CANNOT_SEE_RTU = PartitioningBlocked
     };
 }

@@ -7,5 +7,8 @@ namespace Solrovia.GMS_API.Data.OperationResults
     {
         Success = 0,
         GeneralFailure,
+        // Other spellings used by the callers, and the outcomes they add.
+        SiteModeRequestResult_Success = Success,
+        SiteModeRequestResult_GeneralFailure = GeneralFailure
     };
 }

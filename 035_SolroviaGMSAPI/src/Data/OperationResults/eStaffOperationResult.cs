@@ -11,5 +11,9 @@ namespace Solrovia.GMS_API.Data.OperationResults
         DuplicateVC,
         NotEnoughPrivs,
         WrongOperation,
+        // Other spellings used by the callers, and the outcomes they add.
+        StaffOperationFailedCommsFailure = 5,
+        GMS_RESULT__SUCCESS = Success,
+        GMS_RESULT__PERMISSION_DENIED = NotEnoughPrivs
     };
 }
