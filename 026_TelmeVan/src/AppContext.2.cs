@@ -632,7 +632,9 @@ namespace TelmeVan
         EngageGateway = 48,
         NdeLastSyncTime = 49,
         EngageLockSummary = 50,
-        ResidentActivity=51
+        ResidentActivity=51,
+        CardHolderSummary = 52,
+        SiteInfo = 53
 
     };
     #endregion enums

@@ -151,9 +151,8 @@ namespace TelmeVan
 		{
 			get
 			{
-				// Everything before the last backslash, so "C:\App\bin\TelmeVan.dll" gives
-				// "C:\App\bin". If there is no backslash, Substring gets -1 and throws.
-				return Assembly.GetExecutingAssembly().Location.Substring(0, Assembly.GetExecutingAssembly().Location.LastIndexOf("\\"));
+				// The folder of the assembly, so "C:\App\bin\TelmeVan.dll" gives "C:\App\bin".
+				return System.IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
 			}
 		}
 

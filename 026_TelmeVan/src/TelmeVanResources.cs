@@ -12,7 +12,7 @@ namespace TelmeVan {
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "15.0.0.0")]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
-    public class TelmeVanResources
+    public partial class TelmeVanResources
     {
         
         /// <summary>
@@ -1177,6 +1177,17 @@ namespace TelmeVan {
             {
                 return ResourceManager.GetString("UpdateDataError", resourceCulture);
             }
+        }
+    }
+}
+
+namespace TelmeVan
+{
+    public partial class TelmeVanResources
+    {
+        public static string ResidentDoorSiteLabel
+        {
+            get { return ResourceManager.GetString("ResidentDoorSiteLabel", resourceCulture); }
         }
     }
 }

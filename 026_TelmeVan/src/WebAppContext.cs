@@ -9,7 +9,7 @@ namespace TelmeVan {
     /// Application-wide context for the web host. The only instance is One, and its members stay
     /// null until Initialize has run.
     /// </summary>
-    public class WebAppContext : IAppContext {
+    public partial class WebAppContext : IAppContext {
         #region Private Members
 
         /// <summary>

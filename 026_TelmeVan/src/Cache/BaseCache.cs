@@ -1113,7 +1113,7 @@ namespace TelmeVan.Cache
                     // connection string. It does not use, or need, the context that loaded this
                     // row.
                     using (Premisys.PremisysDataContext pdData =
-                        new Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                        new Premisys.PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
                     {
                         // The query matches on TransactionCodeDescription_ID alone and runs when
                         // FirstOrDefault is called. FirstOrDefault gives null when no row matches.

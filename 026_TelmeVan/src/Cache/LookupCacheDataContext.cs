@@ -1,3 +1,4 @@
+using TelmeVan.Premisys;
 using System.Data;
 using System.Data.Linq;
 using System.Data.Linq.Mapping;
@@ -22,7 +23,7 @@ namespace TelmeVan.Cache {
         /// Takes the connection string from application settings.
         /// </summary>
         public LookupCacheDataContext() : 
-                base(Settings.Default.PremiSysConnectionString, mappingSource)
+                base(Properties.Settings.Default.PremiSysConnectionString, mappingSource)
 		{
 		}
 		public LookupCacheDataContext(string connection) : 

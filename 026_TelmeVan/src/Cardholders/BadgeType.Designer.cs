@@ -21,7 +21,7 @@ namespace TelmeVan.Cardholders
         {
             BadgeType badgeType = null;
 
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 badgeType = new BadgeType();
                 badgeType.Description = description;
@@ -33,7 +33,7 @@ namespace TelmeVan.Cardholders
         }
         public static void Update(short badgeTypeId, string description)
         {
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 var badgeType = db.BadgeTypes.Where(type => type.BadgeType_ID == badgeTypeId).FirstOrDefault();
                 if (badgeType != null)
@@ -47,7 +47,7 @@ namespace TelmeVan.Cardholders
         {
             BadgeType badgeType = null;
 
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 badgeType = db.BadgeTypes.Where(type => type.BadgeType_ID == badgeTypeId).FirstOrDefault();
             }
@@ -58,7 +58,7 @@ namespace TelmeVan.Cardholders
         {
             BadgeType badgeType = null;
 
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 badgeType = db.BadgeTypes.Where(type => type.Description.ToUpper() == description.ToUpper()).FirstOrDefault();
             }
@@ -67,7 +67,7 @@ namespace TelmeVan.Cardholders
         }
         public static void Delete(short badgeTypeId)
         {
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 var cardholderCards = db.Cardholder_Cards.Where(card => card.BadgeType_ID == badgeTypeId);
                 foreach (Cardholder_Card cardholderCard in cardholderCards)
@@ -83,7 +83,7 @@ namespace TelmeVan.Cardholders
         {
             System.Collections.ObjectModel.Collection<BadgeType> badgeTypes
                 = new System.Collections.ObjectModel.Collection<BadgeType>();
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 var bt = db.BadgeTypes.Select(badgeType => badgeType);
                 foreach (BadgeType badgeType in bt)
@@ -99,7 +99,7 @@ namespace TelmeVan.Cardholders
         {
             bool inUse = false;
 
-            using (CardholdersDataContext db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+            using (CardholdersDataContext db = new CardholdersDataContext(global::TelmeVan.AppContext.One.Settings.CardholdersDBConnStr))
             {
                 var cardholders = db.Cardholder_Cards.Where(card => card.BadgeType_ID == this.BadgeType_ID);
                 int cardholdersCount = cardholders.Count();

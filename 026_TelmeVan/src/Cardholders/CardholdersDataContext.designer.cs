@@ -377,27 +377,6 @@ namespace TelmeVan.Cardholders
         #endregion
     }
 
-    #region ICardHoldersDataContext definition
-
-    public interface ICardholdersDataContext
-    {
-        void SubmitChanges();
-        ITable<_CardHolder> _CardHolders { get; }
-        ITable<Automobile> Automobiles { get; }
-        ITable<State> States { get; }
-        ITable<BadgeType> BadgeTypes { get; }
-        ITable<CardholderExt> CardholderExts { get; }
-        ITable<CardholderKey> CardholderKeys { get; }
-        ITable<Department> Departments { get; }
-        ITable<Property> Properties { get; }
-        ITable<Cardholder_Card> Cardholder_Cards { get; }
-        ITable<Photo> Photos { get; }
-        ITable<Cardholder> Cardholders { get; }
-
-        ITable<TEntity> GetTable<TEntity>() where TEntity : class;
-    }
-
-    #endregion
 
     [global::System.Data.Linq.Mapping.TableAttribute(Name="dbo.[_CardHolder]")]
 	public class _CardHolder

@@ -199,9 +199,9 @@ namespace TelmeVan.Data
             var results = false;
             try
             {
-                if (relationSet.Count == 0) throw new ArgumentOutOfRangeException("relationSet", relationSet.Count, Resources.EmptyRelationset);
-                if (dataSetToSave.Tables.Count == 0) throw new ArgumentOutOfRangeException("dataSetToSave", dataSetToSave.Tables.Count, Resources.NoTables);
-                if (String.IsNullOrEmpty(changeUsername)) throw new ArgumentOutOfRangeException("changeUsername", changeUsername, Resources.ArgumentEmpty);
+                if (relationSet.Count == 0) throw new ArgumentOutOfRangeException("relationSet", relationSet.Count, Properties.Resources.EmptyRelationset);
+                if (dataSetToSave.Tables.Count == 0) throw new ArgumentOutOfRangeException("dataSetToSave", dataSetToSave.Tables.Count, Properties.Resources.NoTables);
+                if (String.IsNullOrEmpty(changeUsername)) throw new ArgumentOutOfRangeException("changeUsername", changeUsername, Properties.Resources.ArgumentEmpty);
 
                 // Only save if there are changes in the dataset.
                 if (dataSetToSave.HasChanges())
@@ -671,8 +671,8 @@ namespace TelmeVan.Data
             tableInformation = null;
             try
             {
-                if (relationSet.Count == 0) throw new ArgumentOutOfRangeException("relationSet", relationSet.Count, Resources.EmptyRelationset);
-                if (String.IsNullOrEmpty(tableName)) throw new ArgumentOutOfRangeException("tableName", tableName, Resources.ArgumentEmpty);
+                if (relationSet.Count == 0) throw new ArgumentOutOfRangeException("relationSet", relationSet.Count, Properties.Resources.EmptyRelationset);
+                if (String.IsNullOrEmpty(tableName)) throw new ArgumentOutOfRangeException("tableName", tableName, Properties.Resources.ArgumentEmpty);
 
                 // Loop through the relations to see if the table exists.
                 foreach (DBRelation dbRelationObject in relationSet)
@@ -690,7 +690,7 @@ namespace TelmeVan.Data
                 }
                 if (tableInformation == null)
                 {
-                    throw new Exception(string.Format(Resources.UnknownTable, tableName));
+                    throw new Exception(string.Format(Properties.Resources.UnknownTable, tableName));
                 }
             }
             catch (Exception objException)

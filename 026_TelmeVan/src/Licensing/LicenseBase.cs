@@ -102,7 +102,7 @@ namespace TelmeVan.Licensing
         [Localizable(false)]
         protected void Initialize(string licenseFilePath)
         {
-            var val = Redir(licenseFilePath.Substring(0, licenseFilePath.LastIndexOf("\\")));
+            var val = Redir(Path.GetDirectoryName(licenseFilePath));
 
             //because LicenseBase is also used for the OEMs and Demo version of activation at a later date this
             //algorithm will need to be replaced if we implement licensing for those products.
@@ -116,10 +116,10 @@ namespace TelmeVan.Licensing
                 CPAlgorithm = 16;
             }
 
-            // CPAlgorithmDrive takes the folder without its trailing backslash, while SemPath
+            // CPAlgorithmDrive takes the folder without its trailing separator, while SemPath
             // keeps it.
-            CPAlgorithmDrive = licenseFilePath.Substring(0, licenseFilePath.LastIndexOf("\\"));
-            SemPath = licenseFilePath.Substring(0, licenseFilePath.LastIndexOf("\\") + 1);
+            CPAlgorithmDrive = Path.GetDirectoryName(licenseFilePath);
+            SemPath = CPAlgorithmDrive + Path.DirectorySeparatorChar;
             // Set last, so a missing file throws only after the other settings are applied.
             LicenseFilePath = licenseFilePath;
         }

@@ -176,7 +176,7 @@ namespace TelmeVan.Logging
                             logProperties.Add(new KeyValuePair<string, string>("USER", WindowsIdentity.GetCurrent().Name));
 
                             // TelmeVan login username
-                            logProperties.Add(new KeyValuePair<string, string>("LOGIN", AppContext.One.Settings.Username));
+                            logProperties.Add(new KeyValuePair<string, string>("LOGIN", global::TelmeVan.AppContext.One.Settings.Username));
 
                             // Category
                             logProperties.Add(new KeyValuePair<string, string>("CATEGORY", category.ToString()));

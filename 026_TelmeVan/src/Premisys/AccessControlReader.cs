@@ -238,7 +238,7 @@ namespace TelmeVan.Premisys
         public static AccessControlReader Read(short acrId)
 		{
 			AccessControlReader reader = null;
-			using (PremisysDataContext dataContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (var dataContext = PremisysDataContextWrapper.DataContext)
 			{
 				// ACR_ID is the primary key, so SingleOrDefault returns one row or null when
 				// absent. The context is disposed before return, so the entity is no longer

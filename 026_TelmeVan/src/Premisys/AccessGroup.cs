@@ -19,7 +19,7 @@ namespace TelmeVan.Premisys
     /// node under namespace 90 or 115.
     /// </summary>
     [Table(Name="dbo.AccessGroup")]
-    public class AccessGroup : AccessUIBase, INotifyPropertyChanging, INotifyPropertyChanged
+    public partial class AccessGroup : AccessUIBase, INotifyPropertyChanging, INotifyPropertyChanged
     {
         #region Data
 
@@ -95,7 +95,7 @@ namespace TelmeVan.Premisys
         {
             Collection<AccessGroup> ret = new Collection<AccessGroup>();
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var db = PremisysDataContextWrapper.DataContext)
             {
                 // The join matches any node whose ID equals the group ID in either namespace. A
                 // group with a node in both namespaces is returned once per node.
@@ -135,7 +135,7 @@ namespace TelmeVan.Premisys
         {
             AccessGroup ret = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var db = PremisysDataContextWrapper.DataContext)
             {
                 // The ID is the primary key, so there is at most one row. Returns null when the ID
                 // is absent.
@@ -173,19 +173,19 @@ namespace TelmeVan.Premisys
         [Localizable(false)]
         public void Delete()
         {
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // Row removal is done by the ID_AccessGroupDelete stored procedure. The message is
                 // logged only when it returns without throwing.
                 db.ID_AccessGroupDelete(this.AccessGroup_ID);
-                AppContext.One.Logger.ServerLog(String.Format("The [DataContext] AccessGroup (ID={0}) is deleted.",
+                global::TelmeVan.AppContext.One.Logger.ServerLog(String.Format("The [DataContext] AccessGroup (ID={0}) is deleted.",
                     this.AccessGroup_ID), Category.DataUpdate);
             }
         }
 
         public void DeleteLinkToCardAccessGroup()
         {
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 db.ID_AccessGroupRemoveCardAccessGroup(this.AccessGroup_ID);
             }
@@ -200,7 +200,7 @@ namespace TelmeVan.Premisys
         {
             List<AccessLevel> ret;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // ToList runs the query before the context is disposed. A group with no levels
                 // gives an empty list.
@@ -219,7 +219,7 @@ namespace TelmeVan.Premisys
         {
             AccessGroup ret = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // Returns null when the ID already exists, so callers cannot tell "taken" from a
                 // failed insert.
@@ -240,7 +240,7 @@ namespace TelmeVan.Premisys
                     // Re-read after SubmitChanges so the returned entity is the stored row.
                     ret = (from ag in db.AccessGroups where ag.AccessGroup_ID == accessGroupId select ag).FirstOrDefault();
 
-                    AppContext.One.Logger.ServerLog(String.Format("The [DataContext] AccessGroup (ID={0}) is created.",
+                    global::TelmeVan.AppContext.One.Logger.ServerLog(String.Format("The [DataContext] AccessGroup (ID={0}) is created.",
                         accessGroupId), Category.DataUpdate);
                 }
             }
@@ -252,7 +252,7 @@ namespace TelmeVan.Premisys
         {
             AccessGroup ret = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 List<short> accessGroupIds = (from ag in db.AccessGroups select ag.AccessGroup_ID).ToList();
 
@@ -279,7 +279,7 @@ namespace TelmeVan.Premisys
         {
             Dictionary<short, short> ret = new Dictionary<short, short>();
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 var assignments = db.ID_AccessGroupDoorAssignments(accessGroupId);
 
@@ -309,7 +309,7 @@ namespace TelmeVan.Premisys
         {
             Dictionary<short, short> ret = new Dictionary<short, short>();
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 var assignments = db.ID_AccessGroupRalvariaReaderAssignments(accessGroupId);
 
@@ -336,7 +336,7 @@ namespace TelmeVan.Premisys
 
         public static Dictionary<short, short> EnumerateNdeAssignments(short accessGroupId)
         {
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // Returning inside the using block is fine because ToDictionary materializes
                 // before disposal. Unlike the other maps, a repeated NdeLock_ID throws
@@ -354,7 +354,7 @@ namespace TelmeVan.Premisys
         {
             ElevatorDictionary ret = new ElevatorDictionary();
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 var assignments = db.ID_AccessGroupElevatorAssignments(accessGroupId);
 
@@ -426,7 +426,7 @@ namespace TelmeVan.Premisys
         {
             List<Card> ret = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // Cards are matched through CardAccessGroups on Card_Number. The list is
                 // materialized before the context is disposed.
@@ -571,13 +571,13 @@ namespace TelmeVan.Premisys
         [Localizable(false)]
         public static void Create(short accessGroupId, short accessLevelId)
         {
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // The link is written by the ID_AccessGroupLevelCreate stored procedure, not
                 // through InsertOnSubmit.
                 db.ID_AccessGroupLevelCreate(accessGroupId, accessLevelId);
 
-                AppContext.One.Logger.ServerLog(String.Format("The AccessGroupLevel is created. AccessGroupId={0}, AccessLevelId={1}",
+                global::TelmeVan.AppContext.One.Logger.ServerLog(String.Format("The AccessGroupLevel is created. AccessGroupId={0}, AccessLevelId={1}",
                     accessGroupId, accessLevelId), Category.DataUpdate);
                 
             }

@@ -123,7 +123,7 @@ namespace TelmeVan.Premisys
 		public static Collection<UserLevel> Enumerate()
 		{
 			Collection<UserLevel> collection = null;
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// ToList loads the whole table first. The Node filter then runs in memory as
 				// ordinary C# rather than being translated to SQL. Rows whose Node is null are
@@ -137,7 +137,7 @@ namespace TelmeVan.Premisys
 		public static UserLevel Read(short userLevelId)
 		{
 			UserLevel readResult = null;
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				var query = db.UserLevels.FirstOrDefault(ul => ul.UserLevel_ID == userLevelId);
 
@@ -163,7 +163,7 @@ namespace TelmeVan.Premisys
 			get
 			{
 				UserLevel readResult = null;
-				using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+				using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 				{
 					var query = db.UserLevels.FirstOrDefault(ul => ul.UserLevel_ID == 0);
 					readResult = query;
@@ -835,7 +835,7 @@ namespace TelmeVan.Premisys
 
 		public static void SetColor(TelmeVan.Cache.TransactionCode transactionCode, int backColor, int foreColor)
 		{
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// Loads through this same db so the row is tracked by the context that submits. A
 				// row from the one-argument Load belongs to a disposed context, and edits made to
@@ -879,7 +879,7 @@ namespace TelmeVan.Premisys
 		public static TransactionColor Load(TelmeVan.Cache.TransactionCode transactionCode)
 		{
 			TransactionColor result = null;
-			using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (var db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// Matches all three key columns, so at most one row can come back.
 				var items = from c in db.TransactionColors
@@ -1050,7 +1050,7 @@ namespace TelmeVan.Premisys
 
 		public static void SetUserDescription(TransactionCodeDescription transactionCodeDescription, string description)
 		{
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// The culture expression does not involve the row, so it is evaluated locally and
 				// sent as a parameter. The match therefore depends on the calling thread's
@@ -1072,7 +1072,7 @@ namespace TelmeVan.Premisys
 
 	   public static void SetUserDescription(TelmeVan.Cache.TransactionCode transactionCode, string description)
 		{
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				TransactionCodeDescription item = db.TransactionCodeDescriptions.
 					Where(d => transactionCode.TransactionCodeDescription_ID == d.TransactionCodeDescription_ID &&
@@ -1088,7 +1088,7 @@ namespace TelmeVan.Premisys
 		public static TransactionCodeDescription Load(TelmeVan.Cache.TransactionCode transactionCode)
 		{
 			TransactionCodeDescription result = null;
-			using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (var db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// Null when no description exists for the current UI culture; no other culture is
 				// tried.

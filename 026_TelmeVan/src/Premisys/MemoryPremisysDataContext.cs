@@ -1,3 +1,4 @@
+using AccessPointStatus = TelmeVan.Cache.AccessPointStatus;
 using System;
 using System.Collections.Generic;
 using System.Data.Linq;
@@ -10,7 +11,7 @@ namespace TelmeVan.Premisys
     /// MemoryTable, created on first access and kept for the context's lifetime. Tests that take a
     /// fresh context start with every table empty. Data is never shared between two instances.
     /// </summary>
-    public class MemoryPremisysDataContext : IMockDataContext
+    public class MemoryPremisysDataContext : IPremisysDataContext
     {
         /// <summary>
         /// Holds at most one table per entity type, keyed by the entity's Type. Both GetTable

@@ -38,7 +38,7 @@ namespace TelmeVan.Premisys {
 		public static MonitorPointGroup Read(short monitorPointGroupId)
 		{
 			MonitorPointGroup monitorPointGroup = null;
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// MPG_ID is the primary key, so at most one row matches. FirstOrDefault returns
 				// null when the id is not found.
@@ -51,7 +51,7 @@ namespace TelmeVan.Premisys {
 		public static List<MonitorPointGroup> Enumerate()
 		{
 			List<MonitorPointGroup> monitorPointGroups = null;
-			using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
 			{
 				// An empty table gives an empty list, not null.
 				monitorPointGroups = db.MonitorPointGroups.ToList();
@@ -84,7 +84,7 @@ namespace TelmeVan.Premisys {
             get
             {
                 List<Node> Points = null;
-                using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
                 {
                     // A group row matches a node only when both namespace and id agree, so the
                     // same id in another namespace is not joined.
@@ -110,7 +110,7 @@ namespace TelmeVan.Premisys {
         {
             List<MonitorPointGroupPoint> Points = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 Points =
                 (from mpgp in db.MonitorPointGroupPoints
@@ -127,7 +127,7 @@ namespace TelmeVan.Premisys {
         {
             List<MonitorPointGroupPoint> Points = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 Points =
                 (from mpgp in db.MonitorPointGroupPoints
@@ -145,7 +145,7 @@ namespace TelmeVan.Premisys {
         {
             List<MonitorPointGroupPoint> Points = null;
 
-            using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext db = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 Points =
                 (from mpgp in db.MonitorPointGroupPoints

@@ -16,7 +16,7 @@ namespace TelmeVan.Premisys
     /// compare equal whatever their UI_ID.
     /// </summary>
     [Table(Name = "dbo.Node")]
-    public class Node : INotifyPropertyChanging, INotifyPropertyChanged
+    public partial class Node : INotifyPropertyChanging, INotifyPropertyChanged
     {
         /// <summary>
         /// Filled on the first lookup that needs it and never refreshed. Namespaces added after
@@ -61,7 +61,7 @@ namespace TelmeVan.Premisys
         /// </summary>
         public static Node GetNode(short namespaceId, short nodeId)
         {
-            using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var db = PremisysDataContextWrapper.DataContext)
             {
                 // The two Where calls combine into one AND filter in the SQL sent.
                 var result = db.Nodes.Where(node => node.NameSpace_ID == namespaceId).Where(node => node.Node_ID == nodeId).FirstOrDefault();

@@ -42,7 +42,7 @@ namespace TelmeVan.Premisys
         public static System.Collections.Generic.List<PluginPointDeviceLink> GetLinkedDevices(Nullable<short> pointNamespace_ID, short pointNode_ID)
         {
             System.Collections.Generic.List<PluginPointDeviceLink> links = null;
-            using (PremisysDataContext ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext ctx = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // ToList runs the query while the context is still open; a deferred query
                 // enumerated after the using block would fail on a disposed context.
@@ -56,7 +56,7 @@ namespace TelmeVan.Premisys
         public static PluginPointDeviceLink GetLinkedDeviceByID(int linkedDeviceID)
         {
             PluginPointDeviceLink link = null;
-            using (PremisysDataContext ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext ctx = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // FirstOrDefault returns null when no link has this ID.
                 link = ctx.ID_PluginPointDeviceLinkRead(linkedDeviceID, null, null, null, null)
@@ -69,7 +69,7 @@ namespace TelmeVan.Premisys
         public static List<PluginPointDeviceLink> GetLinkedDevicesWithName(Guid userId, short pointNamespaceId, short pointNodeId)
         {
             var links = new List<PluginPointDeviceLink>();
-            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var context = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // This is read once from the calling thread's principal before the query is built,
                 // so the query gets it as a fixed value rather than checking roles per row.
@@ -130,7 +130,7 @@ namespace TelmeVan.Premisys
             get
             {
                 System.Collections.Generic.List<PluginPointDeviceLink> links = null;
-                using (PremisysDataContext ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                using (PremisysDataContext ctx = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
                 {
                     links = ctx.ID_PluginPointDeviceLinkRead(null, null, null, null, null)
                         .Select(link => new PluginPointDeviceLink(link))
@@ -143,7 +143,7 @@ namespace TelmeVan.Premisys
         public static PluginPointDeviceLink Read(int linkId)
         {
             PluginPointDeviceLink link = null;
-            using (PremisysDataContext ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext ctx = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 link = ctx.ID_PluginPointDeviceLinkRead(linkId, null, null, null, null)
                     .Select(l => new PluginPointDeviceLink(l))
@@ -189,7 +189,7 @@ namespace TelmeVan.Premisys
             short? pointNamespace_Id, short pointNode_Id, 
             short deviceNamespace_Id, short deviceNode_Id, bool isLinked, bool isDefault)
         {
-            using (PremisysDataContext ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext ctx = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // When isLinked is false, only linkId is used and the point, device and default
                 // arguments are ignored.

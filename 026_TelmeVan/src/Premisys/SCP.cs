@@ -750,7 +750,7 @@ namespace TelmeVan.Premisys
         public static SCP Read(short scpId)
         {
             SCP scp;
-            using (TelmeVan.Premisys.PremisysDataContext db = new TelmeVan.Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var db = PremisysDataContextWrapper.DataContext)
             {
                 // SCP_ID is the key, so at most one row matches. An unknown id gives null.
                 scp = (from c in db.SCPs
@@ -767,7 +767,7 @@ namespace TelmeVan.Premisys
         public static SCP Read(int scpId)
         {
             SCP s = null;
-            using (TelmeVan.Premisys.PremisysDataContext db = new TelmeVan.Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var db = PremisysDataContextWrapper.DataContext)
             {
                 s = (from scp in db.SCPs
                      where (scp.SCP_ID == scpId)
@@ -800,7 +800,7 @@ namespace TelmeVan.Premisys
             get
             {
                 List<SIO> ios = null;
-                using (TelmeVan.Premisys.PremisysDataContext db = new TelmeVan.Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                using (var db = PremisysDataContextWrapper.DataContext)
                 {
                     ios = (from sio in db.SIOs
                            where (sio.SCP_ID == SCP_ID)

@@ -126,7 +126,7 @@ namespace TelmeVan.Premisys
 
 			// ToList runs the query while the context is still open. Enumerating the query after
 			// disposal would fail.
-			using (PremisysDataContext dbr = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (var dbr = PremisysDataContextWrapper.DataContext)
 			{
 				results = dbr.Sites.ToList();
 			}
@@ -138,7 +138,7 @@ namespace TelmeVan.Premisys
 		{
 			Site result = null;
 
-			using (PremisysDataContext dbr = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+			using (var dbr = PremisysDataContextWrapper.DataContext)
 			{
 				// Null when no site has this id.
 				result = dbr.Sites.FirstOrDefault(s => s.SITE_ID == siteId);
@@ -155,7 +155,7 @@ namespace TelmeVan.Premisys
 
 				// Each read of this property opens a new context and queries again. Nothing is
 				// cached.
-				using (PremisysDataContext dbr = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+				using (var dbr = PremisysDataContextWrapper.DataContext)
 				{
 					result = dbr.Channels.Where(ch => ch.SITE_ID == this.SITE_ID).ToList();
 				}

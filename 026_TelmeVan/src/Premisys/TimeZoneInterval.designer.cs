@@ -204,7 +204,7 @@ namespace TelmeVan.Premisys
       get
       {
         List<DayOfWeek> dayList = new List<DayOfWeek>();
-        using (PremisysDataContext context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+        using (PremisysDataContext context = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
         {
           var days = context.DayFlags.Where(day => (DayMask & day.DayFlag1) == day.DayFlag1).OrderBy(day => day.DayFlag1).Select(day => day.Name).ToList();
           foreach (string dayName in days)
@@ -222,7 +222,7 @@ namespace TelmeVan.Premisys
       get
       {
         List<Holiday> holidays = null;
-        using (PremisysDataContext context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+        using (PremisysDataContext context = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
         {
           List<short> holidayTypesChecked = new List<short>();
 
@@ -271,7 +271,7 @@ namespace TelmeVan.Premisys
     public static System.Collections.Generic.List<TimeZoneInterval> Enumerate()
     {
       List<TimeZoneInterval> timeZoneIntervals = null;
-      using (PremisysDataContext context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+      using (PremisysDataContext context = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
       {
         timeZoneIntervals = context.TimeZoneIntervals.ToList<TimeZoneInterval>();
       }
@@ -282,7 +282,7 @@ namespace TelmeVan.Premisys
     {
       TimeZoneInterval timeZoneInterval = null;
 
-      using (PremisysDataContext context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+      using (PremisysDataContext context = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
       {
         timeZoneInterval = context.TimeZoneIntervals
               .FirstOrDefault(tzi => tzi.Interval_ID == intervalId);

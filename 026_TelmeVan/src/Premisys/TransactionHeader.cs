@@ -1319,7 +1319,7 @@ namespace TelmeVan.Premisys {
                 // If the table is empty, the start of today is returned.
                 DateTime dt = DateTime.Now.StartOfDay();
 
-                using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
                 {
                     // 10 * 60 = 600 seconds, so a Min scan over a large table may run for up to
                     // ten minutes before timing out.
@@ -1348,7 +1348,7 @@ namespace TelmeVan.Premisys {
                 // If the table is empty, the end of today is returned.
                 DateTime dt = DateTime.Now.EndOfDay();
 
-                using (var dc = new PremisysDataContext (AppContext.One.Settings.SystemDBConnStr))
+                using (var dc = new PremisysDataContext (global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
                 {
                     dc.CommandTimeout = 10 * 60;
 
@@ -1371,7 +1371,7 @@ namespace TelmeVan.Premisys {
         {
             int recordCount = 0;
 
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // No CommandTimeout is set, so this count uses the context's default timeout,
                 // unlike the date properties.
@@ -1405,7 +1405,7 @@ namespace TelmeVan.Premisys {
         {
             int recordCount = 0;
 
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // beforeDate.StartOfDay() does not depend on th, so LINQ to SQL evaluates it
                 // locally and sends the result as a parameter; the extension itself never has to
@@ -1425,7 +1425,7 @@ namespace TelmeVan.Premisys {
         {
             int recordCount = 0;
 
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 // Both bounds are computed locally before the query is sent. Both comparisons are
                 // inclusive.
@@ -1445,7 +1445,7 @@ namespace TelmeVan.Premisys {
             int result = TransactionHeader.Count();
 
             // Delete the all transaction records
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 try
                 {
@@ -1492,7 +1492,7 @@ namespace TelmeVan.Premisys {
             int result = TransactionHeader.Count(beforeDate);
 
             // Delete the transaction records earlier than the provided date
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 try
                 {
@@ -1529,7 +1529,7 @@ namespace TelmeVan.Premisys {
             int result = TransactionHeader.Count(firstDate, lastDate);
 
             // Delete the transaction records between the provided dates
-            using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (var dc = new PremisysDataContext(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 try
                 {
@@ -1637,7 +1637,7 @@ namespace TelmeVan.Premisys {
         {
             // The connection is opened before Fill, so the adapter leaves it open and the using
             // block closes it.
-            using (var conn = new SqlConnection(AppContext.One.Settings.SystemDBConnStr))
+            using (var conn = new SqlConnection(global::TelmeVan.AppContext.One.Settings.SystemDBConnStr))
             {
                 conn.Open();
 

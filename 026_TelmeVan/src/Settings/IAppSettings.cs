@@ -9,7 +9,7 @@ namespace TelmeVan.Settings
     /// SystemTablesCount, RememberUsername, ShowAdvancedUI) are strings; callers must parse them
     /// and handle text that does not parse.
     /// </summary>
-    public interface IAppSettings
+    public interface IAppSettings : TelmeVan.Licensing.IApplicationLicenseInfo
     {
         string DefaultPolicy { get; }
 

@@ -13,6 +13,7 @@ namespace TelmeVan.Utilities
     {
         None = 0,
         Increment = 0x1,
-        Decrement = 0x2
+        Decrement = 0x2,
+        Random = 0x4
     }
 }

@@ -72,7 +72,7 @@ namespace TelmeVan.Utilities
             }
             catch (CryptographicException)
             {
-                AppContext.One.Logger.Log($"Warning: Unable to decrypt Microsoft DPA cypher.");
+                global::TelmeVan.AppContext.One.Logger.Log($"Warning: Unable to decrypt Microsoft DPA cypher.");
                 return null;
             }
         }

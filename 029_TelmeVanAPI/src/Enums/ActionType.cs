@@ -76,6 +76,22 @@ namespace TelmeVan.API.Enums
         [EnumMember]
         RackBackLock = 134,
         [EnumMember]
-        RackBackLockout = 135
+        RackBackLockout = 135,
+        [EnumMember]
+        CabinetLEDControl = 136,
+        [EnumMember]
+        CabinetBuzzerControl = 137,
+        [EnumMember]
+        CabinetLockRelayControl = 138,
+        [EnumMember]
+        CabinetPowerControl = 139,
+        [EnumMember]
+        CabinetConfiguration = 140,
+        [EnumMember]
+        EnableCabinetDTR = 141,
+        [EnumMember]
+        EnableCabinetNoIAC = 142,
+        [EnumMember]
+        EnableCabinetIgnoreDoor = 143
     }
 }

@@ -186,7 +186,8 @@ namespace TelmeVan.Common.FileDownload
         }
 
         /// <summary>
-        /// Walks up until it reaches a directory whose parent exists, and creates that directory.
+        /// Walks up until it reaches a directory whose parent exists, and creates the directories
+        /// from there down to this one.
         /// </summary>
         static bool CreateParentFolder(DirectoryInfo directory)
         {
@@ -197,7 +198,7 @@ namespace TelmeVan.Common.FileDownload
                     System.IO.Directory.CreateDirectory(directory.FullName);
                     return true;
                 }
-                return CreateParentFolder(directory.Parent);
+                return CreateParentFolder(directory.Parent) && CreateParentFolder(directory);
             }
             catch (Exception ex)
             {

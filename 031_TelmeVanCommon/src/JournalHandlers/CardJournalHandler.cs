@@ -10,6 +10,8 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.Common.JournalHandlers
 {
+    using Resources = TelmeVan.Common.Properties.Resources;
+
 	/// <summary>
 	/// Writes journal entries for one card. An instance captures the card's state before editing;
 	/// JournalChanges compares it with the final state and logs each difference. The static methods

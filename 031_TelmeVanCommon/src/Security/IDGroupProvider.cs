@@ -11,7 +11,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.Common.Security
 {
-    public class IDGroupProvider : GroupProvider
+    public partial class IDGroupProvider : GroupProvider
     {
         private volatile IAppContext _context;
 

@@ -22,7 +22,7 @@ namespace TelmeVan.Integrations.IdentityOne
         /// </summary>
         public static bool IsAvailable()
         {
-            return AppContext.One.IsFeatureEnabled(LicensedFeature.IdentityOne)
+            return global::TelmeVan.AppContext.One.IsFeatureEnabled(LicensedFeature.IdentityOne)
                 && (!string.IsNullOrEmpty(GetMorphoManagerInstallPathFromRegistry()) || !string.IsNullOrEmpty(GetBioManagerEmbeddedEnrollmentClientPath()));
         }
 

@@ -616,7 +616,7 @@ namespace TelmeVan.Licensing.LicenseFiles
 
                 telmevanLicense.SetVarChar(SKGETVARCHAR.SKF_DashboardAccessKind, SKSubscriptionAccessKind.Trial.ToString());
                 telmevanLicense.SetVarChar(SKGETVARCHAR.SKF_DashboardAccessExpDate, expirationDateTime.ToString(CultureInfo.InvariantCulture));
-                telmevanLicense.SetUserOption((int)LicensedFeature.TelmevanDashboard, true);
+                telmevanLicense.SetUserOption((int)LicensedFeature.Dashboard, true);
                 return SubscriptionLicenseActivationResult.Success;
             }
 
@@ -644,7 +644,7 @@ namespace TelmeVan.Licensing.LicenseFiles
 
                 telmevanLicense.SetVarChar(SKGETVARCHAR.SKF_DashboardAccessKind, SKSubscriptionAccessKind.Full.ToString());
                 telmevanLicense.SetVarChar(SKGETVARCHAR.SKF_DashboardAccessExpDate, expirationDateTime.ToString(CultureInfo.InvariantCulture));
-                telmevanLicense.SetUserOption((int)LicensedFeature.TelmevanDashboard, true);
+                telmevanLicense.SetUserOption((int)LicensedFeature.Dashboard, true);
                 return SubscriptionLicenseActivationResult.Success;
             }
 
@@ -678,7 +678,7 @@ namespace TelmeVan.Licensing.LicenseFiles
                 var expiryDate = CalculateOldExpiration(getResult, year, month, day);
                 DateTime newExpirationDate = expiryDate.AddYears(1);
                 telmevanLicense.SetVarDate(SKGETVARDATE.SKF_MobileAccessMaintenanceDate, newExpirationDate.Month, newExpirationDate.Day, newExpirationDate.Year);
-                telmevanLicense.SetUserOption((int)LicensedFeature.PremiSysRestApiFeature, true);
+                telmevanLicense.SetUserOption((int)LicensedFeature.PremiSysRestApi, true);
                 return SubscriptionLicenseActivationResult.Success;
             }
 

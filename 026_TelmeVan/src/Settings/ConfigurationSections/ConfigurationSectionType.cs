@@ -7,6 +7,7 @@ namespace TelmeVan.Settings.ConfigurationSections
         /// </summary>
         Unspecified = 0,
         Database = 1,
-        ConfigFile = 2
+        ConfigFile = 2,
+        Unknown = 3
     }
 }

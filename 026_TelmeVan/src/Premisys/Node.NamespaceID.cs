@@ -1,0 +1,31 @@
+namespace TelmeVan.Premisys
+{
+    public partial class Node
+    {
+        /// <summary>
+        /// The namespace IDs of the hardware nodes, as NameSpaceIdEnum numbers them. The kinds of
+        /// lock, gateway and panel that NameSpaceIdEnum does not list get negative values, which no
+        /// node has.
+        /// </summary>
+        public enum NamespaceID : short
+        {
+            eSite = NameSpaceIdEnum.Site,
+            eChannel = NameSpaceIdEnum.Channel,
+            eScp = NameSpaceIdEnum.SCP,
+            eDoor = NameSpaceIdEnum.Door,
+            eElevator = NameSpaceIdEnum.Elevator,
+            eElevator_Floor = NameSpaceIdEnum.ElevatorFloor,
+            eResidentDoor = NameSpaceIdEnum.ResidentDoor,
+            eSchlageNdl = -1,
+            eSchlageENLock = -2,
+            eAssaAbloy = -3,
+            eSallisPort = -4,
+            eAurora = -5,
+            eLcnLock = -6,
+            eLcnGateway = -7,
+            eSchlageGateway = -8,
+            eAdaptorPanel = -9,
+            eExecutiveSeries = -10,
+        }
+    }
+}
