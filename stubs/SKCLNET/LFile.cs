@@ -66,11 +66,11 @@ namespace SKCLNET
         /// <summary>No activation dialog here: it reports a cancel (0).</summary>
         public int ShowEZTriggerDlg(int flags, ref int value) { return 0; }
 
-        /// <summary>Every trigger code is refused (-1).</summary>
+        /// <summary>Every trigger code is refused: the callers read 0 as a rejected code.</summary>
         public int TCode(int regKey1, int regKey2, int guiCode, int compNo, ref int value)
         {
             LastErrorString = "Trigger code refused.";
-            return -1;
+            return 0;
         }
 
         public string GetUserString(int index)

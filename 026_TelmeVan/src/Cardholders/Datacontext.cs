@@ -990,7 +990,7 @@ public class Cardholder_Card : INotifyPropertyChanging, INotifyPropertyChanged
 	/// </summary>
 	public static void Delete(long cardNumber)
 	{
-		using (var db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+		using (var db = CardholdersDataContextWrapper.DataContext)
 		{
 			var card = db.Cardholder_Cards.FirstOrDefault(c => c.Card_Number == cardNumber);
 			if (card != null)
@@ -1016,7 +1016,7 @@ public class Cardholder_Card : INotifyPropertyChanging, INotifyPropertyChanged
 	public static Cardholder_Card Read(long cardNumber)
 	{
 		Cardholder_Card cardholderCard = null;
-		using (var db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
+		using (var db = CardholdersDataContextWrapper.DataContext)
 		{
 			cardholderCard = db.Cardholder_Cards.Where(card => card.Card_Number == cardNumber).FirstOrDefault();
 		}

@@ -1,0 +1,26 @@
+using TelmeVan.Cardholders;
+using Xunit;
+
+namespace TelmeVan.Tests
+{
+    public class CardholderCardTests
+    {
+        [Fact]
+        public void DeletingACardRemovesItsRowAndLeavesTheOthers()
+        {
+            using (CardholdersDataContextWrapper.UseMemoryContext())
+            {
+                var db = CardholdersDataContextWrapper.DataContext;
+                db.Cardholder_Cards.InsertOnSubmit(new Cardholder_Card { Card_Number = 1001, CardHolder_ID = 7 });
+                db.Cardholder_Cards.InsertOnSubmit(new Cardholder_Card { Card_Number = 1002, CardHolder_ID = 7 });
+                db.SubmitChanges();
+
+                Cardholder_Card.Delete(1001);
+                Cardholder_Card.Delete(5555);
+
+                Assert.Null(Cardholder_Card.Read(1001));
+                Assert.Equal(7, Cardholder_Card.Read(1002).CardHolder_ID);
+            }
+        }
+    }
+}
