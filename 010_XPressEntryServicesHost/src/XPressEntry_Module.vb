@@ -185,25 +185,6 @@ Partial Public Module modXpressEntry
         BAD_REQUEST = 3
     End Enum
 
-    Public Enum OS_VERSION
-        UNKNOWN
-        WINDOWS_3_1
-        WINDOWS_95
-        WINDOWS_98
-        WINDOWS_98_SECOND
-        WINDOWS_ME
-        WINDOWS_NT_3_51
-        WINDOWS_NT_4
-        WINDOWS_2000
-        WINDOWS_XP
-        WINDOWS_2003
-        WINDOWS_VISTA
-        WINDOWS_2008
-        WINDOWS_7
-        WINDOWS_CE
-        UNIX
-    End Enum
-
     Private Class XPEBadgePrinter
         Private m_dvBadgePrinting As XPressBadge.Controls.DrawingViewer = Nothing
         Public sPrintSettings As System.Drawing.Printing.PageSettings

@@ -11,7 +11,7 @@ Partial Public Class cXPERFID
     ''' again whenever the last reader goes.
     ''' </summary>
     Public m_ManagementClass As Ralvaria.RFID.modRFIDManager.cRFIDManager = Nothing
-    Dim m_db As DatabaseHelper = Nothing
+    Dim m_db As Ralvaria.Utilities.cDb = Nothing
 
     Public Event LogDownloaded(lst As List(Of Ralvaria.Models.ActivityData)) 'RFID Logs Added
     Public Sub RaiseLogDownloaded(lst As List(Of Ralvaria.Models.ActivityData))
@@ -40,7 +40,7 @@ Partial Public Class cXPERFID
     ''' <summary>
     ''' No reader manager is created here; the first load that finds reader rows creates it.
     ''' </summary>
-    Public Sub New(db As DatabaseHelper, serviceHost As cXPEServiceHost)
+    Public Sub New(db As Ralvaria.Utilities.cDb, serviceHost As cXPEServiceHost)
         m_db = db
         m_serviceHost = serviceHost
     End Sub

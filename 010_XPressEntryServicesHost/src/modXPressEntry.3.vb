@@ -132,16 +132,16 @@ Partial Public Module modXpressEntry
         colParams.Add(modDatabase.NewDbParameter("badge_no", DbType.String, sBadge))
 
         Dim SQL As String = ""
-        Dim iConnType As Ralvaria.Utilities.DB_TYPES = Ralvaria.DatabaseSync.modDatabase.g_iConnType
+        Dim iConnType As Ralvaria.DatabaseSync.modDatabase.DB_TYPES = Ralvaria.DatabaseSync.modDatabase.g_iConnType
         ' The type of a passed-in connection wins over the global setting, because SQLite needs
         ' LIMIT 1 where SQL Server needs TOP 1 in the subquery.
         If TypeOf conn Is SQLiteConnection Then
             'We have been passed an alternative connection so it may mean the sync service is running
-            iConnType = Ralvaria.Utilities.DB_TYPES.SQLite
+            iConnType = Ralvaria.DatabaseSync.modDatabase.DB_TYPES.SQLite
         ElseIf TypeOf conn Is SqlClient.SqlConnection Then
-            iConnType = Ralvaria.Utilities.DB_TYPES.SQLServer
+            iConnType = Ralvaria.DatabaseSync.modDatabase.DB_TYPES.SQLServer
         End If
-        If iConnType = Ralvaria.Utilities.DB_TYPES.SQLite Then
+        If iConnType = Ralvaria.DatabaseSync.modDatabase.DB_TYPES.SQLite Then
             SQL = "SELECT * FROM badges WHERE deleted_at IS NULL AND (badge_no= @badge_no) AND user_id IS NOT NULL AND user_id > 0 AND (select deleted_at from users where users.id = badges.user_id LIMIT 1) IS NULL "
         Else
             SQL = "SELECT * FROM badges WHERE deleted_at IS NULL AND (badge_no= @badge_no) AND user_id IS NOT NULL AND user_id > 0 AND (select TOP 1 deleted_at from users where users.id = badges.user_id) IS NULL "
@@ -340,7 +340,7 @@ GoNull:
                 ' The header column order must match the row order below, where zone_occupancy
                 ' comes before parent_zone_id.
                 If bPrintHeaders Then sReturnString = "id,name,zone_outside,is_muster_point,is_hazard_area,zone_occupancy,parent_zone_id,deleted_at" & vbNewLine
-                Call GetZoneOccupancy(, conn, trans)
+                Call GetZoneOccupancy(-1, conn, trans)
                 For i = 0 To dt.Count - 1
                     ' Commas in zone names become semicolons so every row keeps the same number of
                     ' columns.

@@ -125,7 +125,7 @@ Partial Public Module modXpressEntry
             If CBool(SHGetPathFromIDList(ITEMIDL.mkid.cb, sPath2)) Then
                 ' The returned path is the text before the first null character. If the call
                 ' fails, the result stays "".
-                sPath = Ralvaria.Utilities.Left(sPath2, InStr(sPath2, vbNullChar) - 1)
+                sPath = Strings.Left(sPath2, InStr(sPath2, vbNullChar) - 1)
             End If
         End If
 
@@ -278,7 +278,7 @@ Partial Public Module modXpressEntry
         'Compute the hash value from the source
         Dim ByteHash As Byte() = cMD5Crypt.RunMd5HashAsByteArray(ByteSourceText)
         'And convert it to String format for return
-        Return Convert.ToBase64String(ByteHash)
+        Return System.Convert.ToBase64String(ByteHash)
     End Function
 
     ''' <summary>
@@ -293,7 +293,7 @@ Partial Public Module modXpressEntry
         'Compute the hash value from the source
         Dim ByteHash As Byte() = Sha.ComputeHash(ByteSourceText)
         'And convert it to String format for return
-        Return Convert.ToBase64String(ByteHash)
+        Return System.Convert.ToBase64String(ByteHash)
     End Function
 
     ''' <summary>

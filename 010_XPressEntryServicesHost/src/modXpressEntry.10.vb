@@ -447,7 +447,7 @@ Partial Public Module modXpressEntry
                                     xpePrintJob.Close()
                                     xpePrintJob = Nothing
                                     'And Create New xpePRintJob
-                                    xpePrintJob = New XPEBadgePrinter(g_sConn, DatabaseHelper.GetDbConnNameType(g_iConnType), AddressOf AddToAppSpecificDatabaseLog, sPrintBadgeHtml, ps)
+                                    xpePrintJob = New XPEBadgePrinter(g_sConn, cDb.GetDbConnNameType(g_iConnType), AddressOf AddToAppSpecificDatabaseLog, sPrintBadgeHtml, ps)
                                 End If
                             End If
                             AddToAppSpecificDatabaseLog("Exiting XPEBadgePrinter Found for " & ps.PrinterSettings.PrinterName, Logging.LOG_TYPE.ltDebug, Logging.LOG_SOURCE.lsService)
@@ -456,7 +456,7 @@ Partial Public Module modXpressEntry
                     Next
 
                     If xpePrintJob Is Nothing Then
-                        xpePrintJob = New XPEBadgePrinter(g_sConn, DatabaseHelper.GetDbConnNameType(g_iConnType), AddressOf AddToAppSpecificDatabaseLog, sPrintBadgeHtml, ps)
+                        xpePrintJob = New XPEBadgePrinter(g_sConn, cDb.GetDbConnNameType(g_iConnType), AddressOf AddToAppSpecificDatabaseLog, sPrintBadgeHtml, ps)
                         lstBadgePrinters.Add(xpePrintJob)
                         AddToAppSpecificDatabaseLog("New XPEBadgePrinter Added for " & ps.PrinterSettings.PrinterName, Logging.LOG_TYPE.ltDebug, Logging.LOG_SOURCE.lsService)
                     End If
@@ -517,7 +517,7 @@ Partial Public Module modXpressEntry
     ''' Logging works before settings are loaded: while g_Settings is Nothing, every message is
     ''' written.
     ''' </summary>
-    Public Sub AddToAppSpecificDatabaseLog(sMsg As String, iType As Logging.LOG_TYPE, iSource As LOG_SOURCE)
+    Public Sub AddToAppSpecificDatabaseLog(sMsg As String, Optional iType As Logging.LOG_TYPE = Logging.LOG_TYPE.ERR, Optional iSource As LOG_SOURCE = LOG_SOURCE.SERVER)
         If g_Settings Is Nothing Then
             DatabaseLogger.AddToDatabaseLog(sMsg, iType, iSource)
         Else

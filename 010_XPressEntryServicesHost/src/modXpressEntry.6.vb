@@ -16,7 +16,6 @@ Imports Ralvaria.Utilities
 Imports Ralvaria.DatabaseSync.modDatabase
 Imports Ralvaria.Utilities.modGeneral
 Imports XPressEntryServicesHost.cModels
-Imports XPressReports.HelperFunctions
 Imports XPressReports.HTTPMethods
 
 Partial Public Module modXpressEntry

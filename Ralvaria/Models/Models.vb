@@ -1,0 +1,126 @@
+Imports System.Data
+Imports System.Reflection
+Imports Ralvaria.Utilities
+
+Namespace Ralvaria.Models
+
+    ''' <summary>A record of the XPressEntry database; New(dr) fills the public fields named like the row's columns.</summary>
+    Public Class BaseData
+        Public id As Integer = -1
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(dr As DataRow)
+            For Each col As DataColumn In dr.Table.Columns
+                Dim fi = Me.GetType().GetField(col.ColumnName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+                If fi Is Nothing OrElse IsDBNull(dr(col)) Then Continue For
+                Dim o = dr(col)
+                If fi.FieldType.IsEnum Then
+                    o = [Enum].ToObject(fi.FieldType, modGeneral.NullToInteger(o))
+                ElseIf fi.FieldType Is GetType(Integer) Then
+                    o = modGeneral.NullToInteger(o)
+                ElseIf fi.FieldType Is GetType(Boolean) Then
+                    o = modGeneral.NullToBoolean(o)
+                ElseIf fi.FieldType Is GetType(DateTime) Then
+                    o = modGeneral.NullToDate(o)
+                ElseIf fi.FieldType Is GetType(String) Then
+                    o = modGeneral.NullToString(o)
+                End If
+                fi.SetValue(Me, o)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>An activity as the programs show it: who, where and when.</summary>
+    Public Class ActivityData
+        Inherits BaseData
+        Public user_id As Integer = -1
+        Public user_name As String = ""
+        Public badge_no As String = ""
+        Public reader_name As String = ""
+        Public door_name As String = ""
+        Public zone_start_name As String = ""
+        Public zone_end_name As String = ""
+        Public timestamp As DateTime
+        Public entry_granted As Boolean
+        Public notes As String = ""
+        Public full_text As String = ""
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(dr As DataRow)
+            MyBase.New(dr)
+        End Sub
+    End Class
+
+    ''' <summary>A login or logout of a user at a reader.</summary>
+    Public Class ReaderActivityData
+        Inherits ActivityData
+        Public logged_out_at As Object
+    End Class
+
+    ''' <summary>The zone a user was last seen in, and where and when.</summary>
+    Public Class UserLastZoneData
+        Inherits BaseData
+        Public current_zone_id As Integer = -1
+        Public last_seen_reader_id As Integer = -1
+        Public last_seen_timestamp As DateTime
+    End Class
+
+    Public Class ReaderData
+        Inherits BaseData
+        Public name As String = ""
+        Public guid As String = ""
+        Public credential As String = ""
+        Public freedom_key As String = ""
+        Public last_ip_address As String = ""
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(dr As DataRow)
+            MyBase.New(dr)
+        End Sub
+    End Class
+
+    Public Class DoorData
+        Inherits BaseData
+        Public name As String = ""
+        Public zone_1_id As Integer = -1
+        Public zone_2_id As Integer = -1
+
+        Public Sub New(dr As DataRow)
+            MyBase.New(dr)
+        End Sub
+    End Class
+
+    Public Class BadgeData
+        Inherits BaseData
+        Public badge_no As String = ""
+        Public user_id As Integer = -1
+    End Class
+
+End Namespace
+
+Namespace Ralvaria.Alerts
+
+    ''' <summary>An alert, a row of table alerts.</summary>
+    Public Class AlertData
+        Inherits Models.BaseData
+        Public name As String = ""
+        Public description As String = ""
+        Public alert_source As String = ""
+        Public alert_source_type As modAlerts.ALERT_SOURCE_TYPES
+        Public acknowledged_flags As Integer
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(dr As DataRow)
+            MyBase.New(dr)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,57 @@
+Namespace XPressReports
+
+    ''' <summary>
+    ''' The report engine that the program hands to modXpressEntry.g_xpr. The engine itself
+    ''' (report designs, PDF rendering) is not part of this code base; these are the calls the
+    ''' parts make on it.
+    ''' </summary>
+    Public Interface IXPressReports
+        Function InitializeXPressReports(sConn As String, sConnType As String, sReportsConn As String, sReportsConnType As String, bClient As Boolean,
+                                         bUpdateDefaultReportFile As Boolean, sDefaultReportFile As String, sDefaultReportFilesFile As String,
+                                         sCulture As String, ByRef sErr As String) As Boolean
+        Sub ShutdownXPressReports()
+        Function LoadReportByName(sName As String, sFolder As String) As ReportInformation
+        Function BuildDefaultReportName(sName As String) As String
+        Function GenerateReport(ri As ReportInformation, rv As XPRReportValues, eMode As GenerationModes, ByRef byResult As Byte(), sFile As String, bShow As Boolean, ByRef sErr As String) As Boolean
+        Function SendEmailReport(sRecipients As String, sSubject As String, sBody As String, sAttachment As String, bHtml As Boolean, ByRef sErr As String) As Boolean
+    End Interface
+
+    Public Enum GenerationModes
+        ToPDF = 0
+        File = 1
+    End Enum
+
+    ''' <summary>One filter value of a report run, e.g. name "Muster ID" with its value.</summary>
+    Public Class XPRReportFilterValue
+        Public name As String
+        Public sValue As String
+    End Class
+
+    ''' <summary>The values a report runs with.</summary>
+    Public Class XPRReportValues
+        Public lstFilterDatas As New List(Of XPRReportFilterValue)
+    End Class
+
+    ''' <summary>A report design: its name and the names of its filters.</summary>
+    Public Class ReportInformation
+        Public name As String
+        Public lstFilterNames As New List(Of String)
+
+        ''' <summary>One empty value for each filter of the report.</summary>
+        Public Function BuildDefaultReportValues() As XPRReportValues
+            Dim rv As New XPRReportValues()
+            For Each sName In lstFilterNames
+                rv.lstFilterDatas.Add(New XPRReportFilterValue With {.name = sName, .sValue = ""})
+            Next
+            Return rv
+        End Function
+    End Class
+
+    Public Class HelperFunctions
+        ''' <summary>The current time as the database stores it: UTC, of unspecified kind.</summary>
+        Public Shared Function UtcNowForDBInsert() As DateTime
+            Return DateTime.SpecifyKind(DateTime.UtcNow, DateTimeKind.Unspecified)
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,56 @@
+Imports System.Data.Common
+Imports Ralvaria.DatabaseSync.modDatabase
+Imports XPressEntryDatabaseTool.modDatabaseXPE
+Imports XPressEntryServicesHost.modXpressEntry
+Imports Xunit
+
+Public Class DatabaseTests
+
+    ''' <summary>A new SQLite database made by the tool's own code, in a temporary file.</summary>
+    Friend Shared Sub NewDatabase()
+        g_sConn = "Data Source=" & IO.Path.Combine(IO.Path.GetTempPath(), "xpe_" & Guid.NewGuid().ToString("N") & ".db3")
+        g_iConnType = DB_TYPES.SQLITE
+        g_Settings = Nothing
+        Dim sErr As String = ""
+        Assert.True(CreateDatabaseTables(sErr, Nothing, False), sErr)
+    End Sub
+
+    <Fact>
+    Public Sub CreateDatabaseTables_MakesTablesAndDefaultsAtCurrentVersion()
+        NewDatabase()
+        Assert.NotEqual("", GetTableSchema("badge_activities"))
+        Assert.Equal(GetMaxDBVersion(), g_Settings.DBVersion)
+        Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM reader_profiles WHERE name = 'Default'")))
+    End Sub
+
+    <Fact>
+    Public Sub CreateDatabaseTables_MigratesAnOlderDatabaseToTheCurrentVersion()
+        NewDatabase()
+        g_Settings.DBVersion = 333
+        Dim sErr As String = ""
+        Assert.True(CreateDatabaseTables(sErr, Nothing, False), sErr)
+        Assert.Equal(GetMaxDBVersion(), g_Settings.DBVersion)
+    End Sub
+
+    Private Shared Sub AddLogin(sUser As String, sPassword As String, eMethod As eXPEEncryptionMethod)
+        Dim sSalt = CreateSalt(eMethod, sUser)
+        Dim sErr As String = ""
+        Assert.True(InsertRecord(New List(Of String) From {"username", "first_name", "password", "salt", "encryption_method", "role_id"},
+                                 New List(Of Object) From {sUser, "Pat", GetCryptedPassword(sSalt, sPassword, eMethod), sSalt, CInt(eMethod), 1},
+                                 "logins", g_sConn, 0, Nothing, Nothing, sErr), sErr)
+    End Sub
+
+    <Fact>
+    Public Sub GetXpressEntryLoginInfo_AcceptsRightPasswordsOfBothSchemesAndRefusesAWrongOne()
+        NewDatabase()
+        AddLogin("old", "secret1", eXPEEncryptionMethod.SHA1)
+        AddLogin("new", "secret2", eXPEEncryptionMethod.bcrypt)
+        Dim role = GetXpressEntryLoginInfo("old", "secret1")
+        Assert.NotNull(role)
+        Assert.True(role.IsAdmin)
+        Assert.NotNull(GetXpressEntryLoginInfo("new", "secret2"))
+        Assert.Null(GetXpressEntryLoginInfo("new", "secret1"))
+        Assert.Null(GetXpressEntryLoginInfo("nobody", "secret1"))
+    End Sub
+
+End Class

@@ -1,0 +1,132 @@
+Imports System.Data.Common
+Imports Ralvaria.Alerts
+Imports Ralvaria.DatabaseSync.modDatabase
+Imports Ralvaria.Models
+Imports Ralvaria.Utilities
+Imports XPressEntryServicesHost
+Imports XPressEntryServicesHost.modXpressEntry
+Imports Xunit
+
+Public Class ServicesHostTests
+    Private ReadOnly m_host As cXPEServiceHost
+    Private ReadOnly m_iUserID, m_iBadgeID, m_iReaderID, m_iDoorID, m_iOutsideID, m_iBuildingID As Integer
+
+    Private Shared Function Params(ParamArray values As Object()) As List(Of DbParameter)
+        Return values.Select(Function(v, i) NewDbParameter("@p" & i, If(TypeOf v Is String, DbType.String, DbType.Int32), v)).ToList()
+    End Function
+
+    Private Shared Function Scalar(sSQL As String, ParamArray values As Object()) As Object
+        Return GetDataRowsBySQL(sSQL, Params(values))(0)(0)
+    End Function
+
+    Private Shared Function Insert(sTable As String, ParamArray fieldsAndValues As Object()) As Integer
+        Dim lstFields As New List(Of String), lstValues As New List(Of Object)
+        For i = 0 To fieldsAndValues.Length - 1 Step 2
+            lstFields.Add(CStr(fieldsAndValues(i)))
+            lstValues.Add(fieldsAndValues(i + 1))
+        Next
+        Dim sErr As String = "", iID As Integer = -1
+        Assert.True(InsertRecord(lstFields, lstValues, sTable, g_sConn, 0, Nothing, Nothing, sErr, True, iID), sErr)
+        Return iID
+    End Function
+
+    ''' <summary>A database made by the tool's code, with Pat Lee (badge 1001, group All Access) and an RFID reader at the Test Door.</summary>
+    Public Sub New()
+        g_sConn = "Data Source=" & IO.Path.Combine(IO.Path.GetTempPath(), "xpe_" & Guid.NewGuid().ToString("N") & ".db3")
+        g_iConnType = DB_TYPES.SQLITE
+        g_Settings = Nothing
+        Dim sErr As String = ""
+        Assert.True(XPressEntryDatabaseTool.modDatabaseXPE.CreateDatabaseTables(sErr, Nothing, False), sErr)
+        m_iOutsideID = CInt(ExecuteScalarQuery("SELECT id FROM zones WHERE name = 'Outside'"))
+        m_iBuildingID = CInt(ExecuteScalarQuery("SELECT id FROM zones WHERE name = 'Building'"))
+        m_iDoorID = CInt(ExecuteScalarQuery("SELECT id FROM doors WHERE name = 'Test Door'"))
+        m_iUserID = Insert("users", "first_name", "Pat", "last_name", "Lee")
+        m_iBadgeID = Insert("badges", "user_id", m_iUserID, "badge_no", "1001")
+        Insert("groups_users", "group_id", CInt(ExecuteScalarQuery("SELECT id FROM groups WHERE name = 'All Access'")), "user_id", m_iUserID)
+        Dim iRFID = Insert("rfid_readers", "name", "Gate", "rfid_reader_type_id", CInt(Ralvaria.RFID.modRFIDHelpers.RFID_READER_TYPES.UHF_AWID), "ip_address", "127.0.0.1", "port", 5084, "enabled", True)
+        m_iReaderID = Insert("readers", "name", "Gate antenna", "door_id", m_iDoorID, "rfid_reader_id", iRFID, "antenna_port", 1, "rfid_entry_mode", 1)
+        m_host = New cXPEServiceHost(g_sConn, DB_TYPES.SQLITE)
+    End Sub
+
+    Private Function SaveEntry(iFrom As Integer, iTo As Integer, dt As DateTime) As ActivityData
+        Dim act As ActivityData = Nothing, sErr As String = ""
+        Assert.True(m_host.SaveEntryActivity(m_iUserID, "Pat Lee", m_iBadgeID, "1001", True, m_iReaderID, m_iDoorID, dt, iFrom, iTo, act, "", -1, 1, "", "", Nothing, Nothing, sErr, "", "", "", -1), sErr)
+        Return act
+    End Function
+
+    <Fact>
+    Public Sub SaveEntryActivity_PairsEntryWithExitAndMovesTheOccupant()
+        Dim entry = SaveEntry(m_iOutsideID, m_iBuildingID, DateTime.UtcNow.AddMinutes(-5))
+        Assert.Equal("Building", entry.zone_end_name)
+        Assert.Equal(1, GetZoneOccupancy(m_iBuildingID))
+        Dim [exit] = SaveEntry(m_iBuildingID, m_iOutsideID, DateTime.UtcNow)
+        Assert.Equal(0, GetZoneOccupancy(m_iBuildingID))
+        Assert.Equal(CLng([exit].id), CLng(Scalar("SELECT paired_activity_id FROM badge_activities WHERE id = @p0", entry.id)))
+    End Sub
+
+    <Fact>
+    Public Sub SaveMusterActivity_ChecksTheUserInToTheOpenMuster()
+        Dim iMuster = Insert("musters", "name", "Drill", "date_start", DateTime.UtcNow)
+        Dim act As ActivityData = Nothing, sErr As String = ""
+        Assert.True(m_host.SaveMusterActivity(m_iReaderID, m_iBadgeID, "1001", DateTime.UtcNow, m_iUserID, m_iDoorID, "Pat Lee", m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
+        Assert.Equal(CLng(iMuster), CLng(Scalar("SELECT muster_id FROM muster_activities WHERE user_id = @p0", m_iUserID)))
+    End Sub
+
+    <Fact>
+    Public Sub CsvFeeds_ListZonesOccupantsAndReaderProfiles()
+        SaveEntry(m_iOutsideID, m_iBuildingID, DateTime.UtcNow)
+        Dim iZones As Integer = 0
+        Dim sZones = BuildZoneCSVStringFromDT(iZones)
+        Assert.Equal(2, iZones)
+        Assert.Contains(m_iBuildingID & ",Building,False,False,True,1,", sZones)
+        Assert.Contains("Pat Lee", BuildOccupantsCSVString(CStr(m_iBuildingID)))
+        Dim iProfiles As Integer = 0, sErr As String = ""
+        Assert.Contains("Default", BuildReaderProfilesCSV("", iProfiles, m_iReaderID, Nothing, Nothing, sErr).ToString())
+        Assert.Null(BuildReaderProfilesCSV("", iProfiles, 9999, Nothing, Nothing, sErr))
+        Assert.Equal("Can not find reader id: 9999", sErr)
+    End Sub
+
+    <Fact>
+    Public Sub StoreImageInDB_KeepsThePictureAndItsThumbnails()
+        Dim by As Byte()
+        Using bmp As New Drawing.Bitmap(400, 300), ms As New IO.MemoryStream()
+            bmp.Save(ms, Drawing.Imaging.ImageFormat.Png)
+            by = ms.ToArray()
+        End Using
+        Dim iPictureID As Integer = -1, sErr As String = ""
+        Assert.True(StoreImageInDB(by, m_iUserID, iPictureID, False, sErr), sErr)
+        Dim row = GetDataRowsBySQL("SELECT picture, thumbnail, tiny FROM pictures WHERE id = (SELECT picture_id FROM users WHERE id = @p0)", Params(m_iUserID))(0)
+        Assert.Equal(by, CType(row("picture"), Byte()))
+        Using ms As New IO.MemoryStream(CType(row("tiny"), Byte())), img = Drawing.Image.FromStream(ms)
+            Assert.Equal(50, img.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProcessAlert_MailsTheRfidAlertToItsAdminAndAcknowledgesIt()
+        Using smtp As New SmtpStandIn.SmtpServer(0)
+            Insert("settings", "name", "smtp_server", "value", "127.0.0.1")
+            Insert("settings", "name", "smtp_port", "value", CStr(smtp.Port))
+            Insert("logins", "username", "guard", "email", "guard@example.com", "alerts_on_rfid", True, "role_id", 1)
+            g_Settings.AlertTypeOnRFIDError = modAlerts.ALERT_NOTIFICATIONS.atEmailOnly
+            Assert.True(AddNewAlert("RFID Error", "Reader offline", "Gate", modAlerts.ALERT_SOURCE_TYPES.RFID))
+            Dim alert As New AlertData(GetDataRowsBySQL("SELECT * FROM alerts")(0))
+            ProcessAlert(New List(Of AlertData) From {alert}, 1)
+            Assert.Equal("guard@example.com", smtp.Mails.Single().To.Single())
+            Assert.Equal(1L, CLng(Scalar("SELECT acknowledged_flags FROM alerts WHERE id = @p0", alert.id)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RfidScan_BecomesAnEntryActivityAndAnUnknownTagIsDenied()
+        Dim driverType = GetType(RFIDReaderDrivers.UHF_AWID)
+        m_host.Start()
+        Dim reader = CType(m_host.RFID.GetRFIDReaderList().Values.Single(), RFIDReaderDrivers.UHF_AWID)
+        reader.ScanTags("1001")
+        Assert.True(CBool(Scalar("SELECT entry_granted FROM badge_activities WHERE badge_id = @p0 AND zone_end_id = @p1", m_iBadgeID, m_iBuildingID)))
+        reader.ScanTags("9999")
+        Assert.Equal("User Not Found", ExecuteScalarQuery("SELECT notes FROM badge_activities WHERE badge_no = '9999' AND entry_granted = 0"))
+        m_host.Stop()
+    End Sub
+
+End Class
