@@ -57,4 +57,53 @@ Partial Public Class frmMain
         chkUser.Text = g_Settings.NCUser
     End Sub
 
+    ''' <summary>
+    ''' Refreshes the main tab's occupancy: the counts of the zone tree and the total
+    ''' (UpdateZoneOccupancies). A forced call, or one 10 s after the last refresh, refreshes at
+    ''' once; the calls in between are gathered into one refresh 2 s later. Runs on the UI thread
+    ''' whichever thread calls it.
+    ''' </summary>
+    Private Sub UpdateDisplay(ByVal bForceUpdate As Boolean)
+        If InvokeRequired Then
+            Me.BeginInvoke(New RunUpdateDisplayAsyncDelegate(AddressOf UpdateDisplay), bForceUpdate)
+            Return
+        End If
+        If bInsideUpdateDisplay Then Return
+        bInsideUpdateDisplay = True
+        Try
+            Dim bNow As Boolean
+            SyncLock oZoneOccupancyUpdateTimerLock
+                dtZoneOccupancyUpdateRequested = Now
+                bNow = bForceUpdate OrElse Now - dtZoneOccupancyActuallyUpdated > m_tsZoneOccupancyForcedUpdate
+            End SyncLock
+            If bNow Then
+                RefreshZoneOccupancies()
+            Else
+                SyncLock objtmrUpdateZoneOccupancyLock
+                    If tmrUpdateZoneOccupancy Is Nothing Then tmrUpdateZoneOccupancy = New Threading.Timer(AddressOf ZoneOccupancyTimerElapsed, Nothing, m_tsZoneOccupancyUpdateTimer, Threading.Timeout.InfiniteTimeSpan)
+                End SyncLock
+            End If
+        Finally
+            bInsideUpdateDisplay = False
+        End Try
+    End Sub
+
+    Private Sub ZoneOccupancyTimerElapsed(ByVal state As Object)
+        SyncLock objtmrUpdateZoneOccupancyLock
+            tmrUpdateZoneOccupancy.Dispose()
+            tmrUpdateZoneOccupancy = Nothing
+        End SyncLock
+        SyncLock oZoneOccupancyUpdateTimerLock
+            If dtZoneOccupancyUpdateRequested <= dtZoneOccupancyActuallyUpdated Then Return
+        End SyncLock
+        If IsHandleCreated AndAlso Not IsDisposed Then Me.BeginInvoke(New RefreshZoneOccupanciesDelegate(AddressOf RefreshZoneOccupancies))
+    End Sub
+
+    Private Sub RefreshZoneOccupancies()
+        SyncLock oZoneOccupancyUpdateTimerLock
+            dtZoneOccupancyActuallyUpdated = Now
+        End SyncLock
+        UpdateZoneOccupancies()
+    End Sub
+
 End Class

@@ -21,11 +21,75 @@ Public Module modXPressEntryServer
     Public g_frmReaderStatus As Form = Nothing
 
     ''' <summary>
-    ''' Whether this installation is licensed, and to whom. Nothing sets them yet: the program starts
-    ''' unlicensed, shows its unregistered message and closes (frmMain_Load).
+    ''' Whether this installation is licensed, and to whom. Only RegisterLicense sets them: until a
+    ''' licence passes it, the program shows its unregistered message and closes (frmMain_Load).
     ''' </summary>
     Public g_bLicenseValid As Boolean = False
     Public g_sLicenseCompany As String = ""
+
+    ''' <summary>
+    ''' The licence check of a key entered in the About box. The maker's key validation is not part
+    ''' of this code base, so it stands in refusing every key: the program stays unlicensed.
+    ''' </summary>
+    Public Function RegisterLicense(ByVal sCompany As String, ByVal sKey As String, ByRef sError As String) As Boolean
+        g_bLicenseValid = False
+        g_sLicenseCompany = ""
+        sError = "The licence key is not valid."
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The folder of the global INI, which holds the database location (ConnectionString,
+    ''' ConnectionType), and of the database that the first run creates.
+    ''' </summary>
+    Public g_sGlobalINIFolder As String = Ralvaria.Utilities.modGeneral.GetAndCreateAppDataPath(False)
+
+    ''' <summary>
+    ''' Sets g_sConn and g_iConnType from the global INI; False when it gives no location, with sErr
+    ''' set when it could not be read.
+    ''' </summary>
+    Public Function TryLoadDatabaseLocationFromGlobalINI(ByRef sErr As String) As Boolean
+        sErr = ""
+        Dim ht As Hashtable = XPressEntryDatabaseTool.modGlobaXPElINI.LoadGlobalINIValuesIntoHT(sErr, g_sGlobalINIFolder)
+        If sErr <> "" OrElse ht Is Nothing OrElse Not ht.ContainsKey("ConnectionString") OrElse Not ht.ContainsKey("ConnectionType") Then Return False
+        Dim sConn As String = Convert.ToString(ht("ConnectionString"))
+        If sConn = "" Then Return False
+        g_sConn = sConn
+        g_iConnType = CType(CInt(ht("ConnectionType")), DB_TYPES)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The database tool's job at start-up: with no location in the global INI and
+    ''' bCreateIfMissing, a SQLite database xpress_entry_sample.db3 in g_sGlobalINIFolder, saved to
+    ''' the INI; with bMigrate, its tables made or migrated to the current version
+    ''' (CreateDatabaseTables), the name of a SQL Server database checked when bCheckDBName.
+    ''' False, after a message, when it fails.
+    ''' </summary>
+    Public Function LaunchDatabaseTool(ByVal bCreateIfMissing As Boolean, ByVal bMigrate As Boolean, ByVal bCheckDBName As Boolean) As Boolean
+        Dim sErr As String = ""
+        If Not TryLoadDatabaseLocationFromGlobalINI(sErr) Then
+            If Not bCreateIfMissing Then Return False
+            Directory.CreateDirectory(g_sGlobalINIFolder)
+            g_sConn = "Data Source=" & g_sGlobalINIFolder & "xpress_entry_sample.db3;"
+            g_iConnType = DB_TYPES.SQLITE
+            Dim ht As New Hashtable From {{"ConnectionString", g_sConn}, {"ConnectionType", CInt(g_iConnType)}}
+            sErr = ""
+            If Not XPressEntryDatabaseTool.modGlobaXPElINI.SaveGlobalINIValuesFromHT(sErr, g_sGlobalINIFolder, ht) Then
+                MsgBox(sErr, MsgBoxStyle.Critical)
+                Return False
+            End If
+        End If
+        If bMigrate Then
+            g_Settings = Nothing
+            sErr = ""
+            If Not XPressEntryDatabaseTool.modDatabaseXPE.CreateDatabaseTables(sErr, AddressOf UpdateSplashStatus, bCheckDBName AndAlso g_iConnType <> DB_TYPES.SQLITE) Then
+                MsgBox(sErr, MsgBoxStyle.Critical)
+                Return False
+            End If
+        End If
+        Return True
+    End Function
 
     ''' <summary>The service side that saves activities in this process (GetServiceHost).</summary>
     Public g_XPEServiceHost As XPressEntryServicesHost.cXPEServiceHost = Nothing
