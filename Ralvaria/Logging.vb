@@ -99,7 +99,7 @@ Namespace Ralvaria.Utilities.Logging
 
     ''' <summary>Writes log lines to table server_logs of the program's database (modDatabase.g_sConn).</summary>
     Public Class DatabaseLogger
-        Public Shared Sub AddToDatabaseLog(sMsg As String, lt As LOG_TYPE, ls As LOG_SOURCE)
+        Public Shared Sub AddToDatabaseLog(sMsg As String, lt As LOG_TYPE, Optional ls As LOG_SOURCE = LOG_SOURCE.SERVER)
             Dim sErr As String = ""
             Dim lst As New List(Of Data.Common.DbParameter) From {
                 DatabaseSync.modDatabase.NewDbParameter("@source", Data.DbType.Int32, CInt(ls)),
@@ -107,10 +107,31 @@ Namespace Ralvaria.Utilities.Logging
                 DatabaseSync.modDatabase.NewDbParameter("@now", Data.DbType.DateTime, DateTime.UtcNow),
                 DatabaseSync.modDatabase.NewDbParameter("@data", Data.DbType.String, sMsg)}
             Try
-                DatabaseSync.modDatabase.ExecuteNonQuery("INSERT INTO server_logs (source, type, created_at, updated_at, data) VALUES (@source, @type, @now, @now, @data)", lst, sErr)
+                Const sSQL As String = "INSERT INTO server_logs (source, type, created_at, updated_at, data) VALUES (@source, @type, @now, @now, @data)"
+                If LogQueueHandler.s_db Is Nothing Then
+                    DatabaseSync.modDatabase.ExecuteNonQuery(sSQL, lst, sErr)
+                Else
+                    Using conn = LogQueueHandler.s_db.CreateDbConnection()
+                        conn.Open()
+                        DatabaseSync.modDatabase.ExecuteNonQuery(sSQL, lst, sErr, conn)
+                    End Using
+                End If
+                If sErr = "" AndAlso LogQueueHandler.s_handler IsNot Nothing Then LogQueueHandler.s_handler(New List(Of LogEntry) From {New LogEntry(lt, sMsg, ls)})
             Catch ex As Exception
                 ' Logging never stops the caller, also when the database cannot be opened.
             End Try
+        End Sub
+    End Class
+
+    ''' <summary>Where the server log goes: the database that DatabaseLogger writes to, and the handler that is shown each line written (the Server Log tab).</summary>
+    Public Class LogQueueHandler
+        Public Delegate Sub LogProcessedDelegate(lst As List(Of LogEntry))
+        Friend Shared s_handler As LogProcessedDelegate
+        Friend Shared s_db As cDb
+
+        Public Shared Sub SetLogProcessedHandler(handler As LogProcessedDelegate, db As cDb, sPathData As String)
+            s_handler = handler
+            s_db = db
         End Sub
     End Class
 

@@ -9,12 +9,17 @@ Imports Ralvaria.Utilities
 
 Namespace XPressEntry
 
+    ''' <summary>What a settings change hands on to the windows (SettingsChangedDelegate): the program's settings.</summary>
+    Public MustInherit Class cSettingsVariables
+    End Class
+
     ''' <summary>
     ''' The program's settings, one row each of table settings (name = property name, value as
     ''' text). The constructor loads them and fails when the table is missing; a property that is
     ''' assigned by the programs writes its row back at once.
     ''' </summary>
     Public Class cProgramSettings
+        Inherits cSettingsVariables
         Private ReadOnly m_db As cDb
         Private ReadOnly m_dictValues As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 

@@ -1,18 +1,18 @@
+Imports System.Resources
+
 Namespace XPressEntry
 
     ''' <summary>The programs' user-interface texts by key, e.g. "modDatabaseXPE_2150_Running_Migration".</summary>
     Public Module modLocalization
 
+        Private ReadOnly s_rm As New ResourceManager("XPressEntry.Strings", GetType(modLocalization).Assembly)
+
         ''' <summary>
-        ''' The text of a key. No translated tables ship with the code, so a key gives the words
-        ''' after its number: "frmMain_11382_All_" gives "All ", "modDatabaseXPE_2150_Running_Migration"
-        ''' gives "Running Migration".
+        ''' The text of a key from the string table Strings.resx, in the current user-interface
+        ''' culture where a table for it ships (else English); the key itself when no table holds it.
         ''' </summary>
         Public Function GetLocalizedResource(sKey As String) As String
-            Dim parts = sKey.Split("_"c)
-            Dim iStart = Array.FindIndex(parts, Function(p) p.Length > 0 AndAlso p.All(AddressOf Char.IsDigit)) + 1
-            If iStart <= 0 OrElse iStart >= parts.Length Then Return sKey
-            Return String.Join(" ", parts, iStart, parts.Length - iStart)
+            Return If(s_rm.GetString(sKey), sKey)
         End Function
 
     End Module

@@ -13,6 +13,13 @@ Namespace XPressEntry
                    "roles.can_login_workforce, roles.can_edit_records, roles.can_view_records"
         End Function
 
+        ''' <summary>The login of the Windows account whose SID is parameter @sid (table logins_ntids).</summary>
+        Public Function SQL_USERS_LOGIN_FROM_SID() As String
+            Return "SELECT " & SQL_USERS_LOGIN_FIELDS() & " FROM logins INNER JOIN roles ON roles.id = logins.role_id " &
+                   "INNER JOIN logins_ntids ON logins_ntids.login_id = logins.id AND logins_ntids.deleted_at IS NULL " &
+                   "WHERE logins_ntids.sid = @sid AND logins.deleted_at IS NULL"
+        End Function
+
         ''' <summary>One login with its role's rights, from a row of SQL_USERS_LOGIN_FIELDS.</summary>
         Public Class LoggedInUserRoleData
             Public LoginID As Integer

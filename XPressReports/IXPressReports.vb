@@ -1,3 +1,5 @@
+Imports System.Windows.Forms
+
 Namespace XPressReports
 
     ''' <summary>
@@ -16,20 +18,32 @@ Namespace XPressReports
         Function SendEmailReport(sRecipients As String, sSubject As String, sBody As String, sAttachment As String, bHtml As Boolean, ByRef sErr As String) As Boolean
     End Interface
 
-    Public Enum GenerationModes
-        ToPDF = 0
-        File = 1
-    End Enum
+    Public Module modXPressReportsEnums
+        Public Enum GenerationModes
+            ToPDF = 0
+            File = 1
+        End Enum
+    End Module
+
+    ''' <summary>The engine's windows that the program closes when it ends; Nothing while none is open.</summary>
+    Public Module modXPressReports
+        Public g_frmReportWiz As Form
+        Public g_frmCustomReports As Form
+        Public g_frmFilters As Form
+        Public g_frmReportFiles As Form
+        Public g_frmReportSections As Form
+        Public g_frmScheduleReports As Form
+    End Module
 
     ''' <summary>One filter value of a report run, e.g. name "Muster ID" with its value.</summary>
-    Public Class XPRReportFilterValue
+    Public Class XPRFilter
         Public name As String
         Public sValue As String
     End Class
 
     ''' <summary>The values a report runs with.</summary>
     Public Class XPRReportValues
-        Public lstFilterDatas As New List(Of XPRReportFilterValue)
+        Public lstFilterDatas As New List(Of XPRFilter)
     End Class
 
     ''' <summary>A report design: its name and the names of its filters.</summary>
@@ -41,7 +55,7 @@ Namespace XPressReports
         Public Function BuildDefaultReportValues() As XPRReportValues
             Dim rv As New XPRReportValues()
             For Each sName In lstFilterNames
-                rv.lstFilterDatas.Add(New XPRReportFilterValue With {.name = sName, .sValue = ""})
+                rv.lstFilterDatas.Add(New XPRFilter With {.name = sName, .sValue = ""})
             Next
             Return rv
         End Function

@@ -245,7 +245,7 @@ Partial Public Module modXpressEntry
                 ' Only the first filter whose name contains "muster", matched case-insensitively,
                 ' receives the muster ID. If no filter matches, the report runs with its default
                 ' filter values.
-                For Each fdItem As XPRReportFilterValue In rvReportValues.lstFilterDatas
+                For Each fdItem As XPRFilter In rvReportValues.lstFilterDatas
                     If fdItem.name.ToLower().Contains("muster") Then
                         fdItem.sValue = CType(iMusterID, String)
                         Exit For

@@ -148,7 +148,7 @@ Partial Module modDatabaseXPE
         sErr2 = "UPDATE users set updated_at=NOW() WHERE is_visitor IS NOT NULL and is_visitor <> 0"
         sSQL = ""
         ExecuteNonQuery(sErr2, sSQL, Nothing)
-        Return False
+        Return True
     End Function
 
     Private Function RunMigration115(conn As DbConnection, trans As DbTransaction, ByRef sErr As String) As Boolean

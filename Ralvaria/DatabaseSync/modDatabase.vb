@@ -49,6 +49,10 @@ Namespace Ralvaria.DatabaseSync
         Public g_iConnType As DB_TYPES = DB_TYPES.SQLITE
         Public g_sPathData As String = ""
         Public m_writeLogDelegate As WriteLogDelegate = Nothing
+        ''' <summary>SQLite's journal_mode, locking_mode and synchronous for every connection (the server's sqlite_*= switches); empty keeps SQLite's own.</summary>
+        Public g_sSQLiteDBJournalMode As String = ""
+        Public g_sSQLiteDBLockingMode As String = ""
+        Public g_sSQLiteDBSynchronousMode As String = ""
 
         ''' <summary>Table name to the column list of its CREATE TABLE statement, e.g. "(id INTEGER PRIMARY KEY, name TEXT)".</summary>
         Public g_htTableCreateStatements As New Hashtable(StringComparer.OrdinalIgnoreCase)
@@ -84,6 +88,17 @@ Namespace Ralvaria.DatabaseSync
             End Function
         End Class
 
+        ''' <summary>DATALENGTH() of SQL Server for SQLite: the bytes of a value (text as UTF-8); NULL stays NULL.</summary>
+        <SQLiteFunction(Name:="DATALENGTH", Arguments:=1, FuncType:=FunctionType.Scalar)>
+        Private Class SQLiteDataLengthFunction
+            Inherits SQLiteFunction
+            Public Overrides Function Invoke(args() As Object) As Object
+                If args(0) Is Nothing OrElse IsDBNull(args(0)) Then Return DBNull.Value
+                If TypeOf args(0) Is Byte() Then Return CType(args(0), Byte()).Length
+                Return Text.Encoding.UTF8.GetByteCount(Convert.ToString(args(0), Globalization.CultureInfo.InvariantCulture))
+            End Function
+        End Class
+
         Private Function ConnTypeOf(conn As DbConnection) As DB_TYPES
             If TypeOf conn Is SQLiteConnection Then Return DB_TYPES.SQLITE
             If TypeOf conn Is SqlConnection Then Return DB_TYPES.SQLSERVER
@@ -103,21 +118,41 @@ Namespace Ralvaria.DatabaseSync
                         If Not s_bFunctionsRegistered Then
                             SQLiteFunction.RegisterFunction(GetType(SQLiteNowFunction))
                             SQLiteFunction.RegisterFunction(GetType(SQLiteGetDateFunction))
+                            SQLiteFunction.RegisterFunction(GetType(SQLiteDataLengthFunction))
                             s_bFunctionsRegistered = True
                         End If
                     End SyncLock
-                    Return New SQLiteConnection(sConn)
+                    Dim c As New SQLiteConnection(sConn)
+                    AddHandler c.StateChange, AddressOf ApplySQLiteModes
+                    Return c
             End Select
         End Function
 
+        ''' <summary>Sets the chosen SQLite modes on a connection that has just opened; a mode that is not a plain word is not sent.</summary>
+        Private Sub ApplySQLiteModes(sender As Object, e As StateChangeEventArgs)
+            If e.CurrentState <> ConnectionState.Open Then Return
+            For Each kv In {New String() {"journal_mode", g_sSQLiteDBJournalMode}, New String() {"locking_mode", g_sSQLiteDBLockingMode}, New String() {"synchronous", g_sSQLiteDBSynchronousMode}}
+                If Not Regex.IsMatch(kv(1), "^[A-Za-z0-9]+$") Then Continue For
+                Using cmd = CType(sender, DbConnection).CreateCommand()
+                    cmd.CommandText = "PRAGMA " & kv(0) & " = " & kv(1)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Sub
+
         ''' <summary>
         ''' Rewrites the given SQL for SQLite where the dialects differ: "SELECT TOP n ..." becomes
-        ''' "SELECT ... LIMIT n", INFORMATION_SCHEMA.TABLES the list of tables (TABLE_NAME), and N'text' 'text'.
+        ''' "SELECT ... LIMIT n", INFORMATION_SCHEMA.TABLES the list of tables (TABLE_NAME), N'text' 'text',
+        ''' and a SQL Server batch of statements on lines of their own, with no semicolons, those
+        ''' statements one after another.
         ''' </summary>
         Private Function AdaptSQL(sSQL As String, conn As DbConnection) As String
             If ConnTypeOf(conn) <> DB_TYPES.SQLITE OrElse sSQL Is Nothing Then Return sSQL
             sSQL = Regex.Replace(sSQL, "\bINFORMATION_SCHEMA\.TABLES\b", "(SELECT name AS TABLE_NAME FROM sqlite_master WHERE type = 'table')", RegexOptions.IgnoreCase)
             sSQL = Regex.Replace(sSQL, "\bN'", "'")
+            If Not sSQL.Contains(";") Then
+                sSQL = Regex.Replace(sSQL, "^\s*(?=(UPDATE|INSERT|DELETE|ALTER|CREATE|DROP)\b)", ";", RegexOptions.IgnoreCase Or RegexOptions.Multiline).TrimStart(";"c)
+            End If
             Dim m = Regex.Match(sSQL, "^\s*SELECT\s+TOP\s+(\d+)\s", RegexOptions.IgnoreCase)
             If m.Success AndAlso Not Regex.IsMatch(sSQL, "\bLIMIT\s+\d+\s*$", RegexOptions.IgnoreCase) Then
                 Return "SELECT " & sSQL.Substring(m.Length) & " LIMIT " & m.Groups(1).Value
@@ -401,6 +436,36 @@ Namespace Ralvaria.DatabaseSync
             If TypeOf oValue Is String Then p.DbType = DbType.String
             Return p
         End Function
+
+        ''' <summary>Fills a combo or list box with the rows of a query "SELECT id, name ...": the text is the other column, the ID the id.</summary>
+        Public Sub FillComboOrListFromDbCmd(ctl As Object, sSQL As String, conn As DbConnection)
+            Dim dt = GetDataTableBySQL(sSQL, conn)
+            If dt Is Nothing Then Return
+            Dim iText = If(dt.Columns.Count > 1 AndAlso dt.Columns(0).ColumnName.Equals("id", StringComparison.OrdinalIgnoreCase), 1, 0)
+            For Each dr As DataRow In dt.Rows
+                ctl.Items.Add(New Forms.ItemWithID(NullToString(dr(iText)), NullToString(dr("id"))))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Fills a combo or list box from a query with columns id and sDisplayField: cleared first
+        ''' with bClear, a blank entry first with bAddBlank, an "all" and a "none" entry (id -1 and 0)
+        ''' first with bAddAll / bAddNone, then the entry of id iSelectID, or else of text sSelectText, selected.
+        ''' </summary>
+        Public Sub FillComboBoxFromDB(ctl As Object, sSQL As String, sSelectText As String, bAddBlank As Boolean, iSelectID As Integer, bClear As Boolean, sDisplayField As String,
+                                      conn As DbConnection, trans As DbTransaction, bAddAll As Boolean, bAddNone As Boolean, sAllText As String, sNoneText As String)
+            If bClear Then ctl.Items.Clear()
+            If bAddBlank Then ctl.Items.Add(New Forms.ItemWithID("", ""))
+            If bAddAll Then ctl.Items.Add(New Forms.ItemWithID(sAllText, "-1"))
+            If bAddNone Then ctl.Items.Add(New Forms.ItemWithID(sNoneText, "0"))
+            Dim dt = GetDataTableBySQL(sSQL, conn, trans)
+            If dt Is Nothing Then Return
+            For Each dr As DataRow In dt.Rows
+                Dim itm As New Forms.ItemWithID(NullToString(dr(sDisplayField)), NullToString(dr("id")))
+                Dim i As Integer = ctl.Items.Add(itm)
+                If (iSelectID <> -1 AndAlso itm.ID = CStr(iSelectID)) OrElse (iSelectID = -1 AndAlso sSelectText <> "" AndAlso itm.ToString() = sSelectText) Then ctl.SelectedIndex = i
+            Next
+        End Sub
 
         ''' <summary>The query that returns the id of the row last inserted on conn.</summary>
         Public Function SQL_LAST_INSERTED_IDENTITY(conn As DbConnection) As String

@@ -61,6 +61,14 @@ Namespace Ralvaria.Forms
             pic.Invalidate()
         End Sub
 
+        ''' <summary>An image as the bytes of a PNG file.</summary>
+        Public Function ImageToByteArray(img As Image) As Byte()
+            Using ms As New MemoryStream()
+                img.Save(ms, ImageFormat.Png)
+                Return ms.ToArray()
+            End Using
+        End Function
+
     End Module
 
 End Namespace

@@ -55,6 +55,11 @@ Namespace Ralvaria.Models
         End Sub
     End Class
 
+    ''' <summary>A badge scan at a reader: entry or exit of a user.</summary>
+    Public Class BadgeActivityData
+        Inherits ActivityData
+    End Class
+
     ''' <summary>A login or logout of a user at a reader.</summary>
     Public Class ReaderActivityData
         Inherits ActivityData
@@ -101,6 +106,36 @@ Namespace Ralvaria.Models
         Public badge_no As String = ""
         Public user_id As Integer = -1
     End Class
+
+    ''' <summary>An alarm (panic, alert) of table alarm_activities.</summary>
+    Public Class AlarmActivityData
+        Inherits BaseData
+        Public description As String = ""
+    End Class
+
+    ''' <summary>A zone and the number of people in it.</summary>
+    Public Class ZoneData
+        Inherits BaseData
+        Public external_id As String = ""
+        Public name As String = ""
+        Public description As String = ""
+        Public zone_occupancy As Integer
+    End Class
+
+    ''' <summary>A stored fingerprint of a user, a row of table fingerprints.</summary>
+    Public Class FingerprintData
+        Inherits BaseData
+    End Class
+
+    Public Module modXPEModelDataTypes
+        ''' <summary>The kinds of data-manager synchronisation.</summary>
+        Public Enum SyncType
+            Full
+            [Partial]
+            ZoneOccupancy
+            Activity
+        End Enum
+    End Module
 
 End Namespace
 

@@ -22,6 +22,29 @@ Public Class DatabaseLayerTests
         Assert.Equal("settings", ExecuteScalarQuery("SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'settings'"))
         Assert.StartsWith(DateTime.UtcNow.ToString("yyyy-MM-dd"), CStr(ExecuteScalarQuery("SELECT created_at FROM settings WHERE name = 'a'")))
         Assert.Null(ExecuteScalarQuery("SELECT deleted_at FROM settings WHERE name = 'a'"))
+        Assert.Equal(2, ExecuteNonQuery("UPDATE settings SET value = 'x' WHERE name = 'a'" & vbLf & "UPDATE settings SET value = DATALENGTH(name || 'cd') WHERE name = 'b'", sErr))
+        Assert.Equal("3", CStr(ExecuteScalarQuery("SELECT value FROM settings WHERE name = 'b'")))
+    End Sub
+
+    <Fact>
+    Public Sub SQLiteModesChosenAtStartUp_ApplyToEachConnectionButNoOtherSQL()
+        g_sSQLiteDBJournalMode = "WAL"
+        g_sSQLiteDBSynchronousMode = "OFF; DROP TABLE settings"
+        Try
+            Dim sErr As String = ""
+            CreateTableIfNecessary("settings", sErr)
+            Assert.Equal("wal", CStr(ExecuteScalarQuery("PRAGMA journal_mode")))
+            Assert.Equal("settings", CStr(ExecuteScalarQuery("SELECT name FROM sqlite_master WHERE name = 'settings'")))
+        Finally
+            g_sSQLiteDBJournalMode = ""
+            g_sSQLiteDBSynchronousMode = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GetLocalizedResource_ReadsTheStringTableAndGivesAnUnknownKeyBack()
+        Assert.Equal(" Unread Alarm", GetLocalizedResource("frmMain_Unread_Alarm"))
+        Assert.Equal("no_such_key", GetLocalizedResource("no_such_key"))
     End Sub
 
     <Fact>

@@ -23,13 +23,23 @@ Public Class DatabaseTests
         Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM reader_profiles WHERE name = 'Default'")))
     End Sub
 
+    ''' <summary>
+    ''' An old database at version 100 is migrated up to the current version;
+    ''' the users' ten custom-field columns that migration 227 turns into udfs are added by hand.
+    ''' </summary>
     <Fact>
     Public Sub CreateDatabaseTables_MigratesAnOlderDatabaseToTheCurrentVersion()
         NewDatabase()
-        g_Settings.DBVersion = 333
+        g_Settings.DBVersion = 100
+        For i = 1 To 10
+            ExecuteNonQuery("ALTER TABLE users ADD user_field_data_" & i & " VARCHAR(255)")
+        Next
         Dim sErr As String = ""
+        Assert.Equal(1, ExecuteNonQuery("INSERT INTO pictures (tiny) VALUES (@tiny)", New List(Of DbParameter) From {NewDbParameter("@tiny", Data.DbType.Binary, New Byte() {1, 2, 3})}, sErr))
         Assert.True(CreateDatabaseTables(sErr, Nothing, False), sErr)
         Assert.Equal(GetMaxDBVersion(), g_Settings.DBVersion)
+        Assert.Equal(10L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM udfs")))
+        Assert.Equal(3L, CLng(ExecuteScalarQuery("SELECT tiny_size FROM pictures")))
     End Sub
 
     Private Shared Sub AddLogin(sUser As String, sPassword As String, eMethod As eXPEEncryptionMethod)
