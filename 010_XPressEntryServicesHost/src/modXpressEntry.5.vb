@@ -32,17 +32,16 @@ Partial Public Module modXpressEntry
         Dim sSQL As String = ""
         If g_iConnType = DB_TYPES.SQLITE Then
 
-            ' The same sWhere is added to all four UNION branches, so it may only use aliases
-            ' every branch defines (ba, u, pictures, reader, door, c); z1 is missing from the
-            ' login/logout branches and end_zone exists only in the first.
+            ' The same sWhere is added to all four UNION branches, so every branch defines the
+            ' aliases ba, u, pictures, reader, door, c, z1 and end_zone; logins and logouts have no zone.
             sSQL = "SELECT ba.id as ba_id, CAST(pictures.tiny AS BLOB) as tiny, " &
               "CASE WHEN ba.entry_granted THEN 'True' WHEN ba.notes IS NULL or ba.notes = '' THEN 'DENY' ELSE ba.notes END as Granted, " &
               "u.id as id, " &
-              " CASE WHEN u.id IS NULL THEN 'Unknown User' ELSE user_name END AS '" & g_Settings.NCUser & "', " &
-              " door.name as '" & g_Settings.NCDoor & "', " &
-              "reader.name as Reader, " &
-              "z1.name as 'Start " & g_Settings.NCZone & "', " &
-              " end_zone.name as 'End " & g_Settings.NCZone & "', " &
+              " CASE WHEN u.id IS NULL THEN 'Unknown User' ELSE user_name END AS user_name, " &
+              " door.name as door_name, " &
+              "reader.name as reader_name, " &
+              "z1.name as zone_start_name, " &
+              " end_zone.name as zone_end_name, " &
               "c.name as 'Company', " &
               " ba.timestamp as timestamp, " &
               "ba.badge_no as badge_no," &
@@ -62,11 +61,11 @@ Partial Public Module modXpressEntry
               " CASE WHEN ba.entry_granted THEN 'True' WHEN ba.notes IS NULL or ba.notes = '' THEN 'DENY' ELSE ba.notes END as Granted, " &
               "u.id as id, " &
               " last_name " &
-              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS '" & g_Settings.NCUser & "', " &
-              " 'Verify Activity' as '" & g_Settings.NCDoor & "', " &
-              "reader.name as Reader, " &
-              "z1.name as 'Start " & g_Settings.NCZone & "', " &
-              " z1.name as 'End " & g_Settings.NCZone & "', " &
+              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS user_name, " &
+              " 'Verify Activity' as door_name, " &
+              "reader.name as reader_name, " &
+              "z1.name as zone_start_name, " &
+              " z1.name as zone_end_name, " &
               "c.name as 'Company', " &
               " ba.timestamp as timestamp, " &
               "ba.badge_no as badge_no,u.picture_id" &
@@ -74,6 +73,7 @@ Partial Public Module modXpressEntry
               " LEFT JOIN users u ON ba.user_id=u.id " &
               " LEFT JOIN pictures ON u.picture_id=pictures.id " &
               " LEFT JOIN zones z1 ON ba.zone_id=z1.id " &
+              " LEFT JOIN zones end_zone ON ba.zone_id=end_zone.id " &
               " LEFT JOIN readers reader ON ba.reader_id=reader.id " &
               " LEFT JOIN doors door on door.id = reader.door_id " &
               " LEFT JOIN companies c ON u.company_id=c.id " &
@@ -84,11 +84,11 @@ Partial Public Module modXpressEntry
               "'True' as Granted, " &
               "u.id as id, " &
               " last_name " &
-              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS '" & g_Settings.NCUser & "', " &
-              " door.name as '" & g_Settings.NCDoor & "', " &
-              "reader.name as Reader, " &
-              "'Login' as 'Start " & g_Settings.NCZone & "', " &
-              " '' as 'End " & g_Settings.NCZone & "', " &
+              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS user_name, " &
+              " door.name as door_name, " &
+              "reader.name as reader_name, " &
+              "'Login' as zone_start_name, " &
+              " '' as zone_end_name, " &
               "c.name as 'Company', " &
               " datetime(ba.logged_in_at, 'localtime') as timestamp, " &
               "'' as badge_no,u.picture_id" &
@@ -96,6 +96,7 @@ Partial Public Module modXpressEntry
               " LEFT JOIN users u ON ba.user_id=u.id " &
               " LEFT JOIN pictures ON u.picture_id=pictures.id " &
               " LEFT JOIN doors as door ON ba.door_id=door.id " &
+              " LEFT JOIN zones z1 ON 1 = 0 LEFT JOIN zones end_zone ON 1 = 0 " &
               " LEFT JOIN readers reader ON ba.reader_id=reader.id " &
               " LEFT JOIN companies c ON u.company_id=c.id " &
               IIf(Len(sWhere) = 0, "WHERE", sWhere & "AND") & " ba.logged_in_at IS NOT NULL AND " &
@@ -105,11 +106,11 @@ Partial Public Module modXpressEntry
               "'True' as Granted, " &
               "u.id as id, " &
               " last_name " &
-              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS '" & g_Settings.NCUser & "', " &
-              " door.name as '" & g_Settings.NCDoor & "', " &
-              "reader.name as Reader, " &
-              "'Logout' as 'Start " & g_Settings.NCZone & "', " &
-              " '' as 'End " & g_Settings.NCZone & "', " &
+              " || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS user_name, " &
+              " door.name as door_name, " &
+              "reader.name as reader_name, " &
+              "'Logout' as zone_start_name, " &
+              " '' as zone_end_name, " &
               "c.name as 'Company', " &
               " ba.logged_out_at as timestamp, " &
               "'' as badge_no,u.picture_id " &
@@ -117,6 +118,7 @@ Partial Public Module modXpressEntry
               " LEFT JOIN users u ON ba.user_id=u.id " &
               " LEFT JOIN pictures ON u.picture_id=pictures.id " &
               " LEFT JOIN doors as door ON ba.door_id=door.id " &
+              " LEFT JOIN zones z1 ON 1 = 0 LEFT JOIN zones end_zone ON 1 = 0 " &
               " LEFT JOIN readers reader ON ba.reader_id=reader.id " &
               " LEFT JOIN companies c ON u.company_id=c.id " &
               IIf(Len(sWhere) = 0, "WHERE", sWhere & "AND") & " ba.logged_out_at IS NOT NULL AND " &

@@ -442,7 +442,7 @@ Partial Public Class frmMain
             End If
 
             ' Both query shapes alias their first column 'ID'.
-            dgvActHistory.Columns("id").Visible = False
+            dgvActHistory.Columns("ID").Visible = False
 
             lblAHRecordCount.Text = "Record Count: " & dgvActHistory.Rows.Count
         Catch ex As Exception

@@ -444,7 +444,7 @@ Partial Public Class frmMain
         If m_iPageLocation <= 1 Then
             m_iPageLocation = 1
             sPagination &= " LIMIT " & m_iPageSize
-            iOffset = 1
+            iOffset = 0
         Else
             ' A page whose start lies past the last row is moved to the last page.
             If (m_iPageLocation * m_iPageSize) < iTotal Then

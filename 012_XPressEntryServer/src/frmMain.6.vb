@@ -406,9 +406,8 @@ Partial Public Class frmMain
             iInitialRows = dgv.Rows.Count
             Call StoreDataGridScrollPosition(dgv)
 
-            ' ORDER BY is appended to the generated SQL, so that SQL must end where an ORDER BY
-            ' clause is still valid.
-            cmd = NewDbCommand(GetActivitySQLForMainView(CreateWhereSQLForFilteredAct(tnSelectedNode, sFilterText), dMoreRecentThan, iRecordLimit) & " ORDER BY ba.timestamp DESC ", conn)
+            ' The SQLite SQL sorts and limits its UNION itself; the other SQL gets ORDER BY appended.
+            cmd = NewDbCommand(GetActivitySQLForMainView(CreateWhereSQLForFilteredAct(tnSelectedNode, sFilterText), dMoreRecentThan, iRecordLimit) & If(g_iConnType = DB_TYPES.SQLITE, "", " ORDER BY ba.timestamp DESC "), conn)
             rdr = cmd.ExecuteReader()
 
             dgv.Rows.Clear()

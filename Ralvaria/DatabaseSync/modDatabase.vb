@@ -325,6 +325,7 @@ Namespace Ralvaria.DatabaseSync
             Dim dt = GetDataTableBySQL(sSQL, conn, trans, sErr)
             If dt Is Nothing Then Return Nothing
             Dim ds As New DataSet()
+            dt.TableName = "Table" ' the name that a data adapter gives the first table it fills
             ds.Tables.Add(dt)
             Return ds
         End Function
