@@ -33,7 +33,7 @@ Namespace Ralvaria.Alerts
         Public Shared Sub AddtoEmailQueue(lstRecipients As List(Of KeyValuePair(Of Integer, String)), alert As AlertData)
             If lstRecipients Is Nothing OrElse lstRecipients.Count = 0 Then Return
             Try
-                Using client As New SmtpClient(Setting("smtp_server", "127.0.0.1"), modGeneral.NullToInteger(Setting("smtp_port", "25"), 25))
+                Using client As New SmtpClient(Setting("smtp_server", "localhost"), modGeneral.NullToInteger(Setting("smtp_port", "25"), 25))
                     client.EnableSsl = modGeneral.NullToBoolean(Setting("smtp_ssl", "False"))
                     Dim sUser = Setting("smtp_user", "")
                     If sUser <> "" Then client.Credentials = New Net.NetworkCredential(sUser, Setting("smtp_password", ""))

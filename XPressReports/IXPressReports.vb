@@ -62,9 +62,9 @@ Namespace XPressReports
     End Class
 
     Public Class HelperFunctions
-        ''' <summary>The current time as the database stores it: UTC, of unspecified kind.</summary>
+        ''' <summary>The current time as the database stores it (modDatabase.UtcNowForDBInsert).</summary>
         Public Shared Function UtcNowForDBInsert() As DateTime
-            Return DateTime.SpecifyKind(DateTime.UtcNow, DateTimeKind.Unspecified)
+            Return Ralvaria.DatabaseSync.modDatabase.UtcNowForDBInsert()
         End Function
     End Class
 

@@ -80,15 +80,11 @@ namespace Solrovia.Gms.EventDispatching
     }
 
     /// <summary>
-    /// The filters a listener has set, one for each kind of filtered event; the publisher reads
-    /// them through IListener.Filter.
+    /// The filters a listener has set, handed out through IListener.Filter; no code here reads
+    /// their members.
     /// </summary>
     [Serializable]
     public class EventFiltersCollection
     {
-        public ALMMSG_FilterData GmsEventFilter { get; set; }
-        public OperatorActionedEventFilterData OperatorActionedFilter { get; set; }
-        public OperatorInactionedEventFilterData OperatorInactionedFilter { get; set; }
-        public PointCallEventFilterData[] PointCallFilters { get; set; }
     }
 }

@@ -104,15 +104,15 @@ Public Class ServicesHostTests
 
     <Fact>
     Public Sub ProcessAlert_MailsTheRfidAlertToItsAdminAndAcknowledgesIt()
-        Using smtp As New SmtpStandIn.SmtpServer(0)
+        Using smtp = netDumbster.smtp.Configuration.Configure().WithAddress(Net.IPAddress.Loopback).WithRandomPort().Build()
             Insert("settings", "name", "smtp_server", "value", "127.0.0.1")
-            Insert("settings", "name", "smtp_port", "value", CStr(smtp.Port))
+            Insert("settings", "name", "smtp_port", "value", CStr(smtp.Configuration.Port))
             Insert("logins", "username", "guard", "email", "guard@example.com", "alerts_on_rfid", True, "role_id", 1)
             g_Settings.AlertTypeOnRFIDError = modAlerts.ALERT_NOTIFICATIONS.atEmailOnly
             Assert.True(AddNewAlert("RFID Error", "Reader offline", "Gate", modAlerts.ALERT_SOURCE_TYPES.RFID))
             Dim alert As New AlertData(GetDataRowsBySQL("SELECT * FROM alerts")(0))
             ProcessAlert(New List(Of AlertData) From {alert}, 1)
-            Assert.Equal("guard@example.com", smtp.Mails.Single().To.Single())
+            Assert.Equal("guard@example.com", smtp.ReceivedEmail.Single().ToAddresses.Single().Address)
             Assert.Equal(1L, CLng(Scalar("SELECT acknowledged_flags FROM alerts WHERE id = @p0", alert.id)))
         End Using
     End Sub

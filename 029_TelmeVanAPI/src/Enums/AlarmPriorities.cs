@@ -3,20 +3,23 @@ using System.Runtime.Serialization;
 
 namespace TelmeVan.API.Enums
 {
-    /// <summary>The option bits of an alarm priority level, as AlarmPriority(int flags) reads them.</summary>
+    /// <summary>
+    /// The option bits of an alarm priority level, as AlarmPriority(int flags) reads them: the
+    /// bits of the priority's flags as TelmeVan.Types.AlarmAckPriorityFlags numbers them.
+    /// </summary>
     [Flags]
     [DataContract]
     public enum AlarmPriorities
     {
         [EnumMember]
-        Clear = 0x01,
+        Clear = TelmeVan.Types.AlarmAckPriorityFlags.AllowOneStepClear,
         [EnumMember]
-        AutoAck = 0x02,
+        AutoAck = TelmeVan.Types.AlarmAckPriorityFlags.AllowOneStepAcknowledge,
         [EnumMember]
-        CredentialsOnAck = 0x04,
+        CredentialsOnAck = TelmeVan.Types.AlarmAckPriorityFlags.RequireUsernameAndPasswordToAcknowledge,
         [EnumMember]
-        CredentialsOnClear = 0x08,
+        CredentialsOnClear = TelmeVan.Types.AlarmAckPriorityFlags.RequireUsernameAndPasswordToClear,
         [EnumMember]
-        NotesOnAck = 0x10
+        NotesOnAck = TelmeVan.Types.AlarmAckPriorityFlags.RequiresNotes
     }
 }
