@@ -24,6 +24,7 @@ Public Enum ApplicationMessageType
     ExportToBitmap
     AppRegistered
     DataSourceTableChanged
+    DrawingChanged
 End Enum
 
 Public Enum DockSide
