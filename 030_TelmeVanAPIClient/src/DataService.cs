@@ -4,10 +4,8 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
-using TelmeVan.Common.Utilities;
 using System.ServiceModel;
 using System.Data;
-using TelmeVan.Common.Utilities.Service;
 using System.ServiceModel.Security;
 using System.ComponentModel;
 

@@ -10,6 +10,8 @@ using System.ServiceModel;
 using System.ServiceModel.Channels;
 using System.Text;
 using TelmeVan.APIClient.QueryAPI;
+using Node = TelmeVan.API.Objects.Node;
+using TimeZone = TelmeVan.API.Objects.TimeZone;
 
 namespace TelmeVan.APIClient
 {

@@ -1,5 +1,6 @@
 using System;
 using System.ServiceModel;
+using TelmeVan.API.Objects;
 using TelmeVan.APIClient.TransactionAPI;
 
 namespace TelmeVan.APIClient

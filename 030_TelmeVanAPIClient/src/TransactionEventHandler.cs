@@ -1,3 +1,4 @@
+using TelmeVan.API.Objects;
 using TelmeVan.APIClient.TransactionAPI;
 using System;
 

@@ -70,6 +70,29 @@ namespace TelmeVan.API.Enums
         ResidentDoor = 203,
         [EnumMember]
         Building = 205,
+        // Names the API client (030) uses for these kinds; not part of the data contract.
+        Monitor = MonitorPoint,
+        Controlpoint = ControlPoint,
+        ControlPointGroup = GlobalControlPointGroup,
+        GlobalControlPoint = GlobalControlPointGroup,
+        GlobalMonitorPoint = GlobalMonitorPointGroup,
+        GlobalAlarmPoint = AlarmPointGroup,
+        IDReader = Door,
+        Reader2A = Door,
+        IDReader2 = Elevator,
+        Reader2B = Elevator,
+        KeypadReader = Reader,
+        IO8ReaderModule = Reader,
+        IO8ReaderModuleA = Reader,
+        AccessControlReaderGroup = GlobalDoorGroup,
+        KeyPadGroup = GlobalDoorGroup,
+        OnBoardCardReaderGroup = GlobalElevatorGroup,
+        SiteConsoleMonitorGroup = MonitorPointGroup,
+        ResponseEntityMonitor = GlobalMonitorPointGroup,
+        AlarmPriorityGroup = AlarmPointGroup,
+        LinkedEngageNde = LinkedNdeLock,
+        LinkedSchlageControl = LinkedDeadBolt,
+        LinkedEngageLe = LinkedLeLock,
         /// <summary>
         /// Used when an object's kind cannot be mapped to any other value.
         /// </summary>

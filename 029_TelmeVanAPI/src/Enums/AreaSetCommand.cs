@@ -20,6 +20,13 @@ namespace TelmeVan.API.Enums
         ClearOccupancy = 5,
         [EnumMember]
         DisableMultiOccupanceRules = 6,
+        // Names the API client (030) uses; not part of the data contract.
+        Off = Disable,
+        On = Enable,
+        SoftAPB = SetSpecialOccupancy,
+        Trace = ClearOccupancy,
+        APBOff = DisableMultiOccupanceRules,
+        APBOn = EnableStandardMultiOccupancy,
         [EnumMember]
         EnableStandardMultiOccupancy = 7
     }

@@ -14,6 +14,8 @@ namespace TelmeVan.API.Enums
         /// </summary>
         [EnumMember]
         SinglePulse,
+        // The name the API client (030) uses; not part of the data contract.
+        Pulse = SinglePulse,
         [EnumMember]
         RepeatingPulse
     }

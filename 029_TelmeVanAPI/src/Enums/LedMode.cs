@@ -16,6 +16,8 @@ namespace TelmeVan.API.Enums
         LedMode2 = 2,
         [EnumMember]
         LedMode3 = 3,
+        // The name the API client (030) uses; not part of the data contract.
+        Empty = Unspecified,
         [EnumMember]
         Unspecified = 4
     }

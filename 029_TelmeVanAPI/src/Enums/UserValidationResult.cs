@@ -33,6 +33,9 @@ namespace TelmeVan.API.Enums
         AccountExpired = 9,
         [EnumMember]
         AccountNotActivated = 10,
+        // Names the API client (030) uses; not part of the data contract.
+        InvalidRequest = UnableToAddNote,
+        InvalidServiceCall = APINotLicensedOrConnected,
         /// <summary>
         /// Reported when the service cannot work at all, whatever the given credentials.
         /// </summary>
