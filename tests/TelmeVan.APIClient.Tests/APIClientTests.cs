@@ -1,0 +1,150 @@
+using System;
+using System.Collections.Generic;
+using System.Security.Cryptography;
+using System.ServiceModel;
+using System.Text;
+using System.Threading;
+using TelmeVan.API.Enums;
+using TelmeVan.APIClient.Status;
+using TelmeVan.Utilities;
+using Xunit;
+using Api = TelmeVan.API.Objects;
+using Premisys = TelmeVan.Premisys;
+using StandIn = TelmeVanApiServer;
+
+namespace TelmeVan.APIClient.Tests
+{
+    /// <summary>
+    /// The API stand-in on three free ports of 127.0.0.1, its users and site in the in-memory
+    /// PremiSys context, and the client services pointed at it through ServiceUrlHelper.
+    /// </summary>
+    public sealed class ApiServerFixture : IDisposable
+    {
+        private readonly IDisposable _memoryContext = PremisysDataContextWrapper.UseMemoryContext();
+        public readonly StandIn.TelmeVanApiServer Server;
+
+        public ApiServerFixture()
+        {
+            var db = PremisysDataContextWrapper.DataContext;
+            db.SysUsers.InsertOnSubmit(new Premisys.SysUser { User_ID = Guid.NewGuid(), Name = "api", Password = PasswordUtility.CreatePasswordHash("secret") });
+            var oldHash = Convert.ToBase64String(MD5.Create().ComputeHash(Encoding.UTF8.GetBytes("door42" + "pepper")));
+            db.SysUsers.InsertOnSubmit(new Premisys.SysUser { User_ID = Guid.NewGuid(), Name = "legacy", Salt = "pepper", Password = oldHash });
+            db.Sites.InsertOnSubmit(new Premisys.Site { SITE_ID = 1 });
+            db.Nodes.InsertOnSubmit(new Premisys.Node { NameSpace_ID = NameSpaceIdEnum.Site, Node_ID = 1, Name = "Head office" });
+            db.SubmitChanges();
+
+            int queryPort = StandIn.TelmeVanApiServer.FreePort(), actionPort = StandIn.TelmeVanApiServer.FreePort(), statusPort = StandIn.TelmeVanApiServer.FreePort();
+            Server = new StandIn.TelmeVanApiServer(queryPort, actionPort, statusPort);
+            var urls = new ServiceUrlHelper("127.0.0.1");
+            QueryService.Instance.InitQueryAPIClient("QueryAPIEndpoint", urls.QueryApiUrl(queryPort));
+            ActionService.Instance.InitActionAPIClient("ActionAPIEndpoint", urls.ActionApiUrl(actionPort));
+            StatusService.Instance.HostAddress = urls.StatusApiUrl(statusPort);
+        }
+
+        public void Dispose()
+        {
+            StatusService.Instance.Abort();
+            QueryService.Instance.Abort();
+            ActionService.Instance.Abort();
+            Server.Dispose();
+            _memoryContext.Dispose();
+        }
+    }
+
+    public class APIClientTests : IClassFixture<ApiServerFixture>
+    {
+        private readonly StandIn.TelmeVanApiServer _server;
+
+        public APIClientTests(ApiServerFixture fixture)
+        {
+            _server = fixture.Server;
+        }
+
+        private static Api.Node Node(short namespaceId, short nodeId, string name)
+        {
+            return new Api.Node(new Premisys.Node { NameSpace_ID = namespaceId, Node_ID = nodeId, Name = name, Parent_NameSpace_ID = NameSpaceIdEnum.SCP, Parent_Node_ID = 4 });
+        }
+
+        [Fact]
+        public void ValidateUserSendsTheSaltedMd5HashOrThePasswordTheServerAsksFor()
+        {
+            // "legacy" has an MD5 hash with salt "pepper"; "api" a newer hash, for which the salt is ":1:".
+            Assert.Equal(UserValidationResult.Valid, QueryService.Instance.ValidateUser("legacy", "door42"));
+            Assert.Equal(UserValidationResult.InvalidPassword, QueryService.Instance.ValidateUser("legacy", "door43"));
+            Assert.Equal(UserValidationResult.Valid, QueryService.Instance.ValidateUser("api", "secret"));
+            Assert.Equal(UserValidationResult.InvalidPassword, QueryService.Instance.ValidateUser("api", "Secret"));
+        }
+
+        [Fact]
+        public void ReadObjectReadsTheSiteOfASiteNode()
+        {
+            var site = QueryService.Instance.ReadObject("api", "secret", Node(NameSpaceIdEnum.Site, 1, "Head office"));
+
+            var read = Assert.IsType<Api.Site>(site);
+            Assert.Equal("Head office", read.Node.Name);
+            Assert.Equal(AccessObjectType.Site, read.Node.ObjectType);
+        }
+
+        [Fact]
+        public void AnActionTheValidatorRefusesIsNotSent()
+        {
+            int before = _server.Actions.Count;
+
+            Assert.Throws<ArgumentOutOfRangeException>("strikeTime", () =>
+                ActionService.Instance.MomentaryUnlock("api", "secret", Node(NameSpaceIdEnum.Door, 5, "Front door"), -1, 256, 0, 0));
+            Assert.Throws<ArgumentException>(() =>
+                ActionService.Instance.MomentaryUnlock("api", "secret", Node(NameSpaceIdEnum.MonitorPoint, 8, "Contact"), -1, 5, 0, 0));
+            Assert.Equal(before, _server.Actions.Count);
+        }
+
+        [Fact]
+        public void AMomentaryUnlockOfADoorReachesTheServer()
+        {
+            ActionService.Instance.MomentaryUnlock("api", "secret", Node(NameSpaceIdEnum.Door, 5, "Front door"), -1, 5, 30, 20, "desk");
+
+            Assert.Contains("ExecuteAction_MomentaryUnlock 70/5 floor=-1 strike=5 heldOpen=30 preAlarm=20 device=desk", _server.Actions);
+        }
+
+        [Fact]
+        public void ASubscriptionReceivesTheRequestedDoorStatusDecoded()
+        {
+            var door = Node(NameSpaceIdEnum.Door, 5, "Front door");
+            // mode Card, reader active, strike active, door open, access word forced open, REX idle, flags 0x21, alternate reader offline
+            _server.SetStatus(new StandIn.StatusEventArgs
+            {
+                MessageType = StatusMessageType.Door,
+                Node = new[] { door },
+                ShortStatusAttribs = new short[] { 5, 1, 1, 1, 0x0004, 0, 0, 0x21, 0x0008 },
+                StringStatusAttribs = new[] { "LedMode2" },
+                IntStatusAttribs = new int[0],
+                BooleanStatusAttribs = new bool[0],
+            });
+            var received = new List<StatusBase>();
+            var arrived = new ManualResetEventSlim();
+            StatusCallbackEventHandler handler = e => { lock (received) received.Add(e.Status); arrived.Set(); };
+            StatusService.Instance.StatusReceived += handler;
+            try
+            {
+                StatusService.Instance.Subscribe("api", "secret");
+                Assert.True(StatusService.Instance.RequestDoorStatus("api", "secret", door));
+                Assert.True(arrived.Wait(TimeSpan.FromSeconds(20)));
+            }
+            finally
+            {
+                StatusService.Instance.StatusReceived -= handler;
+            }
+
+            var status = Assert.IsType<DoorStatus>(Assert.Single(received));
+            Assert.Equal((short)5, status.Id);
+            Assert.Equal(NameSpaceIdEnum.Door, status.NamespaceId);
+            Assert.Equal(ReaderModeType.Card, status.Mode);
+            Assert.True(status.StrikeStatus.IsActive);
+            Assert.True(status.PointStatus.IsActive);
+            Assert.True(status.AccessStatus.IsForcedOpen);
+            Assert.False(status.AccessStatus.IsUnlocked);
+            Assert.Equal("LedMode2", status.LedMode);
+            Assert.Equal((short)0x21, status.Flags.Value);
+            Assert.True(status.AltReaderStatus.IsOffline);
+        }
+    }
+}
