@@ -98,6 +98,23 @@ namespace TelmeVan.APIClient.Tests
         }
 
         [Fact]
+        public void TheValidatorKeepsEachActionsRangesUnderTheClientsCommandNames()
+        {
+            int before = _server.Actions.Count;
+
+            // A single pulse may last 32767, a repeating one 255 per value; SoftAPB takes an occupancy; Empty is no LED mode.
+            Assert.Throws<ArgumentOutOfRangeException>("pulseOnTime", () => ActionService.Instance.ControlPoint(
+                "api", "secret", Node(NameSpaceIdEnum.ControlPoint, 7, "Relay"), ControlPointCommand.Pulse, 32768, 0, 0));
+            Assert.Throws<ArgumentOutOfRangeException>("pulseOffTime", () => ActionService.Instance.ControlPoint(
+                "api", "secret", Node(NameSpaceIdEnum.ControlPoint, 7, "Relay"), ControlPointCommand.RepeatingPulse, 255, 256, 1));
+            Assert.Throws<ArgumentOutOfRangeException>("occupancy", () => ActionService.Instance.AccessAreaControl(
+                "api", "secret", Node(NameSpaceIdEnum.AccessArea, 3, "Lobby"), AreaSetCommand.SoftAPB, -1));
+            Assert.Throws<ArgumentException>(() => ActionService.Instance.ReaderLedMode(
+                "api", "secret", Node(NameSpaceIdEnum.Elevator, 6, "Lift"), LedMode.Empty));
+            Assert.Equal(before, _server.Actions.Count);
+        }
+
+        [Fact]
         public void AMomentaryUnlockOfADoorReachesTheServer()
         {
             ActionService.Instance.MomentaryUnlock("api", "secret", Node(NameSpaceIdEnum.Door, 5, "Front door"), -1, 5, 30, 20, "desk");
