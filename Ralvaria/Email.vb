@@ -33,23 +33,28 @@ Namespace Ralvaria.Alerts
         Public Shared Sub AddtoEmailQueue(lstRecipients As List(Of KeyValuePair(Of Integer, String)), alert As AlertData)
             If lstRecipients Is Nothing OrElse lstRecipients.Count = 0 Then Return
             Try
-                Using client As New SmtpClient(Setting("smtp_server", "localhost"), modGeneral.NullToInteger(Setting("smtp_port", "25"), 25))
-                    client.EnableSsl = modGeneral.NullToBoolean(Setting("smtp_ssl", "False"))
-                    Dim sUser = Setting("smtp_user", "")
-                    If sUser <> "" Then client.Credentials = New Net.NetworkCredential(sUser, Setting("smtp_password", ""))
-                    Using msg As New MailMessage()
-                        msg.From = New MailAddress(Setting("smtp_from", "xpressentry@localhost"))
-                        For Each kv In lstRecipients
-                            msg.To.Add(kv.Value)
-                        Next
-                        msg.Subject = alert.name
-                        msg.Body = alert.description
-                        client.Send(msg)
-                    End Using
+                Using msg As New MailMessage()
+                    For Each kv In lstRecipients
+                        msg.To.Add(kv.Value)
+                    Next
+                    msg.Subject = alert.name
+                    msg.Body = alert.description
+                    SendMail(msg)
                 End Using
             Catch ex As Exception
                 Utilities.Logging.DatabaseLogger.AddToDatabaseLog("Alert e-mail not sent: " & ex.Message, Utilities.Logging.LOG_TYPE.ERR, Utilities.Logging.LOG_SOURCE.SERVER)
             End Try
+        End Sub
+
+        ''' <summary>Sends msg from smtp_from through the SMTP server of table settings; throws when it fails.</summary>
+        Public Shared Sub SendMail(msg As MailMessage)
+            Using client As New SmtpClient(Setting("smtp_server", "localhost"), modGeneral.NullToInteger(Setting("smtp_port", "25"), 25))
+                client.EnableSsl = modGeneral.NullToBoolean(Setting("smtp_ssl", "False"))
+                Dim sUser = Setting("smtp_user", "")
+                If sUser <> "" Then client.Credentials = New Net.NetworkCredential(sUser, Setting("smtp_password", ""))
+                msg.From = New MailAddress(Setting("smtp_from", "xpressentry@localhost"))
+                client.Send(msg)
+            End Using
         End Sub
     End Class
 

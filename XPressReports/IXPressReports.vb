@@ -3,9 +3,8 @@ Imports System.Windows.Forms
 Namespace XPressReports
 
     ''' <summary>
-    ''' The report engine that the program hands to modXpressEntry.g_xpr. The engine itself
-    ''' (report designs, PDF rendering) is not part of this code base; these are the calls the
-    ''' parts make on it.
+    ''' The report engine that the program hands to modXpressEntry.g_xpr (cXPressReports); these
+    ''' are the calls the parts make on it.
     ''' </summary>
     Public Interface IXPressReports
         Function InitializeXPressReports(sConn As String, sConnType As String, sReportsConn As String, sReportsConnType As String, bClient As Boolean,
@@ -46,10 +45,11 @@ Namespace XPressReports
         Public lstFilterDatas As New List(Of XPRFilter)
     End Class
 
-    ''' <summary>A report design: its name and the names of its filters.</summary>
+    ''' <summary>A report design: its name, the names of its filters and the SQL it runs.</summary>
     Public Class ReportInformation
         Public name As String
         Public lstFilterNames As New List(Of String)
+        Public sSQL As String
 
         ''' <summary>One empty value for each filter of the report.</summary>
         Public Function BuildDefaultReportValues() As XPRReportValues

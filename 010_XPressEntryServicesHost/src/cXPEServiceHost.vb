@@ -25,14 +25,17 @@ Public Class cXPEServiceHost
         End Get
     End Property
 
-    ''' <summary>Starts the RFID readers of table rfid_readers.</summary>
+    ''' <summary>Starts the report engine (g_xpr) and the RFID readers of table rfid_readers.</summary>
     Public Sub Start()
+        g_xpr = New XPressReports.cXPressReports()
+        InitializeXPressReportsForXPE(False)
         m_rfid = New cXPERFID(m_db, Me)
         m_rfid.UpdateOrCreateReaderThreadsFromDatabase()
     End Sub
 
     Public Sub [Stop]()
         If m_rfid IsNot Nothing Then m_rfid.CloseReaderThreads()
+        StopXPressReportsServers()
     End Sub
 
     ''' <summary>

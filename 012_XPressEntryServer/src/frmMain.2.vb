@@ -338,6 +338,9 @@ Partial Public Class frmMain
 
         modDatabase.m_writeLogDelegate = New Ralvaria.Utilities.Logging.WriteLogDelegate(AddressOf Ralvaria.Utilities.Logging.DatabaseLogger.AddToDatabaseLog)
 
+        g_xpr = New XPressReports.cXPressReports()
+        InitializeXPressReportsForXPE(False)
+
         If RefreshFormAfterSetDBLocation(True) Then
             XPE_UpdateCachedVersionsResponse()
         Else

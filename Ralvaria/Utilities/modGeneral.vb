@@ -75,7 +75,8 @@ Namespace Ralvaria.Utilities
 
         ''' <summary>The folder of the program's files, ending in a path separator.</summary>
         Public Function GetApplicationExecutablePath() As String
-            Return AppDomain.CurrentDomain.BaseDirectory
+            Dim sPath = AppDomain.CurrentDomain.BaseDirectory
+            Return If(sPath.EndsWith(Path.DirectorySeparatorChar), sPath, sPath & Path.DirectorySeparatorChar)
         End Function
 
         ''' <summary>The program's data folder (ProgramData\Ralvaria\XPressEntry\), made when bCreate is set.</summary>
