@@ -163,12 +163,13 @@ Namespace XPressReports
                     msg.Subject = sSubject
                     msg.Body = sBody
                     msg.IsBodyHtml = bHtml
-                    msg.Attachments.Add(New Attachment(sAttachment))
+                    ' A Content-ID as .NET Framework gives every attachment (Mono gives none, which readers of it such as netDumbster fail on).
+                    msg.Attachments.Add(New Attachment(sAttachment) With {.ContentId = Guid.NewGuid().ToString("N")})
                     Ralvaria.Alerts.cEmailAlertQueue.SendMail(msg)
                 End Using
                 Return True
             Catch ex As Exception
-                sErr = ex.Message
+                sErr = modGeneral.GetExceptionText(ex, 25)
                 Return False
             End Try
         End Function

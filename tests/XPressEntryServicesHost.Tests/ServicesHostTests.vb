@@ -118,6 +118,39 @@ Public Class ServicesHostTests
     End Sub
 
     <Fact>
+    Public Sub FinishedMuster_ReportIsMailedToTheSiteAdminsAndASiteWithoutAddressesGetsNone()
+        Using smtp = netDumbster.smtp.Configuration.Configure().WithAddress(Net.IPAddress.Loopback).WithRandomPort().Build()
+            Insert("settings", "name", "smtp_server", "value", "127.0.0.1")
+            Insert("settings", "name", "smtp_port", "value", CStr(smtp.Configuration.Port))
+            m_host.Start()
+            Dim iUnmailedSite = Insert("muster_sites", "name", "Yard")
+            Dim iSite = Insert("muster_sites", "name", "Plant", "admin_emails", "safety@example.com,chief@example.com")
+            Dim iOtherUser = Insert("users", "first_name", "Sam", "last_name", "Roe")
+            For Each muster In {(iUnmailedSite, iOtherUser, "Sam Roe"), (iSite, m_iUserID, "Pat Lee")}
+                Dim iMuster = Insert("musters", "name", "Drill", "muster_site_id", muster.Item1, "date_start", DateTime.UtcNow)
+                Dim act As ActivityData = Nothing, sErr As String = ""
+                Assert.True(m_host.SaveMusterActivity(m_iReaderID, -1, "", DateTime.UtcNow, muster.Item2, m_iDoorID, muster.Item3, m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
+                ExecuteNonQuery("UPDATE musters SET date_end = @p0 WHERE id = @p1", Params(DateTime.UtcNow.ToString("s"), iMuster), sErr)
+                EmailFinishedMuster(iMuster, muster.Item1)
+            Next
+            m_host.Stop()
+
+            Dim mail = MimeKit.MimeMessage.Load(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(smtp.ReceivedEmail.Single().Data)))
+            Assert.Equal({"safety@example.com", "chief@example.com"}, mail.To.Mailboxes.Select(Function(m) m.Address))
+            Dim pdf = CType(mail.Attachments.Single(), MimeKit.MimePart)
+            Assert.EndsWith(".pdf", pdf.FileName)
+            Using ms As New IO.MemoryStream()
+                pdf.Content.DecodeTo(ms)
+                Using doc = UglyToad.PdfPig.PdfDocument.Open(ms.ToArray())
+                    Dim sText As String = String.Join(" ", doc.GetPages().SelectMany(Function(p) p.GetWords()).Select(Function(w) w.Text))
+                    Assert.Contains("Pat Lee Building Safe", sText)
+                    Assert.DoesNotContain("Roe", sText)
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RfidScan_BecomesAnEntryActivityAndAnUnknownTagIsDenied()
         Dim driverType = GetType(RFIDReaderDrivers.UHF_AWID)
         m_host.Start()
