@@ -14,6 +14,8 @@ Namespace XPressReports
     ''' default report file (Reports\DefaultXPEReportsSQLite.sql beside the program): for each report
     ''' its name, its filters and the SQL it runs on the program's database. A report is rendered to
     ''' PDF by PdfSharpCore and mailed through the SMTP server of the program's settings (smtp_*).
+    ''' The other arguments of the calls (report-files file, culture, folder, mode, file, show) are
+    ''' those of the maker's engine; no caller in the code base uses them.
     ''' </summary>
     Public Class cXPressReports
         Implements IXPressReports
