@@ -7,6 +7,9 @@ Namespace Ralvaria.Models
     ''' <summary>A record of the XPressEntry database; New(dr) fills the public fields named like the row's columns.</summary>
     Public Class BaseData
         Public id As Integer = -1
+        ''' <summary>The record's key in the system it comes from (a data manager's id with its prefix).</summary>
+        Public external_id As String = ""
+        Public external_data As String = ""
 
         Public Sub New()
         End Sub
@@ -96,6 +99,9 @@ Namespace Ralvaria.Models
         Public zone_1_id As Integer = -1
         Public zone_2_id As Integer = -1
 
+        Public Sub New()
+        End Sub
+
         Public Sub New(dr As DataRow)
             MyBase.New(dr)
         End Sub
@@ -116,7 +122,6 @@ Namespace Ralvaria.Models
     ''' <summary>A zone and the number of people in it.</summary>
     Public Class ZoneData
         Inherits BaseData
-        Public external_id As String = ""
         Public name As String = ""
         Public description As String = ""
         Public zone_occupancy As Integer
