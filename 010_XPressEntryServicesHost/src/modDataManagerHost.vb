@@ -167,6 +167,7 @@ Public Module modDataManagerHost
         If TypeOf oValue Is DateTime Then p.DbType = DbType.DateTime
         If TypeOf oValue Is String Then p.DbType = DbType.String
         If TypeOf oValue Is Byte() Then p.DbType = DbType.Binary
+        If TypeOf oValue Is Guid Then p.DbType = DbType.Guid
         Return p
     End Function
 
@@ -270,7 +271,7 @@ Public Module modDataManagerHost
             Sub(conn, trans)
                 Dim sErr As String = ""
                 Dim sValue = If(TypeOf oValue Is DateTime, CDate(oValue).ToString("o"), modGeneral.NullToString(oValue))
-                Dim lstParams As New List(Of DbParameter) From {Param("@name", sName), Param("@value", sValue), Param("@dm_guid", modGeneral.NullToString(kv.Value("dm_guid"))), Param("@now", UtcNowForDBInsert())}
+                Dim lstParams As New List(Of DbParameter) From {Param("@name", sName), Param("@value", sValue), Param("@dm_guid", Guid.Parse(modGeneral.NullToString(kv.Value("dm_guid")))), Param("@now", UtcNowForDBInsert())}
                 Dim iRows = ExecuteNonQuery("UPDATE datamanager_table_states SET value = @value, dm_guid = @dm_guid, updated_at = @now WHERE name = @name", lstParams, sErr, conn, trans)
                 If iRows = 0 Then iRows = ExecuteNonQuery("INSERT INTO datamanager_table_states (name, value, dm_guid, created_at, updated_at) VALUES (@name, @value, @dm_guid, @now, @now)", lstParams, sErr, conn, trans)
                 If iRows < 0 Then Throw New Exception(sErr)
