@@ -229,8 +229,12 @@ Public Module modDataManagerHost
         SaveRecords(sTable, lst, False)
     End Sub
 
-    ''' <summary>Marks the records deleted (deleted_at), by id or else external_id.</summary>
     Private Sub OnRecordsRemoved(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))
+        RemoveRecords(sTable, lst)
+    End Sub
+
+    ''' <summary>Marks records of sTable deleted (deleted_at), by id or else external_id.</summary>
+    Public Sub RemoveRecords(sTable As String, lst As List(Of BaseData))
         InTransaction(sTable,
             Sub(conn, trans)
                 For Each d In lst
