@@ -124,9 +124,12 @@ public class CcureSyncTests : IDisposable
     [Fact]
     public void FullSync_WithPersonnelTypesForCompanies_GivesUsersTheirCompany_AndMarksVisitors()
     {
+        // The password is stored protected, as the settings dialogs save it with enable_data_protect.
+        string protectedPassword = cBaseDataManager.SavePasswordField(true, "secret", null);
+        Assert.NotEqual("secret", protectedPassword);
         Put("Personnel Type", "ObjectID", "PT1", "Name", "Employees", "IsVisitor", false);
         Put("Personnel Type", "ObjectID", "PT2", "Name", "Guests", "IsVisitor", true);
-        Start(Settings("secret", "personnel_type_for_company", true, "map_visitor", true));
+        Start(Settings(protectedPassword, "enable_data_protect", true, "personnel_type_for_company", true, "map_visitor", true));
         modDataManagerHost.DataManagerSync(Guid.Empty, modXPEModelDataTypes.SyncType.Full);
         Assert.Equal("Employees", Scalar("SELECT c.name FROM users u JOIN companies c ON c.id = u.company_id WHERE u.external_id = 'CCURE_9000_P1'"));
         Assert.Equal("Guests:1", Scalar("SELECT c.name || ':' || u.is_visitor FROM users u JOIN companies c ON c.id = u.company_id WHERE u.external_id = 'CCURE_9000_P2'"));
