@@ -94,13 +94,13 @@ Public Class cXPEServiceHost
 
     ''' <summary>
     ''' Saves one muster check-in (table muster_activities) for the muster under way, the latest
-    ''' of table musters without date_end; with none it is saved with muster_id -1.
+    ''' of table musters without date_end; with none it is saved with muster_id NULL.
     ''' </summary>
     Public Function SaveMusterActivity(iReaderID As Integer, iBadgeID As Integer, sBadgeNo As String, dtTimeStamp As DateTime, iUserID As Integer, iDoorID As Integer,
                                        sUserName As String, iZoneStartID As Integer, iZoneEndID As Integer, iMusteringGroupID As Integer, ByRef act As ActivityData,
                                        sMessage As String, conn As DbConnection, trans As DbTransaction, ByRef sErr As String) As Boolean
         Dim rows = GetDataRowsBySQL("SELECT id, muster_site_id FROM musters WHERE date_end IS NULL ORDER BY date_start DESC LIMIT 1", conn, trans, sErr)
-        Dim iMusterID = -1, iMusterSiteID = -1
+        Dim iMusterID As Object = Nothing, iMusterSiteID = -1
         If rows IsNot Nothing AndAlso rows.Count > 0 Then
             iMusterID = NullToInteger(rows(0)("id"), -1)
             iMusterSiteID = NullToInteger(rows(0)("muster_site_id"), -1)

@@ -612,7 +612,7 @@ Public Module modXpressEntry
                             profile_id IN(SELECT id FROM reader_profiles WHERE mustering_group_id=" & iMusterSiteID & ")"
         Dim lstFieldNames As New List(Of String)
         Dim lstValues As New List(Of Object)
-        lstFieldNames.Add("muster_started")
+        lstFieldNames.Add("muster_mode")
         lstValues.Add(1)
 
         Return UpdateRecord(lstFieldNames, lstValues, "readers", g_sConn, sWhere, -1, conn, trans, sError, False)

@@ -225,7 +225,7 @@ Partial Public Module modXpressEntry
         db_values.Add(last_seen_timestamp)
         db_fields.Add("updated_at")
         db_values.Add(HelperFunctions.UtcNowForDBInsert)
-        Return UpdateRecord(db_fields, db_values, "users", g_sConn, "WHERE id = " & iUserId, 0, conn, trans, sErr, False)
+        Return UpdateRecord(db_fields, db_values, "user_occupancy", g_sConn, "WHERE id = " & iUserId, 0, conn, trans, sErr, False)
 
     End Function
 

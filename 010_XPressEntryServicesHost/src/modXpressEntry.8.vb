@@ -526,7 +526,7 @@ Partial Public Module modXpressEntry
         Try
 
             '1.) Check if all elements are ok
-            bDataValid = ValidateData(iUserID, iReaderID, iDoorID, -1, -1, conn, trans, sErr)
+            bDataValid = ValidateData(-1, iReaderID, iDoorID, -1, -1, conn, trans, sErr)
 
             If bDataValid = True Then
 

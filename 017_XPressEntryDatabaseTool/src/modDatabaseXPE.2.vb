@@ -199,7 +199,7 @@ Partial Module modDatabaseXPE
         g_htTableCreateStatements.Add("muster_activities", "(id INTEGER PRIMARY KEY, external_id VARCHAR(255), external_data VARCHAR(255), muster_id INTEGER(11), muster_site_id INTEGER(11), reader_id INTEGER(11), zone_start_id INTEGER(11), zone_end_id INTEGER(11), entry_granted BOOLEAN DEFAULT 1 NOT NULL,badge_no VARCHAR(255),status VARCHAR(255),user_id INTEGER(11), user_name VARCHAR(255),processed BOOLEAN DEFAULT 0 NOT NULL,gps VARCHAR(255),updated_at TICKS,created_at TICKS,deleted_at TICKS,timestamp TICKS)")
 
         g_htTableVersions("reader_activities") = 1
-        g_htTableCreateStatements.Add("reader_activities", "(id INTEGER PRIMARY KEY, reader_id INTEGER(11),user_id INTEGER(11),door_id INTEGER(11),logged_in_at TICKS,logged_out_at TICKS,door_last_updated_at TICKS,reader_last_active_at TICKS,login_processed BOOLEAN DEFAULT 0 NOT NULL,logout_processed BOOLEAN DEFAULT 0 NOT NULL,created_at TICKS,updated_at TICKS)")
+        g_htTableCreateStatements.Add("reader_activities", "(id INTEGER PRIMARY KEY, reader_id INTEGER(11),user_id INTEGER(11),door_id INTEGER(11),badge_no VARCHAR(255),success BOOLEAN DEFAULT 1 NOT NULL,logged_in_at TICKS,logged_out_at TICKS,door_last_updated_at TICKS,reader_last_active_at TICKS,login_processed BOOLEAN DEFAULT 0 NOT NULL,logout_processed BOOLEAN DEFAULT 0 NOT NULL,created_at TICKS,updated_at TICKS)")
 
         g_htTableVersions("freedom_memory") = 1
         g_htTableCreateStatements.Add("freedom_memory", "(id INTEGER PRIMARY KEY, rfid_reader_id INTEGER, memory VARBINARY, badges_on_board INTEGER, badge_length INTEGER, last_byte_read INTEGER, created_at TICKS,updated_at TICKS,deleted_at TICKS)")

@@ -142,7 +142,7 @@ Namespace Ralvaria.DatabaseSync
 
         ''' <summary>
         ''' Rewrites the given SQL for SQLite where the dialects differ: "SELECT TOP n ..." becomes
-        ''' "SELECT ... LIMIT n", INFORMATION_SCHEMA.TABLES the list of tables (TABLE_NAME), N'text' 'text',
+        ''' "SELECT ... LIMIT n" (a subquery "(SELECT TOP n ...)" too), INFORMATION_SCHEMA.TABLES the list of tables (TABLE_NAME), N'text' 'text',
         ''' and a SQL Server batch of statements on lines of their own, with no semicolons, those
         ''' statements one after another.
         ''' </summary>
@@ -153,6 +153,7 @@ Namespace Ralvaria.DatabaseSync
             If Not sSQL.Contains(";") Then
                 sSQL = Regex.Replace(sSQL, "^\s*(?=(UPDATE|INSERT|DELETE|ALTER|CREATE|DROP)\b)", ";", RegexOptions.IgnoreCase Or RegexOptions.Multiline).TrimStart(";"c)
             End If
+            sSQL = Regex.Replace(sSQL, "\(\s*SELECT\s+TOP\s+(\d+)\s+((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!)))\)", "(SELECT $2 LIMIT $1)", RegexOptions.IgnoreCase)
             Dim m = Regex.Match(sSQL, "^\s*SELECT\s+TOP\s+(\d+)\s", RegexOptions.IgnoreCase)
             If m.Success AndAlso Not Regex.IsMatch(sSQL, "\bLIMIT\s+\d+\s*$", RegexOptions.IgnoreCase) Then
                 Return "SELECT " & sSQL.Substring(m.Length) & " LIMIT " & m.Groups(1).Value

@@ -12,6 +12,11 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
+            Fill(dr)
+        End Sub
+
+        ''' <summary>Fills the fields from the row; a derived class calls it itself, after its field initialisers have run.</summary>
+        Protected Sub Fill(dr As DataRow)
             For Each col As DataColumn In dr.Table.Columns
                 Dim fi = Me.GetType().GetField(col.ColumnName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
                 If fi Is Nothing OrElse IsDBNull(dr(col)) Then Continue For
@@ -51,7 +56,7 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -86,7 +91,7 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -97,7 +102,7 @@ Namespace Ralvaria.Models
         Public zone_2_id As Integer = -1
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -154,7 +159,7 @@ Namespace Ralvaria.Alerts
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 

@@ -21,6 +21,7 @@ Public Class DatabaseTests
         Assert.NotEqual("", GetTableSchema("badge_activities"))
         Assert.Equal(GetMaxDBVersion(), g_Settings.DBVersion)
         Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM reader_profiles WHERE name = 'Default'")))
+        Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM logins JOIN users ON users.id = logins.user_id WHERE username = 'admin' AND role_id = 1 AND users.last_name = 'Administrator'")))
     End Sub
 
     ''' <summary>

@@ -64,12 +64,26 @@ Public Class ServicesHostTests
         Assert.Equal(CLng([exit].id), CLng(Scalar("SELECT paired_activity_id FROM badge_activities WHERE id = @p0", entry.id)))
     End Sub
 
+    ''' <summary>A check-in before any muster is open is the site's first; a started muster flags the site's muster readers and takes the next check-in.</summary>
     <Fact>
     Public Sub SaveMusterActivity_ChecksTheUserInToTheOpenMuster()
-        Dim iMuster = Insert("musters", "name", "Drill", "date_start", DateTime.UtcNow)
         Dim act As ActivityData = Nothing, sErr As String = ""
         Assert.True(m_host.SaveMusterActivity(m_iReaderID, m_iBadgeID, "1001", DateTime.UtcNow, m_iUserID, m_iDoorID, "Pat Lee", m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
-        Assert.Equal(CLng(iMuster), CLng(Scalar("SELECT muster_id FROM muster_activities WHERE user_id = @p0", m_iUserID)))
+        Assert.True(IsFirstMusterActivityForSite(0, Nothing, Nothing))
+        Dim iProfile = Insert("reader_profiles", "name", "Muster", "mustering_group_id", 5)
+        Dim iMusterReader = Insert("readers", "name", "Assembly point", "profile_id", iProfile, "switch_to_muster", True)
+        Assert.True(FlagReadersMusterStart(5, Nothing, Nothing))
+        Assert.True(CBool(Scalar("SELECT muster_mode FROM readers WHERE id = @p0", iMusterReader)))
+        Dim iMuster = Insert("musters", "name", "Drill", "date_start", DateTime.UtcNow)
+        Assert.True(m_host.SaveMusterActivity(m_iReaderID, m_iBadgeID, "1001", DateTime.UtcNow, m_iUserID, m_iDoorID, "Pat Lee", m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
+        Assert.Equal(CLng(iMuster), CLng(Scalar("SELECT muster_id FROM muster_activities WHERE id = @p0", act.id)))
+    End Sub
+
+    <Fact>
+    Public Sub SaveInvalidLoginActivity_KeepsTheRefusedLoginWithItsBadge()
+        Dim sErr As String = ""
+        Assert.True(SaveInvalidLoginActivity("1001", m_iUserID, m_iReaderID, m_iDoorID, DateTime.UtcNow.ToString("yyyy-MM-dd HH:mm:ss"), Nothing, Nothing, sErr), sErr)
+        Assert.False(CBool(Scalar("SELECT success FROM reader_activities WHERE user_id = @p0 AND badge_no = @p1", m_iUserID, "1001")))
     End Sub
 
     <Fact>
@@ -112,7 +126,10 @@ Public Class ServicesHostTests
             Assert.True(AddNewAlert("RFID Error", "Reader offline", "Gate", modAlerts.ALERT_SOURCE_TYPES.RFID))
             Dim alert As New AlertData(GetDataRowsBySQL("SELECT * FROM alerts")(0))
             ProcessAlert(New List(Of AlertData) From {alert}, 1)
-            Assert.Equal("guard@example.com", smtp.ReceivedEmail.Single().ToAddresses.Single().Address)
+            Dim mail = smtp.ReceivedEmail.Single()
+            Assert.Equal("guard@example.com", mail.ToAddresses.Single().Address)
+            Assert.Equal("RFID Error", mail.Subject)
+            Assert.Contains("Reader offline", mail.MessageParts(0).BodyData)
             Assert.Equal(1L, CLng(Scalar("SELECT acknowledged_flags FROM alerts WHERE id = @p0", alert.id)))
         End Using
     End Sub
@@ -124,6 +141,10 @@ Public Class ServicesHostTests
         Dim reader = CType(m_host.RFID.GetRFIDReaderList().Values.Single(), RFIDReaderDrivers.UHF_AWID)
         reader.ScanTags("1001")
         Assert.True(CBool(Scalar("SELECT entry_granted FROM badge_activities WHERE badge_id = @p0 AND zone_end_id = @p1", m_iBadgeID, m_iBuildingID)))
+        ' The same tag again, with the user already in the building, only moves the last-seen time.
+        Dim oLastSeen = Scalar("SELECT last_seen_timestamp FROM user_occupancy WHERE id = @p0", m_iUserID)
+        reader.ScanTags("1001")
+        Assert.NotEqual(oLastSeen, Scalar("SELECT last_seen_timestamp FROM user_occupancy WHERE id = @p0", m_iUserID))
         reader.ScanTags("9999")
         Assert.Equal("User Not Found", ExecuteScalarQuery("SELECT notes FROM badge_activities WHERE badge_no = '9999' AND entry_granted = 0"))
         m_host.Stop()
