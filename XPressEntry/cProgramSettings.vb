@@ -73,6 +73,13 @@ Namespace XPressEntry
             End Using
         End Sub
 
+        ''' <summary>Writes the current value of a plain setting (one of the region below, e.g. after the Settings window changed it) to its row.</summary>
+        Public Sub SaveSetting(sName As String)
+            If GetType(cProgramSettings).GetField("_" & sName, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing Then Return
+            Dim o = GetType(cProgramSettings).GetProperty(sName).GetValue(Me)
+            SetText(sName, If(TypeOf o Is Color, ColorTranslator.ToHtml(CType(o, Color)), Convert.ToString(o, Globalization.CultureInfo.InvariantCulture)))
+        End Sub
+
         ''' <summary>Every stored setting, by name.</summary>
         Public ReadOnly Property AllVariables As Hashtable
             Get
@@ -244,7 +251,7 @@ Namespace XPressEntry
         End Sub
 #End Region
 
-#Region "Settings that the programs only read"
+#Region "Settings that the Settings window edits (SaveSetting writes them)"
         Public Property NCZone As String = "Zone"
         Public Property NCUser As String = "User"
         Public Property NCDoor As String = "Door"

@@ -90,7 +90,7 @@ Partial Public Module modXpressEntry
               "'Login' as zone_start_name, " &
               " '' as zone_end_name, " &
               "c.name as 'Company', " &
-              " datetime(ba.logged_in_at, 'localtime') as timestamp, " &
+              " ba.logged_in_at as timestamp, " &
               "'' as badge_no,u.picture_id" &
               " FROM reader_activities ba " &
               " LEFT JOIN users u ON ba.user_id=u.id " &

@@ -268,7 +268,7 @@ Partial Public Class frmMain
                 & "ba.timestamp As 'Timestamp', " _
                 & sGPSColumns _
                 & "(SELECT COUNT(id) from activity_attachments where activity_attachments.activity_id = ba.id AND activity_attachments.activity_type=1) as 'Attachments', " _
-                & "CASE WHEN ba.notes LIKE 'WARN=%' THEN 'Warning: ' + SUBSTRING(ba.notes,6,100) ELSE ba.notes END as [Reason] " _
+                & "CASE WHEN ba.notes LIKE 'WARN=%' THEN " & If(g_iConnType = DB_TYPES.SQLite, "'Warning: ' || SUBSTR(ba.notes,6,100)", "'Warning: ' + SUBSTRING(ba.notes,6,100)") & " ELSE ba.notes END as [Reason] " _
                 & "FROM badge_activities as ba " _
                 & "LEFT JOIN users u ON ba.user_id=u.id " _
                 & "LEFT JOIN badges ON badges.id = ba.badge_id " _

@@ -438,7 +438,7 @@ Partial Public Class frmMain
 
         Dim sPagination As String = ""
 
-        m_iLastPage = iTotal \ m_iPageSize
+        m_iLastPage = (iTotal + m_iPageSize - 1) \ m_iPageSize
 
 
         If m_iPageLocation <= 1 Then
@@ -447,13 +447,13 @@ Partial Public Class frmMain
             iOffset = 0
         Else
             ' A page whose start lies past the last row is moved to the last page.
-            If (m_iPageLocation * m_iPageSize) < iTotal Then
-                sPagination &= " LIMIT " & m_iPageSize & " OFFSET " & (m_iPageLocation * m_iPageSize)
-                iOffset = (m_iPageLocation * m_iPageSize)
+            If ((m_iPageLocation - 1) * m_iPageSize) < iTotal Then
+                sPagination &= " LIMIT " & m_iPageSize & " OFFSET " & ((m_iPageLocation - 1) * m_iPageSize)
+                iOffset = ((m_iPageLocation - 1) * m_iPageSize)
             Else
-                m_iPageLocation = m_iLastPage
-                sPagination &= " LIMIT " & m_iPageSize & " OFFSET " & (m_iPageLocation * m_iPageSize)
-                iOffset = (m_iPageLocation * m_iPageSize)
+                m_iPageLocation = Math.Max(m_iLastPage, 1)
+                sPagination &= " LIMIT " & m_iPageSize & " OFFSET " & ((m_iPageLocation - 1) * m_iPageSize)
+                iOffset = ((m_iPageLocation - 1) * m_iPageSize)
             End If
         End If
 
@@ -470,9 +470,9 @@ Partial Public Class frmMain
 
         Me.BindingNavigatorPositionItem.Enabled = True
 
-        ' Zero means every row fits on one page. All move buttons are turned off and the count
-        ' shows "of 1" instead of "of 0".
-        If m_iLastPage = 0 Then
+        ' One page or none: all move buttons are turned off and the count shows "of 1" instead
+        ' of "of 0".
+        If m_iLastPage <= 1 Then
 
             Me.BindingNavigatorMoveFirstItem.Enabled = False
             Me.BindingNavigatorMovePreviousItem.Enabled = False

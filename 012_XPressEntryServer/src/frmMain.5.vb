@@ -569,7 +569,7 @@ Partial Public Class frmMain
         'This function will recurse over the children of ParentNode
         Dim ChildNode As TreeNode
         Dim SearchedNode As TreeNode = g_EquipmentTreeNode
-        If ParentNode.Tag = SearchVal Then
+        If ParentNode.Tag = SearchVal AndAlso ParentNode.ImageIndex = NodeType Then
             SearchedNode = ParentNode
         Else
             'This node is not the searched node

@@ -53,15 +53,30 @@ Public Class ActivityTests
         Return iID
     End Function
 
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Sub tzset()
+    End Sub
+
     <Fact>
     Public Sub RecentAndFilteredActivity_ListTheActivityOfTheChosenZoneAndAFilterTextNarrowsIt()
         TreeTests.NewDatabase()
         NewActivity("Recent", "1234")
+        ' A reader login two minutes ago comes after the newer badge activity, on a machine five hours behind UTC too.
+        Dim sErr As String = ""
+        Assert.True(InsertRecord(New List(Of String) From {"logged_in_at"}, New List(Of Object) From {DateTime.UtcNow.AddMinutes(-2)}, "reader_activities", g_sConn, 0, Nothing, Nothing, sErr), sErr)
         Using dlg As New DialogAnswerer(DialogResult.OK), frm As New frmMain()
             Dim dgvRecentAct = Member(Of DataGridView)(frm, "dgvRecentAct")
-            frm.LoadDataGrid(Nothing, dgvRecentAct, Now.AddHours(-1), "", 100, False)
+            Environment.SetEnvironmentVariable("TZ", "EST5")
+            tzset()
+            Try
+                frm.LoadDataGrid(Nothing, dgvRecentAct, Now.AddHours(-1), "", 100, False)
+            Finally
+                Environment.SetEnvironmentVariable("TZ", Nothing)
+                tzset()
+            End Try
             Assert.True(dlg.Texts.Count = 0, String.Join(" | ", dlg.Texts))
             Assert.Equal("Recent, Ann", dgvRecentAct.Rows(0).Cells(0).Value)
+            Assert.Equal("Login", dgvRecentAct.Rows(1).Cells(3).Value)
 
             frm.LoadActivityTreeView()
             Dim tnBuilding As TreeNode = g_EquipmentTreeNode.Nodes.Cast(Of TreeNode)().Single(Function(tn) tn.Text.StartsWith("Building"))
@@ -83,6 +98,7 @@ Public Class ActivityTests
     Public Sub ActivityHistory_SearchesByBadgeReversesARecordsDirectionAndExportsTheGridAsCSV()
         TreeTests.NewDatabase()
         Dim iActivityID As Integer = NewActivity("History", "1234")
+        ExecuteNonQuery("UPDATE badge_activities SET notes = 'WARN=Expired' WHERE id = " & iActivityID)
         NewActivity("Other", "5678")
         Using dlg As New DialogAnswerer(DialogResult.Yes), frm As New frmMain()
             frm.m_bLoadingForm = False
@@ -95,6 +111,7 @@ Public Class ActivityTests
             Dim dgvActHistory = Member(Of DataGridView)(frm, "dgvActHistory")
             Assert.Equal(1, RowCount(dgvActHistory))
             Assert.Equal("Outside", dgvActHistory.Rows(0).Cells("Start " & g_Settings.NCZone).Value)
+            Assert.Equal("Warning: Expired", dgvActHistory.Rows(0).Cells("Reason").Value)
 
             LoggedInUser.SetLogin(New LoggedInUserRoleData(GetDataRowsBySQL("SELECT 1 AS id, 'admin' AS username, '' AS first_name, '' AS last_name, -1 AS user_id, 'Administrator' AS role_name, 1 AS is_admin, " &
                 "1 AS can_enter_exit_users, 1 AS can_login_workforce, 1 AS can_edit_records, 1 AS can_view_records, NULL AS pw_creation_date")(0)))
@@ -129,9 +146,9 @@ Public Class ActivityTests
             Dim tabServerActivity = Member(Of TabPage)(frm, "tabServerActivity")
             Member(Of TabControl)(frm, "tcMainTabs").SelectedTab = tabServerActivity
             Run(frm, "tcMainTabs_Selecting", frm, New TabControlCancelEventArgs(tabServerActivity, 0, False, TabControlAction.Selecting))
-            ' A page holds as many entries as the grid's height gives; the entries fill one page and five more.
+            ' A page holds as many entries as the grid's height gives; the entries fill two pages and five more.
             Dim iPageSize As Integer = CInt(GetType(frmMain).GetField("m_iPageSize", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
-            Dim iCount As Integer = iPageSize + 5, sErr As String = "", dStart As DateTime = DateTime.UtcNow.AddHours(-1)
+            Dim iCount As Integer = 2 * iPageSize + 5, sErr As String = "", dStart As DateTime = DateTime.UtcNow.AddHours(-1)
             For i As Integer = 1 To iCount
                 Assert.True(InsertRecord(New List(Of String) From {"source", "type", "created_at", "data"}, New List(Of Object) From {0, 0, dStart.AddSeconds(i), "entry " & i}, "server_logs", g_sConn, 0, Nothing, Nothing, sErr), sErr)
             Next
@@ -139,6 +156,8 @@ Public Class ActivityTests
             Dim dgvServerLog = Member(Of DataGridView)(frm, "dgvServerLog")
             Assert.Equal("entry " & iCount, CType(dgvServerLog.Rows(0).DataBoundItem, DataRowView)("Data"))
             Assert.Equal(iPageSize, RowCount(dgvServerLog))
+            Run(frm, "BindingNavigatorMoveNextItem_Click", frm, EventArgs.Empty)
+            Assert.Equal("entry " & (iPageSize + 5), CType(dgvServerLog.Rows(0).DataBoundItem, DataRowView)("Data"))
             Run(frm, "BindingNavigatorMoveNextItem_Click", frm, EventArgs.Empty)
             Assert.Equal(5, RowCount(dgvServerLog))
             Assert.Equal("entry 5", CType(dgvServerLog.Rows(0).DataBoundItem, DataRowView)("Data"))

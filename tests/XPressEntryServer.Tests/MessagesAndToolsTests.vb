@@ -144,6 +144,19 @@ Public Class MessagesAndToolsTests
             End Using
             settings.Reload()
             Assert.Equal(Not bHidden, CBool(settings("_ZonesDoorsHidden")))
+            ' A program setting changed in the Settings window, as its grid changes it, is saved to table settings.
+            Using frmSettings As New frmSettings1()
+                frmSettings.Show()
+                Dim pg = Member(Of PropertyGrid)(frmSettings, "pgSettings")
+                Dim root As GridItem = pg.SelectedGridItem
+                While root.Parent IsNot Nothing
+                    root = root.Parent
+                End While
+                Dim item = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(gi) gi.Label = "NCZone")
+                item.PropertyDescriptor.SetValue(g_Settings, "Area")
+                GetType(PropertyGrid).GetMethod("OnPropertyValueChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pg, {New PropertyValueChangedEventArgs(item, "Zone")})
+            End Using
+            Assert.Equal("Area", New XPressEntry.cProgramSettings(New Ralvaria.Utilities.cDb(g_sConn, Ralvaria.Utilities.cDb.GetDbConnNameType(DB_TYPES.SQLITE))).NCZone)
         Finally
             settings("_ZonesDoorsHidden") = bHidden
             settings.Save()

@@ -21,6 +21,10 @@ Public Class frmSettings1
         pgSettings.SelectedObject = g_Settings
     End Sub
 
+    Private Sub pgSettings_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs) Handles pgSettings.PropertyValueChanged
+        g_Settings.SaveSetting(e.ChangedItem.PropertyDescriptor.Name)
+    End Sub
+
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         Close()
     End Sub
