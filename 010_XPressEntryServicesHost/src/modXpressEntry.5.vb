@@ -90,7 +90,7 @@ Partial Public Module modXpressEntry
               "'Login' as zone_start_name, " &
               " '' as zone_end_name, " &
               "c.name as 'Company', " &
-              " datetime(ba.logged_in_at, 'localtime') as timestamp, " &
+              " ba.logged_in_at as timestamp, " &
               "'' as badge_no,u.picture_id" &
               " FROM reader_activities ba " &
               " LEFT JOIN users u ON ba.user_id=u.id " &
@@ -225,7 +225,7 @@ Partial Public Module modXpressEntry
         db_values.Add(last_seen_timestamp)
         db_fields.Add("updated_at")
         db_values.Add(HelperFunctions.UtcNowForDBInsert)
-        Return UpdateRecord(db_fields, db_values, "users", g_sConn, "WHERE id = " & iUserId, 0, conn, trans, sErr, False)
+        Return UpdateRecord(db_fields, db_values, "user_occupancy", g_sConn, "WHERE id = " & iUserId, 0, conn, trans, sErr, False)
 
     End Function
 

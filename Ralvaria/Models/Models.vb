@@ -15,6 +15,11 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
+            Fill(dr)
+        End Sub
+
+        ''' <summary>Fills the fields from the row; a derived class calls it itself, after its field initialisers have run.</summary>
+        Protected Sub Fill(dr As DataRow)
             For Each col As DataColumn In dr.Table.Columns
                 Dim fi = Me.GetType().GetField(col.ColumnName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
                 If fi Is Nothing OrElse IsDBNull(dr(col)) Then Continue For
@@ -54,7 +59,7 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -89,7 +94,7 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -103,7 +108,7 @@ Namespace Ralvaria.Models
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
@@ -159,7 +164,7 @@ Namespace Ralvaria.Alerts
         End Sub
 
         Public Sub New(dr As DataRow)
-            MyBase.New(dr)
+            Fill(dr)
         End Sub
     End Class
 
