@@ -775,12 +775,12 @@ namespace Solrovia.GMS_API.Web2GMS
                 return null;
             }
 
-            // In socket mode the response object is returned even when WriteToSocket gave null,
-            // with its Result set to that null. Only the Refresh checks above return null
-            // outright, and then nothing is sent to the server.
+            // In socket mode no reply (WriteToSocket gave null) returns null, as the Refresh
+            // checks above do, so each command reports its comms failure.
             if (_socketAvailable == (byte)eTwoStates.Active)
             {
-                cmd.ResponseObject.Result = WriteToSocket(cmd);
+                if ((cmd.ResponseObject.Result = WriteToSocket(cmd)) == null)
+                    return null;
             }
             else
             {

@@ -16,7 +16,7 @@ namespace GmsServer
 {
 	public class GmsServer
 	{
-		private readonly TcpListener m_listener;
+		private TcpListener m_listener;
 		private readonly object m_lock = new object();
 		private readonly Dictionary<string, KeyValuePair<string, int>> m_operators = new Dictionary<string, KeyValuePair<string, int>>();
 		private readonly Dictionary<string, CARDREC> m_cards = new Dictionary<string, CARDREC>();
@@ -48,7 +48,13 @@ namespace GmsServer
 			new Thread(Listen) { IsBackground = true }.Start();
 		}
 
-		public void Stop() { m_listener.Stop(); }
+		/// <summary>Stops listening; a later Start listens on the same port again.</summary>
+		public void Stop()
+		{
+			int port = Port;
+			m_listener.Stop();
+			m_listener = new TcpListener(IPAddress.Loopback, port);
+		}
 
 		private void Listen()
 		{

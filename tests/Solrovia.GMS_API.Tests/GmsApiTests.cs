@@ -143,6 +143,18 @@ namespace Solrovia.GMS_API.Tests
 			{
 				API_AppServices.SetGmsEnvironmentInfoProvider(Share);
 			}
+
+			// The server is known but stopped: no reply comes.
+			Share.Server.Stop();
+			try
+			{
+				Assert.Equal(eRTUOperationResult.RTUOperationFailedModemFailure, gate.SetOutput(new RTU.PointID(3, ePointType.OutputPoint, 4), 0, Soa));
+				Assert.Equal(eCardOperationResult.CardOperationDBCommsfailure, gate.DeleteCard(new CardInfo(new CardUniqueID(1, 0, 1)), Soa));
+			}
+			finally
+			{
+				Share.Server.Start();
+			}
 		}
 	}
 }
