@@ -67,7 +67,7 @@ namespace Solrovia.GMS_API.Web2GMS
             // than Undefined. bUsingSocket is true only for Active.
             _socketAvailable = (byte)eTwoStates.Inactive;
 #pragma warning disable 0168
-            string sFile = GMSMonitor.GetInstance().ActiveServerSharePath + @"\Customer\Updatable\gms32_common.ini";
+            string sFile = GMSMonitor.GetInstance().ActiveServerSharePath + @"\Customer\Updatable\GMS32_common.ini";
             // The 10-character buffer includes the terminator, so at most 9 characters of the port
             // value are read.
             StringBuilder sbCardBadgeLength = new StringBuilder(10);

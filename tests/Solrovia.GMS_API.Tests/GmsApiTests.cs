@@ -99,6 +99,9 @@ namespace Solrovia.GMS_API.Tests
 			Assert.Equal(new byte[] { 1, 2, 3 }, bytes);
 			// A copy as new as the share's is not sent again.
 			Assert.Equal(eGmsFileOperationResult.Destination_file_is_actual, servers.RetrieveFileBytes(saved, out stamp, out bytes));
+			// The common ini is the one the gate reads its port from.
+			Assert.Equal(eGmsFileOperationResult.FileOperationOk, new GmsCommonIni().RetrieveFileBytes(DateTime.MinValue, out stamp, out bytes));
+			Assert.Contains("GMS API Port=" + Share.Server.Port, System.Text.Encoding.ASCII.GetString(bytes));
 
 			File.WriteAllText(Share.PathOf("Customer", "CardAcc", "CDFs", "badge.cdf"), "x");
 			File.WriteAllText(Share.PathOf("Customer", "CardAcc", "CDFs", "notes.txt"), "x");

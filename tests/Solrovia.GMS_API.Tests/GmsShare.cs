@@ -23,7 +23,7 @@ namespace Solrovia.GMS_API.Tests
 			Directory.CreateDirectory(Path.Combine(Root, "Customer", "CardAcc", "CDFs"));
 			Server.AddOperator("alice", "secret", 2);
 			Server.Start();
-			File.WriteAllText(Path.Combine(Root, "Customer", "Updatable", "gms32_common.ini"),
+			File.WriteAllText(Path.Combine(Root, "Customer", "Updatable", "GMS32_common.ini"),
 				"[SYSTEM PARAMETERS]\nGMS API Port=" + Server.Port + "\n");
 			API_AppServices.SetGmsEnvironmentInfoProvider(this);
 		}
