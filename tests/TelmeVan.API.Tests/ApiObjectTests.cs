@@ -19,7 +19,7 @@ namespace TelmeVan.API.Tests
         }
 
         [Fact]
-        public void AChannelObjectIsBuiltFromTheEntityAndItsNode()
+        public void ApiObjectsAreBuiltFromTheEntityAndItsNode()
         {
             using (PremisysDataContextWrapper.UseMemoryContext())
             {
@@ -40,6 +40,19 @@ namespace TelmeVan.API.Tests
                 Assert.Equal(RTSMode.Unknown, channel.RtsMode);
                 Assert.Equal((CommType)3, channel.CommType);
                 Assert.True(channel.Redundant);
+
+                var door = new Api.Door(new Premisys.AccessControlReader
+                {
+                    ACR_ID = 5, Reader_Cfg_ID = 1, StrikeMode_ID = 1, REX0_SIO_ID = 11, REX1_SIO_ID = 12, REX0_Input_ID = 13, REX1_Input_ID = 14
+                });
+                Assert.Equal(new short?[] { 11, 12, 13, 14 }, new[] { door.Rex0IoBoardId, door.Rex1IoBoardId, door.Rex0InputId, door.Rex1InputId });
+
+                // The cabinet's door ids are set where it reads them from its rack's floors.
+                var rack = new Premisys.Cabinet();
+                foreach (var id in new[] { ("FrontAcrId", 21), ("FrontFloorId", 22), ("BackAcrId", 23), ("BackFloorId", 24) })
+                    typeof(Premisys.Cabinet).GetProperty(id.Item1).SetValue(rack, (short)id.Item2);
+                var cabinet = new Api.Cabinet(rack);
+                Assert.Equal(new short[] { 21, 22, 23, 24 }, new[] { cabinet.FrontAcrId, cabinet.FrontFloorId, cabinet.BackAcrId, cabinet.BackFloorId });
             }
         }
 

@@ -23,8 +23,8 @@ namespace TelmeVan.API.Objects
             this.ScpId = cabinet.ScpId;
             this.FrontAcrId = cabinet.FrontAcrId;
             this.FrontFloorId = cabinet.FrontFloorId;
-            this.BackAcrId = cabinet.FrontAcrId;
-            this.BackFloorId = cabinet.FrontFloorId;            
+            this.BackAcrId = cabinet.BackAcrId;
+            this.BackFloorId = cabinet.BackFloorId;            
             if (cabinet.FrontDefaultMode.HasValue)
                 this.FrontDefaultMode = new AcrMode(cabinet.FrontDefaultMode.Value);
             if (cabinet.BackDefaultMode.HasValue)

@@ -71,7 +71,7 @@ namespace TelmeVan.API.Objects
             AdaDoorHoldOpenTime = doorAcr.ADA_Door_Hold_Open_Time;
             StrikeIoBoardId = doorAcr.Strike_SIO_ID;
             DoorIoBoardId = doorAcr.Door_SIO_ID;
-            Rex0IoBoardId = doorAcr.REX1_Input_ID;
+            Rex0IoBoardId = doorAcr.REX0_SIO_ID;
             Rex1IoBoardId = doorAcr.REX1_SIO_ID;
             AltReaderIoBoardId = doorAcr.Alt_Reader_SIO_ID;
             AltReaderReaderId = doorAcr.Alt_Reader_Reader_ID;
