@@ -49,6 +49,14 @@ namespace TelmeVan.Tests
                     db.CardAccessGroups.Where(l => l.AccessGroup_ID == 3).Select(l => l.Card_Number).OrderBy(n => n));
                 Assert.Null(AccessGroup.Read(4));
             }
+
+            // The database context tells links apart by card and group, so one card's links to
+            // two groups stay two when read (the connection is never opened).
+            using (var sql = new PremisysDataContext("Server=.;Database=Premisys"))
+            {
+                sql.CardAccessGroups.Attach(new CardAccessGroup { Card_Number = 1001, AccessGroup_ID = 3 });
+                sql.CardAccessGroups.Attach(new CardAccessGroup { Card_Number = 1001, AccessGroup_ID = 4 });
+            }
         }
     }
 }

@@ -97,7 +97,7 @@ namespace TelmeVan.Premisys
     public partial class CardAccessGroup
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public long Card_Number { get; set; }
-        [Column] public short AccessGroup_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short AccessGroup_ID { get; set; }
     }
 
     [Table(Name = "dbo.CardConfig")]
