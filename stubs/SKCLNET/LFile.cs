@@ -1,8 +1,8 @@
 // Stand-in for SKCLNET, the outside licence-file component (LFile) that the licence classes of
 // TelmeVan derive from. The real component reads vendor-encrypted licence files and checks trigger
-// codes; neither can be had here. This stand-in keeps the values that are set on it in memory and
-// never grants a licence: a licence file is never read (the Error event is raised), every trigger
-// code is refused, and the product counts as a demo with no expiry mode.
+// codes; neither can be had here. This stand-in keeps the strings and values that are set on it in
+// memory and never grants a licence: a licence file is never read (the Error event is raised), no
+// user option (feature) is ever on, every trigger code is refused, and the product counts as a demo.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -21,7 +21,6 @@ namespace SKCLNET
 
         private string _lfName = "";
         private readonly Dictionary<int, string> _userStrings = new Dictionary<int, string>();
-        private readonly Dictionary<int, bool> _userOptions = new Dictionary<int, bool>();
         private readonly Dictionary<object, object> _vars = new Dictionary<object, object>();
 
         public string LFPassword { get; set; }
@@ -81,13 +80,10 @@ namespace SKCLNET
 
         public void SetUserString(int index, string value) { _userStrings[index] = value; }
 
-        public bool GetUserOption(int index)
-        {
-            bool b;
-            return _userOptions.TryGetValue(index, out b) && b;
-        }
+        /// <summary>No licence file is read, so no option is granted, whatever was set.</summary>
+        public bool GetUserOption(int index) { return false; }
 
-        public void SetUserOption(int index, bool value) { _userOptions[index] = value; }
+        public void SetUserOption(int index, bool value) { }
 
         public string GetVarChar(object field) { object o; return _vars.TryGetValue(field, out o) ? (string)o : ""; }
         public void SetVarChar(object field, string value) { _vars[field] = value; }

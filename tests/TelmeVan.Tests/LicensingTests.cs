@@ -17,6 +17,10 @@ namespace TelmeVan.Tests
 
             Assert.Equal(LicensingProductType.Demo, license.LicensingProductType);
             Assert.False(license.IsFeatureEnabled(LicensedFeature.Dashboard));
+            // With no licence file read, nothing set on it grants a feature.
+            license.ExpireMode = "N";
+            license.SetUserOption((int)LicensedFeature.Dashboard, true);
+            Assert.False(license.IsFeatureEnabled(LicensedFeature.Dashboard));
             Assert.Throws<LicenseFileException>(() => license.Initialize(file, "", file, "", file, ""));
             Assert.Throws<LicenseFilePathException>(() => license.Initialize(Path.Combine(folder, "missing.lf"), "", file, "", file, ""));
         }
