@@ -67,7 +67,7 @@ namespace Solrovia.GMS_API.Web2GMS
             // than Undefined. bUsingSocket is true only for Active.
             _socketAvailable = (byte)eTwoStates.Inactive;
 #pragma warning disable 0168
-            string sFile = GMSMonitor.GetInstance().ActiveServerSharePath + @"\Customer\Updatable\gms32_common.ini";
+            string sFile = GMSMonitor.GetInstance().ActiveServerSharePath + @"\Customer\Updatable\GMS32_common.ini";
             // The 10-character buffer includes the terminator, so at most 9 characters of the port
             // value are read.
             StringBuilder sbCardBadgeLength = new StringBuilder(10);
@@ -775,12 +775,12 @@ namespace Solrovia.GMS_API.Web2GMS
                 return null;
             }
 
-            // In socket mode the response object is returned even when WriteToSocket gave null,
-            // with its Result set to that null. Only the Refresh checks above return null
-            // outright, and then nothing is sent to the server.
+            // In socket mode no reply (WriteToSocket gave null) returns null, as the Refresh
+            // checks above do, so each command reports its comms failure.
             if (_socketAvailable == (byte)eTwoStates.Active)
             {
-                cmd.ResponseObject.Result = WriteToSocket(cmd);
+                if ((cmd.ResponseObject.Result = WriteToSocket(cmd)) == null)
+                    return null;
             }
             else
             {

@@ -99,6 +99,9 @@ namespace Solrovia.GMS_API.Tests
 			Assert.Equal(new byte[] { 1, 2, 3 }, bytes);
 			// A copy as new as the share's is not sent again.
 			Assert.Equal(eGmsFileOperationResult.Destination_file_is_actual, servers.RetrieveFileBytes(saved, out stamp, out bytes));
+			// The common ini is the one the gate reads its port from.
+			Assert.Equal(eGmsFileOperationResult.FileOperationOk, new GmsCommonIni().RetrieveFileBytes(DateTime.MinValue, out stamp, out bytes));
+			Assert.Contains("GMS API Port=" + Share.Server.Port, System.Text.Encoding.ASCII.GetString(bytes));
 
 			File.WriteAllText(Share.PathOf("Customer", "CardAcc", "CDFs", "badge.cdf"), "x");
 			File.WriteAllText(Share.PathOf("Customer", "CardAcc", "CDFs", "notes.txt"), "x");
@@ -142,6 +145,18 @@ namespace Solrovia.GMS_API.Tests
 			finally
 			{
 				API_AppServices.SetGmsEnvironmentInfoProvider(Share);
+			}
+
+			// The server is known but stopped: no reply comes.
+			Share.Server.Stop();
+			try
+			{
+				Assert.Equal(eRTUOperationResult.RTUOperationFailedModemFailure, gate.SetOutput(new RTU.PointID(3, ePointType.OutputPoint, 4), 0, Soa));
+				Assert.Equal(eCardOperationResult.CardOperationDBCommsfailure, gate.DeleteCard(new CardInfo(new CardUniqueID(1, 0, 1)), Soa));
+			}
+			finally
+			{
+				Share.Server.Start();
 			}
 		}
 	}
