@@ -3,20 +3,6 @@ Imports System.ServiceModel.Security
 Imports Ralvaria.Models
 
 ''' <summary>
-''' The calls of the XPressEntry API services, served over WCF (net.tcp) by the services host on
-''' My.Settings.SynchronizerMachineName.
-''' </summary>
-<ServiceContract()>
-Public Interface IXPEAPIService
-    <OperationContract()> Function GetZones() As List(Of ZoneData)
-    <OperationContract()> Function GetAlarmsCount() As Integer
-    <OperationContract()> Function ExitUser(ByVal iUserID As Integer, ByVal iReaderID As Integer, ByVal sNotes As String, ByRef sError As String) As Boolean
-    <OperationContract()> Sub DataManagerSync(ByVal gDataManager As Guid, ByVal eSyncType As modXPEModelDataTypes.SyncType)
-    <OperationContract()> Sub UpdateCachedVersionsResponse()
-    <OperationContract()> Sub ShowfrmReaderStatus()
-End Interface
-
-''' <summary>
 ''' The server window's client of the API services: each call opens its own channel, so a failed
 ''' call leaves no faulted channel behind.
 ''' </summary>
@@ -87,8 +73,6 @@ End Enum
 
 Public Module modXPEAPIServiceClient
 
-    Public Const XPE_API_SERVICE_PORT As Integer = 8733
-
     ''' <summary>The client of the API services; Nothing until CreateOrUpdateXPEAPIServiceClient has made one.</summary>
     Public g_cXPEAPIServiceClient As cXPEAPIServiceClient = Nothing
 
@@ -106,8 +90,7 @@ Public Module modXPEAPIServiceClient
         Try
             If g_cXPEAPIServiceClient IsNot Nothing Then g_cXPEAPIServiceClient.Close()
             g_cXPEAPIServiceClient = Nothing
-            Dim binding As New NetTcpBinding(SecurityMode.Transport)
-            binding.Security.Transport.ClientCredentialType = TcpClientCredentialType.None
+            Dim binding As NetTcpBinding = NewXPEAPIServiceBinding()
             Dim uri As New Uri("net.tcp://" & sMachineName & ":" & XPE_API_SERVICE_PORT & "/XPressEntryAPIService")
             Dim address As EndpointAddress = If(sCertificateIdentity = "", New EndpointAddress(uri),
                                                 New EndpointAddress(uri, EndpointIdentity.CreateDnsIdentity(sCertificateIdentity)))
@@ -132,9 +115,11 @@ Public Module modXPEAPIServiceClient
 
     ''' <summary>
     ''' Connects to the services that the settings name (serviceserver: this machine, remoteserver=:
-    ''' another one). SomeError, with sResultMessage, when they cannot be reached.
+    ''' another one); with SynchronizerMethod 1 the services are started here first, on this
+    ''' program's database. SomeError, with sResultMessage, when they cannot be started or reached.
     ''' </summary>
     Public Function StartupOrConnectToXPEServices(ByRef sResultMessage As String) As APIServicesState
+        If My.Settings.SynchronizerMethod = 1 AndAlso Not StartXPEServices(sResultMessage) Then Return APIServicesState.SomeError
         If Not CreateOrUpdateXPEAPIServiceClient(My.Settings.SynchronizerMachineName, "", "", My.Settings.ValidateServiceCertificate,
                                                  My.Settings.ServiceCertificateIdentity, sResultMessage, True) Then
             Return APIServicesState.SomeError

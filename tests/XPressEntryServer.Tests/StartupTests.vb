@@ -29,6 +29,8 @@ Public Class StartupTests
 
     <Fact>
     Public Sub ServicesOutOfReach_StartUpReportsTheErrorAndServiceCallsFail()
+        ' remoteserver=: the window only connects, and no services run there.
+        ServicesTests.SetSynchronizer(2)
         Dim sMessage As String = ""
         Assert.Equal(APIServicesState.SomeError, StartupOrConnectToXPEServices(sMessage))
         Assert.NotEqual("", sMessage)
