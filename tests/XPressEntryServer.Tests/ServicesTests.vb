@@ -28,6 +28,7 @@ Public Class ServicesTests
     ''' RFID reader at the Test Door; the occupancy page on a free port of this machine.
     ''' </summary>
     Public Sub New()
+        Assert.NotNull(GetType(RFIDReaderDrivers.UHF_AWID))   ' the stand-in reader's driver, loaded for the services to find
         TreeTests.NewDatabase()
         m_iBuildingID = CInt(ExecuteScalarQuery("SELECT id FROM zones WHERE name = 'Building'"))
         m_iUserID = Insert("users", "first_name", "Pat", "last_name", "Lee")
@@ -39,7 +40,7 @@ Public Class ServicesTests
         listener.Start()
         m_iWebPort = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
-        g_Settings.ServerPort = m_iWebPort
+        Insert("settings", "name", "ServerPort", "value", CStr(m_iWebPort))
         SetSynchronizer(1)
         Dim sMessage As String = ""
         Assert.True(APIServicesState.RunningLocal = StartupOrConnectToXPEServices(sMessage), sMessage)
@@ -85,7 +86,6 @@ Public Class ServicesTests
 
     <Fact>
     Public Sub RfidTag_SeenWhileTheServicesRunBecomesAnActivity()
-        Dim driverType = GetType(RFIDReaderDrivers.UHF_AWID)
         Dim reader = CType(g_cXPEServiceHost.RFID.GetRFIDReaderList().Values.Single(), RFIDReaderDrivers.UHF_AWID)
         reader.ScanTags("1001")
         Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(id) FROM badge_activities WHERE entry_granted = 1 AND badge_id = " & m_iBadgeID & " AND zone_end_id = " & m_iBuildingID)))
