@@ -18,7 +18,7 @@ Namespace DataManagerBase
         Function UpdatePartialTables(sender As Object) As Boolean
         Function UpdateActivities(sender As Object) As Boolean
         Function UpdateOccupancy(sender As Object) As Boolean
-        Function UpdateSingleTable(sender As Object, listName As LISTS, bPartial As Boolean, ByRef sErr As String, ByRef oPreviousSyncData As Object) As Boolean
+        Function UpdateSingleTable(sender As Object, listName As LISTS, bPartial As Boolean, ByRef sErr As String, Optional ByRef oPreviousSyncData As Object = Nothing) As Boolean
         Function AddActivity(obj As ActivityData, sender As Object, ByRef sErr As String, Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As ACTIVITY_RESULT
         Sub StartWatchingTables()
         Sub StopWatchingTables()

@@ -90,7 +90,7 @@ Namespace DataManagerBase
             Return True
         End Function
 
-        Public Overridable Function UpdateSingleTable(sender As Object, listName As LISTS, bPartial As Boolean, ByRef sErr As String, ByRef oPreviousSyncData As Object) As Boolean Implements IDataManager.UpdateSingleTable
+        Public Overridable Function UpdateSingleTable(sender As Object, listName As LISTS, bPartial As Boolean, ByRef sErr As String, Optional ByRef oPreviousSyncData As Object = Nothing) As Boolean Implements IDataManager.UpdateSingleTable
             sErr = "Single table sync not supported by " & GetDataManagerType().ToString()
             Return False
         End Function

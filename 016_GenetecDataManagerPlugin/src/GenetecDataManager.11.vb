@@ -79,17 +79,17 @@ Partial Public Class GenetecDataManager
 
         ' Each table runs only if every earlier one succeeded, so the first failure skips the
         ' rest.
-        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.UserGroup, "groups", AddressOf MapGroupData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseGroupsUpdated, AddressOf RaiseGroupsRemoved)
+        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.AccessRule, "groups", AddressOf MapGroupData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseGroupsUpdated, AddressOf RaiseGroupsRemoved)
 
-        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Reader, "readers", AddressOf MapReaderData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseReadersUpdated, AddressOf RaiseReadersRemoved)
-        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Zone, "zones", AddressOf MapZoneData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseZonesUpdated, AddressOf RaiseZonesRemoved)
+        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.AccessPoint, "readers", AddressOf MapReaderData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseReadersUpdated, AddressOf RaiseReadersRemoved)
+        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Area, "zones", AddressOf MapZoneData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseZonesUpdated, AddressOf RaiseZonesRemoved)
         If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Door, "doors", Nothing, AddressOf MapDoorData, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseDoorsUpdated, AddressOf RaiseDoorsRemoved)
 
         ' Runs whether or not the earlier tables succeeded.
         UpdateTimezonesAndTimezoneIntervals(sError)
 
         ' Runs after both the groups and readers tables.
-        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.UserGroup, "groups_readers", Nothing, Nothing, Nothing, AddressOf MapGroupReaderData, Nothing, Nothing, AddressOf RaiseGroupsReadersUpdated, AddressOf RaiseGroupsReadersRemoved)
+        If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.AccessRule, "groups_readers", Nothing, Nothing, Nothing, AddressOf MapGroupReaderData, Nothing, Nothing, AddressOf RaiseGroupsReadersUpdated, AddressOf RaiseGroupsReadersRemoved)
         If (bResult = False) Then RaiseLoggedEvent("Error in Partial tables Sync: " & sError, Logging.LOG_TYPE.ERROR)
 
         Return bResult

@@ -22,34 +22,33 @@ Partial Public Class GenetecDataManager
         Dim error_text As String = ""
         Select Case listName
             Case LISTS.GROUPS
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.AccessRule, "groups", AddressOf MapDataResponse_For_Genetec_UserGroupData_To_BaseData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseGroupsUpdated, AddressOf Me.RaiseGroupsRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.AccessRule, "groups", AddressOf MapGroupData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseGroupsUpdated, AddressOf Me.RaiseGroupsRemoved) Then bCalled = False
 
             Case LISTS.READERS
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.AccessPoint, "readers", AddressOf MapDataResponse_For_Genetec_AccessPointData_To_BaseData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseReadersUpdated, AddressOf Me.RaiseReadersRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.AccessPoint, "readers", AddressOf MapReaderData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseReadersUpdated, AddressOf Me.RaiseReadersRemoved) Then bCalled = False
 
             Case LISTS.USERS
-                ' Users pass no mapper, and ProcessUsersAsync takes the slot the other lists fill
-                ' with an Updated raiser.
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.Cardholder, "users", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.ProcessUsersAsync, AddressOf Me.RaiseUsersRemoved) Then bCalled = False
+                ' Users pass no mapper: the cardholder branch of UpdateGenericTableAsync maps them.
+                If Not Await UpdateGenericTableAsync(EntityType.Cardholder, "users", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseUsersUpdated, AddressOf Me.RaiseUsersRemoved) Then bCalled = False
 
             Case LISTS.BADGES
                 ' Badges and doors map through the second mapper slot, while groups, readers and
                 ' zones use the first.
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.Credential, "badges", Nothing, AddressOf MapDataResponse_For_Genetec_CredentialData_To_BaseData, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseBadgesUpdated, AddressOf Me.RaiseBadgesRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.Credential, "badges", Nothing, AddressOf MapBadgeData, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseBadgesUpdated, AddressOf Me.RaiseBadgesRemoved) Then bCalled = False
 
             Case LISTS.DOORS
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.Door, "doors", Nothing, AddressOf MapDataResponse_For_Genetec_DoorData_To_BaseData, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseDoorsUpdated, AddressOf Me.RaiseDoorsRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.Door, "doors", Nothing, AddressOf MapDoorData, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseDoorsUpdated, AddressOf Me.RaiseDoorsRemoved) Then bCalled = False
 
             Case LISTS.ZONES
-                If Not Await UpdateGenericTableAsync(Of BaseData, RESTResponse_Generic(Of BaseData, T_RESTResponse_BaseData_array))(EntityType.Area, "zones", AddressOf MapDataResponse_For_Genetec_AreaData_To_BaseData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseZonesUpdated, AddressOf Me.RaiseZonesRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.Area, "zones", AddressOf MapZoneData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf Me.RaiseZonesUpdated, AddressOf Me.RaiseZonesRemoved) Then bCalled = False
 
             Case LISTS.GROUPS_USERS
                 ' Group membership lists read AccessRule entities, the same type as groups. Each
                 ' entity maps to a List(Of BaseData) of join rows through the fourth mapper slot.
-                If Not Await UpdateGenericTableAsync(Of List(Of BaseData), RESTResponse_Generic(Of List(Of BaseData), T_RESTResponse_BaseDataList_array))(EntityType.AccessRule, "groups_users", Nothing, Nothing, Nothing, AddressOf MapDataResponseList_For_GenetecAccessRuleMembers_To_BaseDataJoinList, Nothing, Nothing, AddressOf Me.RaiseGroupsUsersUpdated, AddressOf Me.RaiseGroupsUsersRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.AccessRule, "groups_users", Nothing, Nothing, Nothing, AddressOf MapGroupUserData, Nothing, Nothing, AddressOf Me.RaiseGroupsUsersUpdated, AddressOf Me.RaiseGroupsUsersRemoved) Then bCalled = False
 
             Case LISTS.GROUPS_READERS
-                If Not Await UpdateGenericTableAsync(Of List(Of BaseData), RESTResponse_Generic(Of List(Of BaseData), T_RESTResponse_BaseDataList_array))(EntityType.AccessRule, "groups_readers", Nothing, Nothing, Nothing, AddressOf MapDataResponseList_For_GenetecReaderAccessRights_To_BaseDataJoinList, Nothing, Nothing, AddressOf Me.RaiseGroupsReadersUpdated, AddressOf Me.RaiseGroupsReadersRemoved) Then bCalled = False
+                If Not Await UpdateGenericTableAsync(EntityType.AccessRule, "groups_readers", Nothing, Nothing, Nothing, AddressOf MapGroupReaderData, Nothing, Nothing, AddressOf Me.RaiseGroupsReadersUpdated, AddressOf Me.RaiseGroupsReadersRemoved) Then bCalled = False
 
             ' Timezones and their intervals are always refreshed together, so either list triggers
             ' both. The result of this call is not checked, so bCalled stays True for these two

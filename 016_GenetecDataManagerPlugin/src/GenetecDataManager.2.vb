@@ -14,8 +14,6 @@ Imports System.Text.RegularExpressions
 Partial Public Class GenetecDataManager
     Inherits cBaseDataManager
 
-    Private Property _sdk As Genetec.Sdk.Engine
-
     Public Overrides Function AddActivity(obj As ActivityData, sender As Object, ByRef sErr As String, Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As ACTIVITY_RESULT
         Dim rc As ACTIVITY_RESULT = ACTIVITY_RESULT.ACTIVITY_UPLOAD_ERROR
         Dim guidUser As Guid = Nothing

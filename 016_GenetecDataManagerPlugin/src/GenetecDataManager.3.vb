@@ -68,7 +68,7 @@ Partial Public Class GenetecDataManager
                         ' Only schedules that produced a timezone in this run get intervals, so
                         ' intervals never point at a timezone that was not sent in the same
                         ' update.
-                        Dim oExistingTimezone As Ralvaria.Models.BaseData = lstTimezones.Find(Function(p) p.id = oSchedule.Guid)
+                        Dim oExistingTimezone As Ralvaria.Models.BaseData = lstTimezones.Find(Function(p) p.external_id = GetExternalIDPrefix() & oSchedule.Guid.ToString())
                         If oExistingTimezone IsNot Nothing Then
                             GenetecMapTimezoneInterval(oSchedule,
                                                          oExistingTimezone.id,

@@ -16,6 +16,13 @@ Namespace Ralvaria.Forms
             Return m_sText
         End Function
 
+        ''' <summary>The text shown.</summary>
+        Public ReadOnly Property Name As String
+            Get
+                Return m_sText
+            End Get
+        End Property
+
         ''' <summary>Selects the entry of a combo box whose ID (or, with bByText, whose text) is oValue; none when no entry has it.</summary>
         Public Shared Sub SetComboEntry(cbo As ComboBox, oValue As Object, bByText As Boolean)
             cbo.SelectedIndex = -1

@@ -10,6 +10,9 @@ Namespace Ralvaria.Models
         ''' <summary>The record's key in the system it comes from (a data manager's id with its prefix).</summary>
         Public external_id As String = ""
         Public external_data As String = ""
+        Public deleted_at As DateTime
+        ''' <summary>Records whose field takes this record's id once the server has saved it.</summary>
+        Public lstDependencies As New List(Of BaseDataDependency)
 
         Public Sub New()
         End Sub
@@ -35,6 +38,27 @@ Namespace Ralvaria.Models
         End Sub
     End Class
 
+    ''' <summary>A record (data) whose field field_to_map takes the id of the record it depends on, once that is saved.</summary>
+    Public Class BaseDataDependency
+        Public field_to_map As String = ""
+        Public data As BaseData
+        Public description As String = ""
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(sField As String, oData As BaseData, sDescription As String)
+            field_to_map = sField
+            data = oData
+            description = sDescription
+        End Sub
+
+        ''' <summary>Sets the field of the dependent record to the id.</summary>
+        Public Sub Apply(iID As Integer)
+            data?.GetType().GetField(field_to_map)?.SetValue(data, iID)
+        End Sub
+    End Class
+
     ''' <summary>An activity as the programs show it: who, where and when.</summary>
     Public Class ActivityData
         Inherits BaseData
@@ -49,6 +73,12 @@ Namespace Ralvaria.Models
         Public entry_granted As Boolean
         Public notes As String = ""
         Public full_text As String = ""
+        Public reader_id As Integer = -1
+        Public door_id As Integer = -1
+        Public badge_id As Integer = -1
+        Public zone_start_id As Integer = -1
+        Public zone_end_id As Integer = -1
+        Public ignore_occupancy_update As Boolean
 
         Public Sub New()
         End Sub
@@ -63,6 +93,11 @@ Namespace Ralvaria.Models
         Inherits ActivityData
     End Class
 
+    ''' <summary>A scan at a muster reader.</summary>
+    Public Class MusterActivityData
+        Inherits ActivityData
+    End Class
+
     ''' <summary>A login or logout of a user at a reader.</summary>
     Public Class ReaderActivityData
         Inherits ActivityData
@@ -73,6 +108,7 @@ Namespace Ralvaria.Models
     Public Class UserLastZoneData
         Inherits BaseData
         Public current_zone_id As Integer = -1
+        Public current_zone_timestamp As DateTime
         Public last_seen_reader_id As Integer = -1
         Public last_seen_timestamp As DateTime
     End Class
@@ -84,6 +120,7 @@ Namespace Ralvaria.Models
         Public credential As String = ""
         Public freedom_key As String = ""
         Public last_ip_address As String = ""
+        Public door_id As Integer = -1
 
         Public Sub New()
         End Sub
@@ -98,6 +135,9 @@ Namespace Ralvaria.Models
         Public name As String = ""
         Public zone_1_id As Integer = -1
         Public zone_2_id As Integer = -1
+        Public external_entry_reader_id As Integer = -1
+        Public external_exit_reader_id As Integer = -1
+        Public paired_external_data As String = ""
 
         Public Sub New()
         End Sub
@@ -111,6 +151,12 @@ Namespace Ralvaria.Models
         Inherits BaseData
         Public badge_no As String = ""
         Public user_id As Integer = -1
+        Public raw_badge_data As String = ""
+        Public facility_code As String = ""
+        ''' <summary>Why the badge is not valid; "" when it is.</summary>
+        Public invalid As String = ""
+        Public activation_date As DateTime?
+        Public expiration_date As DateTime?
     End Class
 
     ''' <summary>An alarm (panic, alert) of table alarm_activities.</summary>

@@ -30,7 +30,18 @@ Namespace Ralvaria.Utilities
             End Select
         End Function
 
-        Public Function CreateDbConnection() As DbConnection
+        Public ReadOnly Property ConnectionString As String
+            Get
+                Return m_sConn
+            End Get
+        End Property
+
+        ''' <summary>The current time as the database stores it.</summary>
+        Public Shared Function UtcNowForDBInsert() As DateTime
+            Return modDatabase.UtcNowForDBInsert()
+        End Function
+
+        Public Function CreateDbConnection(Optional ByRef sErr As String = "") As DbConnection
             Return NewDBConnection(m_sConn, m_iType)
         End Function
 
@@ -57,6 +68,45 @@ Namespace Ralvaria.Utilities
             Return o
         End Function
 
+        ''' <summary>The first column of the first row of a query with parameters; Nothing when there is none.</summary>
+        Public Function ExecuteScalarQuery(sSQL As String, lstParams As List(Of DbParameter), Optional sConn As String = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional ByRef sErr As String = "") As Object
+            Dim dt = GetDataTableBySQL(sSQL, lstParams, conn, trans, sErr)
+            If dt Is Nothing OrElse dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return Nothing
+            Return dt.Rows(0)(0)
+        End Function
+
+        Public Function GetDataTableBySQL(sSQL As String, lstParams As List(Of DbParameter), Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional ByRef sErr As String = "") As DataTable
+            Dim sLocalErr As String = ""
+            Dim dt = Run(conn, Function(c) modDatabase.GetDataTableBySQL(sSQL, lstParams, c, trans, sLocalErr))
+            If sLocalErr <> "" Then sErr = sLocalErr
+            Return dt
+        End Function
+
+        ''' <summary>The rows changed; -1 when the statement fails.</summary>
+        Public Function ExecuteNonQuery(sSQL As String, Optional ByRef sErr As String = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As Integer
+            Dim sLocalErr As String = ""
+            Dim iRet = Run(conn, Function(c) modDatabase.ExecuteNonQuery(sSQL, sLocalErr, c, trans))
+            If iRet < 0 Then sErr = sLocalErr
+            Return iRet
+        End Function
+
+        ''' <summary>Updates the rows that sWhere selects (values as parameters): the rows changed, -1 when it fails.</summary>
+        Public Function UpdateRecord(lstFields As List(Of String), lstValues As List(Of Object), sTable As String, sConn As String, sWhere As String, Optional iTimeout As Integer = 0, Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional ByRef sErr As String = "", Optional bLogErrors As Boolean = False) As Integer
+            Dim iRows As Integer = 0
+            Dim sLocalErr As String = ""
+            Dim bOK = Run(conn, Function(c) modDatabase.UpdateRecord(lstFields, lstValues, sTable, sConn, sWhere, iRows, c, trans, sLocalErr, bLogErrors))
+            If Not bOK Then sErr = sLocalErr
+            Return If(bOK, iRows, -1)
+        End Function
+
+        Public Function GetFieldFromID(iID As Object, sTable As String, sField As String, Optional sConn As String = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As Object
+            Return Run(conn, Function(c) modDatabase.GetFieldFromID(iID, sTable, sField, sConn, c, trans))
+        End Function
+
+        Public Function GetIDFromField(sValue As String, sTable As String, sField As String, Optional iDefault As Integer = -1, Optional bCaseSensitive As Boolean = False, Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional bIncludeDeleted As Boolean = False) As Integer
+            Return Run(conn, Function(c) modDatabase.GetIDFromField(sValue, sTable, sField, iDefault, bCaseSensitive, c, trans, bIncludeDeleted))
+        End Function
+
         Public Function GetDataTableBySQL(sSQL As String, Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional ByRef sErr As String = "") As DataTable
             Dim sLocalErr As String = ""
             Dim dt = Run(conn, Function(c) modDatabase.GetDataTableBySQL(sSQL, c, trans, sLocalErr))
@@ -68,8 +118,12 @@ Namespace Ralvaria.Utilities
             Return GetDataTableBySQL(sSQL, conn, trans, sErr)?.Rows
         End Function
 
-        Public Function GetFieldFromField(sName As String, sTable As String, sReturnField As String, Optional oDefault As Object = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As Object
-            Return Run(conn, Function(c) modDatabase.GetFieldFromField(sName, sTable, sReturnField, oDefault, c, trans))
+        ''' <summary>sReturnField of the sTable row whose sField (a record's external_id unless named) is sValue; oDefault when there is none.</summary>
+        Public Function GetFieldFromField(sValue As String, sTable As String, sReturnField As String, Optional oDefault As Object = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional sField As String = "external_id") As Object
+            Dim lst As New List(Of DbParameter) From {NewDbParameter("@value", DbType.String, sValue)}
+            Dim dt = GetDataTableBySQL("SELECT " & sReturnField & " FROM " & sTable & " WHERE " & sField & " = @value", lst, conn, trans)
+            If dt Is Nothing OrElse dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return oDefault
+            Return dt.Rows(0)(0)
         End Function
 
         Public Function TestConnection(ByRef sErr As String) As Boolean

@@ -13,8 +13,12 @@ using Genetec.Sdk.Entities.CustomFields;
 namespace Genetec.Sdk.Entities
 {
     /// <summary>Guids of related entities; an entity added is kept in the directory and listed by its guid.</summary>
-    public class EntityGuidCollection : Collection<Guid>
+    public class EntityGuidCollection : ReadOnlyCollection<Guid>
     {
+        public EntityGuidCollection() : base(new List<Guid>()) { }
+        public void Add(Guid guid) => Items.Add(guid);
+        public bool Remove(Guid guid) => Items.Remove(guid);
+
         public void Add(Entity entity)
         {
             SecurityCenter.Add(entity);

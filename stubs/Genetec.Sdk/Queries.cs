@@ -37,6 +37,7 @@ namespace Genetec.Sdk.Queries
     {
         internal readonly List<EntityType> Types = new List<EntityType>();
         public void Add(EntityType type) => Types.Add(type);
+        public int Count => Types.Count;
         public void Add(EntityType type, object subType) => Types.Add(type);
     }
 
