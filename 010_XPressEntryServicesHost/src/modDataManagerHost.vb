@@ -221,6 +221,7 @@ Public Module modDataManagerHost
                         If Not InsertRecord(lstFields, lstValues, sTable, "", 0, conn, trans, sErr, True, iID) Then Throw New Exception(sErr)
                     End If
                     d.id = iID
+                    d.lstDependencies?.ForEach(Sub(x) x.Apply(iID))
                 Next
             End Sub)
     End Sub

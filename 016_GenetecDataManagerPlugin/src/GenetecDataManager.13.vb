@@ -361,6 +361,7 @@ Begin:
     End Enum
 
     Public Async Sub GenerateJunkData(count As Integer)
+        Await GenerateJunkCardholders(count)
     End Sub
 
     Private Async Function GenerateJunkCardholders(count As Integer) As Task(Of Boolean)

@@ -447,11 +447,11 @@ Partial Public Class GenetecDataManager
                 Exit Sub
             End If
         Else
-            For Each ev As Object In lGenetecObjects
+            For Each ev As GenetecMSMQEvent In lGenetecObjects
                 ' Without MSMQ, each object is written individually and the remove flag is the
                 ' inverse of bAddOrUpdate. A failed write is logged and the loop continues with
                 ' the rest.
-                If Not InsertSoftwareEventObjectIntoDatabase(ev, LISTS.BADGEKEYPADS, Not bAddOrUpdate, sError, "", False) Then
+                If Not InsertSoftwareEventObjectIntoDatabase(ev.o, ev.lType, Not bAddOrUpdate, sError, ev.o.guid.ToString(), False) Then
                     RaiseLoggedEvent("Failed to insert software event into database- " + sError, LOG_TYPE.ERR)
                 End If
             Next

@@ -79,6 +79,7 @@ Partial Public Class GenetecDataManager
                                     ' Keyed by queue id. lBaseData is filled by
                                     ' ProcessSoftwareEvent and later stored as the mapped data.
                                     htSuccessIDs(NullToInteger(dr("id"), -1)) = lBaseData
+                                    RaiseSoftwareEventRecords(lBaseData)
                                 Else
                                     Dim iRetryCount As Integer = NullToInteger(dr("retry_count"), -1)
                                     Dim kvEvent = New KeyValuePair(Of Integer, String)(iRetryCount + 1, sErr)
@@ -230,11 +231,11 @@ Partial Public Class GenetecDataManager
         Try
             ' Any other type, including -1 when the column is empty, is read as
             ' SerializableEntitySWEvent.
-            If iType = modDataManagerEnums.LISTS.Activity Then
+            If iType = modDataManagerEnums.LISTS.TRANSACTIONS Then
                 ' The single-Type constructor is cached by the framework, so creating it on every
                 ' call does not add assemblies.
                 deserializer = New XmlSerializer(GetType(SerializableActivitySWEvent))
-            ElseIf iType = modDataManagerEnums.LISTS.ACCESS_LEVEL_ENTITY Then
+            ElseIf iType = modDataManagerEnums.LISTS.GROUPS Then
                 deserializer = New XmlSerializer(GetType(SerializableAccessLevelEntitySWEvent))
             Else
                 deserializer = New XmlSerializer(GetType(SerializableEntitySWEvent))

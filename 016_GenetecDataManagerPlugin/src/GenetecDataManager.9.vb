@@ -109,14 +109,14 @@ Partial Public Class GenetecDataManager
                     If dtReader.Rows.Count > 0 Then
                         iDoorID = NullToInteger(dtReader.Rows(0)("door_id"), -1)
                         ' An exit reader means travel from zone 2 to zone 1, and an entry reader
-                        ' means zone 1 to zone 2. If neither column equals the raw access point
-                        ' guid, iReaderID stays -1, no data is built and the function returns
+                        ' means zone 1 to zone 2. If neither column equals the access point's
+                        ' external id, iReaderID stays -1, no data is built and the function returns
                         ' False.
-                        If NullToString(dtReader.Rows(0)("exit_external"), "") = se.AccessPointGuid Then
+                        If NullToString(dtReader.Rows(0)("exit_external"), "") = GetExternalIDPrefix() & se.AccessPointGuid Then
                             iReaderID = NullToInteger(dtReader.Rows(0)("exit_id"), -1)
                             iZoneStartID = NullToInteger(dtReader.Rows(0)("zone_2_id"), -1)
                             iZoneEndID = NullToInteger(dtReader.Rows(0)("zone_1_id"), -1)
-                        ElseIf NullToString(dtReader.Rows(0)("entry_external"), "") = se.AccessPointGuid Then
+                        ElseIf NullToString(dtReader.Rows(0)("entry_external"), "") = GetExternalIDPrefix() & se.AccessPointGuid Then
                             iReaderID = NullToInteger(dtReader.Rows(0)("entry_id"), -1)
                             iZoneStartID = NullToInteger(dtReader.Rows(0)("zone_1_id"), -1)
                             iZoneEndID = NullToInteger(dtReader.Rows(0)("zone_2_id"), -1)

@@ -11,6 +11,7 @@ Imports Ralvaria.Utilities.Logging
 ' adapters that join the sync pieces (.11/.12) to the mappers (.5/.6) and small helpers.
 
 ''' <summary>A software event of Security Center: the entity it is about.</summary>
+<XmlInclude(GetType(SerializableEntitySWEvent)), XmlInclude(GetType(SerializableAccessLevelEntitySWEvent)), XmlInclude(GetType(SerializableActivitySWEvent))>
 Public Class SerializableSWEvent
     Public guid As Guid
 
@@ -127,6 +128,25 @@ Partial Public Class GenetecDataManager
             m_AuthThread = New Thread(AddressOf DoorOnlineThread) With {.IsBackground = True}
             m_AuthThread.Start()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Hands the records a software event was mapped to on to the server, table by table (users
+    ''' first, so the records that depend on a user get its id): those with deleted_at are removed.
+    ''' </summary>
+    Private Sub RaiseSoftwareEventRecords(lst As List(Of BaseData))
+        Dim lstTables As New List(Of Tuple(Of Type, Action(Of List(Of BaseData)), Action(Of List(Of BaseData)))) From {
+            Tuple.Create(Of Type, Action(Of List(Of BaseData)), Action(Of List(Of BaseData)))(GetType(UserData), Sub(l) RaiseUsersUpdated(l), AddressOf RaiseUsersRemoved),
+            Tuple.Create(Of Type, Action(Of List(Of BaseData)), Action(Of List(Of BaseData)))(GetType(BadgeData), AddressOf RaiseBadgesUpdated, AddressOf RaiseBadgesRemoved),
+            Tuple.Create(Of Type, Action(Of List(Of BaseData)), Action(Of List(Of BaseData)))(GetType(PictureData), AddressOf RaisePicturesUpdated, AddressOf RaisePicturesRemoved),
+            Tuple.Create(Of Type, Action(Of List(Of BaseData)), Action(Of List(Of BaseData)))(GetType(GroupUserData), AddressOf RaiseGroupsUsersUpdated, AddressOf RaiseGroupsUsersRemoved)}
+        For Each t In lstTables
+            Dim lstOfType = lst.Where(Function(d) t.Item1.IsInstanceOfType(d)).ToList()
+            t.Item2.Invoke(lstOfType.Where(Function(d) d.deleted_at = DateTime.MinValue).ToList())
+            t.Item3.Invoke(lstOfType.Where(Function(d) d.deleted_at <> DateTime.MinValue).ToList())
+        Next
+        RaiseActivitiesAdded(lst.OfType(Of ActivityData)().Cast(Of BaseData)().ToList())
+        RaiseUsersLastZoneUpdated(lst.OfType(Of UserLastZoneData)().Cast(Of BaseData)().ToList(), False)
     End Sub
 
 #Region "Adapters of the sync pieces to the mappers"
