@@ -156,11 +156,11 @@ Partial Public Class GenetecDataManager
                             ' entry-reader swipe means travel from zone 1 to zone 2. Both branches
                             ' store the reader in iExitReaderID, and that value is what gets
                             ' written as reader_id.
-                            If NullToString(tmp2.Rows(0).Item("exit_external"), "") = gSourceGuid.ToString() Then
+                            If NullToString(tmp2.Rows(0).Item("exit_external"), "") = GetExternalIDPrefix() + gSourceGuid.ToString() Then
                                 iExitReaderID = NullToInteger(tmp2.Rows(0).Item("exit_id"), -1)
                                 iZoneStartID = NullToInteger(tmp2.Rows(0).Item("zone_2_id"), -1)
                                 iZoneEndID = NullToInteger(tmp2.Rows(0).Item("zone_1_id"), -1)
-                            ElseIf NullToString(tmp2.Rows(0).Item("entry_external"), "") = gSourceGuid.ToString() Then
+                            ElseIf NullToString(tmp2.Rows(0).Item("entry_external"), "") = GetExternalIDPrefix() + gSourceGuid.ToString() Then
                                 iExitReaderID = NullToInteger(tmp2.Rows(0).Item("entry_id"), -1)
                                 iZoneStartID = NullToInteger(tmp2.Rows(0).Item("zone_1_id"), -1)
                                 iZoneEndID = NullToInteger(tmp2.Rows(0).Item("zone_2_id"), -1)

@@ -143,6 +143,7 @@ Partial Public Class GenetecDataManager
                     RefreshCustomEvents()
                 End If
                 If Not bConnected Then
+                    sErr = m_sLogonError
                     RaiseLoggedEvent("Error Logging On: " & m_sLogonError, LOG_TYPE.ERR)
                 End If
             Catch ex As Exception
