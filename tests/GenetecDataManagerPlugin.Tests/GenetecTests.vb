@@ -141,6 +141,7 @@ Public Class GenetecTests
 
         Dim dm = NewDataManager(Settings())
         Dim sErr = ""
+        Assert.True(dm.GetStatus(sErr), sErr)
         Assert.True(dm.UpdateSingleTable(Nothing, LISTS.users, False, sErr), sErr)
         Assert.Equal("Lee-Smith", Scalar("SELECT last_name FROM users WHERE external_id = " & Ext(m_pat)))
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM users WHERE deleted_at IS NOT NULL AND external_id = " & Ext(m_kim))))
