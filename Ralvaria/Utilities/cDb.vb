@@ -41,8 +41,12 @@ Namespace Ralvaria.Utilities
             Return modDatabase.UtcNowForDBInsert()
         End Function
 
-        Public Function CreateDbConnection(Optional ByRef sErr As String = "") As DbConnection
+        Public Function CreateDbConnection() As DbConnection
             Return NewDBConnection(m_sConn, m_iType)
+        End Function
+
+        Public Function CreateDbConnection(ByRef sErr As String) As DbConnection
+            Return CreateDbConnection()
         End Function
 
         Private Function Run(Of T)(conn As DbConnection, fn As Func(Of DbConnection, T)) As T
