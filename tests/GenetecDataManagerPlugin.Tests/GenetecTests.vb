@@ -204,6 +204,17 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities()
+        Start(Settings("secret", "dm_watch_tables", True))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Dim ev As New Genetec.Sdk.Events.Cardholder.CardholderAccessGrantedEvent With {.CardholderGuid = m_pat.Guid, .SourceEntity = m_in.Guid, .Timestamp = DateTime.UtcNow}
+        ev.Credentials.Add(m_badge.Guid)
+        SecurityCenter.RaiseEvent(ev)
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
+        Assert.Equal("345|Lobby : In|Lee, Pat", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name FROM badge_activities a JOIN readers r ON r.id = a.reader_id"))
+    End Sub
+
+    <Fact>
     Public Sub SettingsDialog_ShowsTheSettingsItWasHanded_AndSavesThemBack()
         Dim dm = NewDataManager(Settings("secret", "page_size", 500, "rio_server_ip", "rio.example:4590"))
         Dim sShown = ""
