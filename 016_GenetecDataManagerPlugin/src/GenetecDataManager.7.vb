@@ -156,11 +156,11 @@ Partial Public Class GenetecDataManager
                             ' entry-reader swipe means travel from zone 1 to zone 2. Both branches
                             ' store the reader in iExitReaderID, and that value is what gets
                             ' written as reader_id.
-                            If NullToString(tmp2.Rows(0).Item("exit_external"), "") = gSourceGuid.ToString() Then
+                            If NullToString(tmp2.Rows(0).Item("exit_external"), "") = GetExternalIDPrefix() + gSourceGuid.ToString() Then
                                 iExitReaderID = NullToInteger(tmp2.Rows(0).Item("exit_id"), -1)
                                 iZoneStartID = NullToInteger(tmp2.Rows(0).Item("zone_2_id"), -1)
                                 iZoneEndID = NullToInteger(tmp2.Rows(0).Item("zone_1_id"), -1)
-                            ElseIf NullToString(tmp2.Rows(0).Item("entry_external"), "") = gSourceGuid.ToString() Then
+                            ElseIf NullToString(tmp2.Rows(0).Item("entry_external"), "") = GetExternalIDPrefix() + gSourceGuid.ToString() Then
                                 iExitReaderID = NullToInteger(tmp2.Rows(0).Item("entry_id"), -1)
                                 iZoneStartID = NullToInteger(tmp2.Rows(0).Item("zone_1_id"), -1)
                                 iZoneEndID = NullToInteger(tmp2.Rows(0).Item("zone_2_id"), -1)
@@ -447,11 +447,11 @@ Partial Public Class GenetecDataManager
                 Exit Sub
             End If
         Else
-            For Each ev As Object In lGenetecObjects
+            For Each ev As GenetecMSMQEvent In lGenetecObjects
                 ' Without MSMQ, each object is written individually and the remove flag is the
                 ' inverse of bAddOrUpdate. A failed write is logged and the loop continues with
                 ' the rest.
-                If Not InsertSoftwareEventObjectIntoDatabase(ev, LISTS.BADGEKEYPADS, Not bAddOrUpdate, sError, "", False) Then
+                If Not InsertSoftwareEventObjectIntoDatabase(ev.o, ev.lType, Not bAddOrUpdate, sError, ev.o.guid.ToString(), False) Then
                     RaiseLoggedEvent("Failed to insert software event into database- " + sError, LOG_TYPE.ERR)
                 End If
             Next
