@@ -174,7 +174,7 @@ namespace TorviTra.ElmebexAPI
                             break;
                         }
 
-                        CameraModel detailedCamera = new CameraModel(camera.DeviceId, camera.PhysicalId, camera.Name, camera.Desc, server, camera.GlobalNumber, claimedDriverId: -1, isActive: camera.IsActive, isPtzEnabled: camera.IsPtzEnabled);
+                        CameraModel detailedCamera = new CameraModel(camera.DeviceId, camera.PhysicalId, camera.Name, camera.Desc, server, camera.GlobalNumber, recEventId: -1, isActive: camera.IsActive, isPtzEnabled: camera.IsPtzEnabled);
                         children.Add(new XElement("node",
                                      new XElement("name", camera.Name),
                                      new XElement("description", camera.Desc),

@@ -230,7 +230,7 @@ namespace TorviTra.Models
       try
       {
         var apiWrapper = new ElmebexApiWrapper();
-        if (apiWrapper.TestLogin(camera.Server) != Error.NO_ERROR)
+        if (apiWrapper.TestLogin(camera.Server, false) != ResultCode.ResultCode_Success)
           return null;
 
         var presetReply = camera.Server.ApiClient.GetPresets(camera.DeviceId);

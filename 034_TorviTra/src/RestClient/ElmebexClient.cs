@@ -153,12 +153,12 @@ namespace TorviTra.RestClient
 
     #region MJPEG
 
-    public (Uri url, string token, bool ignoreTlsErrors) GetMjpegLiveStream(string cameraId)
+    public (Uri url, string token, bool ignoreCertErrors) GetMjpegLiveStream(string cameraId)
     {
       return (new Uri($"{_baseUrl}/media/{cameraId}.mpjpeg"), _token, _ignoreTlsErrors);
     }
 
-    public (Uri url, string token, bool ignoreTlsErrors) GetMjpegReplayStream(string cameraId, long startTimeMs)
+    public (Uri url, string token, bool ignoreCertErrors) GetMjpegReplayStream(string cameraId, long startTimeMs)
     {
       return (new Uri($"{_baseUrl}/media/{cameraId}.mpjpeg?pos={startTimeMs}&sfd"), _token, _ignoreTlsErrors);
     }

@@ -301,7 +301,7 @@ namespace TorviTra.UI.ViewModels
             ElmebexVideo.Log.Info($"Start VideoControlViewModel.PlayVideo(IntPtr handle). handle={handle}");
             VideoPictureBoxHandle = handle;
 
-            if (ApiWrapper.TestLogin(CameraModel.Server, false) == LoginResults.Success)
+            if (ApiWrapper.TestLogin(CameraModel.Server, false) == ResultCode.ResultCode_Success)
             {
                 _videoStrategy.Play();
             }

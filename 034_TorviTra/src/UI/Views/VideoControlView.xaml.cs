@@ -100,7 +100,7 @@ namespace TorviTra.UI.Views
                         // 300x240 becomes 375x300.
                         switch (_viewModel.DisplayMode)
                         {
-                            case DisplayMode.Live:
+                            case DisplayMode.LiveVideo:
                                 if (newSize.Width < 375) newSize.Width = 375;
 
                                 if (newSize.Height > MinimumControlWidth) break;
@@ -180,7 +180,7 @@ namespace TorviTra.UI.Views
 
         private void ViewModel_PtzInitializedEvent(object sender, System.EventArgs e)
         {
-            if (_viewModel.DisplayMode == DisplayMode.Live || _viewModel.DisplayMode == DisplayMode.Configuration)
+            if (_viewModel.DisplayMode == DisplayMode.LiveVideo || _viewModel.DisplayMode == DisplayMode.Configuration)
             {
                 ControlViewPictureBox.ContextMenuStrip =
                     new LiveVideoContextMenuStrip(
