@@ -286,7 +286,7 @@ namespace MilestonePlugin.UI.ViewModels
             {
                 TestResult = "Testing ...";
                 var resultCode = apiWrapper.TestLogin(_model);
-                if (resultCode == ResultCode.Successful)
+                if (resultCode == ResultCode.ResultCode_Success)
                 {
                     TestResult = "Connected Successfully";
                 }

@@ -254,7 +254,7 @@ namespace MilestonePlugin.UI.ViewModels
             if (_cameraModel.Server.IsConnected == false)
             {
                 var result = _pAPIWrapper.TestLogin(_cameraModel.Server);
-                if (result == ResultCode.Successful)
+                if (result == ResultCode.ResultCode_Success)
                 {
                     _videoStrategy.Play();
                 }
