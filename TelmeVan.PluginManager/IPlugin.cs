@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Drawing;
-using System.Windows;
 using System.Xml.Linq;
 using TelmeVan.PluginManager.Objects;
 
@@ -8,7 +7,8 @@ namespace TelmeVan.PluginManager
 {
     /// <summary>
     /// What a plug-in's main class gives the plug-in manager. The manager makes one instance of
-    /// each public class that implements it in the plug-in folder.
+    /// each public class that implements it in the plug-in folder. Views are WPF FrameworkElements,
+    /// handed over as object so that the contract also loads where WPF is absent (Mono).
     /// </summary>
     public interface IPlugin
     {
@@ -21,7 +21,7 @@ namespace TelmeVan.PluginManager
         IList<PluginAction> Actions { get; }
 
         /// <summary>The view that edits a device of the namespace; a null configuration makes a new device.</summary>
-        FrameworkElement GetDeviceConfigurationControl(short namespaceId, XDocument configuration);
+        object GetDeviceConfigurationControl(short namespaceId, XDocument configuration);
 
         /// <summary>The configuration edited in the namespace's last device view.</summary>
         XDocument ReadDeviceConfiguration(short namespaceId, out bool refreshNeed);
@@ -31,13 +31,13 @@ namespace TelmeVan.PluginManager
 
         bool IsDevicesEqual(short namespaceId, XDocument configuration1, XDocument configuration2);
 
-        FrameworkElement GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration);
+        object GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration);
 
         /// <summary>The configuration edited in the action's last configuration view.</summary>
         XDocument ReadActionConfiguration(int actionId, short namespaceId);
 
         /// <summary>Runs an action on the client; returns the window content it shows, or null with a message.</summary>
-        FrameworkElement ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
+        object ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
             XDocument actionConfiguration, IDictionary<string, string> variables, out string message);
 
         Bitmap GetIcon(short namespaceId);

@@ -43,19 +43,36 @@ namespace TelmeVan.PluginManager
                 Type[] types;
                 try
                 {
-                    types = Assembly.LoadFrom(file).GetExportedTypes();
+                    types = Assembly.LoadFrom(file).GetTypes();
                 }
-                catch (Exception ex) when (ex is BadImageFormatException || ex is FileLoadException || ex is ReflectionTypeLoadException || ex is TypeLoadException || ex is FileNotFoundException)
+                catch (ReflectionTypeLoadException ex)
+                {
+                    types = ex.Types.Where(t => t != null).ToArray();
+                }
+                catch (BadImageFormatException ex)
                 {
                     Trace.WriteLine($"PluginManager: {file} skipped: {ex.Message}");
                     continue;
                 }
-                foreach (Type type in types.Where(t => t.IsClass && !t.IsAbstract && typeof(IPlugin).IsAssignableFrom(t)))
+                foreach (Type type in types.Where(IsPlugin))
                 {
                     if (Plugins.Any(p => p.GetType() == type))
                         continue;
                     Register((IPlugin)Activator.CreateInstance(type));
                 }
+            }
+        }
+
+        private static bool IsPlugin(Type type)
+        {
+            try
+            {
+                return type.IsPublic && type.IsClass && !type.IsAbstract && typeof(IPlugin).IsAssignableFrom(type);
+            }
+            catch (TypeLoadException)
+            {
+                // a type that needs an assembly missing here (such as WPF under Mono)
+                return false;
             }
         }
 
@@ -110,7 +127,7 @@ namespace TelmeVan.PluginManager
         public FrameworkElement GetDeviceConfigurationControl(string uiId, XDocument configuration)
         {
             PluginNamespace ns = GetNamespace(uiId);
-            return ns?.Plugin.GetDeviceConfigurationControl(ns.Id, configuration);
+            return (FrameworkElement)ns?.Plugin.GetDeviceConfigurationControl(ns.Id, configuration);
         }
 
         public XDocument ReadDeviceConfiguration(short namespaceId, ref bool refreshNeed)
@@ -126,7 +143,7 @@ namespace TelmeVan.PluginManager
         public FrameworkElement GetActionConfigurationControl(int actionId, string uiId, XDocument actionConfiguration, XDocument deviceConfiguration)
         {
             PluginNamespace ns = GetNamespace(uiId);
-            return ns?.Plugin.GetActionConfigurationControl(actionId, ns.Id, actionConfiguration, deviceConfiguration);
+            return (FrameworkElement)ns?.Plugin.GetActionConfigurationControl(actionId, ns.Id, actionConfiguration, deviceConfiguration);
         }
 
         public XDocument ReadActionConfiguration(int actionId, short namespaceId) =>
@@ -147,7 +164,7 @@ namespace TelmeVan.PluginManager
                 message = $"No plug-in is loaded for the namespace {namespaceId}.";
                 return null;
             }
-            FrameworkElement content = ns.Plugin.ExecuteActionClientSide(actionId, namespaceId, deviceConfiguration, actionConfiguration, variables, out message);
+            var content = (FrameworkElement)ns.Plugin.ExecuteActionClientSide(actionId, namespaceId, deviceConfiguration, actionConfiguration, variables, out message);
             if (content == null)
                 return null;
             return new KeyValuePair<Guid, FrameworkElement>(Guid.NewGuid(), content);

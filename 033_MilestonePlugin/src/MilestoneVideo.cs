@@ -59,7 +59,7 @@ namespace MilestonePlugin
             TargetNamespaceIds = { { CameraNamespaceId, "Camera" } }
         };
 
-        public FrameworkElement GetDeviceConfigurationControl(short namespaceId, XDocument configuration)
+        public object GetDeviceConfigurationControl(short namespaceId, XDocument configuration)
         {
             switch (namespaceId)
             {
@@ -101,7 +101,7 @@ namespace MilestonePlugin
         }
 
         /// <summary>Only Go To Preset has a configuration view here.</summary>
-        public FrameworkElement GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration)
+        public object GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration)
         {
             if ((VideoAction)actionId != VideoAction.GotoPreset)
                 return null;
@@ -113,7 +113,7 @@ namespace MilestonePlugin
         public XDocument ReadActionConfiguration(int actionId, short namespaceId) =>
             (VideoAction)actionId == VideoAction.GotoPreset ? _presetConfiguration?.Invoke() : null;
 
-        public FrameworkElement ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
+        public object ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
             XDocument actionConfiguration, IDictionary<string, string> variables, out string message)
         {
             message = string.Empty;

@@ -71,7 +71,7 @@ namespace TorviTra
             TargetNamespaceIds = { { CameraNamespaceId, "Camera" } }
         };
 
-        public FrameworkElement GetDeviceConfigurationControl(short namespaceId, XDocument configuration)
+        public object GetDeviceConfigurationControl(short namespaceId, XDocument configuration)
         {
             switch (namespaceId)
             {
@@ -112,7 +112,7 @@ namespace TorviTra
             return XNode.DeepEquals(configuration1, configuration2);
         }
 
-        public FrameworkElement GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration)
+        public object GetActionConfigurationControl(int actionId, short namespaceId, XDocument actionConfiguration, XDocument deviceConfiguration)
         {
             switch ((VideoAction)actionId)
             {
@@ -131,7 +131,7 @@ namespace TorviTra
         public XDocument ReadActionConfiguration(int actionId, short namespaceId) =>
             _actionConfigurations.TryGetValue(actionId, out var read) ? read() : null;
 
-        public FrameworkElement ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
+        public object ExecuteActionClientSide(int actionId, short namespaceId, XDocument deviceConfiguration,
             XDocument actionConfiguration, IDictionary<string, string> variables, out string message)
         {
             message = string.Empty;

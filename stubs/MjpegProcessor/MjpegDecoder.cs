@@ -10,9 +10,27 @@ namespace MjpegProcessor
 {
     public class FrameReadyEventArgs : EventArgs
     {
+        private object _bitmapImage;
+
         public byte[] FrameBuffer;
         public Bitmap Bitmap;
-        public BitmapImage BitmapImage;
+
+        /// <summary>The frame as a WPF image, made when first asked for (WPF is absent under Mono).</summary>
+        public BitmapImage BitmapImage
+        {
+            get
+            {
+                if (_bitmapImage == null)
+                {
+                    var image = new BitmapImage();
+                    image.BeginInit();
+                    image.StreamSource = new MemoryStream(FrameBuffer);
+                    image.EndInit();
+                    _bitmapImage = image;
+                }
+                return (BitmapImage)_bitmapImage;
+            }
+        }
     }
 
     public sealed class ErrorEventArgs : EventArgs
