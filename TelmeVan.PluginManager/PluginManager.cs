@@ -101,15 +101,15 @@ namespace TelmeVan.PluginManager
             configuration != null && (GetNamespace(uiId)?.IsStateMonitored ?? false);
 
         /// <summary>
-        /// How many devices of the node's namespace may be added: the namespace's count under a
-        /// device; one for a top device under the driver root.
+        /// How many devices the node may hold: its namespace's count below a device (maxItems), no
+        /// limit from the plug-in for a node directly under the driver root.
         /// </summary>
         public int GetAllowedCount(string uiId, bool maxItems)
         {
             PluginNamespace ns = GetNamespace(uiId);
             if (ns == null)
                 return 0;
-            return maxItems ? ns.AllowedCount : 1;
+            return maxItems ? ns.AllowedCount : short.MaxValue;
         }
 
         /// <summary>The devices that the plug-in finds under a device: the top nodes of its &lt;addnodes&gt; answer.</summary>

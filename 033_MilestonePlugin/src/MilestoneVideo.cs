@@ -39,8 +39,8 @@ namespace MilestonePlugin
         public IList<PluginNamespace> Namespaces { get; } = new List<PluginNamespace>
         {
             new PluginNamespace { Id = ServerNamespaceId, UiID = "MilestonePlugin.MilestoneVideo.Server", Name = Properties.Resources.ServerConfig, DisplayAllName = "Milestone Servers", CanDelete = true, IsAutoDiscover = true, AllowedCount = 1 },
-            new PluginNamespace { Id = CamerasNamespaceId, UiID = "MilestonePlugin.MilestoneVideo.Cameras", Name = "Camera(s)", DisplayAllName = "Camera(s)", AllowedCount = 1 },
-            new PluginNamespace { Id = CameraNamespaceId, UiID = "MilestonePlugin.MilestoneVideo.Camera", Name = Properties.Resources.CameraConfig, DisplayAllName = "Milestone Cameras", IsStateMonitored = true, AllowedCount = short.MaxValue }
+            new PluginNamespace { Id = CamerasNamespaceId, UiID = "MilestonePlugin.MilestoneVideo.Cameras", Name = "Camera(s)", DisplayAllName = "Camera(s)", AllowedCount = short.MaxValue },
+            new PluginNamespace { Id = CameraNamespaceId, UiID = "MilestonePlugin.MilestoneVideo.Camera", Name = Properties.Resources.CameraConfig, DisplayAllName = "Milestone Cameras", IsStateMonitored = true }
         };
 
         public IList<PluginAction> Actions { get; } = new List<PluginAction>

@@ -52,8 +52,8 @@ namespace TorviTra
         public IList<PluginNamespace> Namespaces { get; } = new List<PluginNamespace>
         {
             new PluginNamespace { Id = ServerNamespaceId, UiID = "TorviTra.ElmebexVideo.Server", Name = Properties.Resources.ServerConfig, DisplayAllName = "Elmebex Servers", CanDelete = true, IsAutoDiscover = true, AllowedCount = 1 },
-            new PluginNamespace { Id = CamerasNamespaceId, UiID = "TorviTra.ElmebexVideo.Cameras", Name = "Camera(s)", DisplayAllName = "Camera(s)", AllowedCount = 1 },
-            new PluginNamespace { Id = CameraNamespaceId, UiID = "TorviTra.ElmebexVideo.Camera", Name = Properties.Resources.CameraConfig, DisplayAllName = "Elmebex Cameras", IsStateMonitored = true, AllowedCount = short.MaxValue }
+            new PluginNamespace { Id = CamerasNamespaceId, UiID = "TorviTra.ElmebexVideo.Cameras", Name = "Camera(s)", DisplayAllName = "Camera(s)", AllowedCount = short.MaxValue },
+            new PluginNamespace { Id = CameraNamespaceId, UiID = "TorviTra.ElmebexVideo.Camera", Name = Properties.Resources.CameraConfig, DisplayAllName = "Elmebex Cameras", IsStateMonitored = true }
         };
 
         public IList<PluginAction> Actions { get; } = new List<PluginAction>

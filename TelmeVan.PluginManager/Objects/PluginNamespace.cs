@@ -20,7 +20,7 @@ namespace TelmeVan.PluginManager.Objects
 
         public bool IsStateMonitored { get; set; }
 
-        /// <summary>How many devices of the namespace one parent may hold.</summary>
+        /// <summary>How many devices a node of the namespace may hold under it.</summary>
         public int AllowedCount { get; set; }
 
         public IPlugin Plugin { get; set; }
