@@ -30,7 +30,7 @@ namespace TelmeVan.PluginManager
 
         private readonly List<PluginNamespace> _namespaces = new List<PluginNamespace>();
 
-        public PluginManager(string pluginFolder)
+        private PluginManager(string pluginFolder)
         {
             if (Directory.Exists(pluginFolder))
                 LoadPlugins(pluginFolder);
