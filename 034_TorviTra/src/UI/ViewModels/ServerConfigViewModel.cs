@@ -345,7 +345,7 @@ namespace TorviTra.UI.ViewModels
 
                 var result = apiWrapper.TestLogin(_model, true);
 
-                // Anything but NoError is reported the same way, with no detail of the failure.
+                // Anything but success is reported the same way, with no detail of the failure.
                 TestResult = result == Enums.ResultCode.ResultCode_Success ? "Connected Successfully" : "Failed To Connect";
             }
         }
