@@ -756,7 +756,7 @@ namespace TelmeVan.Access
 						{
 							MERC_CMD_ACCESS_LEVEL_CONFIGURATION accessLevelCfg = new MERC_CMD_ACCESS_LEVEL_CONFIGURATION();
 
-							accessLevelCfg.LastModified = (long)0;
+							accessLevelCfg.LastModified = 0;
 							accessLevelCfg.scp_number = SqlParamHelper.GetShort(rdr["SCP_ID"]);
 							accessLevelCfg.alvl_number = SqlParamHelper.GetShort(rdr["Mercury_AccessLevel_Index"]);
 

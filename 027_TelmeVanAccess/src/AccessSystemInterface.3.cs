@@ -226,7 +226,7 @@ namespace TelmeVan.Access
 
                     // The online check comes after the optional initialize, so it sees the panel
                     // state after any re-initialization.
-                    MonitorPointMode MonitorMode = ASMClient.IsPanelOnline(nPanel, cPanelServiceComputer);
+                    MonitorPointMode MonitorMode = (MonitorPointMode)ASMClient.IsPanelOnline(nPanel, cPanelServiceComputer);
                     if (MonitorMode != MonitorPointMode.Offline)
                     {                    
                         ASMClient.TransactionPollingControl(nPanel, cPanelServiceComputer, bEnableTransactions);

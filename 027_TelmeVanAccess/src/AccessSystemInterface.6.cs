@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using ConnectionState = System.Data.ConnectionState;
 using System.Data.SqlClient;
 using System.Collections.Generic;
 using System.Linq;

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using ConnectionState = System.Data.ConnectionState;
 using System.Data.Linq;
 using System.Data.SqlClient;
 using System.Linq;

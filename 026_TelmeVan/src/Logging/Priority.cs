@@ -6,6 +6,7 @@ namespace TelmeVan.Logging
     public enum Priority
     {
         Low = 1,
+        Information = Low,
         Medium = 5,
         High = 10
     }

@@ -20,7 +20,7 @@ namespace TelmeVan.Premisys
         private System.Nullable<int> _SioTypeFlag;
 
         /// <summary>READ - Executes ID_HardwareTemplateRead</summary>
-        public static ID_HardwareTemplateReadResult Read(short namespaceId, int? sioTypeFlag)
+        public static ID_HardwareTemplateReadResult Read(short namespaceId, int? sioTypeFlag = null)
         {
             // Returns the first row the procedure yields, or null when it yields none. A null
             // sioTypeFlag reaches the procedure as SQL NULL.
@@ -46,7 +46,7 @@ namespace TelmeVan.Premisys
         }
 
         /// <summary>SETDEFAULT - Executes ID_HardwareTemplateCreateUpdate</summary>
-        public static void SetDefault(short namespaceId, short nodeId, int? sioTypeFlag)
+        public static void SetDefault(short namespaceId, short nodeId, int? sioTypeFlag = null)
         {
             using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {

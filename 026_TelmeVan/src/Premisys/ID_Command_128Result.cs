@@ -6,7 +6,7 @@ namespace TelmeVan.Premisys {
     /// defaults to its property name because no Name is given, so renaming a property breaks its
     /// mapping.
     /// </summary>
-    public class ID_Command_128Result {
+    public partial class ID_Command_128Result {
         
         private System.Nullable<short> _SITE_ID;
         

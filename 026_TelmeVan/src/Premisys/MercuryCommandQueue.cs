@@ -29,6 +29,11 @@ namespace TelmeVan.Premisys
             Card_Add_7304 = 7304,
             ElevatorAccessLevelConfig = 502,
             Unknown = -1,
+            // The names the access layer's card and elevator commands use.
+            AddEditCard_GeneralAccess = Card_Add_5304,
+            AddEditCard_MxmAccess = Card_Add_7304,
+            DeleteCard_GeneralAccess = Card_Delete,
+            FireAlarmReport_MxEVP = ElevatorAccessLevelConfig,
         }
 
         private static PropertyChangingEventArgs emptyChangingEventArgs = new PropertyChangingEventArgs(String.Empty);

@@ -498,8 +498,8 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCPChannel_ID { get; set; }
         [Column] public short SCPType_ID { get; set; }
-        [Column] public short? Port { get; set; }
-        [Column] public short? SIODriver { get; set; }
+        [Column] public short Port { get; set; }
+        [Column] public short SIODriver { get; set; }
         [Column] public short? TR { get; set; }
     }
 

@@ -122,6 +122,20 @@ namespace TelmeVan.Premisys
             public const short Input = NameSpaceIdEnum.Input;
             public const short Door = NameSpaceIdEnum.Door;
         }
+
+        /// <summary>Flags of the card format command, beside the Wiegand control flags.</summary>
+        [Flags]
+        public enum MercCardFormatFlags : short
+        {
+            MCFFLAG_BIGLONG = 0x0800
+        }
+
+        /// <summary>Flags of the web services (MQTT broker) login command.</summary>
+        [Flags]
+        public enum MercWebServicesLoginFlags : short
+        {
+            WebServicesLoginFlagBackupInactive = 0x0001
+        }
     }
 }
 

@@ -212,6 +212,7 @@ namespace TelmeVan.Services
     [Serializable]
     public class ServicesConnectionException : ServicesException
     {
+        public ServicesConnectionException(string message) : base(message) { }
         public ServicesConnectionException(string message, Exception innerException) : base(message, innerException) { }
     }
 

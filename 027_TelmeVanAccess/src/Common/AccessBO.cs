@@ -46,7 +46,6 @@ using TelmeVan.Access.Common.DownloadStatus;
 using TelmeVan.Access.Common.DownloadStatus.Exceptions;
 using TelmeVan.Access.Common.Exceptions;
 using TelmeVan.Access.Common.ReplyClasses;
-using TelmeVan.Access.Common.ReplyClasses.Common;
 using TelmeVan.Access.Common.ReplyClasses.TransTypes;
 using TelmeVan.Access.Common.ReplyClasses.TransTypes.Custom;
 using TelmeVan.Access.Common.Tools;
@@ -1513,7 +1512,7 @@ namespace TelmeVan.Access.Common
             }
 
             transactionHandlingClient.HandleSoftwareTransaction(
-                new TypeUserAction(
+                new ReplyClasses.TransTypes.Custom.TypeUserAction(
                     (short)scpId,
                     sourceType,
                     (short)acrMercuryIndex,

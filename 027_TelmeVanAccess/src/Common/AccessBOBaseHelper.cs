@@ -2,11 +2,11 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
-using TelmeVan.AppContext;
+using static TelmeVan.AppContext;
 using TelmeVan.Common.Security;
 using TelmeVan.Data;
 using TelmeVan.Premisys;
-using Constant = TelmeVan.Common.Constant;
+using Constant = TelmeVan.Access.Common.Constant;
 
 namespace TelmeVan.Access.Common
 {
@@ -26,7 +26,7 @@ namespace TelmeVan.Access.Common
       /// Read leaves Modified_TimeStamp at this value when no record exists, so ReadCreateIfAbsent
       /// compares against it to detect a missing record.
       /// </summary>
-      public static readonly DateTime DefaultModified_TimeStamp = TelmeVan.Common.Constant.DefaultStartTimeDateTime;
+      public static readonly DateTime DefaultModified_TimeStamp = Constant.DefaultStartTimeDateTime;
 
       /// <summary>
       ///    Use this constructor to manage an object

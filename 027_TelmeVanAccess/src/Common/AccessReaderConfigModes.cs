@@ -14,5 +14,8 @@ public enum AccessReaderConfigModes : short
     RalvariaMusterVerification = 10,
     RalvariaEntry = 11,
     RalvariaExit = 12,
-    Engage = 13
+    Engage = 13,
+    // The names the ACR configuration builder uses for the two elevator modes.
+    AccessReaderConfigModeSGL = Elevator1,
+    AccessReaderConfigModeDualLatch = Elevator2
 }

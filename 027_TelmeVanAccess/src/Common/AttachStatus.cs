@@ -3,6 +3,7 @@ namespace TelmeVan.Access.Common;
 public enum AttachStatus : short
 {
     NotAttached = 0,
+    PANEL_NOT_ATTACHED = NotAttached,
     AttachedPrimary = 1,
     AttachedAlternate = 2,
     /// <summary>

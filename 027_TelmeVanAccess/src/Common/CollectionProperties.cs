@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using TelmeVan.AppContext;
+using static TelmeVan.AppContext;
 using TelmeVan.Data;
 using TelmeVan.Extensions;
 

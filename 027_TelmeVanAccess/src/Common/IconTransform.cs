@@ -1,4 +1,3 @@
-using TelmeVan.Access.Resources;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;

@@ -14,6 +14,8 @@ namespace TelmeVan.Access.Common
 	using TelmeVan.Common.Security;
 	using TelmeVan.Data.SqlClient;
 	using TelmeVan.Premisys;
+	using NameSpace = TelmeVan.Access.Common.LinkNodeNameSpace;
+	using AppContext = TelmeVan.AppContext;
 	using TelmeVan.Security;
 
 	public class LinkNode

@@ -303,6 +303,9 @@ namespace TelmeVan.Access.Common
 		public Int32 Protocol;
 		// used for dialect support
 		public Int32 nDialect;
+		public Int16 Device_Type;
+		public Int16 nDirection;
+		public Int16 Poll_Addr;
 	};
 
 	/// This structure holds the data for a MERC_CMD_TRIGGER command sent to the MFR.

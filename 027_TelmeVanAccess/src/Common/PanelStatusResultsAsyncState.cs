@@ -5,7 +5,6 @@ using System.Resources;
 
 using TelmeVan.Common.ObjectModel;
 using TelmeVan.Common.Security;
-using TelmeVan.Debug;
 using TelmeVan.Extensions;
 
 using TelmeVan.Access.ObjectModel.Objects;

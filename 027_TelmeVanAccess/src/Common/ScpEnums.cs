@@ -20,7 +20,8 @@ namespace TelmeVan.Access.Common
         PanelOnlinePrimary = 1,
         PanelOnlineAlternate = 2,
         PanelOnlineBoth = 3,
-        Unspecified = 4
+        Unspecified = 4,
+        PANEL_OFFLINE = PanelOffline
     }
 
     public enum TimezoneModes : short
@@ -58,7 +59,9 @@ namespace TelmeVan.Access.Common
     {
         MPNormal = 0,
         MPNonLatching = 1,
-        MPLatching = 2
+        MPLatching = 2,
+        // Read where the panel's OnlineStatus is cast to a mode: PanelOffline.
+        Offline = OnlineStatus.PanelOffline
     }
 
     public enum StrikeModes : short
@@ -118,6 +121,7 @@ namespace TelmeVan.Access.Common
     public enum PostErrors : short
     {
         NoError = 0,
+        Default = NoError,
         InvalidSCPNumber = 1,
         SCPOffline = 2,
         APIBusy = 3,
@@ -188,6 +192,18 @@ namespace TelmeVan.Access.Common
         tranTypeNde = 193,
         transTypeExtFeaturePoint = 194,
         transTypeCheckIn = 195,
+
+        // The names AccessHelper's granted and denied tables use for the card transaction types.
+        GeneralAccess = tranTypeCardFull,
+        DenyAccess = tranTypeCardID,
+        RequestToExit = tranTypeDblCardFull,
+        RequestToDeny = tranTypeDblCardID,
+        IntrusionShun = tranTypeI64CardFull,
+        IntrusionTerminateShun = tranTypeI64CardID,
+        ActiveCardStatus = tranTypeI64CardFullIc32,
+        CardNotOnFile = tranTypeCardBin,
+        Anti = tranTypeCardBcd,
+        tranTypeBio = tranTypeBio1,
     }
 
     /// <summary>
@@ -354,6 +370,7 @@ namespace TelmeVan.Access.Common
     public enum NAKReasons : short
     // reference Protocol, table 1-13
     {
+        XX_NONE_ = -1,              // no NAK: the command was not refused by the panel
         InvalidPacketHeader = 0, 	// invalid packet header
         InvalidCmdType1 = 1, 		  // command header reference has invalid cmd_type1 value
         InvalidCmdType2 = 2, 	  	// command header reference has invalid cmd_type2 value

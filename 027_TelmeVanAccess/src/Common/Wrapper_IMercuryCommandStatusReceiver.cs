@@ -6,7 +6,6 @@ using TelmeVan.Access.Common;
 
 using TelmeVan.Access.Common.ReplyClasses;
 
-using TelmeVan.Debug;
 
 namespace TelmeVan.Access.Common
 {

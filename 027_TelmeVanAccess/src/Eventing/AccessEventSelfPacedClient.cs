@@ -14,6 +14,7 @@ namespace TelmeVan.Access.Eventing
     using TelmeVan.Collections;
     using TelmeVan.Extensions;
     using TelmeVan.Services;
+    using AppContext = TelmeVan.AppContext;
 
     /// <summary>
     /// Client that keeps one filter per consumer, merges them into a single composite subscription

@@ -45,7 +45,7 @@ namespace TelmeVan.Access.Eventing
     private Dictionary<Tuple<short, short>, short> LoadGatewayIds()
     {
       using (var dataContext =
-        new PremisysDataContext(ApplicationContext.ExpectInstance().ApplicationClient.SystemDBConnStr))
+        new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
       {
         // Nodes that need to be mapped are workstations (210), browsers (212), legacy gateways (182, 184, 186)
         var candidateNodes = dataContext.Nodes.Where(n =>

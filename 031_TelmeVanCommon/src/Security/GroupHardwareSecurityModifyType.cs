@@ -10,6 +10,13 @@ namespace TelmeVan.Common.Security
         InheritOnly,
         PushToBaseOnly,
         InheritAndPushToBase,
-        NewItem
+        NewItem,
+        // The modes the access layer's permission editing asks for.
+        All,
+        UpdateIsInherited,
+        IfNotExistInsertAndSetMode,
+        DeleteAndSetMode,
+        IfNotExistInsert,
+        InheritIfMissing
     }
 }

@@ -10,13 +10,13 @@ namespace TelmeVan.Data.SqlClient
     /// </summary>
     public static class SqlParamHelper
     {
-        public static void SetShort(SqlParameter param, Int16 val)
+        public static void SetShort(this SqlParameter param, Int16 val)
         {
             param.IsNullable = true;
             if (val == -1) param.Value = DBNull.Value;
             else param.Value = val;
         }
-        public static short GetShort(object val)
+        public static short GetShort(this object val)
         {
 			if (val == DBNull.Value)
 			{
@@ -52,7 +52,7 @@ namespace TelmeVan.Data.SqlClient
             parameters.Add(param);
         }
 
-        public static int GetInt(object val)
+        public static int GetInt(this object val)
         {
 			if (val == DBNull.Value)
 			{
@@ -64,7 +64,7 @@ namespace TelmeVan.Data.SqlClient
 			}
         }
 
-        public static void SetLong(SqlParameter param, Int64 val)
+        public static void SetLong(this SqlParameter param, Int64 val)
         {
             param.IsNullable = true;
             if (val == -1) param.Value = DBNull.Value;
@@ -104,7 +104,7 @@ namespace TelmeVan.Data.SqlClient
             parameters.Add(param);
         }
 
-        public static string GetString(object val)
+        public static string GetString(this object val)
         {
 			if (DBNull.Value == val)
 			{
@@ -148,7 +148,7 @@ namespace TelmeVan.Data.SqlClient
             parameters.Add(param);
         }
 
-        public static void SetDateTime(SqlParameter param, DateTime val)
+        public static void SetDateTime(this SqlParameter param, DateTime val)
         {
             // DataConstants.NullDateTime stands for NULL, and GetDateTime returns that same value
             // for DBNull, so the pair round-trips.

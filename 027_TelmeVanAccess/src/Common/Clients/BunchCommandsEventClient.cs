@@ -1,6 +1,6 @@
 using TelmeVan.Access.Eventing;
 using TelmeVan.Access.Eventing.Transactions;
-using TelmeVan.AppContext;
+using static TelmeVan.AppContext;
 using TelmeVan.Services;
 
 namespace TelmeVan.Access.Common.Clients

@@ -1,9 +1,7 @@
 using System.ComponentModel;
 using System.Data.SqlClient;
 using System.Linq;
-using TelmeVan.Access.Data.SqlClient;
 using TelmeVan.Data.SqlClient;
-using TelmeVan.EventHandler;
 using TelmeVan.Extensions;
 using TelmeVan.Models;
 using TelmeVan.Premisys;

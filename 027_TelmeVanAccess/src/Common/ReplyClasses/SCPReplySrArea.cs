@@ -1,7 +1,6 @@
 using System.ComponentModel;
 using System.Data.SqlClient;
 using TelmeVan.Data.SqlClient;
-using TelmeVan.EventHandler;
 using TelmeVan.Extensions;
 using TelmeVan.Models;
 using TelmeVan.StatusMonitor;

@@ -4,7 +4,7 @@ using System.Data.SqlClient;
 using System.Collections.Generic;
 
 using TelmeVan;
-using TelmeVan.AppContext;
+using static TelmeVan.AppContext;
 using TelmeVan.Text;
 using TelmeVan.Extensions;
 using TelmeVan.Data.SqlClient;

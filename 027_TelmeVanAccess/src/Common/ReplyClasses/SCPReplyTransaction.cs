@@ -419,12 +419,12 @@ namespace TelmeVan.Access.Common.ReplyClasses
             // Determine if connection object has been defined within base class.  If connection was created
             if (connection != null)
             {
-                if (connection.State != ConnectionState.Open)
+                if (connection.State != System.Data.ConnectionState.Open)
                 { // open the connection if it is not already open
                     connection.Open();
                 }
 
-                if (connection.State == ConnectionState.Open)
+                if (connection.State == System.Data.ConnectionState.Open)
                 {
                     // The subclass supplies the procedure name and any extra parameters. The
                     // common inputs below are appended after them.

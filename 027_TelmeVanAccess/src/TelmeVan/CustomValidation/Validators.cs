@@ -1,0 +1,92 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace TelmeVan.CustomValidation
+{
+    /// <summary>
+    /// A validator of one control of a form, placed on the form as a component: it keeps its
+    /// result in IsValid and shows its ErrorMessage beside the control while it is not valid.
+    /// </summary>
+    public abstract class BaseValidator : Component, ISupportInitialize
+    {
+        private static readonly List<BaseValidator> _validators = new List<BaseValidator>();
+        private readonly ErrorProvider _errorProvider = new ErrorProvider();
+
+        protected BaseValidator()
+        {
+            IsValid = true;
+            lock (_validators) _validators.Add(this);
+        }
+
+        public Control ControlToValidate { get; set; }
+        public string ErrorMessage { get; set; }
+        public bool IsValid { get; set; }
+
+        /// <summary>The validators whose control is on the given form.</summary>
+        internal static List<BaseValidator> ValidatorsOf(Form form)
+        {
+            lock (_validators)
+                return _validators.Where(v => v.ControlToValidate != null && v.ControlToValidate.FindForm() == form).ToList();
+        }
+
+        public void Validate()
+        {
+            IsValid = EvaluateIsValid();
+            _errorProvider.SetError(ControlToValidate, IsValid ? string.Empty : (ErrorMessage ?? string.Empty));
+        }
+
+        protected abstract bool EvaluateIsValid();
+
+        public void BeginInit() { }
+        public void EndInit() { }
+
+        protected override void Dispose(bool disposing)
+        {
+            lock (_validators) _validators.Remove(this);
+            if (disposing) _errorProvider.Dispose();
+            base.Dispose(disposing);
+        }
+    }
+
+    /// <summary>Valid when its control's text is not empty.</summary>
+    public class RequiredFieldValidator : BaseValidator
+    {
+        protected override bool EvaluateIsValid()
+        {
+            return ControlToValidate == null || ControlToValidate.Text.Trim().Length > 0;
+        }
+    }
+
+    /// <summary>Validates every validator of its hosting form; valid when all of them are.</summary>
+    public class FormValidator : Component, ISupportInitialize
+    {
+        public Form HostingForm { get; set; }
+        public bool IsValid { get; private set; } = true;
+        public event SummarizeEventHandler Summarize;
+
+        public void Validate()
+        {
+            var failed = new List<BaseValidator>();
+            foreach (var validator in BaseValidator.ValidatorsOf(HostingForm))
+            {
+                validator.Validate();
+                if (!validator.IsValid) failed.Add(validator);
+            }
+            IsValid = failed.Count == 0;
+            Summarize?.Invoke(this, new SummarizeEventArgs(failed.Select(v => v.ErrorMessage).ToList()));
+        }
+
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    /// <summary>The error messages of the validators that failed.</summary>
+    public class SummarizeEventArgs : EventArgs
+    {
+        public SummarizeEventArgs(List<string> errorMessages) { ErrorMessages = errorMessages; }
+        public List<string> ErrorMessages { get; private set; }
+    }
+}
