@@ -144,7 +144,30 @@ namespace Belikov.GenuineChannels.GenuineTcp
 
         public IMessageSink CreateMessageSink(string url, object remoteChannelData, out string objectURI)
         {
-            return _inner.CreateMessageSink(ToTcp(url), remoteChannelData, out objectURI);
+            var sink = _inner.CreateMessageSink(ToTcp(url), remoteChannelData, out objectURI);
+            return sink == null || url == null || !url.StartsWith("gtcp", StringComparison.OrdinalIgnoreCase) ? sink : new TcpUriSink(sink);
+        }
+
+        /// <summary>Sends a call made on a gtcp URL with its tcp URL, the one the receiving TcpChannel parses.</summary>
+        private sealed class TcpUriSink : IMessageSink
+        {
+            private readonly IMessageSink _next;
+
+            public TcpUriSink(IMessageSink next) { _next = next; }
+
+            public IMessageSink NextSink { get { return _next; } }
+
+            private static IMessage WithTcpUri(IMessage msg)
+            {
+                var call = msg as IMethodCallMessage;
+                if (call != null && call.Uri != null)
+                    msg.Properties["__Uri"] = ToTcp(call.Uri);
+                return msg;
+            }
+
+            public IMessage SyncProcessMessage(IMessage msg) { return _next.SyncProcessMessage(WithTcpUri(msg)); }
+
+            public IMessageCtrl AsyncProcessMessage(IMessage msg, IMessageSink replySink) { return _next.AsyncProcessMessage(WithTcpUri(msg), replySink); }
         }
 
         public string[] GetUrlsForUri(string objectURI) { return _inner.GetUrlsForUri(objectURI); }
