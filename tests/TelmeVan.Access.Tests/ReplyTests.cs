@@ -1,4 +1,5 @@
 using System;
+using TelmeVan.Access.Caching;
 using TelmeVan.Access.Common;
 using TelmeVan.Access.Common.Helper;
 using TelmeVan.Access.Common.ReplyClasses;
@@ -124,6 +125,54 @@ namespace TelmeVan.Access.Tests
             Assert.False(AccessHelper.IsAccessDeniedTransaction(unclassed));
             Assert.False(AccessHelper.IsAccessGrantedTransaction(otherSource));
             Assert.False(AccessHelper.IsAccessDeniedTransaction(otherSource));
+        }
+
+        private static SCPReplySIOStatusReport SioReport(short sio, short commStatus)
+        {
+            return (SCPReplySIOStatusReport)new SCPReply(Reply(5, MercurySCPReplyType.MercSCPReplySrSio, p =>
+            {
+                BitConverter.GetBytes(sio).CopyTo(p, 0);
+                BitConverter.GetBytes(commStatus).CopyTo(p, 2);
+            })).ReplyData;
+        }
+
+        /// <summary>
+        /// Cached I/O board statuses follow the board's transactions: a communication transaction
+        /// replaces the board's identity (its own serial number, not the transaction's), a power
+        /// change its power state, and a controller going offline marks only that controller's
+        /// boards as not communicating and hands them back.
+        /// </summary>
+        [Fact]
+        public void CachedIoBoardStatusFollowsTheBoardsTransactionsAndItsControllerGoingOffline()
+        {
+            var cache = new StatusCacheManager();
+            cache.ReplaceCachedStatusReport(SioReport(1, 1), StatusReportType.SioStatus, 5, 11);
+            cache.ReplaceCachedStatusReport(SioReport(1, 1), StatusReportType.SioStatus, 6, 12);
+            var key = new StatusCacheKey { ReportType = StatusReportType.SioStatus, ControllerId = 5, DatabaseId = 11 };
+            var comm = (TypeSIOComm)new SCPReply(Reply(5, MercurySCPReplyType.MercSCPReplyTransaction, p =>
+            {
+                BitConverter.GetBytes(4711).CopyTo(p, 0);
+                BitConverter.GetBytes((short)MercurySCPTransSrcType.tranSrcSioCom).CopyTo(p, 8);
+                BitConverter.GetBytes((short)MercurySCPTransType.tranTypeSioComm).CopyTo(p, 12);
+                BitConverter.GetBytes((short)1).CopyTo(p, 14);
+                p[18] = 101;
+                p[19] = 7;
+                BitConverter.GetBytes(998877).CopyTo(p, 20);
+            })).ReplyData;
+
+            cache.UpdateStatusIoBoardCommunication(key, comm, 1);
+            cache.UpdateStatusIoBoardPowerMonitor(key, 3);
+            var offline = cache.UpdateIoBoardCacheForOfflineController(5);
+
+            var board = (SCPReplySIOStatusReport)cache.GetStatusReportFromCache(key);
+            Assert.Equal(101, board.SIOModel);
+            Assert.Equal(7, board.Revision);
+            Assert.Equal(998877, board.SerialNumber);
+            Assert.Equal(3, board.PowerMonitorStatus);
+            Assert.Same(board, Assert.Single(offline));
+            Assert.Equal(2, board.CommStatus);
+            var other = (SCPReplySIOStatusReport)cache.GetStatusReportFromCache(StatusReportType.SioStatus, 6, 12);
+            Assert.Equal(1, other.CommStatus);
         }
     }
 }

@@ -282,7 +282,7 @@ namespace TelmeVan.Access.Caching
             // valid.
             sIoReport.CommStatus = transCode;
             sIoReport.Revision = ioCommunication.Revision;
-            sIoReport.SerialNumber = ioCommunication.SerialNumber;
+            sIoReport.SerialNumber = ioCommunication.SioCommSerialNumber;
             sIoReport.SIOModel = ioCommunication.Model;
             sIoReport.ExtendedInfoValid = ioCommunication.ExtendedInfoValid;
             sIoReport.HardwareId = ioCommunication.HardwareId;
