@@ -17,6 +17,8 @@ Namespace DataManagerBase
             BerlinerWHDB = 9
             GENETEC = 10
             CCURE_9000 = 11
+            ONGUARD = 12
+            BIOSTAR = 13
         End Enum
 
         ''' <summary>

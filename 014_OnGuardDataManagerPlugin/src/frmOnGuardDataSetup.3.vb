@@ -474,7 +474,7 @@ Partial Public Class frmOnGuardDataSetup
     Dim dtr As System.Data.Common.DbDataReader = Nothing
     Try
       If conn Is Nothing Then
-        conn = m_dbConn.CreateDbConnection("")
+        conn = m_dbConn.CreateDbConnection()
         conn.Open()
       End If
       dtr = m_dbConn.NewDbCommand("SELECT * FROM " & sTable & " LIMIT 0", conn).ExecuteReader()
@@ -519,7 +519,7 @@ Partial Public Class frmOnGuardDataSetup
 #End Region
 
 #Region "Pictures"
-  Private Sub btnCheckPictures_Click(sender As Object, e As EventArgs)
+  Private Sub btnCheckPictures_Click(sender As Object, e As EventArgs) Handles btnCheckPictures.Click
     If MsgBox("This will check all users against the OnGuard system and see if their pictures are up to date. This can take a while", vbYesNo, "Are you Sure?") <> vbYes Then
       Exit Sub
     End If
@@ -545,7 +545,7 @@ Partial Public Class frmOnGuardDataSetup
     End If
   End Sub
 
-  Private Sub btnFullPicturesUpdate_Click(sender As Object, e As EventArgs)
+  Private Sub btnFullPicturesUpdate_Click(sender As Object, e As EventArgs) Handles btnFullPicturesUpdate.Click
     If MsgBox("This will grab ALL pictures from OnGuard. This can take a while", vbYesNo, "Are you Sure?") <> vbYes Then
       Exit Sub
     End If
@@ -626,7 +626,7 @@ Partial Public Class frmOnGuardDataSetup
   ''' <summary>
   ''' The removal delay can be edited only when events are not deleted as they are processed.
   ''' </summary>
-  Private Sub chkDeleteSoftwareEventsUponProcessing_CheckedChanged(sender As Object, e As EventArgs)
+  Private Sub chkDeleteSoftwareEventsUponProcessing_CheckedChanged(sender As Object, e As EventArgs) Handles chkDeleteSoftwareEventsUponProcessing.CheckedChanged
     Me.nudDaysBeforeSoftwareEventRemoval.Enabled = Not Me.chkDeleteSoftwareEventsUponProcessing.Checked
   End Sub
 
