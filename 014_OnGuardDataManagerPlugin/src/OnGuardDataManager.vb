@@ -47,6 +47,7 @@ Public Class OnGuardDataManager
             Dim sStatus As String = ""
             If m_openAccess.Login(modGeneral.NullToString(m_htSettings("user")), sPassword, modGeneral.NullToString(m_htSettings("open_access_directory_id")), sStatus) Then Return True
             sErr = sStatus
+            m_openAccess = Nothing
             Return False
         End If
         Try
@@ -60,6 +61,7 @@ Public Class OnGuardDataManager
             Return True
         Catch ex As Exception
             sErr = ex.Message
+            m_wmiScope = Nothing
             Return False
         End Try
     End Function
@@ -85,13 +87,16 @@ Public Class OnGuardDataManager
     End Function
 
 #Region "OnGuard instances"
+    ''' <summary>Opens the session unless one is open.</summary>
+    Private Function Connected(ByRef sErr As String) As Boolean
+        If If(UseOpenAccess, m_openAccess IsNot Nothing, m_wmiScope IsNot Nothing) Then Return True
+        Return GetStatus(sErr)
+    End Function
+
     ''' <summary>The instances of an OnGuard type as property maps, filtered ("NAME=x"), through OpenAccess or DataConduIT.</summary>
     Private Function GetInstances(sTypeName As String, sFilter As String, ByRef sErr As String) As List(Of Dictionary(Of String, Object))
+        If Not Connected(sErr) Then Return Nothing
         If UseOpenAccess Then
-            If m_openAccess Is Nothing Then
-                sErr = "Not connected to OpenAccess"
-                Return Nothing
-            End If
             Return m_openAccess.GetInstances(sTypeName, sFilter, PageSize, sErr)?.Select(Function(jo) jo.Properties().ToDictionary(Function(p) p.Name, Function(p) CType(p.Value, JValue).Value, StringComparer.OrdinalIgnoreCase)).ToList()
         End If
         Try
@@ -110,7 +115,8 @@ Public Class OnGuardDataManager
 
     ''' <summary>Creates an instance of an OnGuard type; False with sErr when it fails.</summary>
     Private Function AddInstance(sTypeName As String, dict As Dictionary(Of String, Object), ByRef sErr As String) As Boolean
-        If UseOpenAccess Then Return m_openAccess IsNot Nothing AndAlso m_openAccess.AddInstance(sTypeName, dict, sErr) IsNot Nothing
+        If Not Connected(sErr) Then Return False
+        If UseOpenAccess Then Return m_openAccess.AddInstance(sTypeName, dict, sErr) IsNot Nothing
         Try
             Using mc As New ManagementClass(m_wmiScope, New ManagementPath(sTypeName), Nothing), mo = mc.CreateInstance()
                 For Each kv In dict
@@ -181,8 +187,12 @@ Public Class OnGuardDataManager
     ''' <summary>The fields of an OnGuard cardholder, the sources of the cardholder field mapping.</summary>
     Public Function GetCardholderFields() As List(Of String)
         Dim sErr As String = ""
+        If Not Connected(sErr) Then
+            RaiseLoggedEvent("Unable to read the cardholder fields: " & sErr, LOG_TYPE.ERR)
+            Return Nothing
+        End If
         If UseOpenAccess Then
-            Dim lst = m_openAccess?.GetTypeProperties("Lnl_Cardholder", sErr)
+            Dim lst = m_openAccess.GetTypeProperties("Lnl_Cardholder", sErr)
             If lst Is Nothing Then RaiseLoggedEvent("Unable to read the cardholder fields: " & sErr, LOG_TYPE.ERR)
             Return lst
         End If
@@ -238,10 +248,11 @@ Public Class OnGuardDataManager
 #Region "Event subscriptions"
     ''' <summary>The OpenAccess business-event subscriptions of XPressEntry (description holds "XPressEntry").</summary>
     Public Function getSubscription(ByRef sMessage As String) As List(Of String)
-        If Not UseOpenAccess OrElse m_openAccess Is Nothing Then
+        If Not UseOpenAccess Then
             sMessage = "Subscriptions need an OpenAccess connection"
             Return Nothing
         End If
+        If Not Connected(sMessage) Then Return Nothing
         Return m_openAccess.GetEventSubscriptions(sMessage)?.
             Where(Function(s) modGeneral.NullToString(s("Description")).IndexOf("xpressentry", StringComparison.OrdinalIgnoreCase) >= 0).
             Select(Function(s) CStr(s("Description")) & " (ID " & CStr(s("ID")) & ")").ToList()
@@ -249,7 +260,7 @@ Public Class OnGuardDataManager
 
     ''' <summary>Deletes the OpenAccess subscriptions with the description sDescription; sMessage stays empty when it did.</summary>
     Public Sub deleteSubscription(ByRef sMessage As String, sDescription As String)
-        If Not UseOpenAccess OrElse m_openAccess Is Nothing Then
+        If Not UseOpenAccess Then
             sMessage = "Subscriptions need an OpenAccess connection"
             Return
         End If
