@@ -89,6 +89,11 @@ Public Class BioStarDataManager
         Return True
     End Function
 
+    ''' <summary>Logs in unless a session is open.</summary>
+    Private Function HasSession(ByRef sErr As String) As Boolean
+        Return m_sSessionID <> "" OrElse GetStatus(sErr)
+    End Function
+
     ''' <summary>Opens the settings dialog as the server does; on OK its options replace the entries of this data manager's settings.</summary>
     Public Overrides Function ShowSettingsForm() As DialogResult
         Dim htHost = m_htSettings
@@ -123,8 +128,8 @@ Public Class BioStarDataManager
 
     ''' <summary>The XPressEntry handhelds: the local readers that are neither server nor external readers.</summary>
     Public Function GetHandheldList(ByRef sErr As String) As List(Of ReaderData)
-        Dim rows = g_dbConn.GetDataRowsBySQL("SELECT * FROM readers WHERE deleted_at IS NULL AND server_reader = 0 AND external_reader = 0 ORDER BY name", Nothing, Nothing, sErr)
-        Return rows?.Cast(Of DataRow)().Select(Function(dr) New ReaderData(dr)).ToList()
+        Dim rows = g_dbConn.GetDataRowsBySQL("SELECT id, name, last_ip_address FROM readers WHERE deleted_at IS NULL AND server_reader = 0 AND external_reader = 0 ORDER BY name", Nothing, Nothing, sErr)
+        Return rows?.Cast(Of DataRow)().Select(Function(dr) New ReaderData With {.id = modGeneral.NullToInteger(dr("id"), -1), .name = modGeneral.NullToString(dr("name")), .last_ip_address = modGeneral.NullToString(dr("last_ip_address"))}).ToList()
     End Function
 
     Private Shared Function RowsToItems(jo As JObject, sPath As String) As List(Of ItemWithID)
@@ -133,11 +138,13 @@ Public Class BioStarDataManager
 
     ''' <summary>The BioStar device types.</summary>
     Public Function GetDeviceTypes(ByRef sErr As String) As List(Of ItemWithID)
+        If Not HasSession(sErr) Then Return Nothing
         Return RowsToItems(Send("GET", "/device_types", Nothing, sErr), "DeviceTypeCollection.rows")
     End Function
 
     ''' <summary>The BioStar device groups, searched page by page in the order of their ids.</summary>
     Public Function GetDeviceGroups(ByRef sErr As String) As List(Of ItemWithID)
+        If Not HasSession(sErr) Then Return Nothing
         Dim lst As New List(Of ItemWithID)
         Const PAGE As Integer = 100
         Do
@@ -152,7 +159,7 @@ Public Class BioStarDataManager
     ''' <summary>Posts JSON to an API path (e.g. /devices); False, logged, when BioStar refuses it.</summary>
     Public Function PostAddBioStarDevice(sPath As String, sJson As String) As Boolean
         Dim sErr As String = ""
-        If Send("POST", sPath, sJson, sErr) IsNot Nothing Then Return True
+        If HasSession(sErr) AndAlso Send("POST", sPath, sJson, sErr) IsNot Nothing Then Return True
         RaiseLoggedEvent("BioStar refused " & sPath & ": " & sErr, LOG_TYPE.ERR)
         Return False
     End Function
