@@ -95,11 +95,14 @@ Public Class OnGuardSettingsTests
     End Sub
 
     <Fact>
-    Public Sub TestConnect_ConnectsToOpenAccess_AndAWrongPasswordIsRefused()
-        Dim dm = LoadPlugin(DATAMANAGER_TYPE.ONGUARD, Settings(), m_db)
+    Public Sub TestConnect_ConnectsToOpenAccessInTheDirectoryPicked_AndAWrongPasswordIsRefused()
+        Dim dm = LoadPlugin(DATAMANAGER_TYPE.ONGUARD, Settings("open_access_directory_id", Nothing, "open_access_directory_name", Nothing), m_db)
         Dim sGood = "", sBad = ""
         ShowSettings(dm, m_lstMessages,
             Sub(f)
+                Dim cmb = Ctl(Of ComboBox)(f, "cmbDirectory")
+                GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cmb, {EventArgs.Empty})
+                cmb.SelectedIndex = 0
                 Click(f, "btnTestConnect")
                 sGood = StatusText(f)
                 Ctl(Of TextBox)(f, "txtPassword").Text = "wrong"
