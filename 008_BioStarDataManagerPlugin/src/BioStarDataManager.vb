@@ -79,6 +79,12 @@ Public Class BioStarDataManager
         Return Nothing
     End Function
 
+    ''' <summary>Takes the settings; a session of the settings before is closed (the next call opens one).</summary>
+    Public Overrides Sub SetSettings(ht As Hashtable, dbConn As cDb)
+        MyBase.SetSettings(ht, dbConn)
+        m_sSessionID = ""
+    End Sub
+
     ''' <summary>Logs in with userid and password and keeps the session.</summary>
     Public Overrides Function GetStatus(ByRef sErr As String) As Boolean
         m_sSessionID = ""

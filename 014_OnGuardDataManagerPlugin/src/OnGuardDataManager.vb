@@ -38,6 +38,13 @@ Public Class OnGuardDataManager
         End Get
     End Property
 
+    ''' <summary>Takes the settings; a session of the settings before is closed (the next call opens one).</summary>
+    Public Overrides Sub SetSettings(ht As Hashtable, dbConn As cDb)
+        MyBase.SetSettings(ht, dbConn)
+        m_openAccess = Nothing
+        m_wmiScope = Nothing
+    End Sub
+
     ''' <summary>Opens the session: an OpenAccess login to the chosen directory, or a connection to the DataConduIT namespace.</summary>
     Public Overrides Function GetStatus(ByRef sErr As String) As Boolean
         Dim sPassword = LoadPasswordField(modGeneral.NullToBoolean(m_htSettings("enable_data_protect")), modGeneral.NullToString(m_htSettings("password")), Me)
@@ -216,7 +223,7 @@ Public Class OnGuardDataManager
             Return False
         End If
         Dim sErr As String = ""
-        Dim lstSources = GetInstances("Lnl_LogicalSource", "NAME=" & sSource, sErr)
+        Dim lstSources = GetInstances("Lnl_LogicalSource", "NAME='" & sSource.Replace("'", "''") & "'", sErr)
         If lstSources Is Nothing Then
             sMessage = sErr
             Return False
@@ -226,7 +233,7 @@ Public Class OnGuardDataManager
                 sMessage = sErr
                 Return False
             End If
-            lstSources = GetInstances("Lnl_LogicalSource", "NAME=" & sSource, sErr)
+            lstSources = GetInstances("Lnl_LogicalSource", "NAME='" & sSource.Replace("'", "''") & "'", sErr)
         End If
         Dim sSourceID = modGeneral.NullToString(lstSources.First()("ID"))
         Dim hsDevices As New HashSet(Of String)(GetInstances("Lnl_LogicalDevice", "SOURCEID=" & sSourceID, sErr).Select(Function(d) modGeneral.NullToString(d("NAME"))), StringComparer.OrdinalIgnoreCase)
