@@ -16,6 +16,7 @@ using TelmeVan.Common.Security;
 using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI
 {

@@ -24,6 +24,7 @@ using TelmeVan.Premisys;
 using System.Data.SqlClient;
 using System.Collections;
 using TelmeVan.DAL;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
 namespace TelmeVan.AccessUI
 {

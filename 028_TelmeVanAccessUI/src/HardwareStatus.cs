@@ -5,15 +5,15 @@ using TelmeVan.Access.Eventing.HardwareStatusing;
 
 namespace TelmeVan.AccessUI
 {
-    internal class AcrStatus : HardwareStatus<Common.ReplyClasses.SCPReplySrAcr>
+    internal class AcrStatus : HardwareStatus<Access.Common.ReplyClasses.SCPReplySrAcr>
     {
         private readonly IAsi _asi;
         private readonly short _scpid;
         private readonly short _mercuryIndex;
-        private readonly Action<Common.ReplyClasses.SCPReplySrAcr> _statusHandlerAction;
+        private readonly Action<Access.Common.ReplyClasses.SCPReplySrAcr> _statusHandlerAction;
 
         public AcrStatus(IAsi asi, short scpid, short mercuryIndex, 
-            Action<Common.ReplyClasses.SCPReplySrAcr> statusHandlerAction)
+            Action<Access.Common.ReplyClasses.SCPReplySrAcr> statusHandlerAction)
         {
             _asi = asi;
             _scpid = scpid;
@@ -36,7 +36,7 @@ namespace TelmeVan.AccessUI
             _asi.StatusRequestAcr(_scpid, _mercuryIndex, 1, ar => { });
         }
 
-        protected override void HandleHardwareStatusReport(Common.ReplyClasses.SCPReplySrAcr report)
+        protected override void HandleHardwareStatusReport(Access.Common.ReplyClasses.SCPReplySrAcr report)
         {
             // The event filter already selects by panel and source, but reports are checked again
             // here so the handler only sees this reader's ACR.
@@ -48,15 +48,15 @@ namespace TelmeVan.AccessUI
 
     }
 
-    internal class SioStatus : HardwareStatus<Common.ReplyClasses.SCPReplySIOStatusReport>
+    internal class SioStatus : HardwareStatus<Access.Common.ReplyClasses.SCPReplySIOStatusReport>
     {
         private readonly IAsi _asi;
         private readonly short _scpid;
         private readonly short _mercuryIndex;
-        private readonly Action<Common.ReplyClasses.SCPReplySIOStatusReport> _statusHandlerAction;
+        private readonly Action<Access.Common.ReplyClasses.SCPReplySIOStatusReport> _statusHandlerAction;
 
         public SioStatus(IAsi asi, short scpid, short mercuryIndex, 
-            Action<Common.ReplyClasses.SCPReplySIOStatusReport> statusHandlerAction)
+            Action<Access.Common.ReplyClasses.SCPReplySIOStatusReport> statusHandlerAction)
         {
             _asi = asi;
             _scpid = scpid;
@@ -82,14 +82,14 @@ namespace TelmeVan.AccessUI
         /// Unlike AcrStatus, no panel or reader check is made here, so every report that passes the
         /// subscription filter reaches the handler.
         /// </summary>
-        protected override void HandleHardwareStatusReport(Common.ReplyClasses.SCPReplySIOStatusReport report)
+        protected override void HandleHardwareStatusReport(Access.Common.ReplyClasses.SCPReplySIOStatusReport report)
         {
             _statusHandlerAction(report);
         }
     }
 
 
-    internal abstract partial class HardwareStatus<T> where T : Common.ReplyClasses.SCPReplyStatusReportBase
+    internal abstract partial class HardwareStatus<T> where T : Access.Common.ReplyClasses.SCPReplyStatusReportBase
     {
         private readonly AccessEventClient _hardwareStatusClient;
 

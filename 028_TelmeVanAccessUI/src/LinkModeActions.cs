@@ -60,7 +60,7 @@ namespace TelmeVan.AccessUI
             return WaitForOsdpFlag(asi, readerScpId, readerIndex, f => f.Encrypted);
         }
 
-        private static bool WaitForOsdpFlag(AccessSystemInterface asi, short readerScpId, short readerIndex, Func<Common.ReplyClasses.SCPReplySrAcr.OsdpStatusField, bool> isFlagSet)
+        private static bool WaitForOsdpFlag(AccessSystemInterface asi, short readerScpId, short readerIndex, Func<Access.Common.ReplyClasses.SCPReplySrAcr.OsdpStatusField, bool> isFlagSet)
         {
             return ActionWithCallback<AcrStatus>.ActionWithWaitForCallback(
                 i =>

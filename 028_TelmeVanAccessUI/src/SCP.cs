@@ -29,6 +29,8 @@ using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using TelmeVan.WcfClient;
 using TelmeVan.WcfClient.CornwallService;
+using DownloadLog = TelmeVan.Access.Common.DownloadLog;
+using SIOType = TelmeVan.Access.Common.SIOType;
 
 
 namespace TelmeVan.AccessUI

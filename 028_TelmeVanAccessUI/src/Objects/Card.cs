@@ -22,6 +22,7 @@ using TelmeVan.Premisys.Nde;
 using TelmeVan.Types;
 using TelmeVan.Utilities;
 using CardFunction = TelmeVan.Premisys.Nde.CardFunction;
+using DownloadLog = TelmeVan.Access.Common.DownloadLog;
 
 namespace TelmeVan.AccessUI.Objects
 {

@@ -18,6 +18,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
     using TelmeVan.Access;
     using TelmeVan.Report;
     using EngageCardFormats.Nde;
+    using CardAcrAssignment = TelmeVan.AccessUI.Objects.CardAcrAssignment;
 
     #endregion
 

@@ -29,6 +29,7 @@ using TelmeVan.PluginManager.Shared.InterModuleEvents.AccessUI;
 using TelmeVan.AccessUI.AccessUIInterModuleEventLocal;
 using TelmeVan.AccessUI.UIHelpers;
 using Label = System.Windows.Forms.Label;
+using GroupBox = System.Windows.Forms.GroupBox;
 namespace TelmeVan.AccessUI.PropertiesDialogs
 {
 	public partial class CardProperties : Form

@@ -9,6 +9,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data.SqlClient;
 using System.Linq;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
 namespace TelmeVan.AccessUI.Utilities
 {

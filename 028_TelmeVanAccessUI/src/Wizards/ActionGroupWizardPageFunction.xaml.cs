@@ -19,6 +19,7 @@ using TelmeVan.AccessUI.Collections.Global;
 using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.Common.Security;
 using TelmeVan.AccessUI.Wpf;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 namespace TelmeVan.AccessUI.Wizards
 {

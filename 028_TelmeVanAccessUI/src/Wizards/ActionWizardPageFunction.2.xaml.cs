@@ -21,6 +21,7 @@ using TelmeVan.AccessUI.Objects.DigitalVideoRecorder;
 using TelmeVan.AccessUI.Configs;
 using TelmeVan.AccessUI.Buses;
 using TelmeVan.Common.Security;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 namespace TelmeVan.AccessUI.Wizards
 {

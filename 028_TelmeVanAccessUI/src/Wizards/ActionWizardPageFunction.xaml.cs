@@ -16,6 +16,7 @@ using System.Windows.Forms;
 using System.Windows.Media.Effects;
 using System.Windows.Navigation;
 using WinForms = System.Windows.Forms;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 namespace TelmeVan.AccessUI.Wizards
 {

@@ -24,6 +24,7 @@ using TelmeVan.AccessUI.Wpf;
 using TelmeVan.Data;
 using Trigger = TelmeVan.AccessUI.Objects.Global.Trigger;
 using MessageBox = System.Windows.MessageBox;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 
 namespace TelmeVan.AccessUI.Wizards

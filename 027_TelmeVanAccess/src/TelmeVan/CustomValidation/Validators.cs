@@ -25,6 +25,13 @@ namespace TelmeVan.CustomValidation
         public string ErrorMessage { get; set; }
         public bool IsValid { get; set; }
 
+        /// <summary>The icon shown beside the control while it is not valid.</summary>
+        public System.Drawing.Icon Icon
+        {
+            get { return _errorProvider.Icon; }
+            set { _errorProvider.Icon = value; }
+        }
+
         /// <summary>The validators whose control is on the given form.</summary>
         internal static List<BaseValidator> ValidatorsOf(Form form)
         {
@@ -64,6 +71,7 @@ namespace TelmeVan.CustomValidation
     public class FormValidator : Component, ISupportInitialize
     {
         public Form HostingForm { get; set; }
+        public bool ValidateOnAccept { get; set; }
         public bool IsValid { get; private set; } = true;
         public event SummarizeEventHandler Summarize;
 
@@ -81,6 +89,69 @@ namespace TelmeVan.CustomValidation
 
         public void BeginInit() { }
         public void EndInit() { }
+    }
+
+    /// <summary>Valid as its Validating handlers say; valid when no handler is attached.</summary>
+    public class CustomValidator : BaseValidator
+    {
+        public delegate void ValidatingEventHandler(object sender, ValidatingCancelEventArgs e);
+
+        public event ValidatingEventHandler Validating;
+
+        protected override bool EvaluateIsValid()
+        {
+            var e = new ValidatingCancelEventArgs(true, ControlToValidate);
+            Validating?.Invoke(this, e);
+            return e.Valid;
+        }
+
+        /// <summary>Handed to the Validating handlers, which clear Valid when the control's value fails.</summary>
+        public class ValidatingCancelEventArgs : EventArgs
+        {
+            public ValidatingCancelEventArgs(bool valid, Control controlToValidate)
+            {
+                Valid = valid;
+                ControlToValidate = controlToValidate;
+            }
+
+            public bool Valid { get; set; }
+            public Control ControlToValidate { get; private set; }
+        }
+    }
+
+    /// <summary>Valid when its control's text, read as Type, lies between MinimumValue and MaximumValue; an empty text is valid.</summary>
+    public class RangeValidator : BaseValidator
+    {
+        public string MinimumValue { get; set; }
+        public string MaximumValue { get; set; }
+        public ValidationDataType Type { get; set; } = ValidationDataType.String;
+
+        protected override bool EvaluateIsValid()
+        {
+            string text = ControlToValidate == null ? string.Empty : ControlToValidate.Text.Trim();
+            if (text.Length == 0) return true;
+            IComparable value = Parse(text);
+            if (value == null) return false;
+            return (string.IsNullOrEmpty(MinimumValue) || value.CompareTo(Parse(MinimumValue)) >= 0)
+                && (string.IsNullOrEmpty(MaximumValue) || value.CompareTo(Parse(MaximumValue)) <= 0);
+        }
+
+        private IComparable Parse(string text)
+        {
+            switch (Type)
+            {
+                case ValidationDataType.Integer:
+                    int i; return int.TryParse(text, out i) ? (IComparable)i : null;
+                case ValidationDataType.Double:
+                    double d; return double.TryParse(text, out d) ? (IComparable)d : null;
+                case ValidationDataType.Currency:
+                    decimal m; return decimal.TryParse(text, out m) ? (IComparable)m : null;
+                case ValidationDataType.Date:
+                    DateTime t; return DateTime.TryParse(text, out t) ? (IComparable)t : null;
+                default:
+                    return text;
+            }
+        }
     }
 
     /// <summary>The error messages of the validators that failed.</summary>

@@ -16,6 +16,7 @@ using TelmeVan.Access.Eventing.HardwareStatusing;
 using TelmeVan.AccessUI.Utilities;
 using TelmeVan.Access.Common.ReplyClasses;
 using TelmeVan.Access.Common.Services;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {

@@ -12,6 +12,7 @@ using TelmeVan.AccessUI.Statuses;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
 using Newtonsoft.Json;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI.Objects.Global
 {

@@ -9,6 +9,7 @@ using TelmeVan.AccessUI.Security;
 using TelmeVan.Common.Security;
 using TelmeVan.Lorribex.CacheManager;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI.Objects.Global
 {

@@ -12,6 +12,7 @@ using TelmeVan.AccessUI.Properties;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using TelmeVan.Utilities;
+using Building = TelmeVan.AccessUI.Objects.Global.Building;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 {
