@@ -35,6 +35,7 @@ using TelmeVan.Licensing;
 using TelmeVan.Premisys;
 using TelmeVan.PluginManager;
 using TelmeVan.PluginManager.Services;
+using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 namespace TelmeVan.AccessUI
 {

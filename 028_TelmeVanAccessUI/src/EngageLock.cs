@@ -1,6 +1,6 @@
 using TelmeVan.Access.Common;
 using TelmeVan.Sydero;
-using TelmeVan.Sydero.SyderoHelpers;
+using static TelmeVan.Sydero.SyderoHelpers;
 using TelmeVan.AccessUI.ExtenstionMethods;
 using TelmeVan.AccessUI.OtherDialogs;
 using TelmeVan.AccessUI.Security;

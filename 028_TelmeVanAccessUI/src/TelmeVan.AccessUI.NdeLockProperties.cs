@@ -18,7 +18,7 @@ using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using TelmeVan.Premisys.Nde;
 using TelmeVan.WcfClient.CornwallService;
-using TelmeVan.Sydero.SyderoHelpers;
+using static TelmeVan.Sydero.SyderoHelpers;
 
 using ConfigCard = TelmeVan.Sydero.ConfigCard;
 

@@ -11,7 +11,7 @@ using TelmeVan.AccessUI.CustomCommand.ElevatorFloor;
 using TelmeVan.AccessUI.CustomCommand.ElevatorFloorGroup;
 using TelmeVan.AccessUI.CustomCommand.EngageDoor;
 using TelmeVan.AccessUI.Objects;
-using TelmeVan.Sydero.SyderoHelpers;
+using static TelmeVan.Sydero.SyderoHelpers;
 using TelmeVan.Common;
 using TelmeVan.Common.Security;
 using CommonResUI = TelmeVan.Access.Common.ResUI;

@@ -8,7 +8,7 @@ using System.Threading.Tasks;
 using TelmeVan.Access.Common;
 using TelmeVan.Access.Common.GatewayManagement;
 using TelmeVan.Sydero;
-using TelmeVan.Sydero.SyderoHelpers;
+using static TelmeVan.Sydero.SyderoHelpers;
 using TelmeVan.Sydero.Gateway;
 using TelmeVan.Sydero.Gateway.EdgeDevice;
 using TelmeVan.AccessUI.GatewayManagement;

@@ -6,6 +6,7 @@ using TelmeVan.Access.Common;
 using TelmeVan.AccessUI.Utilities;
 using TelmeVan.Premisys;
 using WinForms = System.Windows.Forms;
+using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 namespace TelmeVan.AccessUI.StatusBar
 {

@@ -85,7 +85,6 @@ namespace TelmeVan.AccessUI.Utility { }
 namespace TelmeVan.AccessUI.ViewModels { }
 namespace TelmeVan.AccessUI.Wpf.Commands { }
 namespace TelmeVan.AccessUI.Wpf.Page { }
-namespace TelmeVan.AxWMPLib { }
 namespace TelmeVan.Business { }
 namespace TelmeVan.BusinessControl { }
 namespace TelmeVan.BusinessObject.Common { }

@@ -19,6 +19,7 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Linq.Expressions;
 using MessageBox = System.Windows.MessageBox;
+using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 namespace TelmeVan.AccessUI.Wizards
 {

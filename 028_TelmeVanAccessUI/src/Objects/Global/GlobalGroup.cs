@@ -8,6 +8,7 @@ using TelmeVan.Common.Security;
 using TelmeVan.Data;
 using TelmeVan.Lorribex.CacheManager;
 using TelmeVan.Premisys;
+using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 namespace TelmeVan.AccessUI.Objects.Global
 {
