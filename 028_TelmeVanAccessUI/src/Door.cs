@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
 using TelmeVan.Access.Common.Exceptions;
-using TelmeVan.AccessUI.Common.SCP;
 using TelmeVan.AccessUI.IndicatorIcons;
 using TelmeVan.AccessUI.Objects.SystemGenerated;
 using TelmeVan.Data;

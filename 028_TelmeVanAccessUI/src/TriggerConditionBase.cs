@@ -13,7 +13,7 @@ using TelmeVan.AccessUI.Security;
 using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
-using AppContext = TelmeVan.AccessUI.AppContext;
+using AppContext = TelmeVan.AppContext;
 
 namespace TelmeVan.AccessUI
 {

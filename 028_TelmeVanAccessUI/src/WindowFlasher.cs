@@ -59,4 +59,15 @@ namespace TelmeVan.AccessUI
         public const UInt32 FLASHW_TIMER = 4;
         public const UInt32 FLASHW_TIMERNOFG = 12;
     }
+
+    /// <summary>The FLASHWINFO structure that FlashWindowEx takes.</summary>
+    [StructLayout(LayoutKind.Sequential)]
+    public struct FLASHWINFO
+    {
+        public UInt32 cbSize;
+        public IntPtr hwnd;
+        public UInt32 dwFlags;
+        public UInt32 uCount;
+        public UInt32 dwTimeout;
+    }
 }

@@ -260,6 +260,8 @@ namespace TelmeVan.Access.Common
         /// Negative sentinel meaning no particular board type; it never maps to a product id.
         /// </summary>
         ANY = -1,
+        /// <summary>The name the access UI gives the same sentinel.</summary>
+        NotValid = ANY,
         /// <summary>
         /// Board types shared with OEMAuthProductID take their numbers from it, so both enums agree
         /// on the wire value.

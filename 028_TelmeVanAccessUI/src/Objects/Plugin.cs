@@ -9,7 +9,6 @@ using TelmeVan.Data;
 using System.Data.Linq;
 
 using TelmeVan.Premisys;
-using TelmeVan.AccessUI.Common;
 using TelmeVan.AccessUI.Utility;
 using TelmeVan.PluginManager;
 using PluginHostViews;

@@ -22,32 +22,11 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
 
     #endregion
 
-    public class CardProperties : System.Windows.Forms.Form
+    public partial class CardProperties : System.Windows.Forms.Form
     {
-        private  const int MaxCommands = 11;  // maximum number of commands items offered
-        private TelmeVan.AccessUI.Objects.Card _card;
-        private int _issueCodeIndexStore;
-
         #region Fields
 
-        private System.Windows.Forms.TabControl _tabControlHardwareType;
-
         #region NDE tab controls
-
-        private System.Windows.Forms.TabPage _tabPageNde;
-
-        private System.Windows.Forms.ComboBox _comboBoxNdeCardFunction;
-        private System.Windows.Forms.Label _labelCardFunctionDescription;
-        private System.Windows.Forms.DataGridView _dataGridViewLockAccessGroups;
-        private System.Windows.Forms.ComboBox _comboBoxNdeSiteCode;
-        private System.Windows.Forms.ComboBox _comboBoxNdeCardFormat;
-        private System.Windows.Forms.Label _labelFunctionWarning;
-        private System.Windows.Forms.DataGridViewCheckBoxColumn _dataGridViewCheckBoxColumnLockAssignAccessGroup;
-        private System.Windows.Forms.DataGridViewTextBoxColumn _dataGridViewTextBoxColumnLockName;
-        private System.Windows.Forms.DataGridViewTextBoxColumn _dataGridViewTextBoxColumnLockId;
-        private System.Windows.Forms.DataGridViewTextBoxColumn _dataGridViewTextBoxColumnNamespaceId;
-        private System.Windows.Forms.Label _labelEngageIssueCode;
-        private System.Windows.Forms.ComboBox _comboBoxEngageIssueCode;
 
         // these are the card formats that support issue codes
         private static readonly List<LockCardFormat> FormatsThatSupportIssueCode = new List<LockCardFormat>

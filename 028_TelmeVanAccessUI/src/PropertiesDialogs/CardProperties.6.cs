@@ -38,12 +38,6 @@ public partial class CardProperties : Form
     };
 
     /// <summary>
-    /// Only formats in this list accept an issue code.
-    /// </summary>
-    private static readonly List<EngageCardFormats.Nde.LockCardFormat>
-    FormatsThatSupportIssueCode = new List<EngageCardFormats.Nde.LockCardFormat> { EngageCardFormats.Nde.LockCardFormat.Nde108 };
-
-    /// <summary>
     /// This reads every card database once when it is created. Later changes to the database are
     /// not seen.
     /// </summary>

@@ -189,3 +189,9 @@ namespace TelmeVan.WinFormsUI { }
 namespace TelmeVan.WinFormsUI.Controls { }
 namespace TelmeVan.Wpf.Common { }
 namespace TelmeVanUpdater { }
+namespace TelmeVan.Resources.Greenwich.AccessClientRes.ImageObjectCollection { }
+namespace TelmeVan.Resources.Greenwich.AccessClientRes.IDDatabase { }
+namespace TelmeVan.Resources.Greenwich.AccessClientRes.Files { }
+namespace AccessUI.Common.Model { }
+namespace AccessUI.DataSource { }
+namespace TelmeVan.AccessUI.Helper.Windows { }

@@ -3,7 +3,6 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Navigation;
-using TelmeVan.AccessUI.Objects.Common;
 using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.Common;
 using TelmeVan.Common.Security;

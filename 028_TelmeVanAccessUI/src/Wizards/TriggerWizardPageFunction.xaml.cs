@@ -6,7 +6,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Navigation;
 using TelmeVan.AccessUI.Collections.Global;
-using TelmeVan.AccessUI.Common;
 using TelmeVan.AccessUI.Model;
 using TelmeVan.AccessUI.Objects;
 using TelmeVan.AccessUI.Objects.Global;

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Windows.Input;
+using TelmeVan.Common.Wpf;
 
 namespace TelmeVan.AccessUI.Wpf.PluginRefresh
 {

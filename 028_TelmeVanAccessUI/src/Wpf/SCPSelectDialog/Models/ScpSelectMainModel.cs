@@ -14,7 +14,6 @@ using TelmeVan.Access.Common.Utilities;
 using TelmeVan.Access.Eventing;
 using TelmeVan.Access.Eventing.BunchCommands;
 using TelmeVan.Access.Services.PanelDownload;
-using TelmeVan.AccessUI.Common.Wpf;
 using TelmeVan.AccessUI.Objects.SystemGenerated;
 using TelmeVan.AccessUI.Properties;
 using TelmeVan.Common.Security;
