@@ -3,6 +3,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Navigation;
 using TelmeVan.AccessUI.Objects.Global;
+using Trigger = TelmeVan.AccessUI.Objects.Global.Trigger;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
 

@@ -5,6 +5,7 @@ using System.Windows.Controls.Primitives;
 using System.Windows.Input;
 using System.Windows.Navigation;
 using TelmeVan.AccessUI.Objects.Global;
+using Trigger = TelmeVan.AccessUI.Objects.Global.Trigger;
 
 namespace TelmeVan.AccessUI.Wizards
 {

@@ -105,6 +105,17 @@ namespace TelmeVan.AccessUI.Objects.Global
             return retVal;
         }
 
+        /// <summary>
+        /// A resident door group is edited in the global group dialog, its members being the
+        /// resident doors.
+        /// </summary>
+        public override PropertiesBase GetPropertiesDialog()
+        {
+            var dialog = new PropertiesDialogs.Global.ResidentDoorGroupProperties(this, isEditMode);
+            isEditMode = true;
+            return dialog;
+        }
+
         protected override short GetPointNamespaceId(PremisysDataContext context)
         {
             // First throws if no namespace is registered for ResidentDoor.

@@ -17,5 +17,29 @@ namespace TelmeVan.AccessUI.Objects.MapIcons
         public EngageMapIcon(int databaseId, short mapId, short drillDownMapId, short mapIconNodeId, short mapIconNamespaceId, short mapIconSubTypeId, short mapIconScpId, short xPosition, short yPosition, int height, int width, int labelPosition, object parent) : base(databaseId, mapId, drillDownMapId, mapIconNodeId, mapIconNamespaceId, mapIconSubTypeId, mapIconScpId, xPosition, yPosition, height, width, labelPosition, parent)
         {
         }
+
+        /// <summary>
+        /// ENGAGE sites, access levels, holidays and time periods report no hardware status.
+        /// </summary>
+        public override AccessHardwareStatusFilterSpec GetFilterSpec()
+        {
+            return new AccessHardwareStatusFilterSpec();
+        }
+
+        public override void RequestStatus(IAsi asi)
+        {
+        }
+
+        /// <summary>
+        /// These items have no actions to show.
+        /// </summary>
+        public override void ShowActionDialog(ImageList imgList, IMainFormAccessMethods methods)
+        {
+        }
+
+        protected override bool ValidReportType(MercurySCPReplyType replyType)
+        {
+            return false;
+        }
     }
 }
