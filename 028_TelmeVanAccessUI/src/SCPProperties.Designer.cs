@@ -11,9 +11,7 @@ namespace TelmeVan.AccessUI
     using TelmeVan.CustomValidation;
     using TelmeVan.MultiLanguage;
 
-    using AddressMode = TelmeVan.Access.Common.AddressMode;
     using Control = System.Windows.Forms.Control;
-    using EncodingHelpers = Common.Configuration.EncodingHelpers;
     using Environment = System.Environment;
     using Label = System.Windows.Forms.Label;
     using TextBox = System.Windows.Forms.TextBox;

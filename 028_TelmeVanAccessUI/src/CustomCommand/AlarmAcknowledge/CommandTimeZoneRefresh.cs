@@ -5,7 +5,6 @@ namespace TelmeVan.AccessUI.CustomCommand.AlarmAcknowledge
     using System.Linq;
     using TelmeVan.Access.Common;
     using TelmeVan.Premisys;
-    using MercuryGlobal = TelmeVan.Access.Common.Mercury.MercuryGlobal;
 
     public class CommandTimeZoneRefresh : CustomCommandBase
     {        
@@ -40,7 +39,7 @@ namespace TelmeVan.AccessUI.CustomCommand.AlarmAcknowledge
             }
 
             // With no matching time zones, the refresh is sent with an empty list.
-            var result = Asi.TimeZoneControlCommand(timeZones, (short)MercuryGlobal.TimeZoneCommand.Refresh, ResultHandler);
+            var result = Asi.TimeZoneControlCommand(timeZones, (short)TimeZoneControlCommands.Refresh, ResultHandler);
 
             return result;
         }

@@ -88,7 +88,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             ScpList = concreteScpModels;
         }
 
-        public ScpSelectMainModel(IEnumerable<Access.Common.SCP> controllers, Boolean isDemo)
+        public ScpSelectMainModel(IEnumerable<SCP> controllers, Boolean isDemo)
             : this(isDemo)
         {
             foreach (SCP scp in controllers)
