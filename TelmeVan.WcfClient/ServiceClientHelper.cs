@@ -1,5 +1,6 @@
 using System;
 using System.ServiceModel;
+using System.ServiceModel.Channels;
 using TelmeVan.WcfClient.CornwallService;
 
 namespace TelmeVan.WcfClient
@@ -7,21 +8,23 @@ namespace TelmeVan.WcfClient
     /// <summary>Makes the clients of the PremiSys server's services.</summary>
     public static class ServiceClientHelper
     {
-        /// <summary>
-        /// The ENGAGE service's client. The service is reached beside the PremiSys service, as the
-        /// dashboard is: "CornwallService" in the folder of the PremiSysWcfServiceURL setting (the
-        /// code base names no other address).
-        /// </summary>
+        /// <summary>The ENGAGE service's client, on the CornwallServiceURL setting.</summary>
         public static CornwallServiceClient GetCornwallServiceClient()
         {
-            var url = AppContext.One.Settings.PremiSysWcfServiceURL;
-            var index = url.LastIndexOf('/');
-            if (index > 0)
+            return new CornwallServiceClient(CreateNetTcpBinding(), new EndpointAddress(AppContext.One.Settings.CornwallServiceURL));
+        }
+
+        /// <summary>The binding of the server's net.tcp services, with quotas for large lists and files.</summary>
+        internal static Binding CreateNetTcpBinding()
+        {
+            var binding = new NetTcpBinding(SecurityMode.None)
             {
-                url = url.Substring(0, index + 1);
-            }
-            return new CornwallServiceClient(new BasicHttpBinding { MaxReceivedMessageSize = int.MaxValue },
-                new EndpointAddress(new Uri(new Uri(url), "CornwallService")));
+                MaxReceivedMessageSize = int.MaxValue,
+                MaxBufferSize = int.MaxValue,
+            };
+            binding.ReaderQuotas.MaxArrayLength = int.MaxValue;
+            binding.ReaderQuotas.MaxStringContentLength = int.MaxValue;
+            return binding;
         }
     }
 }

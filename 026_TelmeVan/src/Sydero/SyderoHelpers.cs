@@ -35,13 +35,15 @@ namespace TelmeVan.Sydero
         /// <returns></returns>
         public static IEnumerable<int> AlertSelectionToList(AlertSelection alerts)
         {
-            // Every defined AlertSelection value must have an entry in AlertEventDictionary, or
-            // enumerating the result throws KeyNotFoundException. The query runs lazily on each
-            // enumeration. Example: LowBattery | TamperAlert (17) yields 0x100 and 0x702; an empty
-            // selection (0) yields an empty sequence.
+            // Every defined AlertSelection value but None must have an entry in AlertEventDictionary, or
+            // enumerating the result throws KeyNotFoundException; DoorForced, another name of
+            // ForcedDoorAlert, is counted once. The query runs lazily on each enumeration. Example:
+            // LowBattery | TamperAlert (17) yields 0x100 and 0x702; an empty selection (0) yields an
+            // empty sequence.
             return Enum.GetValues(typeof(AlertSelection))
                 .Cast<AlertSelection>()
-                .Where(a => (alerts & a) == a)
+                .Distinct()
+                .Where(a => a != AlertSelection.None && (alerts & a) == a)
                 .Select(a => AlertEventDictionary[a]);
         }
 
@@ -522,9 +524,10 @@ namespace TelmeVan.Sydero
         public enum AlertSelection : long
         {
             /// <summary>
-            /// Each flag must be a distinct power of two for the mask test in AlertSelectionToList.
-            /// Any new value also needs an AlertEventDictionary entry.
+            /// Each flag but None must be a distinct power of two for the mask test in
+            /// AlertSelectionToList. Any new value also needs an AlertEventDictionary entry.
             /// </summary>
+            None = 0L,
             LowBattery = 1L,
             CriticalBattery = 2L,
             UserDatabaseCorrupt = 4L,
@@ -532,6 +535,8 @@ namespace TelmeVan.Sydero
             TamperAlert = 16L,
             MagneticTamperAlert = 32L,
             ReaderTamperAlert = 64L,
+            /// <summary>The name the ENGAGE lock dialog uses for ForcedDoorAlert.</summary>
+            DoorForced = ForcedDoorAlert,
         }
     }
 }

@@ -3,10 +3,13 @@ using System.Runtime.Serialization;
 
 namespace TelmeVan.Common.DataContracts
 {
-    /// <summary>What the server tells of a file it sends: its date, size and MD5 hash.</summary>
+    /// <summary>What the server tells of a file it holds or sends: its name, date, size and MD5 hash.</summary>
     [DataContract]
     public class IDFileInfo
     {
+        [DataMember]
+        public string Filename { get; set; }
+
         [DataMember]
         public DateTime Filedate { get; set; }
 
