@@ -10,7 +10,7 @@ namespace TelmeVan.AccessUI
     /// Edits an NDE site's name and description. It can also copy a name from an existing site into
     /// the name box.
     /// </summary>
-    public class NdeSiteProperties : PropertiesBase
+    public class NdeSiteProperties : TelmeVan.Access.Common.PropertiesBase
     {
         private readonly NdeSite _ndeSite;
         private ComboBox _comboBoxSiteNameImport;

@@ -10,7 +10,6 @@ using TelmeVan.Common.Security;
 using TelmeVan.Data;
 using TelmeVan.Extensions;
 using Constant = TelmeVan.Access.Common.Constant;
-using Strings = TelmeVan.Data.Strings;
 
 namespace TelmeVan.AccessUI
 {

@@ -8,7 +8,6 @@ using TelmeVan.Common;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
 using TelmeVan.WcfClient;
-using WPFRes = TelmeVan.AccessUI.Resources.Wizards;
 using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 namespace TelmeVan.AccessUI.Wizards
