@@ -1,4 +1,5 @@
 using System;
+using TelmeVan.Access.Common;
 using TelmeVan.AccessUI.Properties;
 using TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models;
 using TelmeVan.Common.Wpf.ProgressBar;
@@ -29,6 +30,15 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
         public string LogHtml
         {
             get { return Model.Log.ToString(); }
+        }
+
+        /// <summary>
+        /// The log shows every item (detail) rather than the summary.
+        /// </summary>
+        public bool IsDetailView
+        {
+            get { return Model.Log.LogLevel == DownloadLogLevel.detail; }
+            set { Model.Log.LogLevel = value ? DownloadLogLevel.detail : DownloadLogLevel.summary; }
         }
 
         public int Maximum
