@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Linq.Expressions;
 using System.Runtime.Serialization.Formatters.Binary;
 using TelmeVan.Premisys;
 
@@ -14,6 +15,8 @@ namespace TelmeVan.AccessUI
     /// </summary>
     public class PopulateTransactionSettings : IPopulateTransactionSettings
     {
+        private static readonly string NdeSiteUiId = typeof(NdeSite).FullName;
+        private static readonly string GatewayUiId = typeof(Gateway).FullName;
         private static readonly object _lock = new object();
         private static Dictionary<string, object> _members;
 
@@ -79,17 +82,17 @@ namespace TelmeVan.AccessUI
                     mapTransactionTypeIdToSettings[type.TransactionType_ID] = new SettingObject(type.TransactionType_ID, type.Description ?? type.Name, type.MonitorDefault ?? true);
                 }
 
-                FillFromNodes(db, Namespace.TelmeVan_AccessUI_Site, mapSiteIdToSettingsFiltered, mapSiteIdToSettingsUnfiltered);
-                FillFromNodes(db, Namespace.TelmeVan_AccessUI_Channel, mapChannelIdToSettingsFiltered, mapChannelIdToSettingsUnfiltered);
-                FillFromNodes(db, Namespace.TelmeVan_AccessUI_SCP, mapControllerIdToSettingsFiltered, mapControllerIdToSettingsUnfiltered);
-                FillFromNodes(db, (short)AccessNameSpaces.NdeSite, mapNdeSiteIdToSettingsFiltered, mapNdeSiteIdToSettingsUnfiltered);
-                FillFromNodes(db, (short)AccessNameSpaces.Gateway, mapGatewayIdToSettingsFiltered, mapGatewayIdToSettingsUnfiltered);
+                FillFromNodes(db, n => n.NameSpace_ID == NameSpace.TelmeVan_AccessUI_Site, mapSiteIdToSettingsFiltered, mapSiteIdToSettingsUnfiltered);
+                FillFromNodes(db, n => n.NameSpace_ID == NameSpace.TelmeVan_AccessUI_Channel, mapChannelIdToSettingsFiltered, mapChannelIdToSettingsUnfiltered);
+                FillFromNodes(db, n => n.NameSpace_ID == NameSpace.TelmeVan_AccessUI_SCP, mapControllerIdToSettingsFiltered, mapControllerIdToSettingsUnfiltered);
+                FillFromNodes(db, n => n.UI_ID == NdeSiteUiId, mapNdeSiteIdToSettingsFiltered, mapNdeSiteIdToSettingsUnfiltered);
+                FillFromNodes(db, n => n.UI_ID == GatewayUiId, mapGatewayIdToSettingsFiltered, mapGatewayIdToSettingsUnfiltered);
             }
         }
 
-        private static void FillFromNodes(PremisysDataContext db, short nameSpaceId, Dictionary<int, SettingObject> filtered, Dictionary<int, SettingObject> unfiltered)
+        private static void FillFromNodes(PremisysDataContext db, Expression<Func<Node, bool>> isOfKind, Dictionary<int, SettingObject> filtered, Dictionary<int, SettingObject> unfiltered)
         {
-            foreach (Node node in db.Nodes.Where(n => n.NameSpace_ID == nameSpaceId).ToList())
+            foreach (Node node in db.Nodes.Where(isOfKind).ToList())
             {
                 filtered?.Add(node.Node_ID, new SettingObject(node.Node_ID, node.Name, true));
                 unfiltered?.Add(node.Node_ID, new SettingObject(node.Node_ID, node.Name, true));

@@ -34,10 +34,10 @@ namespace TelmeVan.AccessUI.Wpf.Controls
             _gridPermissions.ColumnDefinitions.Add(new ColumnDefinition { Width = new GridLength(1, GridUnitType.Star) });
             _gridPermissions.ColumnDefinitions.Add(new ColumnDefinition { Width = GridLength.Auto });
             _gridPermissions.ColumnDefinitions.Add(new ColumnDefinition { Width = GridLength.Auto });
-            AddCell(new TextBlock { Text = ResUI.SecurityPermissions }, 0, 0);
-            AddCell(new TextBlock { Text = ResUI.SecurityAllow, Margin = new Thickness(8, 0, 8, 0) }, 0, 1);
-            AddCell(new TextBlock { Text = ResUI.SecurityDeny }, 0, 2);
-            string[] captions = { ResUI.GroupHardwareSecurityView, ResUI.GroupHardwareSecurityDelete, ResUI.GroupHardwareSecurityAdd, ResUI.GroupHardwareSecurityViewActions };
+            AddCell(new TextBlock { Text = TelmeVan.Access.Common.ResUI.SecurityPermissions }, 0, 0);
+            AddCell(new TextBlock { Text = TelmeVan.Access.Common.ResUI.SecurityAllow, Margin = new Thickness(8, 0, 8, 0) }, 0, 1);
+            AddCell(new TextBlock { Text = TelmeVan.Access.Common.ResUI.SecurityDeny }, 0, 2);
+            string[] captions = { TelmeVan.Access.Common.ResUI.GroupHardwareSecurityView, TelmeVan.Access.Common.ResUI.GroupHardwareSecurityDelete, TelmeVan.Access.Common.ResUI.GroupHardwareSecurityAdd, TelmeVan.Access.Common.ResUI.GroupHardwareSecurityViewActions };
             for (int i = 0; i < _permissionTypes.Length; i++)
             {
                 AccessPermissionType type = _permissionTypes[i];
@@ -55,7 +55,7 @@ namespace TelmeVan.AccessUI.Wpf.Controls
             right.Children.Add(_checkBoxIsInherited);
             right.Children.Add(_checkBoxIsBase);
             var panel = new DockPanel();
-            var left = new GroupBox { Header = ResUI.SecurityGroups, Content = _listBoxGroups };
+            var left = new GroupBox { Header = TelmeVan.Access.Common.ResUI.SecurityGroups, Content = _listBoxGroups };
             DockPanel.SetDock(left, Dock.Left);
             panel.Children.Add(left);
             panel.Children.Add(right);

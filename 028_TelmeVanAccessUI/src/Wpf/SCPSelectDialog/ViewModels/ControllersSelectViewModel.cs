@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Input;
-using TelmeVan.AccessUI.Properties;
 using TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models;
 using TelmeVan.Common.Wpf;
 
@@ -18,7 +17,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
         public ControllersSelectViewModel(ScpSelectMainModel model)
             : base(model)
         {
-            Title = Resources.ControllersSelectViewHeader;
+            Title = Properties.Resources.ControllersSelectViewHeader;
         }
 
         public event EventHandler Download;

@@ -1,6 +1,5 @@
 using System;
 using TelmeVan.Access.Common;
-using TelmeVan.AccessUI.Properties;
 using TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models;
 using TelmeVan.Common.Wpf.ProgressBar;
 
@@ -20,7 +19,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
         public DownloadLogViewModel(ScpSelectMainModel model)
             : base(model)
         {
-            Title = Resources.Download;
+            Title = Properties.Resources.Download;
             model.Log.LogUpdated += (sender, e) => OnPropertyChanged("LogHtml");
         }
 

@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using TelmeVan.AccessUI.Properties;
 using TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models;
 
 namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
@@ -12,8 +11,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
         public OfflineControllerViewModel(List<ControllerModel> controllers)
             : base(null)
         {
-            Title = Resources.OfflineControllersDialogWindowTitle;
-            Header = Resources.OfflineControllersDialog_Header;
+            Title = Properties.Resources.OfflineControllersDialogWindowTitle;
+            Header = Properties.Resources.OfflineControllersDialog_Header;
             Controllers = controllers;
         }
 

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Input;
-using TelmeVan.AccessUI.Properties;
 using TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models;
 using TelmeVan.Common.Wpf;
 
@@ -18,8 +17,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.ViewModels
         public ResetControllerViewModel(List<ControllerModel> controllers)
             : base(null)
         {
-            Title = Resources.ResetControllersDialogWindowTitle;
-            Header = Resources.ResetControllersDialog_Header;
+            Title = Properties.Resources.ResetControllersDialogWindowTitle;
+            Header = Properties.Resources.ResetControllersDialog_Header;
             Controllers = controllers;
         }
 
