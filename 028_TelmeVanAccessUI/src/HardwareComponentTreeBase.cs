@@ -8,6 +8,7 @@ using TelmeVan.Access.Common;
 using TelmeVan.Common;
 using TelmeVan.Common.Base;
 using TelmeVan.Common.Security;
+using TelmeVan.Common.Wpf;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 
@@ -107,6 +108,19 @@ namespace TelmeVan.AccessUI
         /// The globals tree's link nodes, null until the globals tab is loaded.
         /// </summary>
         protected List<LinkNode> GlobalLinkNodes { get; set; }
+
+        /// <summary>
+        /// The link node of the global triggers (the collection the trigger, procedure, action
+        /// group and action wizards share), from the globals tree; null until that is loaded.
+        /// </summary>
+        protected LinkNode Triggers
+        {
+            get
+            {
+                return GlobalLinkNodes?.SelectMany(LinkNodeManager.Flatten)
+                    .FirstOrDefault(node => node.UiId == typeof(Collections.Global.GlobalTriggerCollection).FullName);
+            }
+        }
 
         /// <summary>
         /// The plug-in devices linked to points, as last read.
@@ -372,6 +386,21 @@ namespace TelmeVan.AccessUI
         }
 
         #endregion
+
+        /// <summary>
+        /// The click of every menu and tool strip item: runs the command in the item's Tag.
+        /// </summary>
+        protected void ToolStripItem_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                ((sender as ToolStripItem)?.Tag as CommandWithParam)?.Execute();
+            }
+            catch (Exception ex)
+            {
+                HandleUIException(ex);
+            }
+        }
 
         protected void HandleUIException(Exception ex)
         {
