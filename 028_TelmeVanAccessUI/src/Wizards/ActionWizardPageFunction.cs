@@ -3,13 +3,12 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Navigation;
-using TelmeVan.AccessUI.Objects.Common;
 using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.Common;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
 using TelmeVan.WcfClient;
-using WPFRes = TelmeVan.AccessUI.Resources.Wizards;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
 
 namespace TelmeVan.AccessUI.Wizards
 {

@@ -14,7 +14,6 @@ using TelmeVan.Access.Common.Utilities;
 using TelmeVan.Access.Eventing;
 using TelmeVan.Access.Eventing.BunchCommands;
 using TelmeVan.Access.Services.PanelDownload;
-using TelmeVan.AccessUI.Common.Wpf;
 using TelmeVan.AccessUI.Objects.SystemGenerated;
 using TelmeVan.AccessUI.Properties;
 using TelmeVan.Common.Security;
@@ -89,7 +88,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             ScpList = concreteScpModels;
         }
 
-        public ScpSelectMainModel(IEnumerable<Access.Common.SCP> controllers, Boolean isDemo)
+        public ScpSelectMainModel(IEnumerable<SCP> controllers, Boolean isDemo)
             : this(isDemo)
         {
             foreach (SCP scp in controllers)
