@@ -287,11 +287,7 @@ Public Class OnGuardDataManager
 #Region "Pictures"
     ''' <summary>The first field of the first row of a query on the local database with one value (@v); Nothing when none.</summary>
     Private Function QueryValue(sSQL As String, oValue As Object) As Object
-        Using conn = g_dbConn.CreateDbConnection()
-            conn.Open()
-            Dim rows = modDatabase.GetDataRowsBySQL(sSQL, New List(Of DbParameter) From {modDatabase.NewDbParameter("@v", If(TypeOf oValue Is Integer, DbType.Int32, DbType.String), oValue)}, conn)
-            Return If(rows Is Nothing OrElse rows.Count = 0 OrElse IsDBNull(rows(0)(0)), Nothing, rows(0)(0))
-        End Using
+        Return g_dbConn.ExecuteScalarQuery(sSQL, New List(Of DbParameter) From {modDatabase.NewDbParameter("@v", If(TypeOf oValue Is Integer, DbType.Int32, DbType.String), oValue)})
     End Function
 
     ''' <summary>The photo of an OnGuard multimedia object as the picture of the local user of its cardholder (PERSONID); Nothing while that user is not stored.</summary>

@@ -45,8 +45,14 @@ Namespace Ralvaria.Utilities
             Return NewDBConnection(m_sConn, m_iType)
         End Function
 
+        ''' <summary>A new connection; Nothing, with sErr set, when it cannot be made.</summary>
         Public Function CreateDbConnection(ByRef sErr As String) As DbConnection
-            Return CreateDbConnection()
+            Try
+                Return CreateDbConnection()
+            Catch ex As Exception
+                sErr = ex.Message
+                Return Nothing
+            End Try
         End Function
 
         Private Function Run(Of T)(conn As DbConnection, fn As Func(Of DbConnection, T)) As T
