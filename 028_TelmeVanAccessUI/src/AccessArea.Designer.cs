@@ -11,7 +11,7 @@ namespace TelmeVan.AccessUI
     using TelmeVan.Extensions;
     using TelmeVan.Resources;
     using TelmeVan.AccessUI.Properties;
-    using AppContext = TelmeVan.AccessUI.AppContext;
+    using AppContext = TelmeVan.AppContext;
     using TelmeVan.Access;
 
     /// <summary>

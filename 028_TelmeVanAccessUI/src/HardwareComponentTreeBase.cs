@@ -5,6 +5,7 @@ using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.AccessUI.Controls;
 using TelmeVan.Common;
 using TelmeVan.Common.Base;
 using TelmeVan.Common.Security;

@@ -10,7 +10,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.OtherDialogs
 {
-	public class ComponentDeletionForm : Form
+	public partial class ComponentDeletionForm : Form
 	{
 		protected TelmeVan.Access.Common.DeleteDialogResult _deleteDialogResult;
 

@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using TelmeVan.Access.Common;
 using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.CustomValidation;
+using GlobalGroup = TelmeVan.AccessUI.Objects.Global.GlobalGroup;
 using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs.Global
