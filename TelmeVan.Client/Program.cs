@@ -1,0 +1,40 @@
+using System;
+using System.Windows.Forms;
+using TelmeVan.AccessUI;
+using TelmeVan.Settings;
+
+namespace TelmeVan.Client
+{
+    internal static class Program
+    {
+        /// <summary>
+        /// Sets up the application context from the settings store, signs the user in and opens
+        /// the main window. When the settings store (the system database) cannot be reached the
+        /// window still opens, without a signed-in user, and says why in its status line.
+        /// </summary>
+        [STAThread]
+        private static void Main()
+        {
+            Application.EnableVisualStyles();
+            Application.SetCompatibleTextRenderingDefault(false);
+            var mainForm = new MainForm();
+            try
+            {
+                AppContext.One.Initialize();
+                using (var signIn = new AuthenticateUser())
+                {
+                    if (signIn.ShowDialog() != DialogResult.OK)
+                        return;
+                    mainForm.CurrentlyLoggedInUserIdentity = signIn.UserIDentity;
+                    mainForm.CurrentlyLoggedInUserPrincipal = signIn.UserPrincipal;
+                }
+            }
+            catch (AppSettingsInitializationException ex)
+            {
+                AppContext.One.ExHandler.Handle(ex);
+                mainForm.Status = ex.Message;
+            }
+            Application.Run(mainForm);
+        }
+    }
+}
