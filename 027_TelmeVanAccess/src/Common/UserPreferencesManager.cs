@@ -235,12 +235,13 @@ namespace TelmeVan.Access.Common
 		#region User management
 		/// <summary>
 		/// The thread principal must be a RolePrincipal carrying an IDIdentity or the cast throws,
-		/// so preferences can only be read or written after sign-in has set it.
+		/// so preferences can only be read or written after sign-in has set it. The identity is read
+		/// through IPrincipal, which every runtime's RolePrincipal implements (Mono's is no ClaimsPrincipal).
 		/// </summary>
 		private static string GetUserName()
 		{
 			RolePrincipal principal = (RolePrincipal)Thread.CurrentPrincipal;
-			IDIdentity identity = (IDIdentity)principal.Identity;
+			IDIdentity identity = (IDIdentity)((System.Security.Principal.IPrincipal)principal).Identity;
 			return identity.Name;
 		}
 		#endregion
