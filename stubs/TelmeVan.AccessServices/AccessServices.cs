@@ -64,12 +64,13 @@ namespace TelmeVan.AccessServices
             ChannelServices.UnregisterChannel(_channel);
         }
 
-        /// <summary>Runs the services until Enter is pressed: AccessServices.exe [port].</summary>
+        /// <summary>Runs the services until Enter is pressed: AccessServices.exe [port [change notification port]].</summary>
         public static void Main(string[] args)
         {
             using (var host = new AccessServicesHost(args.Length > 0 ? int.Parse(args[0]) : 0))
+            using (var changes = new ChangeNotificationHost(args.Length > 1 ? int.Parse(args[1]) : 0))
             {
-                Console.WriteLine("Access services on 127.0.0.1:{0}", host.Port);
+                Console.WriteLine("Access services on 127.0.0.1:{0}, change notification at {1}", host.Port, changes.Url);
                 Console.ReadLine();
             }
         }

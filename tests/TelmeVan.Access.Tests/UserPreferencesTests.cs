@@ -25,36 +25,49 @@ namespace TelmeVan.Access.Tests
         [Fact]
         public void PreferencesAreSavedToTheFileAndReadBackForTheirUserOnly()
         {
+            // Under Mono a RolePrincipal reads System.Web's configuration, which then takes over the
+            // process's configuration (the WCF client endpoints too): this runs in its own domain.
+            var domain = AppDomain.CreateDomain("UserPreferences", null, AppDomain.CurrentDomain.SetupInformation);
+            try
+            {
+                domain.DoCallBack(SaveAndReadBack);
+                Assert.Equal(new[] { "alice: 25 False True", "bob: 1 True", "alice: 25",
+                        "alice LastTransactionsNumber 25", "alice CrossControllerTriggersConfirmation False", "bob LastTransactionsNumber 7" },
+                    (string[])domain.GetData("ReadBack"));
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+            }
+        }
+
+        private static void SaveAndReadBack()
+        {
             // The program's common data folder, which CommonDataPath makes when it is missing.
             var file = Path.Combine(TelmeVan.AppContext.CommonDataPath, "PremiSys.ini");
             File.Delete(file);
-            var principal = Thread.CurrentPrincipal;
             try
             {
                 SignIn("alice");
                 var preferences = UserPreferencesManager.Instance();
                 preferences.LastTransactionsNumber = 25;
                 preferences.HasCrossControllerTriggersConfirmation = false;
-
-                Assert.Equal(25, preferences.LastTransactionsNumber);
-                Assert.False(preferences.HasCrossControllerTriggersConfirmation);
-                Assert.True(preferences.HasCrossControllerProceduresConfirmation);
+                var alice = string.Format("alice: {0} {1} {2}", preferences.LastTransactionsNumber,
+                    preferences.HasCrossControllerTriggersConfirmation, preferences.HasCrossControllerProceduresConfirmation);
 
                 SignIn("bob");
-                Assert.Equal(1, preferences.LastTransactionsNumber);
-                Assert.True(preferences.HasCrossControllerTriggersConfirmation);
+                var bob = string.Format("bob: {0} {1}", preferences.LastTransactionsNumber, preferences.HasCrossControllerTriggersConfirmation);
                 preferences.LastTransactionsNumber = 7;
 
                 SignIn("alice");
-                Assert.Equal(25, preferences.LastTransactionsNumber);
+                var aliceAgain = "alice: " + preferences.LastTransactionsNumber;
                 var saved = new DataSet();
                 saved.ReadXml(file);
-                Assert.Equal(new[] { "alice LastTransactionsNumber 25", "alice CrossControllerTriggersConfirmation False", "bob LastTransactionsNumber 7" },
-                    saved.Tables["Setting"].Rows.Cast<DataRow>().Select(r => r["User"] + " " + r["Key"] + " " + r["Value"]).ToArray());
+                AppDomain.CurrentDomain.SetData("ReadBack", new[] { alice, bob, aliceAgain }.Concat(
+                    saved.Tables["Setting"].Rows.Cast<DataRow>().Select(r => r["User"] + " " + r["Key"] + " " + r["Value"])).ToArray());
             }
             finally
             {
-                Thread.CurrentPrincipal = principal;
                 File.Delete(file);
             }
         }
