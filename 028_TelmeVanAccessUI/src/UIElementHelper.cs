@@ -16,7 +16,7 @@ namespace TelmeVan.AccessUI
         /// <param name="child">the initial control from which to start. if you are in button_Click the parameter sender is the first control!</param>
         /// <returns>returns the first matching control, or null if none is found.</returns>
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Globalization", "CA1305:Specify IFormatProvider", Justification = "Ok")]
-        public static T TryFindParent<T>(DependencyObject child) where T: DependencyObject
+        public static T TryFindParent<T>(this DependencyObject child) where T: DependencyObject
         {
             //get parent item
             DependencyObject parentObject = VisualTreeHelper.GetParent(child);

@@ -4,6 +4,7 @@ using System.Windows.Controls;
 using System.Windows.Navigation;
 using TelmeVan.AccessUI.Objects.Global;
 using Trigger = TelmeVan.AccessUI.Objects.Global.Trigger;
+using Building = TelmeVan.AccessUI.Objects.Global.Building;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
 

@@ -17,7 +17,7 @@ namespace TelmeVan.AccessUI.Wizards
                         join nodes in _context.Nodes on timeZones.TimeZone_ID equals nodes.Node_ID
                         select new { timeZones, nodes };
             IQueryable<Node> nodeCollection =
-                query.Select(h => h.nodes).Where(nodeCurrent => nodeCurrent.UI_ID == typeof(Objects.Global.TimeZone).ToString());
+                query.Select(h => h.nodes).Where(nodeCurrent => nodeCurrent.UI_ID == typeof(TimeZone).ToString());
             // Overwrites cached entity values with current database values, so the list shows
             // other users' time zone edits instead of stale context data.
             _context.Refresh(System.Data.Linq.RefreshMode.OverwriteCurrentValues, nodeCollection);
@@ -55,7 +55,7 @@ namespace TelmeVan.AccessUI.Wizards
             // The UI_ID filter stays in SQL; only the permission check, which needs per-object
             // security lookup, runs after ToList.
             IQueryable<Node> nodeCollection =
-                from nodeCurrent in query.Select(h => h.nodes).Where(nodeCurrent => nodeCurrent.UI_ID == typeof(Objects.Global.AccessArea).ToString())
+                from nodeCurrent in query.Select(h => h.nodes).Where(nodeCurrent => nodeCurrent.UI_ID == typeof(AccessArea).ToString())
                             .ToList().AsQueryable()
                 where GroupSecurity.UserHasObjectPermission((int)nodeCurrent.Node_ID, nodeCurrent.UI_ID, AccessPermissionType.ReadAccess)
                 select nodeCurrent;

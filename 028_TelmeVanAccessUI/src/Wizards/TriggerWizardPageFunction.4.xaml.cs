@@ -74,7 +74,7 @@ namespace TelmeVan.AccessUI.Wizards
         private static IQueryable<Node> AppendTheAnyNode(IQueryable<Node> query)
         {
             var converted = query.ToList();
-            converted.Insert(0, new Node { Node_ID = -1, NameSpace_ID = -1, Name = Resources.AnyDisplayName, Description = Resources.AnyPointDescription });
+            converted.Insert(0, new Node { Node_ID = -1, NameSpace_ID = -1, Name = Properties.Resources.AnyDisplayName, Description = Properties.Resources.AnyPointDescription });
             return converted.AsQueryable();
         }
         /// <summary>
@@ -87,9 +87,9 @@ namespace TelmeVan.AccessUI.Wizards
                 new Group
                 {
                     group_id = -1,
-                    display_name = Resources.AnyDisplayName,
-                    description = Resources.AnyGroupDescription,
-                    time_period = Resources.TimeZone247Name
+                    display_name = Properties.Resources.AnyDisplayName,
+                    description = Properties.Resources.AnyGroupDescription,
+                    time_period = Properties.Resources.TimeZone247Name
                 });
             return converted.AsQueryable();
         }
