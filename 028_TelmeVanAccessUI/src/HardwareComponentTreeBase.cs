@@ -108,19 +108,36 @@ namespace TelmeVan.AccessUI
         /// <summary>
         /// The globals tree's link nodes, null until the globals tab is loaded.
         /// </summary>
-        protected List<LinkNode> GlobalLinkNodes { get; set; }
+        public List<LinkNode> GlobalLinkNodes { get; protected set; }
 
         /// <summary>
         /// The link node of the global triggers (the collection the trigger, procedure, action
         /// group and action wizards share), from the globals tree; null until that is loaded.
         /// </summary>
-        protected LinkNode Triggers
+        public LinkNode Triggers
         {
             get
             {
                 return GlobalLinkNodes?.SelectMany(LinkNodeManager.Flatten)
                     .FirstOrDefault(node => node.UiId == typeof(Collections.Global.GlobalTriggerCollection).FullName);
             }
+        }
+
+        /// <summary>
+        /// The hardware tree's site collection link node (the sites with all they hold), null
+        /// until the hardware tab is loaded.
+        /// </summary>
+        public LinkNode SiteLinkNode
+        {
+            get { return _hardwareLinkNodes?.FirstOrDefault(node => node.UiId == typeof(SiteCollection).FullName); }
+        }
+
+        /// <summary>
+        /// The same node as <see cref="SiteLinkNode"/>, under the name the property dialogs use.
+        /// </summary>
+        public LinkNode Sites
+        {
+            get { return SiteLinkNode; }
         }
 
         /// <summary>
@@ -196,7 +213,7 @@ namespace TelmeVan.AccessUI
 
         #region Trees
 
-        protected void LoadHardwareTreeView(bool asSecurityAdministrator)
+        public void LoadHardwareTreeView(bool asSecurityAdministrator)
         {
             if (_hardwareRootNode == null)
             {
@@ -215,7 +232,7 @@ namespace TelmeVan.AccessUI
         /// <summary>
         /// The globals tree, with the access settings (alarm acknowledgement) beside it.
         /// </summary>
-        protected void LoadGlobalsTreeView(bool asSecurityAdministrator)
+        public void LoadGlobalsTreeView(bool asSecurityAdministrator)
         {
             if (_globalsRootNode == null)
             {

@@ -20,6 +20,7 @@ using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.Common.Security;
 using TelmeVan.AccessUI.Wpf;
 using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
+using TriggerActionCollection = TelmeVan.AccessUI.Collections.Global.TriggerActionCollection;
 
 namespace TelmeVan.AccessUI.Wizards
 {

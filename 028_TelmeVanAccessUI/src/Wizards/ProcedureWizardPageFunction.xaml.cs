@@ -534,7 +534,7 @@ namespace TelmeVan.AccessUI.Wizards
                 }          
 
                 this._allControllerNodes = (from nodes in _context.Nodes
-                                                where nodes.UI_ID == typeof(TelmeVan.AccessUI.Objects.Device.SCP).ToString()
+                                                where nodes.UI_ID == typeof(TelmeVan.AccessUI.SCP).ToString()
                                                 select nodes).ToList();
 
                 List<TelmeVan.Premisys.GlobalProcedureActionGroup> procedureActionGroups = (from actionGroups in _context.GlobalProcedureActionGroups where actionGroups.GlobalProcedure_ID == this._procedure.ProcedureId select actionGroups).ToList();

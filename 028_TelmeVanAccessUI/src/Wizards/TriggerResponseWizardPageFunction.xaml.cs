@@ -25,6 +25,7 @@ using TelmeVan.Data;
 using Trigger = TelmeVan.AccessUI.Objects.Global.Trigger;
 using MessageBox = System.Windows.MessageBox;
 using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
+using TriggerActionCollection = TelmeVan.AccessUI.Collections.Global.TriggerActionCollection;
 using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 

@@ -115,6 +115,18 @@ namespace TelmeVan.AccessUI.Wpf.Helper
         }
 
         /// <summary>
+        /// Takes the row's database action, node and action type from Action, after the action was
+        /// created or edited.
+        /// </summary>
+        public void UpdateInfoFromAction()
+        {
+            DatabaseAction = GlobalAction.Read(Action.ActionId);
+            DatabaseNode = DatabaseAction?.Node;
+            DatabaseActionType = RetrieveActionTypeWrapper(new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr),
+                                                           Action.SourceNamespaceId, Action.ActionType);
+        }
+
+        /// <summary>
         /// Looks up an action type in the all-types list, which is cached for 15 seconds, so the
         /// context argument goes unused. Returns null when nothing matches.
         /// </summary>

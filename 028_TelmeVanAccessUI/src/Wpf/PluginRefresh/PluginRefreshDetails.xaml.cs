@@ -10,6 +10,8 @@ using System.ComponentModel;
 using System.Linq;
 using System.Windows;
 using System.Windows.Forms;
+using TriggerAction = TelmeVan.AccessUI.Objects.Global.TriggerAction;
+using TriggerActionCollection = TelmeVan.AccessUI.Collections.Global.TriggerActionCollection;
 
 namespace TelmeVan.AccessUI.Wpf.PluginRefresh
 {
@@ -151,7 +153,7 @@ namespace TelmeVan.AccessUI.Wpf.PluginRefresh
             // Matches global actions on both keys: Namespace_ID must equal the device's
             // NameSpaceID and Argument2 must equal its Node_ID.
             var actions = GlobalAction.Enumerate().Where(a => a.Namespace_ID == device.NameSpaceID && a.Argument2 == device.Node_ID).ToList();
-            List<AccessBO> actionValues = actions.Select(a => new TriggerAction(a.GlobalAction_ID)).ToList();
+            List<AccessBO> actionValues = actions.Select(a => new TriggerAction(a.GlobalAction_ID)).ToList<AccessBO>();
 
             // The result follows the order of the link node children, not the order of the
             // enumeration. A matching action with no link node under the trigger collection is
