@@ -13,9 +13,9 @@ namespace TelmeVan.Access.Common
     {
         private readonly CacheFunctionReturnValueWithTimeout<bool, TResult> _cache;
 
-        public CacheFunctionReturnValueWithTimeout(TimeSpan timeout, Func<TResult> function)
+        public CacheFunctionReturnValueWithTimeout(TimeSpan cacheTimeout, Func<TResult> functionToGetValue)
         {
-            _cache = new CacheFunctionReturnValueWithTimeout<bool, TResult>(timeout, _ => function());
+            _cache = new CacheFunctionReturnValueWithTimeout<bool, TResult>(cacheTimeout, _ => functionToGetValue());
         }
 
         public TResult Get()

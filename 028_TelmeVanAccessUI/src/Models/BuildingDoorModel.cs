@@ -96,10 +96,10 @@ namespace TelmeVan.AccessUI.Models
         public string GetModeToolTipText()
         {
             return _lockoutUnsupportedNamespaces.Contains(NamespaceId)
-                ? Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode
+                ? Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode
                 : IsLockout
-                    ? Resources.BuildingDoorModel_GetModeToolTipText_Lockout___Lockdown_mode
-                    : Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode;
+                    ? Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockout___Lockdown_mode
+                    : Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode;
         }
     }
 }

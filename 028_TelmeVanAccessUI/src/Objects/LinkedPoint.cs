@@ -29,6 +29,16 @@ namespace TelmeVan.AccessUI.Objects
         public string Point => Point_Name;
 
         /// <summary>
+        /// True when the search text stands, in any case, in one of the point's shown columns.
+        /// </summary>
+        public bool Match(string searchText)
+        {
+            var text = searchText.ToUpperInvariant();
+            return new[] { Site_Name, Channel_Name, Controller_Name, Point_Type, Point_Name }
+                .Any(value => value != null && value.ToUpperInvariant().Contains(text));
+        }
+
+        /// <summary>
         /// The points the user may see, each marked when linked to the plug-in device; a null user
         /// (the security administrator) sees all.
         /// </summary>

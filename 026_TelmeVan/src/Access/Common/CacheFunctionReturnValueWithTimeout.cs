@@ -14,10 +14,10 @@ namespace TelmeVan.Access.Common
         private readonly Dictionary<TArgument, Tuple<DateTime, TResult>> _results = new Dictionary<TArgument, Tuple<DateTime, TResult>>();
         private readonly object _lock = new object();
 
-        public CacheFunctionReturnValueWithTimeout(TimeSpan timeout, Func<TArgument, TResult> function)
+        public CacheFunctionReturnValueWithTimeout(TimeSpan cacheTimeout, Func<TArgument, TResult> functionToGetValueWithParameter)
         {
-            _timeout = timeout;
-            _function = function;
+            _timeout = cacheTimeout;
+            _function = functionToGetValueWithParameter;
         }
 
         public TResult Get(TArgument argument)

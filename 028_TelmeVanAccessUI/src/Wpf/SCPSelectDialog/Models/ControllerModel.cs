@@ -3,6 +3,8 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 {
+    using SCP = TelmeVan.Premisys.SCP;
+
     /// <summary>
     /// One row in the controller list.
     /// </summary>

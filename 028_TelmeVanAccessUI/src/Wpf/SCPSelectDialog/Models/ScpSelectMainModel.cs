@@ -22,6 +22,7 @@ using TelmeVan.Common.Wpf.ProgressBar;
 using TelmeVan.Logging;
 using TelmeVan.Premisys;
 using TelmeVan;
+using SIOType = TelmeVan.Access.Common.SIOType;
 
 namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 {
@@ -51,15 +52,15 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             Log = new Access.Common.DownloadLog();
             IsCardsDownload = true;
             List<ControllerModel> concreteScpModels = new List<ControllerModel>();
-            List<Site> sites = Site.Enumerate();
-            List<Channel> channels = Channel.Enumerate();
-            List<SCP> scpList = SCP.Enumerate();
+            List<Premisys.Site> sites = Premisys.Site.Enumerate();
+            List<Premisys.Channel> channels = Premisys.Channel.Enumerate();
+            List<Premisys.SCP> scpList = Premisys.SCP.Enumerate();
             // Encoder panels and panels whose polling is disabled are never listed. A SCPType_ID
             // of null becomes -1, so such panels stay in the list.
             scpList = scpList.Where(s => ((s.SCPType_ID ?? -1) != (Int16) TelmeVan.AccessUI.Common.SCPType.Encoder) &&
                                          MonitorHW.IsPollingEnabledForAccessBo(null, s.SCP_ID))
                                          .ToList();
-            foreach (SCP scp in scpList)
+            foreach (Premisys.SCP scp in scpList)
             {
                 // Assumes that every listed panel's site and channel exist in the enumerated
                 // lists. A panel with no matching site or channel makes FirstOrDefault return
@@ -147,7 +148,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 			List<Int16> readerIds = new List<short>();
 			List<Int16> acrIds = new List<short>();
 			// Keeps Premisys panels that have exactly one access-control-cabinet SIO.
-			IEnumerable<IGrouping<Int16, SIO>> scpSioGrouping = SIO.Enumerate()
+			IEnumerable<IGrouping<Int16, Premisys.SIO>> scpSioGrouping = Premisys.SIO.Enumerate()
 				.Where(a => ScpList.Where(t => t.Scp.SCPType_ID == (Int16)SCPType.Premisys).Select(s => s.Scp.SCP_ID).Contains(a.SCP_ID) && a.SIOType_ID == (Int16)SIOType.AccessControlCabinet)
 				.GroupBy(b => b.SCP_ID).Where(z => z.Count() == 1);
 			List<AccessControlReader> acrsList;
@@ -260,8 +261,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             resetRequerdScpModels = new List<ControllerModel>();
             Boolean IsResetRequired = false;
             var downloadScList = ScpList.Where(s => s.Download).Select(sc => sc.Scp).ToList();
-            List<SCP> isRequered;
-            List<SCP> stopped;
+            List<Premisys.SCP> isRequered;
+            List<Premisys.SCP> stopped;
 
             if (SCP.IsResetRequired(downloadScList, out isRequered, out stopped))
             {
@@ -274,10 +275,10 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             // set a list for it and never null.
             if (stopped.Count > 0)
             {
-                Log.AddHeader(String.Format("{0} {1}", Resources.SCPDownload_LogHeader, stopped.Count.ToString(CultureInfo.InvariantCulture)));
-                Log.AddSubHeader(Resources.SCPDownload_LogSubHeader);
+                Log.AddHeader(String.Format("{0} {1}", Properties.Resources.SCPDownload_LogHeader, stopped.Count.ToString(CultureInfo.InvariantCulture)));
+                Log.AddSubHeader(Properties.Resources.SCPDownload_LogSubHeader);
             }
-            foreach (SCP scp in stopped)
+            foreach (Premisys.SCP scp in stopped)
             {
                 ScpList.Where(s => s.Scp.Id == scp.Id)
                        .ToList()
@@ -369,7 +370,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             progressBar.IsVisible = false;
         }
         
-        private void DownloadCards(SCP scp)
+        private void DownloadCards(Premisys.SCP scp)
         {
             // A new event is created for each panel. The timer and event handlers always read the
             // field, so they signal the wait for the panel now in progress.
@@ -452,7 +453,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
                     {
                         // A Failed status is always logged as a timed-out operation, whatever the
                         // server reported as the cause.
-                        Log.WriteFailure(Resources.OperationTimedOut);
+                        Log.WriteFailure(Properties.Resources.OperationTimedOut);
                         _resetEventDownloadFinished.Set();
                         _downloadTimeOutTimer.Stop();
                         break;
@@ -583,7 +584,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
                         {
                             TimeZoneCollection tzCol = boCollection as TimeZoneCollection;
                             List<Int32> tzIds = new List<Int32>();
-                            foreach (TelmeVan.Access.Common.TimeZone tz in tzCol)
+                            foreach (TelmeVan.AccessUI.TimeZone tz in tzCol)
                             {
                                 tzIds.Add(tz.TimeZone_ID);
                             }
@@ -673,7 +674,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
                         }
                     case (Int16)(NameSpaces.TimeZone):
                         {
-                            TelmeVan.Access.Common.TimeZone tz = bo as TelmeVan.Access.Common.TimeZone;
+                            TelmeVan.AccessUI.TimeZone tz = bo as TelmeVan.AccessUI.TimeZone;
                             MarkByTimeZoneIds(new List<int> { tz.TimeZone_ID });
                             break;
                         }
