@@ -60,9 +60,9 @@ namespace TelmeVan.AccessUI.Wizards
 
                 if (_comboBoxSourceId.SelectedItem != null)
                 {
-                    // A time-zone source is a group, not a node, so it has no namespace and is
+                    // A user-group source is a group, not a node, so it has no namespace and is
                     // bound to no controller.
-                    if (_trigger.SourceTypeId == (short)MercurySCPTransSrcType.TimeZone)
+                    if (_comboBoxSourceId.SelectedItem is TelmeVan.Premisys.Group)
                     {
                         var group = (TelmeVan.Premisys.Group)_comboBoxSourceId.SelectedItem;
                         _trigger.SourceItemId = (short)group.group_id;
