@@ -484,7 +484,7 @@ namespace TelmeVan.AccessUI
             this._helpProvider.SetHelpKeyword(this._ActionMaskHeldOpen, resources.GetString("_ActionMaskHeldOpen.HelpKeyword"));
             this._helpProvider.SetHelpNavigator(this._ActionMaskHeldOpen, ((System.Windows.Forms.HelpNavigator)(resources.GetObject("_ActionMaskHeldOpen.HelpNavigator"))));
             this._helpProvider.SetHelpString(this._ActionMaskHeldOpen, resources.GetString("_ActionMaskHeldOpen.HelpString"));
-            this._ActionMaskHeldOpen.Mask = ((uint)(1u));
+            this._ActionMaskHeldOpen.Mask = ((short)(1));
             this._ActionMaskHeldOpen.Name = "_ActionMaskHeldOpen";
             this._ActionMaskHeldOpen.ShowExecuteButton = true;
             this._helpProvider.SetShowHelp(this._ActionMaskHeldOpen, ((bool)(resources.GetObject("_ActionMaskHeldOpen.ShowHelp"))));
@@ -497,7 +497,7 @@ namespace TelmeVan.AccessUI
             this._helpProvider.SetHelpKeyword(this._ActionMaskForcedOpen, resources.GetString("_ActionMaskForcedOpen.HelpKeyword"));
             this._helpProvider.SetHelpNavigator(this._ActionMaskForcedOpen, ((System.Windows.Forms.HelpNavigator)(resources.GetObject("_ActionMaskForcedOpen.HelpNavigator"))));
             this._helpProvider.SetHelpString(this._ActionMaskForcedOpen, resources.GetString("_ActionMaskForcedOpen.HelpString"));
-            this._ActionMaskForcedOpen.Mask = ((uint)(1u));
+            this._ActionMaskForcedOpen.Mask = ((short)(1));
             this._ActionMaskForcedOpen.Name = "_ActionMaskForcedOpen";
             this._ActionMaskForcedOpen.ShowExecuteButton = true;
             this._helpProvider.SetShowHelp(this._ActionMaskForcedOpen, ((bool)(resources.GetObject("_ActionMaskForcedOpen.ShowHelp"))));

@@ -128,6 +128,12 @@ namespace TelmeVan.AccessUI
         /// </summary>
         protected List<PluginPointDeviceLink> LinkedDevices { get; set; }
 
+        /// <summary>Shows the list view's items as the view menu chose (icons, list or details).</summary>
+        public void SetListViewViewState(View state)
+        {
+            _listViewItems.View = state;
+        }
+
         #region What the windows fill in
 
         /// <summary>

@@ -183,10 +183,10 @@ namespace TelmeVan.AccessUI
     /// Get the default icon from the shared 32X32 icon image list for the current MDI child 
     /// </summary>
     /// <returns></returns>
-    private Icon GetDefaultIconfromImageList(ImageList imgList)
+    private System.Drawing.Icon GetDefaultIconfromImageList(ImageList imgList)
     {
       // The resource icon is returned if the lookup or the conversion fails.
-      Icon rtnIcon = ResUI.PhotoRecallDefaultIcon;
+      System.Drawing.Icon rtnIcon = ResUI.PhotoRecallDefaultIcon;
       IntPtr handle = IntPtr.Zero;
 
       try 
@@ -206,9 +206,9 @@ namespace TelmeVan.AccessUI
         // returned icon invalid.
         handle = tempBitmap.GetHicon();
 
-        Icon tmpIcon = System.Drawing.Icon.FromHandle(handle);
+        System.Drawing.Icon tmpIcon = System.Drawing.Icon.FromHandle(handle);
 
-        rtnIcon = new Icon(tmpIcon, 32, 32);
+        rtnIcon = new System.Drawing.Icon(tmpIcon, 32, 32);
 
       } catch (System.Exception radn) {
         Trace.WriteLine(radn.Message, radn.Source);

@@ -1525,7 +1525,7 @@ namespace TelmeVan.Access.Common
         public static void SendUserActionTransaction(
             Dictionary<short, List<short>> deviceDictionary,
             short transCode,
-            MercurySCPTransSrcType sourceType,
+            MercurySCPTransSrcType sourceType = MercurySCPTransSrcType.tranSrcACR,
             IDIdentity userIdentity = null,
             string computerName = "",
             ITransactionHandlingServices transactionHandlingClient = null,

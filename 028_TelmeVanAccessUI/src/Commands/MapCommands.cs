@@ -585,7 +585,7 @@ namespace TelmeVan.AccessUI.Commands
                     comm.CommandText = "SELECT DATEDIFF(minute, GETUTCDATE(), GETDATE())";
                     int svrOffset = (int)comm.ExecuteScalar();
                     conn.Close();
-                    TimeZone tz = System.TimeZone.CurrentTimeZone;
+                    System.TimeZone tz = System.TimeZone.CurrentTimeZone;
                     TimeSpan utcOffset = tz.GetUtcOffset(DateTime.Now);
 
                     // The stored value is the server clock's offset from UTC minus this machine's

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using TelmeVan.Extensions;
@@ -37,6 +38,11 @@ namespace TelmeVan.Access.Common.ReplyClasses
         public short OemCode { get; set; }
         public short EncConfig { get; set; }
         public short EncKeyStatus { get; set; }
+
+        /// <summary>The board's inputs, outputs and readers with their states, as the status service lists them (ID_Status_404_Inputs/_Outputs/_Readers).</summary>
+        public List<DatabaseIdStatus> StatusReturnInputList { get; set; } = new List<DatabaseIdStatus>();
+        public List<DatabaseIdStatus> StatusReturnOutputList { get; set; } = new List<DatabaseIdStatus>();
+        public List<DatabaseIdStatus> StatusReturnReaderList { get; set; } = new List<DatabaseIdStatus>();
 
         public SCPReplySIOStatusReport()
         {

@@ -88,40 +88,7 @@ namespace TelmeVan.AccessUI.Actions.Global
         /// </summary>
         private Dictionary<short, List<short>> GetControllerDoorsToAffect()
         {
-            // The group's doors are reread from the database on every action. A change to group
-            // membership applies from the next click without reopening the form.
-            var controllerDoorsDictionary = new Dictionary<short, List<short>>();
-            using (var dac = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
-            {
-                // Doors are joined to group membership on ACR_ID. The filter uses both the
-                // namespace and the group node ID, so a node ID that appears in another namespace
-                // does not pull in its doors.
-                var doorsSelectedQuery = from doors in dac.AccessControlReaders
-                                         join globalPoints in dac.GlobalGroupPoints on doors.ACR_ID equals globalPoints.GlobalGroupPoint_ID
-                                         where globalPoints.NameSpace_ID == _doorGroup.NameSpaceID
-                                             && globalPoints.GlobalGroup_ID == _doorGroup.Node_ID
-                                         select doors;
-
-                // SCP_ID and Mercury_ACR_Index are read with .Value. A door row with either column
-                // null throws InvalidOperationException, and the whole action fails.
-                foreach (AccessControlReader dbAcr in doorsSelectedQuery)
-                {
-                    // Door indexes are grouped by controller ID so each controller's doors can be
-                    // handled together. The result is a new dictionary on each call, and it is
-                    // empty when the group has no doors.
-                    if (controllerDoorsDictionary.ContainsKey(dbAcr.SCP_ID.Value))
-                    {
-                        controllerDoorsDictionary[dbAcr.SCP_ID.Value].Add(dbAcr.Mercury_ACR_Index.Value);
-                    }
-                    else
-                    {
-                        var list = new List<short>();
-                        list.Add(dbAcr.Mercury_ACR_Index.Value);
-                        controllerDoorsDictionary.Add(dbAcr.SCP_ID.Value, list);
-                    }
-                }
-            }
-            return controllerDoorsDictionary;
+            return CustomCommand.CustomCommandHelper.GetControllerDoorsToAffect(_doorGroup);
         }
 
         /// <summary>
