@@ -19,7 +19,13 @@ namespace TelmeVan.AccessUI
 
       /// <summary>Copy the node.</summary>
       /// <seealso cref="TelmeVan.AccessUI.LinkNodeResult"/>
-      Copy
+      Copy,
+
+      /// <summary>The node's object was read again after a change elsewhere.</summary>
+      Updated,
+
+      /// <summary>The node's object no longer exists.</summary>
+      Deleted
    }
 
    /// <summary>

@@ -19,5 +19,9 @@ namespace TelmeVan.Licensing
         YOUGetItFirst = 12,
         LegacyOEMSupport = 13,
         PremiSysRestApi = 14,
+
+        // The muster zone option of the access areas: the next free number (EnabledFeatures
+        // lists every member, so it takes no other member's number).
+        EmergencyMuster = 15,
     }
 }

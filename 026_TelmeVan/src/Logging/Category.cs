@@ -17,6 +17,17 @@ namespace TelmeVan.Logging
         DataAccess = 7,
         DataUpdate = 8,
         HardwareDownload = 9,
-        ServerLog = 10
+        ServerLog = 10,
+
+        // The names the access UI logs under for the categories above.
+        Info = General,
+        AccessDatabase = DataUpdate,
+        CONFIGURATION = DataUpdate,
+        EventGeneration = DataUpdate,
+        Schedule = DataUpdate,
+        ManagementAction = HardwareDownload,
+        OPERATION = HardwareDownload,
+        Panel = HardwareDownload,
+        User = HardwareDownload
     }
 }

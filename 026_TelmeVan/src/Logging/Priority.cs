@@ -8,6 +8,8 @@ namespace TelmeVan.Logging
         Low = 1,
         Information = Low,
         Medium = 5,
+        // The name the access UI logs its ordinary messages under.
+        Normal = Medium,
         High = 10
     }
 }

@@ -11,6 +11,15 @@ namespace TelmeVan.Premisys
         Door = 3,
         AlarmPointGroup = 4,
         ElevatorFloorGroup = 5,
-        Unknown = 6
+        Unknown = 6,
+
+        // The names the access UI uses for the group types above.
+        MonitorPoints = MonitorPoint,
+        ControlPoints = ControlPoint,
+        Elevators = Elevator,
+        Doors = Door,
+        AlarmPoints = AlarmPointGroup,
+        ElevatorFloor = ElevatorFloorGroup,
+        ElevatorFloors = ElevatorFloorGroup
     }
 }

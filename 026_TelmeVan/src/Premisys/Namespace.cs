@@ -505,6 +505,15 @@ namespace TelmeVan.Premisys
         /// Namespace Id for Plugin_ASCIICommand.
         /// </summary>
         public const short Plugin_ASCIICommand = 1065;
+
+        /// <summary>
+        /// The namespace a controller's control point collection carries in its transactions (its
+        /// node id is the controller's).
+        /// </summary>
+        public const short ControlPoint = TelmeVan_AccessUI_ControlPointCollection;
+
+        /// <summary>The namespace of a reader's parameters: the reader's.</summary>
+        public const short ReaderParameter = TelmeVan_AccessUI_Reader;
         /// <summary>
         /// One shared instance serves every PropertyChanging call, so listeners always receive an
         /// empty property name and cannot tell which member is about to change.

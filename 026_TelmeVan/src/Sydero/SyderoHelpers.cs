@@ -247,6 +247,10 @@ namespace TelmeVan.Sydero
                 Lebms = 16, // LEMS
                 Lebmb = 17, // LEMB
                 Lebmd = 18, // LEMD
+
+                // The RMRU model the context menu tests for a locally wired lock: the next free
+                // number.
+                RMRU_2_Local = 19,
             }
 
             /// <summary>

@@ -22,7 +22,14 @@ namespace TelmeVan.Types
     public enum AuthenticationType
     {
         Application = 0x1,
-        LDAP = 0x2
+        LDAP = 0x2,
+
+        // The names the access UI compares with the KeystoneAuthMethod setting by their text, so
+        // each keeps a number of its own (the next free ones).
+        ActiveDirectory = 0x3,
+        Hybrid = 0x4,
+        Keystone = 0x5,
+        SQLDB = 0x6
     }
 
     /// <summary>
@@ -33,7 +40,10 @@ namespace TelmeVan.Types
         Unknown = 0x0,
         Clear = 0x1,
         Lockout = 0x2,
-        Lockdown = 0x3
+        Lockdown = 0x3,
+
+        // The name the access UI uses for the mode without restriction.
+        Normal = Clear
     }
 
     public enum CardholderGroupLevelEnum
@@ -69,7 +79,15 @@ namespace TelmeVan.Types
         CardDesign = 0x4,
         Photo = 0x5,
         Signature = 0x6,
-        FileCallUp = 0x7
+        FileCallUp = 0x7,
+
+        // The names the access UI uses for the shares above.
+        Icons = Icon,
+        Images = Map,
+        MapImageLocation = Map,
+
+        // A share on a local absolute path: it has no number above and takes the next free one.
+        LocalAbsolute = 0x8
     }
 
     public enum GroupTypeEnum
@@ -83,7 +101,14 @@ namespace TelmeVan.Types
         Developer = 0x0,
         Imaging = 0x1,
         Access = 0x2,
-        ImagingAccess = 0x3
+        ImagingAccess = 0x3,
+
+        // Editions the access UI compares with the installed product; they have no number above
+        // and take the next free ones.
+        Design = 0x4,
+        Enterprise = 0x5,
+        Masterstation = 0x6,
+        SE = 0x7
     }
 
     public enum LogicOperatorEnum

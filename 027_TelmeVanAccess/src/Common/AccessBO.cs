@@ -656,7 +656,9 @@ namespace TelmeVan.Access.Common
             Mercury,
             Id9000,
             Schlage,
-            RackArmor
+            RackArmor,
+            // The board type the input dialog tests to leave board supervision off.
+            SGS
         };
 
         protected static BoardType DetermineBoardType(SIOType sioType)

@@ -20,5 +20,18 @@ public enum AccessPointStatusType
     HeldOpenMasked = 32,
     HeldOpenAndMasked = HeldOpen | HeldOpenMasked,
     HeldOpenPreAlarm = 64,
-    ExtendedHeldOpen = 128
+    ExtendedHeldOpen = 128,
+
+    // The name the map icons use for a door held open.
+    ProppedDoorStatus = HeldOpen,
+
+    // States the map icons read from the access point status word that have no bit above; they
+    // take the next free bits.
+    ScheduleActiveStatusMask = 256,
+    ScheduleActiveMask = 512,
+    ContactClosureStatus = 1024,
+    EntranceDelayStatus = 2048,
+    ReservedStatus = 4096,
+    AntiPassbackStatusMask = 8192,
+    PendingExitApbStatus = 16384
 }

@@ -43,5 +43,39 @@ public enum ActionTypes : short
     DisplayMap = 128,
     FileCallUp = 129,
     Building = 130,
-    EngageOnlineDoor = 131
+    EngageOnlineDoor = 131,
+
+    // The names the access UI's global actions use for the types above.
+    MonitorPointDisable = MonitorPointMask,
+    ControlPointActivate = ControlPointControl,
+    AcrInhibitDoorHeld = HeldOpenMask,
+    AcrActivateNoDelayUnlock = ACRUnlock,
+    RunTriggerProcedure = Procedure,
+    TimeZoneActivate = TimeZoneCmd,
+    SetOutputPattern = TimeZoneCmd,
+    ApbAreaSetLevel = AccessAreaControl,
+    GrantAccess = AccessAreaControl,
+    UnlockDoor = AccessAreaControl,
+    AlarmPointGroupEnable = MonitorPointGroupSet,
+    InvokePopupResource = DisplayMap,
+    OnlineLockUnlock = EngageOnlineDoor,
+
+    // Actions the access UI names that have no number above; they take the next free numbers
+    // after SetOperatingMode.
+    MonitorPointEnable = 28,
+    MonitorPointActivateAccessModeAlarmGuardMode = 29,
+    MonitorPointActivateAlarmGuardMode = 30,
+    ControlPointDeactivate = 31,
+    ControlPointPulse = 32,
+    ControlPointLatch = 33,
+    ControlPointValve = 34,
+    ControlPointReturn = 35,
+    AcrPulseTimedDeactivation = 36,
+    AcrActivateLatchLock = 37,
+    AcrActivateTimedLock = 38,
+    ElevatorProg = 39,
+    TimeZoneDeactivate = 40,
+    AlarmPointGroupDisable = 41,
+    OnlineLockDriveOpen = 42,
+    OnlineLockLock = 43,
 }

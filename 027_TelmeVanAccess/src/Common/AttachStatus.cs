@@ -10,5 +10,9 @@ public enum AttachStatus : short
     /// Value 3 is the bitwise OR of Primary (1) and Alternate (2).
     /// </summary>
     AttachedBoth = 3,
-    Unspecified = 4
+    Unspecified = 4,
+
+    // The names the access UI uses for a panel attached to no service.
+    AttachNo = NotAttached,
+    Detached = NotAttached
 }

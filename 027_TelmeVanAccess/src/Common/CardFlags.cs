@@ -15,5 +15,8 @@ public enum CardFlags : short
     ExemptCard = 16,
     NoAntipassback = 32,
     DoNotUseCounts = 64,
-    DoNotUseCurrentCounts = 128
+    DoNotUseCurrentCounts = 128,
+
+    // The name the card object gives the lowest bit.
+    Bit0 = ActiveCard
 }

@@ -21,5 +21,22 @@ public enum ChangeStatuses
     Mask = 16,
     EntryExitDelay = 32,
     EntryDelay = 64,
-    NotAttached = 128
+    NotAttached = 128,
+
+    // The names the access UI uses for the codes and flags above: the low three bits hold the
+    // code (0 secure, 1 alarm, above that a fault).
+    StatusMask = SupervisoryFault,
+    SupervisoryFaultCodes = SupervisoryFault,
+    SecureStatus = Inactive,
+    AlarmStatus = Active,
+    HardFault = SupervisoryFault,
+    ShortClosed = Short,
+    Masked = Mask,
+    Disabled = Mask,
+
+    // Door states the map icons test that have no bit above; they take the next free bits.
+    Propped1 = 256,
+    Propped2 = 512,
+    Unlocked = 1024,
+    Locked = 2048
 }

@@ -17,5 +17,25 @@ public enum CommType : short
     Disabled_ModemDialIn = 258,
     Disabled_ModemDualDialing = 259,
     Disabled_NetworkOut = 260,
-    Disabled_NetworkIn = 261
+    Disabled_NetworkIn = 261,
+
+    // The names the access UI's channel and controller dialogs use for the types above.
+    RS232 = Serial,
+    ModemSerial = Serial,
+    DialOutOnly = ModemDialOut,
+    ModemTapiIo = ModemDialOut,
+    DialIn = ModemDialIn,
+    ModemTapiObj = ModemDialIn,
+    DialInOut = ModemDualDialing,
+    TCPIP = NetworkOut,
+    TcpIp = NetworkOut,
+    Network = NetworkOut,
+    Ethernet = NetworkOut,
+    TcpEmbedded = NetworkOut,
+    EthernetProcTCP = NetworkIn,
+    Virtual = NetworkIn,
+    TcpSerialEncapsulation = NetworkIn,
+
+    // A direct link that has no number above; it takes the next free number.
+    DirectComm = 6,
 }

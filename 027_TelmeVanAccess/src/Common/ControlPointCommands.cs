@@ -8,5 +8,10 @@ public enum ControlPointCommands : short
     Off = 1,
     On = 2,
     SinglePulse = 3,
-    RepeatingPulse = 4
+    RepeatingPulse = 4,
+
+    // The names the access UI's group commands use for the commands above.
+    CommandTurnOff = Off,
+    CommandTurnOn = On,
+    CommandPulse = SinglePulse
 }

@@ -9,5 +9,9 @@ public enum DownloadLogLevel
     /// Zero is the summary level, which the default value gives.
     /// </summary>
     summary = 0,
-    detail = 1
+    detail = 1,
+
+    // The names the download dialog uses for the two levels.
+    Summary = summary,
+    Detailed = detail
 }

@@ -7,5 +7,8 @@ public enum EngageReaderSensitivity
     /// </summary>
     Normal,
     High,
-    Max
+    Max,
+
+    // The lowest setting the lock dialog offers: the next free number.
+    Low
 }

@@ -8,5 +8,8 @@ public enum IconPosition
     UpperLeft = 1, 
     UpperRight = 0,
     LowerLeft = 3,
-    LowerRight = 2
+    LowerRight = 2,
+
+    // The name the global groups use for the lower right corner.
+    BelowRight = LowerRight
 }

@@ -7,5 +7,9 @@ public enum LabelPosition
     /// </summary>
     Above = 2,
     Below = 3,
-    None = 1
+    None = 1,
+
+    // The names the map icons use for no label.
+    Hidden = None,
+    Off = None
 }

@@ -35,9 +35,28 @@ namespace TelmeVan.Access.Common
         EngageSc = 19,
         EngageLe = 20,
         EngageRmru = 21,
-        EngageCte = 22
+        EngageCte = 22,
         //Choosing not to start the numbers in a new range since there are some doubts in the
         //map manager code assuming the numbers are in a sequence.
+
+        // Types the map code names that have no number above; they go on from 23.
+        EngageSite = 23,
+        EngageAccessLevel = 24,
+        EngageHoliday = 25,
+        EngageReusableHoliday = 26,
+        EngageTimePeriod = 27,
+        DrillDownFloorPlan = 28,
+
+        // The names the map code uses for the types above.
+        Default = Unspecified,
+        DoorPoint = Door,
+        ElevatorPoint = Elevator,
+        PluginLinkIcon = Plugin,
+        Scp = SCP,
+        Sio = SIO,
+        Cabinet_MapIcon = Cabinet,
+        LinkedRack = Cabinet,
+        MonitorPointGroup = MonitorPointGlobalGroup,
     }
 
     /// <summary>
@@ -119,6 +138,36 @@ namespace TelmeVan.Access.Common
         MercSCPReplyTrigger = 117,              // Reply data to request for Trigger Record
         MercSCPReplyCard = 5304,                // Reply data to request for Card/Credential Record
         MercSCPReplyMemRead = 1851,              // Reply data to request for Memory Read
+
+        // The names the access UI's status filters use for the replies above.
+        MercuryReplyPanelStatus = MercSCPReplyCommStatus,
+        SCPStatusReport = MercSCPReplyCommStatus,
+        IDReport = MercSCPReplyIDReport,
+        MasterSCPIDReport = MercSCPReplyIDReport,
+        SCPIDReported = MercSCPReplyIDReport,
+        statusIdReport = MercSCPReplyIDReport,
+        SIOStatusReport = MercSCPReplySrSio,
+        SIO_STATUS_REPORT = MercSCPReplySrSio,
+        SrSIO = MercSCPReplySrSio,
+        Cabinet = MercSCPReplySrMp,
+        Monitor = MercSCPReplySrMp,
+        ReportStatus2 = MercSCPReplySrMp,
+        SR_MONITORPOINT = MercSCPReplySrMp,
+        StatusMp = MercSCPReplySrMp,
+        ControlPointReport = MercSCPReplySrCp,
+        ControlPointStatus = MercSCPReplySrCp,
+        Input = MercSCPReplySrCp,
+        SrOP = MercSCPReplySrCp,
+        EngageCardReaderStatusRequestReply = MercSCPReplySrAcr,
+        MTSRP_TYPE_SR_ACR = MercSCPReplySrAcr,
+        SrAcr = MercSCPReplySrAcr,
+        StatusAcr = MercSCPReplySrAcr,
+        Strike = MercSCPReplySrAcr,
+        StatusTz = MercSCPReplySrTz,
+        TimezoneStatus = MercSCPReplySrTz,
+        MonitorStatusReport = MercSCPReplySrMpg,
+        SrAAG = MercSCPReplySrArea,
+        SrArea = MercSCPReplySrArea,
     }
 
     /// <summary>
@@ -191,6 +240,73 @@ namespace TelmeVan.Access.Common
         Panel = tranSrcACR,
         transSrcResidentDoor = 133,
         transSrcSite = 134,
+
+        // The names the access UI uses for the sources above.
+        AccessArea = tranSrcArea,
+        AccessCard = tranSrcACR,
+        AccessControlReader = tranSrcACR,
+        AccessControlSystemCheck = tranSrcClientSystem,
+        AccessPoint = tranSrcACR,
+        ACRRelay = tranSrcAcrDoor,
+        AcrAlternateTamper = tranSrcAcrTmprAlt,
+        AcrRex0 = tranSrcAcrRex0,
+        AcrRex1 = tranSrcAcrRex1,
+        AcrTamper = tranSrcAcrTmpr,
+        AlarmPointGroup = tranSrcMPG,
+        ApplicationLoginInstance = tranSrcLoginService,
+        Building = transSrcBuilding,
+        Cabinet = tranSrcCabinet,
+        ControlPoint = tranSrcCP,
+        Controller = tranSrcScpCom,
+        ControllerId = tranSrcScpLcl,
+        DOOR = tranSrcACR,
+        Gateway = transSrcNdeGateway,
+        GatewayGeneral = transSrcNdeGateway,
+        GlobalTriggerProcedure = tranSrcProcedure,
+        IdentiCAB = tranSrcCabinet,
+        IoBoardCabinetTamper = tranSrcSioTmpr,
+        IoBoardPowerMonitor = tranSrcSioPwr,
+        MonitorPoint = tranSrcMP,
+        MTSRC_TYPE_USER_ACTION_ACCESS = tranSrcACR,
+        Scp = tranSrcScpCom,
+        SCP_TRANSACTION_SRC_CONTROL_POINT = tranSrcCP,
+        SCPTransSrcMonitorPoint = tranSrcMP,
+        SIOTamperedWith = tranSrcSioTmpr,
+        Site = transSrcSite,
+        SiteIOBoard = tranSrcSioCom,
+        STS_MONITORPOINT = tranSrcMP,
+        TimeSchedule = tranSrcTimeZone,
+        TimeZone = tranSrcTimeZone,
+        Trigger = tranSrcTrigger,
+        TriggerProcedures = tranSrcProcedure,
+        UINTypeCabinet = tranSrcCabinet,
+
+        // Sources the access UI names that have no number above; they take the next free numbers.
+        Any = 135,
+        Manual = 136,
+        NA = 137,
+        Onboard_Controller = 138,
+        IOBoard = 139,
+        UserGroup = 140,
+        AcrPair = 141,
+        Reader = 142,
+        Elevator = 143,
+        ElevatorFloor = 144,
+        ElevatorReader = 145,
+        TempFixedAccessLevel = 146,
+        TempElevatedAccessLevel = 147,
+        TimeBasedAntiPassback = 148,
+        AntiPassbackReset = 149,
+        TempFixedTimeZone = 150,
+        OutputRelay = 151,
+        AuxRelayModule = 152,
+        SIOAntiPassbackReset = 153,
+        WatchdogTimer = 154,
+        SwitchChan = 155,
+        SingleCtrlReader = 156,
+        SiteIOControl = 157,
+        SiteIOInput = 158,
+        SiteIOOutput = 159,
     }
 
     /// <summary>
@@ -518,6 +634,8 @@ namespace TelmeVan.Access.Common
         SetDaylightSavings = MercuryCmdScpDaylight,
         SetSCPDateAndTime302 = MercuryCmdTime,
         Sio_Network = MercuryCmdNewtworkSio,
+        CMND_CREATE_CARD = MercuryCmdAdbCardI64DTic32A128FF,
+        CMND_DELETE_CARD = MercuryCmdCardDelete,
     }
 
 }

@@ -61,7 +61,9 @@ namespace TelmeVan.Access.Common
         MPNonLatching = 1,
         MPLatching = 2,
         // Read where the panel's OnlineStatus is cast to a mode: PanelOffline.
-        Offline = OnlineStatus.PanelOffline
+        Offline = OnlineStatus.PanelOffline,
+        // The name the monitor point dialog uses for the normal mode.
+        Standard = MPNormal
     }
 
     public enum StrikeModes : short
@@ -204,6 +206,37 @@ namespace TelmeVan.Access.Common
         CardNotOnFile = tranTypeCardBin,
         Anti = tranTypeCardBcd,
         tranTypeBio = tranTypeBio1,
+
+        // The names the access UI uses for the transaction types above.
+        Communication = tranTypeSys,
+        SCPTransScp = tranTypeSys,
+        IoBoardCommunications = tranTypeSioComm,
+        SCPTransSio = tranTypeSioComm,
+        AccessGranted = tranTypeCardFull,
+        UserAccess = tranTypeCardFull,
+        AccessDenied = tranTypeCardID,
+        CoS = tranTypeCoS,
+        Change = tranTypeCoS,
+        Monitor = tranTypeCoS,
+        AcrDoorPoint = tranTypeCoSDoor,
+        CommandInput = tranTypeCoSDoor,
+        Input = tranTypeCoSDoor,
+        Keypad = tranTypeUserCmnd,
+        UserCommands = tranTypeUserCmnd,
+        AcrMode = tranTypeAcr,
+        MonitorPointGroup = tranTypeMpg,
+        Use = tranTypeUseLimit,
+        SCPTransSecurityRisk = tranTypeSecurityRisk,
+
+        // Transaction types the access UI names that have no number above; they take the next
+        // free numbers after transTypeCheckIn.
+        UserPasswordVerified = 196,
+        UserDurationTimeout = 197,
+        CabinetBusy = 198,
+        CabinetUnlockTimerQueued = 199,
+        EndVaultRequest = 200,
+        MonitorPointActiveEvent = 201,
+        MonitorPointClearEvent = 202,
     }
 
     /// <summary>
@@ -251,7 +284,40 @@ namespace TelmeVan.Access.Common
         Global = 2,
         AccessSetting = 3,
         DeviceDrivers = 4,
-        NdeHardware = 5
+        NdeHardware = 5,
+
+        // The names the access UI's objects give the tree they sit in; map icons sit in none.
+        Device = Hardware,
+        Devices = Hardware,
+        ControlTree = Hardware,
+        Default = Hardware,
+        ElevatorFloor = Hardware,
+        Panel_Tree = Hardware,
+        System = Hardware,
+        Unset = Hardware,
+        GlobalSetup = Global,
+        GLOBAL_TREE = Global,
+        Links = Global,
+        SiteTree = Global,
+        AccessComponent = AccessSetting,
+        AccessType = AccessSetting,
+        Area = AccessSetting,
+        Data = AccessSetting,
+        Icons = AccessSetting,
+        Location = AccessSetting,
+        Map = AccessSetting,
+        PhotoRecall = AccessSetting,
+        Schedule = AccessSetting,
+        Standard = AccessSetting,
+        User = AccessSetting,
+        UserLevels = AccessSetting,
+        LockWorks = NdeHardware,
+        Child = NdeHardware,
+        HardwareGateway = NdeHardware,
+        Passage = NdeHardware,
+        Reader = NdeHardware,
+        Leaf = NotApplicable,
+        ListView = NotApplicable,
     }
 
     public enum SIOType : short
@@ -293,6 +359,42 @@ namespace TelmeVan.Access.Common
         WiQGateway = 180,
         SchlagePIMAD300 = 32101,
         RalvariaVirtualBoard = 32201,
+
+        // The names the access UI uses for the board types above.
+        MercFourReaderInputsSchlage = SchlagePIM,
+        ENGAGELockRev = SchlagePIMAD300,
+        MercuryOneReader = Gateway,
+        RE104_RACKARMOR_RA104 = OnBoard_RACKARMOR,
+
+        // Board types the access UI names that have no number above; they take the next free
+        // numbers after WiQGateway.
+        ACR8 = 181,
+        ACR8_V3 = 182,
+        ACR8_V4 = 183,
+        Ccms400OutboardIo = 184,
+        Celsius = 185,
+        Celsius8Int = 186,
+        CelsiusV2 = 187,
+        Ctana2IpReader = 188,
+        CtanaHidSeceraReaderModule = 189,
+        Desfire16R1 = 190,
+        MaximumGateway = 191,
+        MercuryLNL300x = 192,
+        ODIN = 193,
+        Olc = 194,
+        OnboardReaders = 195,
+        P2000 = 196,
+        RE104 = 197,
+        SIO_EXPANSION_READER_BOARD = 198,
+        SIO_INTERLOGIX_PEGASUS = 199,
+        SIO_ON_BOARD = 200,
+        SIO_ON_BOARD_16_READER = 201,
+        SIO_POE_ERIO_8U = 202,
+        SIO_POE_ONE_DOOR_READER_BOARD = 203,
+        SIO_POE_SWITCH5 = 204,
+        SchlageLEBEthernet = 205,
+        ScpOldOutboardIo = 206,
+        ScpOutboardIo = 207,
     }
 
     /// <summary>
@@ -316,6 +418,64 @@ namespace TelmeVan.Access.Common
         EP4502 = 11,          //"EP-4502";
         TEL = 128,          //"TEL";
         RACK_ARMOR = 129,          //"RACK_ARMOR"
+
+        // The names the access UI's controller dialogs use for the models above.
+        ICS = MSICS,
+        MercuryEdgeEvolutionLP1501 = LP1501,
+        MercuryEdgeEvolutionLP1502 = LP1502,
+        RackArmor = RACK_ARMOR,
+        Telsaris = TEL,
+
+        // Models the controller dialogs name that have no number above; they take the next free
+        // numbers from 12 on.
+        DualReader = 12,
+        DualReaderUpgradableToQuadReader = 13,
+        Duplex = 14,
+        DynaLock_1211X = 15,
+        EXPANSION_READER_BOARD = 16,
+        EightDoorIO = 17,
+        GCM_IO1 = 18,
+        GCM_IO2 = 19,
+        GatewayInterface = 20,
+        HoneywellVision = 21,
+        Keypad = 22,
+        M2FourReader = 23,
+        M5 = 24,
+        M5PoE = 25,
+        MercGateway = 26,
+        Mercury = 27,
+        MercuryV2 = 28,
+        Mx = 29,
+        Network = 30,
+        OSDPLector = 31,
+        OSDPLector2 = 32,
+        Other = 33,
+        P16ForThirdpart = 34,
+        PC = 35,
+        PCX = 36,
+        PCX_TWOFORONE = 37,
+        POE_ONE_DOOR_CONTROLLER = 38,
+        QuadReader = 39,
+        R13 = 40,
+        R16 = 41,
+        RalvariaEnergyManager = 42,
+        S3000_E4 = 43,
+        S3000_E8 = 44,
+        S300_One_Reader = 45,
+        S300_One_Reader_Ten_Aux = 46,
+        S300_Two_Readers = 47,
+        S300_Two_Readers_Eight_Aux = 48,
+        S300_Two_Readers_Four_Aux = 49,
+        S300_Two_Readers_Ten_Aux = 50,
+        S3030 = 51,
+        Scp22x = 52,
+        Sp = 53,
+        Standard = 54,
+        TripleReader = 55,
+        Turnstile = 56,
+        Type20Controller = 57,
+        Type20ControllerV2 = 58,
+        Undefined = 59,
     }
 
     /// <summary>

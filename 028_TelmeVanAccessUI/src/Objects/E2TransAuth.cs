@@ -12,7 +12,15 @@ namespace TelmeVan.AccessUI.Objects
         BackMomentaryUnlock  = 5,
         BackUnlock           = 6,
         BackLock             = 7,
-        BackLockout          = 8
+        BackLockout          = 8,
+
+        // The names the cabinet context menu uses for the codes above.
+        RM1_FRONT_TIMED_UNLOCKED = FrontMomentaryUnlock,
+        RM1_FRONT_UNLOCKED       = FrontUnlock,
+        RM1_FRONT_SECURED        = FrontLock,
+        RM2_BACK_TIMED_UNLOCKED  = BackMomentaryUnlock,
+        RM2_BACK_UNLOCKED        = BackUnlock,
+        RM2_BACK_SECURED         = BackLock
     }
 
     /// <summary>
@@ -39,7 +47,12 @@ namespace TelmeVan.AccessUI.Objects
         DisableCipher     = 22,
         EnableCipher      = 23,
         ClearModeTrig     = 24,
-        SetModeTrig       = 25
+        SetModeTrig       = 25,
+
+        // The names the access UI uses for the modes above.
+        Disabled          = Disable,
+        Unlocked          = Unlock,
+        FacilityCodeOnly  = FacilityCode
     }
 
     /// <summary>
@@ -52,6 +65,13 @@ namespace TelmeVan.AccessUI.Objects
         ThirtySeconds = 30,
         TwoMinutes = 120,
         ThreeMinutes = 180,
-        FourMinutes = 240
+        FourMinutes = 240,
+
+        // The names the cabinet context menu uses for the times above.
+        Five = FiveSeconds,
+        Thirty = ThirtySeconds,
+        Two = TwoMinutes,
+        Three = ThreeMinutes,
+        Four = FourMinutes
     }
 }

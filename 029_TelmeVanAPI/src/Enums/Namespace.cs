@@ -28,5 +28,8 @@ namespace TelmeVan
         AccessAreaDetectorPointACR = -8,
         RandomWeightedProcedure = -9,
         TriggerVar = -10,
+
+        // Namespace ids from 1000 on belong to plug-ins (see 027's LinkNode).
+        Plugin = 1000,
     }
 }

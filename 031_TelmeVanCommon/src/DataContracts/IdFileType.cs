@@ -60,6 +60,10 @@ namespace TelmeVan.Common.DataContracts {
         /// <para xml:lang="en">Arvhive.</para>
         /// </summary>
         [EnumMember]
-        Archive
+        Archive,
+
+        // The names the access UI uses for the sound files; they stay out of the contract.
+        Sounds = Sound,
+        eSound = Sound
     }
 }

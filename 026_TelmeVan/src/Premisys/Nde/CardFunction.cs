@@ -16,5 +16,14 @@ namespace TelmeVan.Premisys.Nde
         CtAuxToggle,
         CtMainAuxToggle,
         CtMainAuxPassThru,
+
+        // The names the access UI's card dialog uses for the functions above.
+        Main = Normal,
+        DeleteAndAlarm = DeleteWithAlarm,
+        Aux_Latch = CtAuxUnlock,
+        Aux_Momentary = CtMainAuxUnlock,
+        Aux_Toggle = CtAuxToggle,
+        Main_Aux_Toggle = CtMainAuxToggle,
+        Main_Aux_Latch = CtMainAuxPassThru,
     }
 }

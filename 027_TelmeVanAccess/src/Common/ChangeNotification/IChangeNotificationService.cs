@@ -68,6 +68,9 @@ namespace TelmeVan.Access.Common.ChangeNotification
         
         [System.Runtime.Serialization.EnumMemberAttribute()]
         Delete = 2,
+
+        // The name the gateway uses for an update.
+        Modification = Update,
     }
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
@@ -86,5 +89,10 @@ namespace TelmeVan.Access.Common.ChangeNotification
         
         [System.Runtime.Serialization.EnumMemberAttribute()]
         HardwareStatus = 3,
+
+        // The names the access UI uses for the notifications above: lockdown's building mode
+        // changes and a hardware state change.
+        HomeNotification = BuildingMode,
+        HardwareStateUpdate = HardwareStatus,
     }
 }

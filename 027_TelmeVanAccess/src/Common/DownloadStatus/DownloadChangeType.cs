@@ -7,6 +7,12 @@ namespace TelmeVan.Access.Common.DownloadStatus
     {
 
         NoChange,
-        DownloadRequired
+        DownloadRequired,
+
+        // The names the access UI's global objects set for the two results above.
+        None = NoChange,
+        HardwareOnlyUpdate = DownloadRequired,
+        Procedure = DownloadRequired,
+        TimeMode = DownloadRequired
     }
 }

@@ -11,6 +11,10 @@ namespace TelmeVan.Access.Common.DownloadStatus
         Header = 0,
         SubHeader = 1,
         Success = 2,
-        Failure = 3
+        Failure = 3,
+
+        // The names the controller download log uses for the results above.
+        OperationSuccess = Success,
+        OperationFailed = Failure
     }
 }

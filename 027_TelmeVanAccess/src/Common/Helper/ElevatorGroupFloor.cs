@@ -12,7 +12,16 @@ namespace TelmeVan.Access.Common.Helper
         /// <summary>
         /// The numeric values are explicit, so reordering the members does not change them.
         /// </summary>
-        public enum FloorType { AllFloors = 0, ElevatorFloors = 1, SingleFloor = 2}
+        public enum FloorType
+        {
+            AllFloors = 0, ElevatorFloors = 1, SingleFloor = 2,
+
+            // The names the access UI's unlock controls use for the scopes above.
+            All_Floors = AllFloors, Public_Floors = ElevatorFloors, Unlock_Floor = SingleFloor,
+
+            // A floor reached through an output of its own: the next free number.
+            AssociatedOutput = 3
+        }
 
         public short ScpId { get; set; }
         public Int16 FloorNumber { get; set; }

@@ -13,5 +13,10 @@ namespace TelmeVan.Access.Common.Helper
         Off = 500,
         On = 501,
         Normal = 502,
+
+        // States the access UI starts a point or a roll-up with before a status is known; they
+        // have no number above and take the next free ones.
+        Unknown = 503,
+        Unset = 504,
     }
 }

@@ -20,5 +20,14 @@ namespace TelmeVan.Access.Common.ReplyClasses
         MonitorPointGroup = 12,
         AccessArea = 13,
         ScpCommStatus = 14,
+
+        // The names the access UI's lists and groups cache their reports under.
+        Device = ScpId,
+        CommunicationStatus = ScpCommStatus,
+        LanneDex = SioStatus,
+        AcrGroupReport = Door,
+        TimeZone = Timezone,
+        ElevatorFloorStatusReport = Timezone,
+        AsiFloorGroupReport = Timezone,
     }
 }

@@ -19,6 +19,11 @@ namespace TelmeVan.Access.Eventing.PhotoRecall
     {
         Static,
         Dynamic,
-        Both
+        Both,
+
+        // The names the photo recall window uses: a saved configuration is keyed by its id, a
+        // passing one by a new Guid.
+        ById = Static,
+        ByGuid = Dynamic
     }
 }

@@ -20,6 +20,11 @@ namespace TelmeVan.Access.Eventing.PluginDeviceStateUpdate
         PluginDeviceAdded = 1,
         PluginDeviceRemoved = 2,
         PluginDeviceViewAccessRightChanged = 3,
-        Unknown = 4
+        Unknown = 4,
+
+        // The names the access UI uses for the actions above.
+        Added = PluginDeviceAdded,
+        Deleted = PluginDeviceRemoved,
+        AccessPermission = PluginDeviceViewAccessRightChanged
     }
 }

@@ -21,6 +21,15 @@ namespace TelmeVan.Access.Eventing.QueuedCommands
         AddQueuedItem = 1,
         RemoveQueuedItem = 2,
         DownloadController = 3,
-        Unknown = 4
+        Unknown = 4,
+
+        // The names the access UI's status bar uses for the actions above.
+        Queued = AddQueuedItem,
+        Dequeued = RemoveQueuedItem,
+        Purged = DownloadController,
+
+        // A stored command shown again after a restart: it has no number above and takes the next
+        // free one.
+        Retry = 5
     }
 }
