@@ -87,7 +87,7 @@ namespace TelmeVan.AccessUI
     private int _StrikeOutputId = -1;
     protected int _StrikeMinimumTime = DEFAULT_STRIKE_MIN;
     protected int _StrikeMaximumTime = DEFAULT_STRIKE_MAX;
-    protected int _StrikeModeId = (int)Strike.Normal;
+    protected int _StrikeModeId = (int)StrikeModes.Normal;
     private int _DoorInputId = -1;
     private int _DoorHoldOpenTime = DEFAULT_HELD_OPEN;
     private int _Rex0InputId = -1;
@@ -99,9 +99,9 @@ namespace TelmeVan.AccessUI
     private int _AntiPassbackAreaInId = -1;
     private int _AntiPassbackAreaToId = -1;
     private int _AcrControlFlags = (int)ACRControlFlags.Registered;
-    private int _OfflineModeId = (int)ACRMode.Locked;
-    private int _DefaultModeId = (int)ACRMode.Controlled;
-    private int _LedModeId = (int)LEDMode.Active;
+    private int _OfflineModeId = (int)Objects.AcrMode.Locked;
+    private int _DefaultModeId = (int)Objects.AcrMode.Controlled;
+    private int _LedModeId = (int)API.Enums.LedMode.Active;
     private int _PreHeldOpenAlarm = DEFAULT_PREALARM;
     private int _AdaDoorStrikeTime = DEFAULT_ADA_TIME;
     private int _AdaDoorHoldOpenTime = DEFAULT_ADA_DELAY;

@@ -309,7 +309,7 @@ namespace TelmeVan.AccessUI
 
 					// remove log on and log off transaction from the transaction list.
 					// these items are now handled in the SecurityAlarm condition screen.
-					string filter = string.Format("TransactionType_ID = {0} OR TransactionType_ID = {1}", (int)MercuryTransactionType.paLogOn, (int)MercuryTransactionType.paLogOff);                        
+					string filter = string.Format("TransactionType_ID = {0} OR TransactionType_ID = {1}", (int)MercurySCPTransType.paLogOn, (int)MercurySCPTransType.paLogOff);                        
 					// The rows are deleted from the table itself, and view.ToTable() below copies
 					// only the rows that remain.
 					DataRow[] logRows = dtTransaction.Select(filter);
@@ -407,7 +407,7 @@ namespace TelmeVan.AccessUI
 		private bool PopulateTransactionCodesListForCabinet(int sourceType, TransactionDefinition transDef)
 		{
 			if( (MercurySCPTransSrcType)(short)sourceType != MercurySCPTransSrcType.UINTypeCabinet ||
-				 (MercuryTransactionType)(short)transDef.TransactionType != MercuryTransactionType.SimpleStatusChange ||
+				 (MercurySCPTransType)(short)transDef.TransactionType != MercurySCPTransType.SimpleStatusChange ||
 				  !(_AccessObject is AlarmAckTrigger ))
 			{
 				return false;
@@ -422,7 +422,7 @@ namespace TelmeVan.AccessUI
                 // status trigger are hidden.
                 if (_comboSourceItem.SelectedIndex < 1)
                 {
-                    var codeList = (from r in transDef.Items where !(from s in usedCodes where s.SourceType_ID == (short)MercurySCPTransSrcType.MonitorPoint && s.TransactionType_ID == (short)MercuryTransactionType.SimpleStatusChange select s.TransactionCode).Contains((short)r.TransactionCode) select r).ToList();
+                    var codeList = (from r in transDef.Items where !(from s in usedCodes where s.SourceType_ID == (short)MercurySCPTransSrcType.MonitorPoint && s.TransactionType_ID == (short)MercurySCPTransType.SimpleStatusChange select s.TransactionCode).Contains((short)r.TransactionCode) select r).ToList();
                     foreach (TransactionCodeDescriber item in codeList)
                     {
                         _listTransactionCodes.Add(item);
@@ -436,7 +436,7 @@ namespace TelmeVan.AccessUI
                     cabinet.Read();
                 
                     List<short> monitorPointIds = cabinet.GetAllMonitorPointIds();
-                    var codeList = (from r in transDef.Items where !(from s in usedCodes where s.SourceType_ID == (short)MercurySCPTransSrcType.MonitorPoint && s.TransactionType_ID == (short)MercuryTransactionType.SimpleStatusChange && (!s.SourceItemDBID.HasValue || (_comboSourceItem.SelectedIndex > 0 && monitorPointIds.Contains(s.SourceItemDBID.Value))) select s.TransactionCode).Contains((short)r.TransactionCode) select r).ToList();
+                    var codeList = (from r in transDef.Items where !(from s in usedCodes where s.SourceType_ID == (short)MercurySCPTransSrcType.MonitorPoint && s.TransactionType_ID == (short)MercurySCPTransType.SimpleStatusChange && (!s.SourceItemDBID.HasValue || (_comboSourceItem.SelectedIndex > 0 && monitorPointIds.Contains(s.SourceItemDBID.Value))) select s.TransactionCode).Contains((short)r.TransactionCode) select r).ToList();
 
                     foreach (TransactionCodeDescriber item in codeList)
                     {

@@ -651,6 +651,16 @@ namespace TelmeVan.Access.Common
 
         }
 
+        /// <summary>The menu entries of an object's MenuMask, as LinkNode.MenuItem numbers them.</summary>
+        public enum MenuValue
+        {
+            New = LinkNode.MenuItem.Add,
+            Delete = LinkNode.MenuItem.Delete,
+            Download = LinkNode.MenuItem.Download,
+            Monitor = LinkNode.MenuItem.Monitor,
+            Control = LinkNode.MenuItem.Control
+        }
+
         public enum BoardType
         {
             Mercury,

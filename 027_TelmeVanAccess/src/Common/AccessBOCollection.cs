@@ -316,6 +316,15 @@ namespace TelmeVan.Access.Common
         /// </summary>
         public virtual int MenuMask { get { return 3; } }
 
+        /// <summary>The menu entries of a collection's MenuMask, as LinkNode.MenuItem numbers them.</summary>
+        public enum MenuValue
+        {
+            New = LinkNode.MenuItem.Add,
+            Delete = LinkNode.MenuItem.Delete,
+            Monitor = LinkNode.MenuItem.Monitor,
+            Control = LinkNode.MenuItem.Control
+        }
+
         /// <summary>
         /// Indicates the context menu items available when this object is selected in the monitor and control window.
         /// </summary>

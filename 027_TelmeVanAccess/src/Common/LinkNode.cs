@@ -20,6 +20,30 @@ namespace TelmeVan.Access.Common
 
 	public class LinkNode
 	{
+		/// <summary>
+		/// The bits of a node's MenuMask: which menu entries the hardware explorer shows for it.
+		/// A collection starts with Add | Edit (3), an object with Edit | Delete (6), a
+		/// system-generated object with Edit (2).
+		/// </summary>
+		[Flags]
+		public enum MenuItem
+		{
+			Add = 0x001,
+			Edit = 0x002,
+			Delete = 0x004,
+			Refresh = 0x008,
+			Download = 0x010,
+			Firmware = 0x020,
+			DoorElevatorRemove = 0x040,
+			Statistics = 0x080,
+			Diagnostics = 0x100,
+			Monitor = 0x200,
+			Control = 0x400,
+			Global = 0x800,
+			Trigger = 0x1000,
+			Report = 0x2000
+		}
+
 		public string Name { get; set; }
 
 		public string Description { get; set; }

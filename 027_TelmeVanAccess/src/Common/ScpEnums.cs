@@ -70,7 +70,9 @@ namespace TelmeVan.Access.Common
     {
         None = 0,
         Open = 1,
-        Closed = 2
+        Closed = 2,
+        // The name an access control reader starts with.
+        Normal = None
     }
 
     /// <summary>
@@ -226,6 +228,7 @@ namespace TelmeVan.Access.Common
         AcrMode = tranTypeAcr,
         MonitorPointGroup = tranTypeMpg,
         Use = tranTypeUseLimit,
+        SimpleStatusChange = tranTypeCoS,
         SCPTransSecurityRisk = tranTypeSecurityRisk,
 
         // Transaction types the access UI names that have no number above; they take the next
@@ -237,6 +240,8 @@ namespace TelmeVan.Access.Common
         EndVaultRequest = 200,
         MonitorPointActiveEvent = 201,
         MonitorPointClearEvent = 202,
+        paLogOn = 203,
+        paLogOff = 204,
     }
 
     /// <summary>
@@ -476,6 +481,14 @@ namespace TelmeVan.Access.Common
         Type20Controller = 57,
         Type20ControllerV2 = 58,
         Undefined = 59,
+        Omni = 60,
+        Omni2E = 61,
+        Omni2EWNetworking = 62,
+        Omni4E = 63,
+        Omni4EWNetworking = 64,
+        Omni4EPlus = 65,
+        Omni4EPlusWNetworking = 66,
+        RalvariaController = 67,
     }
 
     /// <summary>

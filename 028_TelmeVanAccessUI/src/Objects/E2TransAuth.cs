@@ -52,7 +52,8 @@ namespace TelmeVan.AccessUI.Objects
         // The names the access UI uses for the modes above.
         Disabled          = Disable,
         Unlocked          = Unlock,
-        FacilityCodeOnly  = FacilityCode
+        FacilityCodeOnly  = FacilityCode,
+        Controlled        = Card
     }
 
     /// <summary>

@@ -1448,7 +1448,7 @@ namespace TelmeVan.AccessUI.Security
                         if ((globalTrigger.SourceType_ID.Value ==
                             (short)MercurySCPTransSrcType.AccessControlReader) &&
                             (globalTrigger.TransactionType_ID.Value ==
-                            (short)MercuryTransactionType.AccessGranted))
+                            (short)MercurySCPTransType.AccessGranted))
                         {
                             if (globalTrigger.Argument1.HasValue 
                                 && globalTrigger.Argument2.HasValue

@@ -18,6 +18,9 @@ namespace TelmeVan.API.Enums
         LedMode3 = 3,
         // The name the API client (030) uses; not part of the data contract.
         Empty = Unspecified,
+        // The name an access control reader starts with in the access UI; not part of the data
+        // contract.
+        Active = LedMode1,
         [EnumMember]
         Unspecified = 4
     }

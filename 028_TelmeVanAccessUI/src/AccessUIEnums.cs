@@ -1,0 +1,248 @@
+using System;
+using TelmeVan.Access.Common;
+using TelmeVan.AccessUI.Objects;
+
+namespace TelmeVan.AccessUI
+{
+    // Codes, states and menu bits the access UI's files name and no part numbers. Where another
+    // enum or the code gives the value, the member takes it from there; otherwise it takes the
+    // next free number, as the comments say.
+
+    /// <summary>
+    /// The transaction codes of a server cabinet's inputs, as the cabinet icon reads them: front
+    /// DPI 8 to 10, back DPI 11 to 13, front latch 14 to 16, back latch 17 to 19, front strike 20
+    /// and 21, back strike 22 and 23, top, left and right monitor points 24 to 29. Monitor point
+    /// codes end at doorOpenTimeout (7); the fault codes start after the cabinet's.
+    /// </summary>
+    public enum MercuryTransactionCodeTransactionType
+    {
+        doorOpenTimeout = 7,
+        dpiSecureEntry = 8,
+        dpiUnlockedEntry = 9,
+        dpiLockedEntry = 10,
+        backDpiSecureEntry = 11,
+        backDpiUnlockedEntry = 12,
+        backDpiLockedEntry = 13,
+        frontMechLockClose = 14,
+        frontMechLockOpen = 15,
+        frontMechLockOpenRequest = 16,
+        backMechLockClose = 17,
+        backMechLockOpen = 18,
+        backMechLockOpenRequest = 19,
+        frontElecLockDeactivated = 20,
+        frontElecLockActivated = 21,
+        backElecLockDeactivated = 22,
+        backElecLockActivated = 23,
+        topMonitorPointDeactivated = 24,
+        topMonitorPointActivated = 25,
+        leftMonitorPointDeactivated = 26,
+        leftMonitorPointActivated = 27,
+        rightMonitorPointDeactivated = 28,
+        rightMonitorPointActivated = 29,
+        dmCommumicationFault = 30
+    }
+
+    /// <summary>The days of an ENGAGE time zone's weekday flags, one bit each.</summary>
+    [Flags]
+    public enum WeekdayType
+    {
+        Sunday = 0x01,
+        Monday = 0x02,
+        Tuesday = 0x04,
+        Wednesday = 0x08,
+        Thursday = 0x10,
+        Friday = 0x20,
+        Saturday = 0x40
+    }
+
+    /// <summary>The controller models whose DHCP ranges the controller list reads.</summary>
+    public enum SCPTypeCode
+    {
+        SCPTypeCodeOmni = ScpType.Omni,
+        SCPTypeCodeOmni2E = ScpType.Omni2E,
+        SCPTypeCodeOmni2EWNetworking = ScpType.Omni2EWNetworking,
+        SCPTypeCodeOmni4E = ScpType.Omni4E,
+        SCPTypeCodeOmni4EWNetworking = ScpType.Omni4EWNetworking,
+        SCPTypeCodeOmni4EPlus = ScpType.Omni4EPlus,
+        SCPTypeCodeOmni4EPlusWNetworking = ScpType.Omni4EPlusWNetworking,
+        SCPTypeCodeRalvariaController = ScpType.RalvariaController
+    }
+
+    /// <summary>The entries a collection hides from its menu, one bit each (next free bits).</summary>
+    [Flags]
+    public enum ObjectVisibility
+    {
+        AlwaysVisible = 0x0,
+        HideFromAdd = 0x1,
+        HideFromEdit = 0x2,
+        HideFromDelete = 0x4,
+        HideFromRename = 0x8
+    }
+
+    /// <summary>The results of AccessBO.WasDataChanged.</summary>
+    public enum DataChangeState
+    {
+        Modified = 1,
+        Deleted = 2,
+        NotModified = 3
+    }
+
+    /// <summary>The AckCleared_ID of an alarm: acknowledged is 1, as AcknowledgeAlarmDialog sets it.</summary>
+    public static class AlarmAcknowledgementStatusId
+    {
+        public const int Acknowledged = 1;
+        public const int Cleared = 2;
+        public const int ClearedAndAcknowledged = 3;
+    }
+
+    /// <summary>The AckCleared_ID values the alarm window reads.</summary>
+    public enum AckClearedEnum
+    {
+        Acknowledged = AlarmAcknowledgementStatusId.Acknowledged,
+        NotAcknowledgedAndCleared = AlarmAcknowledgementStatusId.Cleared,
+        ClearedAndAcknowledged = AlarmAcknowledgementStatusId.ClearedAndAcknowledged
+    }
+
+    /// <summary>The action types an action group tells apart.</summary>
+    public enum ActionNodeType
+    {
+        Delay = ActionTypes.Delay
+    }
+
+    /// <summary>
+    /// The control flags of an access control reader, one bit each (next free bits); a newly
+    /// registered reader has none set.
+    /// </summary>
+    [Flags]
+    public enum ACRControlFlags
+    {
+        Registered = 0x00,
+        RequestsToExitTimedEvents = 0x01,
+        FactoryDefaultMode = 0x02,
+        GrantAccessWhenModeChanged = 0x04,
+        CardholderLanguages = 0x08
+    }
+
+    /// <summary>The control flags the cabinet dialog offers, as ACRControlFlags numbers them.</summary>
+    public enum AcrControlFlagIndex
+    {
+        RequestsToExitTimedEvents = ACRControlFlags.RequestsToExitTimedEvents,
+        FactoryDefaultMode = ACRControlFlags.FactoryDefaultMode,
+        GrantAccessWhenModeChanged = ACRControlFlags.GrantAccessWhenModeChanged,
+        CardholderLanguages = ACRControlFlags.CardholderLanguages
+    }
+
+    /// <summary>
+    /// The strike modes of a cabinet's reader that let the door be walked through without the
+    /// latch: the next free numbers after StrikeModes.
+    /// </summary>
+    public enum StrikeMode
+    {
+        WalkThroughModeNoLatch = 3,
+        WalkThroughModeNoLatchRaceway = 4,
+        WalkThroughModeNoLatchHalfRack = 5
+    }
+
+    /// <summary>
+    /// The reader modes the door dialog logs: a forced open door is the unlocked mode; held open
+    /// has no mode and takes the next free number.
+    /// </summary>
+    public enum ACRDoorModes : short
+    {
+        FORCED_OPEN = AcrMode.Unlock,
+        HELD_OPEN = 9
+    }
+
+    /// <summary>
+    /// The user action codes a door logs, as RackTransCode numbers the same actions on a cabinet;
+    /// held open has none and takes the next free number.
+    /// </summary>
+    public enum AccLogTransCode : short
+    {
+        ACC_TRANS_MOMENTARY_UNLOCK = RackTransCode.FrontMomentaryUnlock,
+        ACC_TRANS_DOOR_FORCED_OPEN = RackTransCode.FrontUnlock,
+        ACC_TRANS_DOOR_SECURED = RackTransCode.FrontLock,
+        ACC_TRANS_DOOR_HELD_OPEN = 9
+    }
+
+    /// <summary>The user action codes of a control point, as ControlPointCommands numbers them.</summary>
+    public enum ControlPointLocalOverrideTransCode : short
+    {
+        TurnOff = ControlPointCommands.Off,
+        TurnOn = ControlPointCommands.On,
+        Pulse = ControlPointCommands.SinglePulse
+    }
+
+    /// <summary>The user action codes of a control point group, as ControlPointCommands numbers them.</summary>
+    public enum ControlPointGroupOverrideTransCode : short
+    {
+        TurnOff = ControlPointCommands.Off,
+        TurnOn = ControlPointCommands.On,
+        Pulse = ControlPointCommands.SinglePulse
+    }
+
+    /// <summary>The user action codes the control point window logs.</summary>
+    public static class SCPUserCommand
+    {
+        public const short ControlPointOff = (short)ControlPointCommands.Off;
+        public const short ControlPointOn = (short)ControlPointCommands.On;
+        public const short ControlPointPulse = (short)ControlPointCommands.SinglePulse;
+    }
+
+    /// <summary>The codes a controller's or gateway's polling change is logged with (7 off, 8 on).</summary>
+    public enum TransEventAscii : short
+    {
+        PollingDisabled = 7,
+        PollingEnabled = 8
+    }
+
+    /// <summary>The commands a credential carries (next free numbers).</summary>
+    public static class CredentialCommandType
+    {
+        public const int Add = 1;
+        public const int Block = 2;
+        public const int Replace = 3;
+        public const int ToggleLock = 4;
+    }
+
+    /// <summary>Menu bits of the monitor and control collections, as LinkNode.MenuItem numbers them.</summary>
+    [Flags]
+    public enum MenusMask
+    {
+        Monitor = LinkNode.MenuItem.Monitor,
+        Control = LinkNode.MenuItem.Control,
+        Global = LinkNode.MenuItem.Global
+    }
+
+    /// <summary>Menu bits of a door, as LinkNode.MenuItem numbers them.</summary>
+    public enum MenuMaskValues
+    {
+        TriggerVisible = LinkNode.MenuItem.Trigger,
+        ReportVisible = LinkNode.MenuItem.Report
+    }
+
+    /// <summary>Menu bits of a reader, as LinkNode.MenuItem numbers them.</summary>
+    public enum BOMenuMask
+    {
+        Edit = LinkNode.MenuItem.Edit,
+        Delete = LinkNode.MenuItem.Delete
+    }
+
+    /// <summary>Menu bits of an ENGAGE site or time zone: properties and delete.</summary>
+    public enum AccessMenuMask
+    {
+        PropDeleteSeparator = LinkNode.MenuItem.Edit | LinkNode.MenuItem.Delete
+    }
+
+    /// <summary>Control menu bits (1 view, 2 overview, 4 override, as AccessBO.ControlMenuMask tells).</summary>
+    public enum SioControlMenuMask
+    {
+        SioProperties = 1
+    }
+
+    /// <summary>Control menu masks (1 view, 2 overview, 4 override, as AccessBO.ControlMenuMask tells).</summary>
+    public static class ContextMenuStripMask
+    {
+        public const int Mask1 = 1;
+    }
+}
