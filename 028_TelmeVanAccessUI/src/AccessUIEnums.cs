@@ -245,4 +245,139 @@ namespace TelmeVan.AccessUI
     {
         public const int Mask1 = 1;
     }
+
+    /// <summary>The namespaces the monitor point and output objects are created in.</summary>
+    public enum ID_ObjectNameSpace : short
+    {
+        ID_Output = NameSpaceIdEnum.Output,
+        ID_MonitorPoint = NameSpaceIdEnum.MonitorPoint
+    }
+
+    /// <summary>The namespace a reader under a door collection is created in: the door's.</summary>
+    public static class Namespaces
+    {
+        public const short ACCESS_CONTROL_READER = NameSpaceIdEnum.Door;
+    }
+
+    /// <summary>The kinds of point a controller offers, by the namespace of the point.</summary>
+    public enum AssetDataTypes
+    {
+        SCPSioBoard = NameSpaceIdEnum.SIO,
+        SCPInput = NameSpaceIdEnum.Input,
+        SCPRelay = NameSpaceIdEnum.Output,
+        SCPReader = NameSpaceIdEnum.Reader
+    }
+
+    /// <summary>The kinds of point a controller offers, by the namespace of the point.</summary>
+    public enum PointType
+    {
+        Input = AssetDataTypes.SCPInput,
+        Output = AssetDataTypes.SCPRelay,
+        Reader = AssetDataTypes.SCPReader
+    }
+
+    // The count of one point a map icon asks the status of.
+    public enum SR_ACR { AcrSupervised = 1 }
+    public enum SR_ACP { CpSupervised = 1 }
+    public enum SR_AAG { AreaStatusSupervised = 1 }
+
+    /// <summary>What a time zone refresh asks of the controller.</summary>
+    public enum StatusRequest : short
+    {
+        OnOffNormal = TimeZoneControlCommands.Refresh
+    }
+
+    /// <summary>The count of time zones a floor asks the status of.</summary>
+    public static class MercuryConstants
+    {
+        public const short NORMAL_PRIORITY = 1;
+    }
+
+    /// <summary>
+    /// The mask of a monitor point (0 unmasked, 1 masked) and the user action codes it is logged
+    /// with (1 mask, 2 unmask), as the global monitor point actions send them.
+    /// </summary>
+    public enum MaskState
+    {
+        UNMASKED = 0,
+        MASKED = 1
+    }
+
+    public enum MonitorPointActionType : short
+    {
+        MASK = 1,
+        UNMASK = 2
+    }
+
+    /// <summary>The results of AccessBO.DataChanged under the names the collections test.</summary>
+    public enum ObjectChangedState
+    {
+        Existing = DataChangeState.NotModified
+    }
+
+    public static class DataChangedFlag
+    {
+        public const int IsDeleted = (int)DataChangeState.Deleted;
+    }
+
+    /// <summary>The code an overridden DataChanged gives for an object not stored yet (4).</summary>
+    public enum AccessObjectStatus
+    {
+        PendingAdd = 4
+    }
+
+    /// <summary>The reader modes the ENGAGE door commands send.</summary>
+    public static class DoorOverrideMode
+    {
+        public const short Unlock = (short)AcrMode.Unlock;
+        public const short Lock = (short)AcrMode.Locked;
+    }
+
+    /// <summary>The @UsrDefined argument of ID_DayFlagRead: 1 asks for the user-defined days.</summary>
+    public static class DayFlag
+    {
+        public const short Standard = 0;
+        public const short UserDefined = 1;
+    }
+
+    /// <summary>The reader configurations the access UI tells apart, as AccessReaderConfigModes numbers them.</summary>
+    public enum ReaderType
+    {
+        // The Ralvaria configurations lie between these two (10 to 12).
+        _3TECHWIEGAND = 9,
+        _GALLAGHER = AccessReaderConfigModes.Engage
+    }
+
+    public enum ReaderTypes : short
+    {
+        // The configurations below this one are a controller's own readers.
+        PremisysReader = AccessReaderConfigModes.RalvariaMusterVerification
+    }
+
+    public enum ReaderFormat
+    {
+        Edge = AccessReaderConfigModes.Engage
+    }
+
+    public enum AccessControlHardware
+    {
+        VirtualLock = AccessReaderConfigModes.Engage
+    }
+
+    public enum PreconfiguredAcrType : short
+    {
+        None = AccessReaderConfigModes.Single
+    }
+
+    /// <summary>The controller an ENGAGE lock has none of.</summary>
+    public enum IoBoardObjectId : short
+    {
+        NoController = -1
+    }
+
+    /// <summary>The action types of an action group that run on no controller.</summary>
+    public enum GroupActionType : short
+    {
+        GoTo = ActionTypes.GoTo
+    }
 }

@@ -815,6 +815,10 @@ namespace TelmeVan.Premisys
     [global::System.Data.Linq.Mapping.TableAttribute(Name = "dbo.NdeEventScheduleLockAssociations")]
     public class NdeEventScheduleLockAssociation
     {
+        // The event namespaces a lock's schedules come from.
+        public const short TimeZoneNamespaceId = NameSpaceIdEnum.NdeTimeZone;
+        public const short HolidayNamespaceId = NameSpaceIdEnum.NdeHoliday;
+
         private short _NdeLock_ID;
 
         private short _Event_ID;

@@ -78,4 +78,5 @@ public enum ActionTypes : short
     AlarmPointGroupDisable = 41,
     OnlineLockDriveOpen = 42,
     OnlineLockLock = 43,
+    GoTo = 44,
 }
