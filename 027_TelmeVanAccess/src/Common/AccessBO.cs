@@ -651,12 +651,24 @@ namespace TelmeVan.Access.Common
 
         }
 
+        /// <summary>The menu entries of an object's MenuMask, as LinkNode.MenuItem numbers them.</summary>
+        public enum MenuValue
+        {
+            New = LinkNode.MenuItem.Add,
+            Delete = LinkNode.MenuItem.Delete,
+            Download = LinkNode.MenuItem.Download,
+            Monitor = LinkNode.MenuItem.Monitor,
+            Control = LinkNode.MenuItem.Control
+        }
+
         public enum BoardType
         {
             Mercury,
             Id9000,
             Schlage,
-            RackArmor
+            RackArmor,
+            // The board type the input dialog tests to leave board supervision off.
+            SGS
         };
 
         protected static BoardType DetermineBoardType(SIOType sioType)
