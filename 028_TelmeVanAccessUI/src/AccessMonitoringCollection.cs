@@ -800,7 +800,7 @@ namespace TelmeVan.AccessUI
             // calling this method.
             string status1 = (item.ImageIndex == iconIndexForPollingDisabled)
                 ? ResUI.Polling_Manually_Disabled
-                : ResUI.StatusOffline;
+                : TelmeVan.Access.Common.ResUI.StatusOffline;
             string status2 = string.Empty;
 
             if (item.SubItems.ContainsKey(_status1ColumnName))

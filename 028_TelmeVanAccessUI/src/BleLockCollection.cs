@@ -15,6 +15,7 @@ using TelmeVan.BusinessObject;
 
 namespace TelmeVan.AccessUI
 {
+   using Resources = TelmeVan.AccessUI.Properties.Resources;
    /// <summary>
    /// Collection of the locks linked to one gateway node. New entries come from a device scan, and
    /// existing ones are loaded from the system database.

@@ -39,6 +39,7 @@ using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// Summary description for ConfigHW.
     /// </summary>

@@ -14,6 +14,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	/// <summary>
 	/// Collection of a controller's doors; adds enforce door counts, free points and reader licence
 	/// limits.

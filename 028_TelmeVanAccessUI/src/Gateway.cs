@@ -23,6 +23,7 @@ using System.Windows.Forms;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// Gateway class
     /// </summary>

@@ -15,6 +15,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of GATs
   /// </summary>

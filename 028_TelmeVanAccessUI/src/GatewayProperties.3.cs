@@ -10,6 +10,7 @@ using TelmeVan.AccessUI.Service;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	public partial class GatewayProperties : PropertiesBase
 	{
 		/// <summary>

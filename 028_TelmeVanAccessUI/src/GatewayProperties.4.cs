@@ -24,6 +24,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public partial class GatewayProperties : PropertiesBase
     {
         private static string FormatDateString(string dateString)

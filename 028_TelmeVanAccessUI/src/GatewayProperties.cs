@@ -16,6 +16,7 @@ using TelmeVan.Common.Security;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public partial class GatewayProperties : PropertiesBase
     {
         #region Button Event Handlers

@@ -1,6 +1,7 @@
 namespace TelmeVan.AccessUI
 {
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.Collections.Generic;
     using System.Data;
     using System.Data.SqlClient;

@@ -7,6 +7,7 @@ using TelmeVan.AccessUI.PropertiesDialogs;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public abstract class LinkedEngageLock : EngageLock
     {
         /// <summary>

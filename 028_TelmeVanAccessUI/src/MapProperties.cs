@@ -1,6 +1,7 @@
 namespace TelmeVan.AccessUI
 {
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.ComponentModel;
     using System.Drawing;
     using System.IO;

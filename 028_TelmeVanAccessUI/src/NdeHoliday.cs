@@ -13,6 +13,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// NDE Holiday
     /// </summary>

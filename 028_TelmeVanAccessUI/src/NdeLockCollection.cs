@@ -14,6 +14,7 @@ using ResUI = TelmeVan.Access.Common.ResUI;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	/// <summary>
 	/// Offline locks that hang under one lock site; each child is an EngageLock or an
 	/// EngageRmruLock, chosen by the node's namespace.

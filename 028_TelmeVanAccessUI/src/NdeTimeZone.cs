@@ -12,6 +12,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public class NdeTimeZone : AccessBO
     {
         private bool _isEditMode = true;

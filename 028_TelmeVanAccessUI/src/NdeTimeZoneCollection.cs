@@ -13,6 +13,7 @@ using Constant = TelmeVan.Access.Common.Constant;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	/// <summary>
 	/// All NDE lock time schedules in the system; the query is not limited to this node.
 	/// </summary>

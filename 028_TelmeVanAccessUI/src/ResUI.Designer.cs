@@ -4151,5 +4151,1140 @@ namespace TelmeVan.AccessUI {
                 return ResourceManager.GetString("WarningPanelConfigurationChanged", resourceCulture);
             }
         }
+    
+        
+        /// <summary>
+        ///   Looks up a localized string similar to A Procedure and Action Group must be selected..
+        /// </summary>
+        public static string A_Procedure_and_Action_Group_must_be_selected_ {
+            get {
+                return ResourceManager.GetString("A_Procedure_and_Action_Group_must_be_selected_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to A file by the name of {0} already exists; this item will be ignored.
+        /// </summary>
+        public static string A_file_by_the_name_of__0__already_exists__this_item_will_be_ignored {
+            get {
+                return ResourceManager.GetString("A_file_by_the_name_of__0__already_exists__this_item_will_be_ignored", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to A file with this name already exists in the cache.
+        /// </summary>
+        public static string A_file_with_this_name_already_exists_in_the_cache {
+            get {
+                return ResourceManager.GetString("A_file_with_this_name_already_exists_in_the_cache", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to LOW BATTERY.
+        /// </summary>
+        public static string AccessMonitoringCollection_LOW_BATTERY {
+            get {
+                return ResourceManager.GetString("AccessMonitoringCollection_LOW_BATTERY", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Off.
+        /// </summary>
+        public static string AccessMonitoringCollection_Off {
+            get {
+                return ResourceManager.GetString("AccessMonitoringCollection_Off", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to On.
+        /// </summary>
+        public static string AccessMonitoringCollection_On {
+            get {
+                return ResourceManager.GetString("AccessMonitoringCollection_On", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Access Area Configuration.
+        /// </summary>
+        public static string Access_Area_Configuration {
+            get {
+                return ResourceManager.GetString("Access_Area_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Access Control Reader Configuration.
+        /// </summary>
+        public static string Access_Control_Reader_Configuration {
+            get {
+                return ResourceManager.GetString("Access_Control_Reader_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Access Is Denied.
+        /// </summary>
+        public static string Access_Is_Denied {
+            get {
+                return ResourceManager.GetString("Access_Is_Denied", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Access Level Block Configuration.
+        /// </summary>
+        public static string Access_Level_Block_Configuration {
+            get {
+                return ResourceManager.GetString("Access_Level_Block_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Access Level Configuration.
+        /// </summary>
+        public static string Access_Level_Configuration {
+            get {
+                return ResourceManager.GetString("Access_Level_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Action Sent.
+        /// </summary>
+        public static string Action_Sent {
+            get {
+                return ResourceManager.GetString("Action_Sent", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Action executed successfully..
+        /// </summary>
+        public static string Action_executed_successfully_ {
+            get {
+                return ResourceManager.GetString("Action_executed_successfully_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Add Is Denied.
+        /// </summary>
+        public static string Add_Is_Denied {
+            get {
+                return ResourceManager.GetString("Add_Is_Denied", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Add access is denied.
+        /// </summary>
+        public static string Add_access_is_denied {
+            get {
+                return ResourceManager.GetString("Add_access_is_denied", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to All Rack Doors.
+        /// </summary>
+        public static string All_Rack_Doors {
+            get {
+                return ResourceManager.GetString("All_Rack_Doors", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to All of your rack licenses have been used. Please contact your authorized TelmeVan reseller to add additional licenses..
+        /// </summary>
+        public static string All_of_your_rack_licenses_have_been_used__Please_contact_your_authorized_TelmeVan_reseller_to_add_additional_licenses_ {
+            get {
+                return ResourceManager.GetString("All_of_your_rack_licenses_have_been_used__Please_contact_your_authorized_TelmeVan_reseller_to_add_additional_licenses_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to An Action Group must consist of at least one Action and cannot contain only Delay Actions..
+        /// </summary>
+        public static string An_Action_Group_must_consist_of_at_least_one_Action_and_cannot_contain_only_Delay_Actions_ {
+            get {
+                return ResourceManager.GetString("An_Action_Group_must_consist_of_at_least_one_Action_and_cannot_contain_only_Delay_Actions_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Are you sure?.
+        /// </summary>
+        public static string Are_you_sure_ {
+            get {
+                return ResourceManager.GetString("Are_you_sure_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Are you sure want to delete all Map Icon(s) associated with this Linked Rack?.
+        /// </summary>
+        public static string Are_you_sure_want_to_delete_all_Map_Icon_s__associated_with_this_Linked_Rack_ {
+            get {
+                return ResourceManager.GetString("Are_you_sure_want_to_delete_all_Map_Icon_s__associated_with_this_Linked_Rack_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Assign All.
+        /// </summary>
+        public static string Assign_All {
+            get {
+                return ResourceManager.GetString("Assign_All", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to At least one Action Group must be selected to create a Procedure..
+        /// </summary>
+        public static string At_least_one_Action_Group_must_be_selected_to_create_a_Procedure_ {
+            get {
+                return ResourceManager.GetString("At_least_one_Action_Group_must_be_selected_to_create_a_Procedure_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Cannot Upload Duplicate File.
+        /// </summary>
+        public static string Cannot_Upload_Duplicate_File {
+            get {
+                return ResourceManager.GetString("Cannot_Upload_Duplicate_File", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Card Formats Configuration.
+        /// </summary>
+        public static string Card_Formats_Configuration {
+            get {
+                return ResourceManager.GetString("Card_Formats_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Card Record Configuration.
+        /// </summary>
+        public static string Card_Record_Configuration {
+            get {
+                return ResourceManager.GetString("Card_Record_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Clear All.
+        /// </summary>
+        public static string Clear_All {
+            get {
+                return ResourceManager.GetString("Clear_All", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Comm Port:.
+        /// </summary>
+        public static string CommPort {
+            get {
+                return ResourceManager.GetString("CommPort", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Complete.
+        /// </summary>
+        public static string Complete {
+            get {
+                return ResourceManager.GetString("Complete", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Control Point Configuration.
+        /// </summary>
+        public static string Control_Point_Configuration {
+            get {
+                return ResourceManager.GetString("Control_Point_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Create.
+        /// </summary>
+        public static string Create {
+            get {
+                return ResourceManager.GetString("Create", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Delete.
+        /// </summary>
+        public static string Delete {
+            get {
+                return ResourceManager.GetString("Delete", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Description for .
+        /// </summary>
+        public static string Description_for_ {
+            get {
+                return ResourceManager.GetString("Description_for_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Description for Indicator Icon.
+        /// </summary>
+        public static string Description_for_Indicator_Icon {
+            get {
+                return ResourceManager.GetString("Description_for_Indicator_Icon", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Duplicate Filename.
+        /// </summary>
+        public static string Duplicate_Filename {
+            get {
+                return ResourceManager.GetString("Duplicate_Filename", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to ENGAGE Exit Device.
+        /// </summary>
+        public static string ENGAGE_Exit_Device {
+            get {
+                return ResourceManager.GetString("ENGAGE_Exit_Device", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Edit.
+        /// </summary>
+        public static string Edit {
+            get {
+                return ResourceManager.GetString("Edit", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Edit Is Denied.
+        /// </summary>
+        public static string Edit_Is_Denied {
+            get {
+                return ResourceManager.GetString("Edit_Is_Denied", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Edit access is denied.
+        /// </summary>
+        public static string Edit_access_is_denied {
+            get {
+                return ResourceManager.GetString("Edit_access_is_denied", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Elevator Access Level Block Configuration.
+        /// </summary>
+        public static string Elevator_Access_Level_Block_Configuration {
+            get {
+                return ResourceManager.GetString("Elevator_Access_Level_Block_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Error.
+        /// </summary>
+        public static string Error {
+            get {
+                return ResourceManager.GetString("Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Execute Action Error.
+        /// </summary>
+        public static string Execute_Action_Error {
+            get {
+                return ResourceManager.GetString("Execute_Action_Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Fatal Error.
+        /// </summary>
+        public static string Fatal_Error {
+            get {
+                return ResourceManager.GetString("Fatal_Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Holiday Configuration.
+        /// </summary>
+        public static string Holiday_Configuration {
+            get {
+                return ResourceManager.GetString("Holiday_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Inactive - Secure.
+        /// </summary>
+        public static string Inactive___Secure {
+            get {
+                return ResourceManager.GetString("Inactive___Secure", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Input Configuration.
+        /// </summary>
+        public static string Input_Configuration {
+            get {
+                return ResourceManager.GetString("Input_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Item For Deletion.
+        /// </summary>
+        public static string Item_For_Deletion {
+            get {
+                return ResourceManager.GetString("Item_For_Deletion", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Jammed.
+        /// </summary>
+        public static string Jammed {
+            get {
+                return ResourceManager.GetString("Jammed", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Label Above.
+        /// </summary>
+        public static string Label_Above {
+            get {
+                return ResourceManager.GetString("Label_Above", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Label Below.
+        /// </summary>
+        public static string Label_Below {
+            get {
+                return ResourceManager.GetString("Label_Below", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to License Error.
+        /// </summary>
+        public static string License_Error {
+            get {
+                return ResourceManager.GetString("License_Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Limit Exceeded.
+        /// </summary>
+        public static string Limit_Exceeded {
+            get {
+                return ResourceManager.GetString("Limit_Exceeded", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Lock offline with communication hub.
+        /// </summary>
+        public static string Lock_offline_with_communication_hub {
+            get {
+                return ResourceManager.GetString("Lock_offline_with_communication_hub", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Low battery.
+        /// </summary>
+        public static string Low_battery {
+            get {
+                return ResourceManager.GetString("Low_battery", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Map.
+        /// </summary>
+        public static string Map {
+            get {
+                return ResourceManager.GetString("Map", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Monitor Point Configuration.
+        /// </summary>
+        public static string Monitor_Point_Configuration {
+            get {
+                return ResourceManager.GetString("Monitor_Point_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Monitor point Group Configuration.
+        /// </summary>
+        public static string Monitor_point_Group_Configuration {
+            get {
+                return ResourceManager.GetString("Monitor_point_Group_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Name.
+        /// </summary>
+        public static string Name {
+            get {
+                return ResourceManager.GetString("Name", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to No Label.
+        /// </summary>
+        public static string No_Label {
+            get {
+                return ResourceManager.GetString("No_Label", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to No action type is selected.  An action type must be selected..
+        /// </summary>
+        public static string No_action_type_is_selected___An_action_type_must_be_selected_ {
+            get {
+                return ResourceManager.GetString("No_action_type_is_selected___An_action_type_must_be_selected_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Offline.
+        /// </summary>
+        public static string Offline {
+            get {
+                return ResourceManager.GetString("Offline", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to One or more reader relay selections are not valid. .
+        /// </summary>
+        public static string One_or_more_reader_relay_selections_are_not_valid__ {
+            get {
+                return ResourceManager.GetString("One_or_more_reader_relay_selections_are_not_valid__", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Output Configuration.
+        /// </summary>
+        public static string Output_Configuration {
+            get {
+                return ResourceManager.GetString("Output_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Permission Error.
+        /// </summary>
+        public static string Permission_Error {
+            get {
+                return ResourceManager.GetString("Permission_Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Photo Recall.
+        /// </summary>
+        public static string Photo_Recall {
+            get {
+                return ResourceManager.GetString("Photo_Recall", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Play.
+        /// </summary>
+        public static string Play {
+            get {
+                return ResourceManager.GetString("Play", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Please enter a name before continuing..
+        /// </summary>
+        public static string Please_enter_a_name_before_continuing_ {
+            get {
+                return ResourceManager.GetString("Please_enter_a_name_before_continuing_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Please specify the IP address ranges which represent the pool of available addresses assignable to PoE One Door Reader Boards.  PoE One Door Reader Boards associated with this controller are assigned an IP address from these ranges..
+        /// </summary>
+        public static string Please_specify_the_IP_address_ranges_which_represent_the_pool_of_available_addresses_assignable_to_PoE_One_Door_Reader_Boards___PoE_One_Door_Reader_Boards_associated_with_this_controller_are_assigned_an_IP_address_from_these_ranges_ {
+            get {
+                return ResourceManager.GetString("Please_specify_the_IP_address_ranges_which_represent_the_pool_of_available_addresses_assignable_to_PoE_One_Door_Reader_Boards___PoE_One_Door_Reader_Boards_associated_with_this_controller_are_assigned_an_IP_address_from_these_ranges_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Point Type.
+        /// </summary>
+        public static string Point_Type {
+            get {
+                return ResourceManager.GetString("Point_Type", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Polling Manually Disabled.
+        /// </summary>
+        public static string Polling_Manually_Disabled {
+            get {
+                return ResourceManager.GetString("Polling_Manually_Disabled", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Pop Out.
+        /// </summary>
+        public static string Pop_Out {
+            get {
+                return ResourceManager.GetString("Pop_Out", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to PremiSys 1.x Transaction Log (*.xml)|*.xml|All Files (*.*)|*.*.
+        /// </summary>
+        public static string PremiSys_1_x_Transaction_Log____xml____xml_All_Files__________ {
+            get {
+                return ResourceManager.GetString("PremiSys_1_x_Transaction_Log____xml____xml_All_Files__________", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Procedure Configuration.
+        /// </summary>
+        public static string Procedure_Configuration {
+            get {
+                return ResourceManager.GetString("Procedure_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Procedure Wizard.
+        /// </summary>
+        public static string Procedure_Wizard {
+            get {
+                return ResourceManager.GetString("Procedure_Wizard", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Rack Door:.
+        /// </summary>
+        public static string Rack_Door_ {
+            get {
+                return ResourceManager.GetString("Rack_Door_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Radio Disturbance.
+        /// </summary>
+        public static string Radio_Disturbance {
+            get {
+                return ResourceManager.GetString("Radio_Disturbance", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Deleting this Ralvaria Reader also deletes its paired Ralvaria Reader. Do you wish to continue?.
+        /// </summary>
+        public static string RalvariaReaderProperties_Delete_paired_warning {
+            get {
+                return ResourceManager.GetString("RalvariaReaderProperties_Delete_paired_warning", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to You do not have permission to delete the paired Ralvaria Reader associated with this Ralvaria Reader.
+        /// </summary>
+        public static string RalvariaReaderProperties_DisplayDeletePermissionError_You_do_not_have_permission_to_delete_the_paired_Ralvaria_Reader_associated_with_this_Ralvaria_Reader {
+            get {
+                return ResourceManager.GetString("RalvariaReaderProperties_DisplayDeletePermissionError_You_do_not_have_permission_to_delete_the_paired_Ralvaria_Reader_associated_with_this_Ralvaria_Reader", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to You do not have permission to view one or more points on this Ralvaria Reader.
+        /// </summary>
+        public static string RalvariaReaderProperties_DisplayPermissionError_You_do_not_have_permission_to_view_one_or_more_points_on_this_Ralvaria_Reader {
+            get {
+                return ResourceManager.GetString("RalvariaReaderProperties_DisplayPermissionError_You_do_not_have_permission_to_view_one_or_more_points_on_this_Ralvaria_Reader", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Reader Configuration.
+        /// </summary>
+        public static string Reader_Configuration {
+            get {
+                return ResourceManager.GetString("Reader_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Reader Tamper active.
+        /// </summary>
+        public static string Reader_Tamper_active {
+            get {
+                return ResourceManager.GetString("Reader_Tamper_active", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Related Item.
+        /// </summary>
+        public static string Related_Item {
+            get {
+                return ResourceManager.GetString("Related_Item", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Related Item Description.
+        /// </summary>
+        public static string Related_Item_Description {
+            get {
+                return ResourceManager.GetString("Related_Item_Description", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Related Item Type.
+        /// </summary>
+        public static string Related_Item_Type {
+            get {
+                return ResourceManager.GetString("Related_Item_Type", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Rotate Left.
+        /// </summary>
+        public static string Rotate_Left {
+            get {
+                return ResourceManager.GetString("Rotate_Left", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Rotate Right.
+        /// </summary>
+        public static string Rotate_Right {
+            get {
+                return ResourceManager.GetString("Rotate_Right", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to SIO Configuration.
+        /// </summary>
+        public static string SIO_Configuration {
+            get {
+                return ResourceManager.GetString("SIO_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Schedule.
+        /// </summary>
+        public static string Schedule {
+            get {
+                return ResourceManager.GetString("Schedule", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Select Archive File To Import.
+        /// </summary>
+        public static string Select_Archive_File_To_Import {
+            get {
+                return ResourceManager.GetString("Select_Archive_File_To_Import", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Select Sound File To Add.
+        /// </summary>
+        public static string Select_Sound_File_To_Add {
+            get {
+                return ResourceManager.GetString("Select_Sound_File_To_Add", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Status 1.
+        /// </summary>
+        public static string Status_1 {
+            get {
+                return ResourceManager.GetString("Status_1", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Status 2.
+        /// </summary>
+        public static string Status_2 {
+            get {
+                return ResourceManager.GetString("Status_2", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Stop.
+        /// </summary>
+        public static string Stop {
+            get {
+                return ResourceManager.GetString("Stop", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to TCP/IP Port:.
+        /// </summary>
+        public static string TCPIPPort {
+            get {
+                return ResourceManager.GetString("TCPIPPort", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The DIP switches on each of the PoE One Door Reader Boards must be set for DHCP (Set 1 ON, 2 OFF, 3 OFF, and 4 OFF, then press RESET S2).  The network must have a DNS server that resolves the names of the PoE One Door Reader Boards.
+        /// </summary>
+        public static string The_DIP_switches_on_each_of_the_PoE_One_Door_Reader_Boards_must_be_set_for_DHCP__Set_1_ON__2_OFF__3_OFF__and_4_OFF__then_press_RESET_S2___The_network_must_have_a_DNS_server_that_resolves_the_names_of_the_PoE_One_Door_Reader_Boards {
+            get {
+                return ResourceManager.GetString("The_DIP_switches_on_each_of_the_PoE_One_Door_Reader_Boards_must_be_set_for_DHCP__Set_1_ON__2_OFF__3_OFF__and_4_OFF__then_press_RESET_S2___The_network_must_have_a_DNS_server_that_resolves_the_names_of_the_PoE_One_Door_Reader_Boards", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The IP address must be set on each PoE One Door Reader Board using a separate utility (included on the PremiSys installation disk).  See the addressing tool&apos;s documentation for more information.
+        /// </summary>
+        public static string The_IP_address_must_be_set_on_each_PoE_One_Door_Reader_Board_using_a_separate_utility__included_on_the_PremiSys_installation_disk__See_the_addressing_tool_s_documentation_for_more_information {
+            get {
+                return ResourceManager.GetString("The_IP_address_must_be_set_on_each_PoE_One_Door_Reader_Board_using_a_separate_utility__included_on_the_PremiSys_installation_disk__See_the_addressing_tool_s_documentation_for_more_information", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The action configuration is invalid..
+        /// </summary>
+        public static string The_action_configuration_is_invalid_ {
+            get {
+                return ResourceManager.GetString("The_action_configuration_is_invalid_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The archive file have been converted and uploaded.  Your original files have not been deleted. Please verify the converted archives work properly by opening them in PremiSys.  After verification, you may safely delete your original file..
+        /// </summary>
+        public static string The_archive_file_have_been_converted_and_uploaded___Your_original_files_have_not_been_deleted__Please_verify_the_converted_archives_work_properly_by_opening_them_in_PremiSys___After_verification__you_may_safely_delete_your_original_file_ {
+            get {
+                return ResourceManager.GetString("The_archive_file_have_been_converted_and_uploaded___Your_original_files_have_not_been_deleted__Please_verify_the_converted_archives_work_properly_by_opening_them_in_PremiSys___After_verification__you_may_safely_delete_your_original_file_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The quantity selected exceeds system limitations. For the current configuration, please select a value less than or equal to 128.
+        /// </summary>
+        public static string The_quantity_selected_exceeds_system_limitations__For_the_current_configuration__please_select_a_value_less_than_or_equal_to_128 {
+            get {
+                return ResourceManager.GetString("The_quantity_selected_exceeds_system_limitations__For_the_current_configuration__please_select_a_value_less_than_or_equal_to_128", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to The quantity selected exceeds system limitations. For the current configuration, please select a value less than or equal to 64.
+        /// </summary>
+        public static string The_quantity_selected_exceeds_system_limitations__For_the_current_configuration__please_select_a_value_less_than_or_equal_to_64 {
+            get {
+                return ResourceManager.GetString("The_quantity_selected_exceeds_system_limitations__For_the_current_configuration__please_select_a_value_less_than_or_equal_to_64", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to There are an insufficient amount of Rack Armor licenses to add the selected number of racks.
+        /// </summary>
+        public static string There_are_an_insufficient_amount_of_Rack_Armor_licenses_to_add_the_selected_number_of_racks {
+            get {
+                return ResourceManager.GetString("There_are_an_insufficient_amount_of_Rack_Armor_licenses_to_add_the_selected_number_of_racks", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to There are not enough consecutive relays to create the number of racks selected.
+        /// </summary>
+        public static string There_are_not_enough_consecutive_relays_to_create_the_number_of_racks_selected {
+            get {
+                return ResourceManager.GetString("There_are_not_enough_consecutive_relays_to_create_the_number_of_racks_selected", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to There are too many procedures associated with the specified controller.  This procedure will require host communication.{0}{0}Do you still want to create this procedure?.
+        /// </summary>
+        public static string There_are_too_many_procedures_associated_with_the_specified_controller___This_procedure_will_require_host_communication__0__0_Do_you_still_want_to_create_this_procedure_ {
+            get {
+                return ResourceManager.GetString("There_are_too_many_procedures_associated_with_the_specified_controller___This_procedure_will_require_host_communication__0__0_Do_you_still_want_to_create_this_procedure_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to This file exceeds the maximum recommended duration of 10 seconds..
+        /// </summary>
+        public static string This_file_exceeds_the_maximum_recommended_duration_of_10_seconds_ {
+            get {
+                return ResourceManager.GetString("This_file_exceeds_the_maximum_recommended_duration_of_10_seconds_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to This object is built using objects you do not have permission to view.  Please notify your Security Administrator..
+        /// </summary>
+        public static string This_object_is_built_using_objects_you_do_not_have_permission_to_view___Please_notify_your_Security_Administrator_ {
+            get {
+                return ResourceManager.GetString("This_object_is_built_using_objects_you_do_not_have_permission_to_view___Please_notify_your_Security_Administrator_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to This would exceed the number of action groups able to be held by this procedure..
+        /// </summary>
+        public static string This_would_exceed_the_number_of_action_groups_able_to_be_held_by_this_procedure_ {
+            get {
+                return ResourceManager.GetString("This_would_exceed_the_number_of_action_groups_able_to_be_held_by_this_procedure_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Time Zone.
+        /// </summary>
+        public static string Time_Zone {
+            get {
+                return ResourceManager.GetString("Time_Zone", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to TimeoutException occurred..
+        /// </summary>
+        public static string TimeoutException_occurred_ {
+            get {
+                return ResourceManager.GetString("TimeoutException_occurred_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Timezone Configuration.
+        /// </summary>
+        public static string Timezone_Configuration {
+            get {
+                return ResourceManager.GetString("Timezone_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Trigger Configuration.
+        /// </summary>
+        public static string Trigger_Configuration {
+            get {
+                return ResourceManager.GetString("Trigger_Configuration", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Trigger Wizard - Procedure - Action Group.
+        /// </summary>
+        public static string Trigger_Wizard___Procedure___Action_Group {
+            get {
+                return ResourceManager.GetString("Trigger_Wizard___Procedure___Action_Group", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Unknown Controller.
+        /// </summary>
+        public static string Unknown_Controller {
+            get {
+                return ResourceManager.GetString("Unknown_Controller", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Unknown fault condition - Lock not paired with hub.
+        /// </summary>
+        public static string Unknown_fault_condition___Lock_not_paired_with_hub {
+            get {
+                return ResourceManager.GetString("Unknown_fault_condition___Lock_not_paired_with_hub", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Use Extended Length Audio File?.
+        /// </summary>
+        public static string Use_Extended_Length_Audio_File_ {
+            get {
+                return ResourceManager.GetString("Use_Extended_Length_Audio_File_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Validation Error.
+        /// </summary>
+        public static string Validation_Error {
+            get {
+                return ResourceManager.GetString("Validation_Error", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to WARNING.
+        /// </summary>
+        public static string WARNINGCaps {
+            get {
+                return ResourceManager.GetString("WARNINGCaps", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to You are currently in demo mode, downloading of panels is not allowed.
+        /// </summary>
+        public static string You_are_currently_in_demo_mode__downloading_of_panels_is_not_allowed {
+            get {
+                return ResourceManager.GetString("You_are_currently_in_demo_mode__downloading_of_panels_is_not_allowed", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Zoom Default.
+        /// </summary>
+        public static string Zoom_Default {
+            get {
+                return ResourceManager.GetString("Zoom_Default", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Zoom In.
+        /// </summary>
+        public static string Zoom_In {
+            get {
+                return ResourceManager.GetString("Zoom_In", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Zoom Out.
+        /// </summary>
+        public static string Zoom_Out {
+            get {
+                return ResourceManager.GetString("Zoom_Out", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to  Download Cards.
+        /// </summary>
+        public static string _Download_Cards {
+            get {
+                return ResourceManager.GetString("_Download_Cards", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Floor Number:.
+        /// </summary>
+        public static string _Floor_Number_ {
+            get {
+                return ResourceManager.GetString("_Floor_Number_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to  Hardware Download.
+        /// </summary>
+        public static string _Hardware_Download {
+            get {
+                return ResourceManager.GetString("_Hardware_Download", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to (IP : Port).
+        /// </summary>
+        public static string _IP___Port_ {
+            get {
+                return ResourceManager.GetString("_IP___Port_", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to Use Default Sound.
+        /// </summary>
+        public static string _Use_Default_Sound {
+            get {
+                return ResourceManager.GetString("_Use_Default_Sound", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to (None).
+        /// </summary>
+        public static string __None__ {
+            get {
+                return ResourceManager.GetString("__None__", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to wave files (*.wav)|*.wav|mp3 files (*.mp3)|*.mp3|wma files (*.wma)|*.wma.
+        /// </summary>
+        public static string wave_files____wav____wav_mp3_files____mp3____mp3_wma_files____wma____wma {
+            get {
+                return ResourceManager.GetString("wave_files____wav____wav_mp3_files____mp3____mp3_wma_files____wma____wma", resourceCulture);
+            }
+        }
     }
 }

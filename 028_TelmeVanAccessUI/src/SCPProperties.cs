@@ -123,7 +123,7 @@ namespace TelmeVan.AccessUI
         ex.WriteToTrace();
         var dex = new ReadDataException(
           ex,
-          Common.Constant.ExceptionFailAccessBoRead,
+          Access.Common.Constant.ExceptionFailAccessBoRead,
           new object[] { GetType().Name });
 
         if (AppContext.One.ExHandler.Handle(dex))

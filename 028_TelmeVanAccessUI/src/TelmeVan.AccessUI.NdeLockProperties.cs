@@ -24,6 +24,7 @@ using ConfigCard = TelmeVan.Sydero.ConfigCard;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	internal class NdeLockProperties : PropertiesBase
 	{
 		private const int MaxDeadboltRelockDelay = 60;

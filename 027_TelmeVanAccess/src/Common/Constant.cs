@@ -116,6 +116,44 @@ namespace TelmeVan.Access.Common
         /// ambiguous.
         /// </summary>
         public const int MenuAction = 1;
+
+        /// <summary>
+        /// Menu flags of a channel's controller list (SCPCollection.MenuMask). The add-panel entry
+        /// is the Add flag that the tree reads; the others take the next free bits.
+        /// </summary>
+        public const int MenuChannelNodeAddChild = 1024;
+        public const int MenuChannelNodeAddChildSCP = MenuAdd;
+        public const int MenuChannelNodeReportStatus = 2048;
+        public const int MenuControllerNodePingController = 4096;
+
+        /// <summary>Control point commands, as ControlPointCommands numbers them.</summary>
+        public const short ControlPointCommandOff = (short)ControlPointCommands.Off;
+        public const short ControlPointCommandOn = (short)ControlPointCommands.On;
+        public const short ControlPointCommandPulse = (short)ControlPointCommands.SinglePulse;
+        public const short ControlPointCommandRepeat = (short)ControlPointCommands.RepeatingPulse;
+
+        /// <summary>
+        /// Point types of Lookup.GetAvailablePoints: inputs 0, relays (outputs) 1, readers 2.
+        /// </summary>
+        public enum AvailableResourceType
+        {
+            Input = 0,
+            Relay = 1,
+            Reader = 2
+        }
+
+        /// <summary>The point type that a control point's output is chosen from.</summary>
+        public const int LookupControlPoint = (int)AvailableResourceType.Relay;
+
+        /// <summary>Namespace id of a controller node.</summary>
+        public const short ScpNamespaceId = TelmeVan.Premisys.NameSpace.TelmeVan_AccessUI_SCP;
+
+        /// <summary>SCP types of the TelmeVan internal board (TEL) and the Rack Armor panel.</summary>
+        public const int amazonSCP = (int)ScpType.TEL;
+        public const int RackArmorSCP = (int)ScpType.RACK_ARMOR;
+
+        /// <summary>A map icon's position or size that the database leaves empty.</summary>
+        public const int UndefinedPointValue = -1;
         #endregion  //Constants
 
         #region tbl_MaxNoByteComponents

@@ -9,6 +9,7 @@ using TelmeVan.WcfClient.CornwallService;
 
 namespace TelmeVan.AccessUI.Models
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// This model represents a door to be added to a building
     /// </summary>

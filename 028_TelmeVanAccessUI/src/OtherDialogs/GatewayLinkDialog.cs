@@ -5,6 +5,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI.OtherDialogs
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public partial class GatewayLinkDialog : Form
     {
         private readonly short _scpId;

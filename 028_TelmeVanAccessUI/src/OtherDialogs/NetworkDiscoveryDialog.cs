@@ -16,6 +16,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.OtherDialogs
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public class NetworkDiscoveryDialog : Form
     {
         private const int MaxIpAddressSegmentLength = 3;

@@ -6,6 +6,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.OtherDialogs
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public sealed partial class OfflineLockFirmwareUpdateDialog : Form
     {
         private readonly short _namespaceId;

@@ -3,6 +3,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
     #region using directives
 
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.Collections.Generic;
     using System.Data;
     using System.Linq;

@@ -423,7 +423,7 @@ namespace TelmeVan.AccessUI.Collections.Global
 					}
 					lstVWItem.SubItems.Add(new ListViewItem.ListViewSubItem
 					{
-						Name = ResUI.TextDescription,
+						Name = TelmeVan.Access.Common.ResUI.TextDescription,
 						Text = description
 					});
 

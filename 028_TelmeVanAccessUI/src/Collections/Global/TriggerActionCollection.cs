@@ -14,6 +14,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global trigger actions; the cap comes from the "MercuryActions" lookup key.
   /// </summary>

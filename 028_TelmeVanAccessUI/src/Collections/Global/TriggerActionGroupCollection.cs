@@ -15,6 +15,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global trigger action groups; the cap comes from the "SCPActionGroups" lookup
   /// key.

@@ -13,6 +13,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global triggers; the cap comes from the "MercuryTriggers" lookup key.
   /// </summary>

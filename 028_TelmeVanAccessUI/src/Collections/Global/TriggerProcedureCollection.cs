@@ -6,6 +6,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// Collection of global trigger procedures; the cap comes from the "SCPProcedures" lookup.
     /// </summary>

@@ -1,6 +1,7 @@
 namespace TelmeVan.AccessUI.CustomCommand.AlarmAcknowledge
 {
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.Collections.Generic;
     using System.Linq;
     using TelmeVan.Access.Common;

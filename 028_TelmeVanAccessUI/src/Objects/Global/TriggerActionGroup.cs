@@ -3,6 +3,7 @@ namespace TelmeVan.AccessUI.Objects.Global
     #region Using Directives
 
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.ComponentModel;
     using System.Collections.Generic;
     using System.IO;

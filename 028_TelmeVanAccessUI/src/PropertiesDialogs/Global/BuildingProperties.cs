@@ -16,6 +16,7 @@ using Building = TelmeVan.AccessUI.Objects.Global.Building;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public partial class BuildingProperties : PropertiesBase
     {
         private readonly Building _building;

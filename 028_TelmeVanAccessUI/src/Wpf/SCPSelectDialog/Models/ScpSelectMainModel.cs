@@ -25,6 +25,7 @@ using TelmeVan;
 
 namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public class ScpSelectMainModel : NotifyPropertyChangedBase
     {
         private readonly object _asmClientLock = new object();
