@@ -349,6 +349,9 @@ namespace TelmeVan
     /// </summary>
     public interface IAppContext
     {
+        /// <summary>The helper objects that the client's code reaches through the context.</summary>
+        AppContextUtil Util { get; }
+
         /// <summary>
         /// Gets the executing assembly's directory.
         /// </summary>

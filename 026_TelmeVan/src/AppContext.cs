@@ -166,6 +166,8 @@ namespace TelmeVan
 			get { return _exceptionHandler; }
 		}
 
+		public AppContextUtil Util { get; } = new AppContextUtil();
+
 		public ILogger Logger
 		{
 			get { return _logger; }

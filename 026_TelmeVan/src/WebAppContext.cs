@@ -95,6 +95,8 @@ namespace TelmeVan {
             get { return _exceptionHandler; }
         }
 
+        public AppContextUtil Util { get; } = new AppContextUtil();
+
         public TelmeVan.Logging.ILogger Logger {
             get { return _logger; }
         }

@@ -23,6 +23,8 @@ namespace TelmeVan.Common
 
         public static string Initializing { get { return ResourceManager.GetString("Initializing", Culture); } }
 
+        public static string MemoryInsufficientHeader { get { return ResourceManager.GetString("MemoryInsufficientHeader", Culture); } }
+
         public static string Unable_to_create_folder__ { get { return ResourceManager.GetString("Unable_to_create_folder__", Culture); } }
 
         public static string _0__of__1______Transferred__2_____3____4__ { get { return ResourceManager.GetString("_0__of__1______Transferred__2_____3____4__", Culture); } }

@@ -22,7 +22,13 @@ namespace TelmeVan.Types
     public enum AuthenticationType
     {
         Application = 0x1,
-        LDAP = 0x2
+        LDAP = 0x2,
+        // The authentication methods that the KeystoneAuthMethod setting names; they are told
+        // apart by name (ToString("f")), so each takes the next free value.
+        Keystone = 0x4,
+        ActiveDirectory = 0x8,
+        Hybrid = 0x10,
+        SQLDB = 0x20
     }
 
     /// <summary>

@@ -97,7 +97,32 @@ namespace TelmeVan.Common.Security
             UserId = userId;
         }
 
+        /// <summary>A logged-in user as the login and re-authentication dialogs make it.</summary>
+        public IDIdentity(string name, Guid userId, bool isAuthenticated, string authenticationType,
+            DateTime expires, DateTime activation, int screenDesignId)
+            : base(name, authenticationType)
+        {
+            UserId = userId;
+            _isAuthenticated = isAuthenticated;
+            Expires = expires;
+            Activation = activation;
+            ScreenDesignId = screenDesignId;
+        }
+
+        private readonly bool? _isAuthenticated;
+
         public Guid UserId { get; private set; }
+
+        public override bool IsAuthenticated => _isAuthenticated ?? base.IsAuthenticated;
+
+        /// <summary>DateTime.MinValue when the account has no expiry.</summary>
+        public DateTime Expires { get; private set; }
+
+        /// <summary>DateTime.MinValue when the account has no activation date.</summary>
+        public DateTime Activation { get; private set; }
+
+        /// <summary>int.MinValue when the user has no screen design.</summary>
+        public int ScreenDesignId { get; private set; }
     }
 }
 

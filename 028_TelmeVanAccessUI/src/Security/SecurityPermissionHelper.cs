@@ -15,6 +15,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.Security
 {
+    using GlobalGroup = TelmeVan.Premisys.GlobalGroup;
     /// <summary>
     /// Class for managing application permissions
     /// </summary>

@@ -9,6 +9,7 @@ using TelmeVan.AccessUI.Wpf.Helper;
 using TelmeVan.Extensions;
 using TelmeVan.PluginManager;
 using TelmeVan.PluginManager.Objects;
+using TelmeVan.PluginManager.Enumerations;
 using TelmeVan.Premisys;
 using TelmeVan.Services;
 using Ionic.Zip;

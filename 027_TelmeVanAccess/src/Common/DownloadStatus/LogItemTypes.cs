@@ -11,6 +11,8 @@ namespace TelmeVan.Access.Common.DownloadStatus
         Header = 0,
         SubHeader = 1,
         Success = 2,
-        Failure = 3
+        Failure = 3,
+        OperationSuccess = Success,
+        OperationFailed = Failure
     }
 }
