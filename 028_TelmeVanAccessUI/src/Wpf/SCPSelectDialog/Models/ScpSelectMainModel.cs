@@ -26,6 +26,7 @@ using SIOType = TelmeVan.Access.Common.SIOType;
 
 namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public class ScpSelectMainModel : NotifyPropertyChangedBase
     {
         private readonly object _asmClientLock = new object();
