@@ -23,6 +23,7 @@ using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using IDNode = TelmeVan.Premisys.Node;
+using DataModel = TelmeVan.Premisys;
 using static TelmeVan.Access.Common.Constant;
 
 namespace TelmeVan.AccessUI

@@ -84,7 +84,7 @@ namespace TelmeVan.Premisys {
 
                 using (PremisysDataContext DALObj = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr)) {
                     items = (from scpaa in DALObj.SCPAccessAreas
-                             join scp in DALObj.SCPs on scpaa.SCP_ID equals scp.SCP_ID
+                             join scp in DALObj.SCPs on scpaa.SCP_ID equals (short?)scp.SCP_ID
                              where scpaa.AccessArea_ID == AccessArea_ID
                              select scp).ToList<SCP>();
                 } // using

@@ -815,6 +815,10 @@ namespace TelmeVan.Premisys
     [global::System.Data.Linq.Mapping.TableAttribute(Name = "dbo.NdeEventScheduleLockAssociations")]
     public class NdeEventScheduleLockAssociation
     {
+        /// <summary>The Event_NameSpace_ID of an ENGAGE holiday and of an ENGAGE time zone.</summary>
+        public const short HolidayNamespaceId = NameSpaceIdEnum.NdeHoliday;
+        public const short TimeZoneNamespaceId = NameSpaceIdEnum.NdeTimeZone;
+
         private short _NdeLock_ID;
 
         private short _Event_ID;

@@ -121,6 +121,9 @@ namespace TelmeVan.Premisys
 			}
 		}
 		
+		[global::System.Data.Linq.Mapping.ColumnAttribute(DbType="SmallInt NOT NULL")]
+		public short UserLevelValue { get; set; }
+		
 		[global::System.Data.Linq.Mapping.ColumnAttribute(Storage="_SlotNumber", DbType="SmallInt NOT NULL")]
 		public short SlotNumber
 		{

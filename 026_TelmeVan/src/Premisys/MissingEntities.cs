@@ -58,17 +58,18 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.Building")]
     public partial class Building
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_Id { get; set; }
         [Column] public string Name { get; set; }
         [Column] public string Description { get; set; }
+        [Column] public int CurrentMode { get; set; }
     }
 
     [Table(Name = "dbo.BuildingMember")]
     public partial class BuildingMember
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public int BuildingMember_ID { get; set; }
-        [Column] public short Building_ID { get; set; }
-        [Column] public short Node_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_Id { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Namespace_Id { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Node_Id { get; set; }
     }
 
     [Table(Name = "dbo.Card")]
@@ -198,8 +199,9 @@ namespace TelmeVan.Premisys
     public partial class DhcpRange
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int DhcpRange_ID { get; set; }
-        [Column] public string StartAddress { get; set; }
-        [Column] public string EndAddress { get; set; }
+        [Column] public short SCP_ID { get; set; }
+        [Column] public long StartAddress { get; set; }
+        [Column] public long EndAddress { get; set; }
     }
 
     [Table(Name = "dbo.DownloadLog")]
@@ -224,6 +226,7 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short ElevAccessLevel_ID { get; set; }
         [Column] public short RelayNumber { get; set; }
         [Column] public short? TimeZone_ID { get; set; }
+        [Column] public short? OverRideTimeZone_ID { get; set; }
     }
 
     [Table(Name = "dbo.ElevatorFloor")]
@@ -243,6 +246,7 @@ namespace TelmeVan.Premisys
         [Column] public string Name { get; set; }
         [Column] public string Description { get; set; }
         [Column] public string Directory { get; set; }
+        [Column(Name = "FileshareType_ID")] public TelmeVan.Types.FileshareTypeEnum Type { get; set; }
     }
 
     [Table(Name = "dbo.GlobalActionController")]
@@ -343,6 +347,10 @@ namespace TelmeVan.Premisys
         [Column] public int? Y { get; set; }
         [Column] public int? Height { get; set; }
         [Column] public int? Width { get; set; }
+        [Column] public int? LabelPosition { get; set; }
+        [Column] public int? IconType { get; set; }
+        [Column] public int? MercuryIndex { get; set; }
+        [Column] public double RotateAngle { get; set; }
     }
 
     [Table(Name = "dbo.MonitorPoint")]
@@ -352,8 +360,8 @@ namespace TelmeVan.Premisys
         [Column] public short? Input_ID { get; set; }
         [Column] public short? SCP_ID { get; set; }
         [Column] public short? Mercury_MonitorPoint_Index { get; set; }
-        [Column] public short MonitorPointMode_ID { get; set; }
-        [Column] public short LogFunctionCode_ID { get; set; }
+        [Column] public short? MonitorPointMode_ID { get; set; }
+        [Column] public short? LogFunctionCode_ID { get; set; }
         [Column] public short? Entry_Delay { get; set; }
         [Column] public short? Exit_Delay { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.MonitorPoint; } }
@@ -366,6 +374,12 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int NdeDbMessage_ID { get; set; }
         [Column] public string LockId { get; set; }
         [Column] public string PropertiesJson { get; set; }
+        [Column] public DateTime? PropertiesJsonTime { get; set; }
+        [Column] public string ConfigJson { get; set; }
+        [Column] public DateTime? ConfigJsonTime { get; set; }
+        [Column] public string DbJson { get; set; }
+        [Column] public DateTime? DbJsonTime { get; set; }
+        [Column] public DateTime? LastSyncTime { get; set; }
     }
 
     [Table(Name = "dbo.NodeViewState")]
@@ -468,7 +482,7 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.SCPAccessArea")]
     public partial class SCPAccessArea
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true)] public short? SCP_ID { get; set; }
         [Column] public short AccessArea_ID { get; set; }
         [Column] public short? DB_ID { get; set; }
         [Column] public short? Mercury_Index { get; set; }
@@ -489,6 +503,7 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
+        [Column] public short? CardFormat_ID { get; set; }
         [Column] public short? Mercury_CardFormat_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -508,6 +523,7 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
+        [Column] public short? Holiday_ID { get; set; }
         [Column] public short? Mercury_Holiday_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -530,9 +546,9 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.SCPTimeZone")]
     public partial class SCPTimeZone
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true)] public short? SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
-        [Column] public short TimeZone_ID { get; set; }
+        [Column] public short? TimeZone_ID { get; set; }
         [Column] public short? Mercury_TimeZone_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -570,7 +586,9 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int SIOIpAssignment_ID { get; set; }
         [Column] public short? SIO_ID { get; set; }
-        [Column] public string IpAddress { get; set; }
+        [Column] public long? IpAddress { get; set; }
+        [Column] public long? MacAddress { get; set; }
+        [Column] public string WiQMacAddress { get; set; }
     }
 
     [Table(Name = "dbo.SyderoBleSecurityToken")]

@@ -681,7 +681,7 @@ namespace TelmeVan.Premisys {
 					// row for this zone.
 					result = (from scptz in pdc.SCPTimeZones
 							  join scp in pdc.SCPs
-							  on scptz.SCP_ID equals scp.SCP_ID
+							  on scptz.SCP_ID equals (short?)scp.SCP_ID
 							  where scptz.TimeZone_ID == this.TimeZone_ID
 							  select scp).ToList();
 				}

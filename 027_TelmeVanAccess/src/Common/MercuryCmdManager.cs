@@ -60,11 +60,11 @@ namespace TelmeVan.Access.Common
             }
         }
 
-        public IEnumerable<MercuryCmd> CmdSuccesses => _successfulMercCmds.ToArray();
+        public MercuryCmd[] CmdSuccesses => _successfulMercCmds.ToArray();
 
         public bool HasSuccesses => _successfulMercCmds.Any();
 
-        public IEnumerable<MercuryCmd> CmdFailures => _failedMercCmds.ToArray();
+        public MercuryCmd[] CmdFailures => _failedMercCmds.ToArray();
 
         public bool HasFailures => _failedMercCmds.Any();
 

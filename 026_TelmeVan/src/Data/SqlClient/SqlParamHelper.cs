@@ -29,7 +29,7 @@ namespace TelmeVan.Data.SqlClient
 			}
         }
 
-        public static void SetInt(SqlParameter param, Int32 val)
+        public static void SetInt(this SqlParameter param, Int32 val)
         {
             param.IsNullable = true;
             if (val == -1) param.Value = DBNull.Value;
@@ -71,7 +71,7 @@ namespace TelmeVan.Data.SqlClient
             else param.Value = val;
         }
 
-        public static long GetLong(object val)
+        public static long GetLong(this object val)
         {
 			if (val == DBNull.Value)
 			{
@@ -83,7 +83,7 @@ namespace TelmeVan.Data.SqlClient
 			}
         }
 
-        public static void SetString(SqlParameter param, String val)
+        public static void SetString(this SqlParameter param, String val)
         {
             param.IsNullable = true;
             // Both null and "" are sent as NULL, and GetString returns null for NULL, so an empty
@@ -116,7 +116,7 @@ namespace TelmeVan.Data.SqlClient
 			}
         }
 
-        public static bool GetBool(object val, bool dbnullReplacement)
+        public static bool GetBool(this object val, bool dbnullReplacement)
         {
             if (DBNull.Value == val)
             {
@@ -131,7 +131,7 @@ namespace TelmeVan.Data.SqlClient
         /// <summary>
         /// There is no NULL sentinel here: false is written as false.
         /// </summary>
-        public static void SetBool(SqlParameter param, Boolean val)
+        public static void SetBool(this SqlParameter param, Boolean val)
         {
             param.Value = val;
         }
@@ -163,7 +163,7 @@ namespace TelmeVan.Data.SqlClient
             }
         }
 
-        public static DateTime GetDateTime(object val)
+        public static DateTime GetDateTime(this object val)
         {
             if (DBNull.Value == val)
             {

@@ -27,7 +27,7 @@ namespace TelmeVan.Access.Common.Helper
         /// does not throw on bad input. More than one colon, as in an IPv6 literal, gives (null,
         /// -1).
         /// </summary>
-        public static DeviceEndPoint ParseDeviceEndPoint(string ipEndPoint)
+        public static DeviceEndPoint ParseDeviceEndPoint(this string ipEndPoint)
         {
             if (ipEndPoint == null)
             {
@@ -57,7 +57,7 @@ namespace TelmeVan.Access.Common.Helper
             return new DeviceEndPoint(null, -1);
         }
 
-        public static string ReplacePortDotWithColon(string input)
+        public static string ReplacePortDotWithColon(this string input)
         {
             int count = input.Count(c => c == '.');
 

@@ -1,0 +1,193 @@
+// The look-ups and stored procedures of the PremiSys database that the access UI (028) calls and
+// no file of this part held, mapped the way the rest of this model is.
+using System;
+using System.Data.Linq;
+using System.Data.Linq.Mapping;
+using System.Linq;
+using System.Reflection;
+
+namespace TelmeVan.Premisys
+{
+    /// <summary>The TransactionType_ID values of the transactions a photo recall shows by default.</summary>
+    public enum PremisysTransaction : short
+    {
+        AccessGranted = 5,
+        AccessDenied = 6,
+        CardNotFound = 21,
+        CardSubPartFailure = 22,
+        AlarmZoneCleared = 37,
+        AlarmZoneActive = 38,
+        AsynchronousAcknowledgeLogic = 53
+    }
+
+    public partial class Node
+    {
+        /// <summary>
+        /// The kinds of ENGAGE device node, as namespace ids of NameSpaceIdEnum: each linked form
+        /// (even id) and its card-only, unlinked form (the odd id after it); a resident door.
+        /// </summary>
+        public enum NodeType : short
+        {
+            NdeLock = NameSpaceIdEnum.LinkedNdeLock,
+            NdeLockCard = NameSpaceIdEnum.UnlinkedNdeLock,
+            SetPointSchedLock = NameSpaceIdEnum.LinkedSchlageControl,
+            SetPointSchedLockCard = NameSpaceIdEnum.UnlinkedSchlageControl,
+            LeLock = NameSpaceIdEnum.LinkedLELock,
+            LeLockCard = NameSpaceIdEnum.UnlinkedLELock,
+            ResiDoor = NameSpaceIdEnum.ResidentDoor
+        }
+    }
+
+    public partial class SCPTimeZone
+    {
+        /// <summary>The panel's record of the time zone, or null when the panel has none.</summary>
+        public static SCPTimeZone Read(short scpId, short timeZoneId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.SCPTimeZones.FirstOrDefault(s => s.SCP_ID == scpId && s.TimeZone_ID == timeZoneId);
+        }
+
+        /// <summary>Gives the panel a record of the time zone (ID_SCPTimeZoneCreate picks its index).</summary>
+        public static void Insert(short scpId, short timeZoneId)
+        {
+            using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                db.ID_SCPTimeZoneCreate(scpId, timeZoneId);
+        }
+
+        /// <summary>Removes the panel's time zone records in the caller's context, sent with its next SubmitChanges.</summary>
+        public static void Delete(PremisysDataContext db, short scpId)
+        {
+            db.SCPTimeZones.DeleteAllOnSubmit(db.SCPTimeZones.Where(s => s.SCP_ID == scpId));
+        }
+    }
+
+    public partial class MonitorPoint
+    {
+        public static MonitorPoint Read(short monitorPointId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.MonitorPoints.FirstOrDefault(m => m.MonitorPoint_ID == monitorPointId);
+        }
+    }
+
+    public partial class Reader
+    {
+        public static Reader Read(short readerId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.Readers.FirstOrDefault(r => r.Reader_ID == readerId);
+        }
+    }
+
+    public partial class PremisysDataContext
+    {
+        [Function(Name = "dbo.ID_GetNextGlobalDatabaseID")]
+        public ISingleResult<ID_GetNextGlobalDatabaseIDResult> ID_GetNextGlobalDatabaseID([Parameter(Name = "NameSpace_ID", DbType = "SmallInt")] short? nameSpace_ID)
+        {
+            return (ISingleResult<ID_GetNextGlobalDatabaseIDResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), nameSpace_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_NodeDelete")]
+        public int ID_NodeDelete([Parameter(Name = "UI_ID", DbType = "NVarChar(255)")] string uI_ID, [Parameter(Name = "Node_ID", DbType = "SmallInt")] short? node_ID, [Parameter(Name = "User_Name", DbType = "NVarChar(50)")] string user_Name)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), uI_ID, node_ID, user_Name).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SIOCreate")]
+        public int ID_SIOCreate([Parameter(Name = "SIO_ID", DbType = "SmallInt")] short? sIO_ID, [Parameter(Name = "SCP_ID", DbType = "SmallInt")] short? sCP_ID, [Parameter(Name = "Mercury_SIO_Index", DbType = "SmallInt")] short? mercury_SIO_Index, [Parameter(Name = "SIOType_ID", DbType = "SmallInt")] short? sIOType_ID, [Parameter(Name = "Enable", DbType = "Bit")] bool? enable, [Parameter(Name = "Port", DbType = "SmallInt")] short? port, [Parameter(Name = "Channel_Out", DbType = "SmallInt")] short? channel_Out, [Parameter(Name = "Channel_In", DbType = "SmallInt")] short? channel_In, [Parameter(Name = "PhysicalAddress", DbType = "SmallInt")] short? physicalAddress, [Parameter(Name = "MaxSIORetryCount", DbType = "SmallInt")] short? maxSIORetryCount, [Parameter(Name = "NumOfSioNextIn", DbType = "SmallInt")] short? numOfSioNextIn, [Parameter(Name = "NumOfSioNextOut", DbType = "SmallInt")] short? numOfSioNextOut, [Parameter(Name = "NumOfSioNextRdr", DbType = "SmallInt")] short? numOfSioNextRdr, [Parameter(Name = "SisterSIO_ID", DbType = "SmallInt")] short? sisterSIO_ID, [Parameter(Name = "Reverse", DbType = "Bit")] bool? reverse)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sIO_ID, sCP_ID, mercury_SIO_Index, sIOType_ID, enable, port, channel_Out, channel_In, physicalAddress, maxSIORetryCount, numOfSioNextIn, numOfSioNextOut, numOfSioNextRdr, sisterSIO_ID, reverse).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SIOUpdate")]
+        public int ID_SIOUpdate([Parameter(Name = "SIO_ID", DbType = "SmallInt")] short? sIO_ID, [Parameter(Name = "SCP_ID", DbType = "SmallInt")] short? sCP_ID, [Parameter(Name = "Mercury_SIO_Index", DbType = "SmallInt")] short? mercury_SIO_Index, [Parameter(Name = "SIOType_ID", DbType = "SmallInt")] short? sIOType_ID, [Parameter(Name = "Enable", DbType = "Bit")] bool? enable, [Parameter(Name = "Port", DbType = "SmallInt")] short? port, [Parameter(Name = "Channel_Out", DbType = "SmallInt")] short? channel_Out, [Parameter(Name = "Channel_In", DbType = "SmallInt")] short? channel_In, [Parameter(Name = "PhysicalAddress", DbType = "SmallInt")] short? physicalAddress, [Parameter(Name = "MaxSIORetryCount", DbType = "SmallInt")] short? maxSIORetryCount, [Parameter(Name = "NumOfSioNextIn", DbType = "SmallInt")] short? numOfSioNextIn, [Parameter(Name = "NumOfSioNextOut", DbType = "SmallInt")] short? numOfSioNextOut, [Parameter(Name = "NumOfSioNextRdr", DbType = "SmallInt")] short? numOfSioNextRdr, [Parameter(Name = "SisterSIO_ID", DbType = "SmallInt")] short? sisterSIO_ID, [Parameter(Name = "Reverse", DbType = "Bit")] bool? reverse)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sIO_ID, sCP_ID, mercury_SIO_Index, sIOType_ID, enable, port, channel_Out, channel_In, physicalAddress, maxSIORetryCount, numOfSioNextIn, numOfSioNextOut, numOfSioNextRdr, sisterSIO_ID, reverse).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_AlarmAckPriorityLevelCreateUpdate")]
+        public int ID_AlarmAckPriorityLevelCreateUpdate([Parameter(Name = "AlarmAckPriorityLevel_ID", DbType = "Int")] int? alarmAckPriorityLevel_ID, [Parameter(Name = "PriorityLevel_ID", DbType = "Int")] int? priorityLevel_ID, [Parameter(Name = "AlarmAckPriorityFlags", DbType = "Int")] int? alarmAckPriorityFlags, [Parameter(Name = "UserID", DbType = "UniqueIdentifier")] Guid? userID, [Parameter(Name = "SoundFile", DbType = "NVarChar(MAX)")] string soundFile)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), alarmAckPriorityLevel_ID, priorityLevel_ID, alarmAckPriorityFlags, userID, soundFile).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_AlarmAckPriorityLevelRead")]
+        public ISingleResult<ID_AlarmAckPriorityLevelReadResult> ID_AlarmAckPriorityLevelRead([Parameter(Name = "AlarmAckPriorityLevel_ID", DbType = "Int")] int? alarmAckPriorityLevel_ID)
+        {
+            return (ISingleResult<ID_AlarmAckPriorityLevelReadResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), alarmAckPriorityLevel_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_AlarmAckPriorityLevelDelete")]
+        public int ID_AlarmAckPriorityLevelDelete([Parameter(Name = "AlarmAckPriorityLevel_ID", DbType = "Int")] int? alarmAckPriorityLevel_ID)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), alarmAckPriorityLevel_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_AlarmAckNoteGetAllNotesForAlarm")]
+        public ISingleResult<ID_AlarmAckNoteGetAllNotesForAlarmResult> ID_AlarmAckNoteGetAllNotesForAlarm([Parameter(Name = "AlarmAck_ID", DbType = "BigInt")] long? alarmAck_ID)
+        {
+            return (ISingleResult<ID_AlarmAckNoteGetAllNotesForAlarmResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), alarmAck_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_ValidateAccessLevelCountPerCardByScp")]
+        public ISingleResult<ID_ValidateAccessLevelCountPerCardByScpResult> ID_ValidateAccessLevelCountPerCardByScp([Parameter(Name = "SCP_ID", DbType = "SmallInt")] short? sCP_ID, [Parameter(Name = "AccessGroup_ID", DbType = "SmallInt")] short? accessGroup_ID)
+        {
+            return (ISingleResult<ID_ValidateAccessLevelCountPerCardByScpResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), sCP_ID, accessGroup_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SiteCreate")]
+        public int ID_SiteCreate([Parameter(Name = "SITE_ID", DbType = "SmallInt")] int? sITE_ID, [Parameter(Name = "CheckInRequired", DbType = "Bit")] bool? checkInRequired, [Parameter(Name = "AccessDeactivationHours", DbType = "SmallInt")] short? accessDeactivationHours)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sITE_ID, checkInRequired, accessDeactivationHours).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SiteRead")]
+        public ISingleResult<ID_SiteReadResult> ID_SiteRead([Parameter(Name = "SITE_ID", DbType = "SmallInt")] int? sITE_ID)
+        {
+            return (ISingleResult<ID_SiteReadResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), sITE_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SiteUpdate")]
+        public int ID_SiteUpdate([Parameter(Name = "SITE_ID", DbType = "SmallInt")] int? sITE_ID, [Parameter(Name = "CheckInRequired", DbType = "Bit")] bool? checkInRequired, [Parameter(Name = "AccessDeactivationHours", DbType = "SmallInt")] short? accessDeactivationHours)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sITE_ID, checkInRequired, accessDeactivationHours).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SiteDelete")]
+        public int ID_SiteDelete([Parameter(Name = "SITE_ID", DbType = "SmallInt")] int? sITE_ID)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sITE_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_SCPTimeZoneCreate")]
+        public int ID_SCPTimeZoneCreate([Parameter(Name = "SCP_ID", DbType = "SmallInt")] short? sCP_ID, [Parameter(Name = "TimeZone_ID", DbType = "SmallInt")] short? timeZone_ID)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), sCP_ID, timeZone_ID).ReturnValue;
+        }
+
+        /// <summary>Removes the point (a building, by its source) from the panels' actions.</summary>
+        [Function(Name = "dbo.ID_DeletePointFromSCPAction")]
+        public int ID_DeletePointFromSCPAction([Parameter(Name = "Point_ID", DbType = "SmallInt")] short? point_ID, [Parameter(Name = "Source_ID", DbType = "SmallInt")] short? source_ID)
+        {
+            return (int)Run((MethodInfo)MethodBase.GetCurrentMethod(), point_ID, source_ID).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_CardRead")]
+        public ISingleResult<ID_CardReadResult> ID_CardRead([Parameter(Name = "CardHolder_ID", DbType = "BigInt")] long? cardHolder_ID, [Parameter(Name = "Card_Number", DbType = "BigInt")] long? card_Number)
+        {
+            return (ISingleResult<ID_CardReadResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), cardHolder_ID, card_Number).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_CardAccessGroupBelong")]
+        public ISingleResult<ID_CardAccessGroupBelongResult> ID_CardAccessGroupBelong([Parameter(Name = "Card_Number", DbType = "BigInt")] long? card_Number)
+        {
+            return (ISingleResult<ID_CardAccessGroupBelongResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), card_Number).ReturnValue;
+        }
+
+        [Function(Name = "dbo.ID_CardUserLevelBelong")]
+        public ISingleResult<ID_CardUserLevelBelongResult> ID_CardUserLevelBelong([Parameter(Name = "CardNumber", DbType = "BigInt")] long? cardNumber)
+        {
+            return (ISingleResult<ID_CardUserLevelBelongResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), cardNumber).ReturnValue;
+        }
+    }
+}
