@@ -58,7 +58,7 @@ namespace TelmeVan.AccessUI
             List<short> siteIds;
             using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
-                siteIds = context.Sites.Select(site => site.Site_ID).OrderBy(id => id).ToList();
+                siteIds = context.Sites.Select(site => site.SITE_ID).OrderBy(id => id).ToList();
             }
             foreach (var siteId in siteIds)
                 Add(new Site(siteId, 0, this));

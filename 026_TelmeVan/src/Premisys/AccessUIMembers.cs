@@ -1,6 +1,7 @@
 // The look-ups and stored procedures of the PremiSys database that the access UI (028) calls and
 // no file of this part held, mapped the way the rest of this model is.
 using System;
+using System.Collections.Generic;
 using System.Data.Linq;
 using System.Data.Linq.Mapping;
 using System.Linq;
@@ -58,6 +59,192 @@ namespace TelmeVan.Premisys
         public static void Delete(PremisysDataContext db, short scpId)
         {
             db.SCPTimeZones.DeleteAllOnSubmit(db.SCPTimeZones.Where(s => s.SCP_ID == scpId));
+        }
+    }
+
+    public partial class ElevAccessLevelTimeZone
+    {
+        /// <summary>The time zones of one relay (floor, zero-based) of an elevator access level, or null.</summary>
+        public static ElevAccessLevelTimeZone Read(short elevAccessLevelId, int relayNumber)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.ElevAccessLevelTimeZones.FirstOrDefault(e => e.ElevAccessLevel_ID == elevAccessLevelId && e.RelayNumber == relayNumber);
+        }
+
+        /// <summary>Stores the relay's time zone and the override time zone that is in force now.</summary>
+        public static void SetTimeZone(short elevAccessLevelId, short relayNumber, short timeZoneId, short overRideTimeZoneId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                var row = db.ElevAccessLevelTimeZones.FirstOrDefault(e => e.ElevAccessLevel_ID == elevAccessLevelId && e.RelayNumber == relayNumber);
+                if (row == null)
+                {
+                    row = new ElevAccessLevelTimeZone { ElevAccessLevel_ID = elevAccessLevelId, RelayNumber = relayNumber };
+                    db.ElevAccessLevelTimeZones.InsertOnSubmit(row);
+                }
+                row.TimeZone_ID = timeZoneId;
+                row.OverRideTimeZone_ID = overRideTimeZoneId;
+                db.SubmitChanges();
+            }
+        }
+    }
+
+    public partial class ElevatorFloor
+    {
+        /// <summary>The floor of the node id, or null.</summary>
+        public static ElevatorFloor Read(short nodeId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.ElevatorFloors.FirstOrDefault(f => f.Node_ID == nodeId);
+        }
+
+        /// <summary>The elevator reader the floor belongs to, or null.</summary>
+        public static AccessControlReader GetAcr(short nodeId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                var floor = db.ElevatorFloors.FirstOrDefault(f => f.Node_ID == nodeId);
+                return floor == null ? null : db.AccessControlReaders.FirstOrDefault(a => a.ACR_ID == floor.ACR_ID);
+            }
+        }
+    }
+
+    public partial class Card
+    {
+        public static Card Read(long cardNumber)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.Cards.FirstOrDefault(c => c.Card_Number == cardNumber);
+        }
+
+        /// <summary>Takes the card out of all its access groups.</summary>
+        public void ClearAccessGroups()
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                foreach (var group in db.CardAccessGroups.Where(g => g.Card_Number == Card_Number).ToList())
+                    db.CardAccessGroups.DeleteOnSubmit(group);
+                db.SubmitChanges();
+            }
+        }
+
+        /// <summary>
+        /// Moves the number that card entry offers next on from the card number just saved: one up
+        /// when numbers increment, one down when they decrement; other methods keep no sequence.
+        /// </summary>
+        public static void SetNextCardNumber(long cardNumber, TelmeVan.Utilities.CardGenerationMethod method)
+        {
+            if (method == TelmeVan.Utilities.CardGenerationMethod.Increment)
+                ConfigValue.WriteValue(TelmeVan.Utilities.CardEntrySettings.NextCardNumberConfigValue, cardNumber + 1);
+            else if (method == TelmeVan.Utilities.CardGenerationMethod.Decrement)
+                ConfigValue.WriteValue(TelmeVan.Utilities.CardEntrySettings.NextCardNumberConfigValue, cardNumber - 1);
+        }
+    }
+
+    public partial class SIOIpAssignment
+    {
+        /// <summary>
+        /// Gives the I/O board the address when no board holds it yet; the address, or null when
+        /// it is taken.
+        /// </summary>
+        public static System.Net.IPAddress ID_SioAssignIp(short sioId, System.Net.IPAddress address)
+        {
+            long value = TelmeVan.Extensions.IpAddressExtenders.ToLong(address);
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                if (db.SIOIpAssignments.Any(a => a.IpAddress == value && a.SIO_ID != sioId))
+                    return null;
+                var row = db.SIOIpAssignments.FirstOrDefault(a => a.SIO_ID == sioId);
+                if (row == null)
+                {
+                    row = new SIOIpAssignment { SIO_ID = sioId };
+                    db.SIOIpAssignments.InsertOnSubmit(row);
+                }
+                row.IpAddress = value;
+                db.SubmitChanges();
+                return address;
+            }
+        }
+    }
+
+    public partial class SIO
+    {
+        [Column] public short? MaxSIORetryCount { get; set; }
+        [Column] public short? NumOfSioNextIn { get; set; }
+        [Column] public short? NumOfSioNextOut { get; set; }
+        [Column] public short? NumOfSioNextRdr { get; set; }
+        [Column] public short? SisterSIO_ID { get; set; }
+        [Column] public bool Reverse { get; set; }
+
+        public static List<SIO> Enumerate()
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.SIOs.ToList();
+        }
+
+        public List<InputPoint> EnumerateInputs()
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.InputPoints.Where(i => i.SIO_ID == SIO_ID).ToList();
+        }
+
+        public List<OutputPoint> EnumerateOutputs()
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.OutputPoints.Where(o => o.SIO_ID == SIO_ID).ToList();
+        }
+
+        public List<Reader> EnumerateReaders()
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.Readers.Where(r => r.SIO_ID == SIO_ID).ToList();
+        }
+    }
+
+    public partial class SCP
+    {
+        /// <summary>Panel types (SCPType_ID) that the card checks tell apart: an I/O-only panel holds no cards.</summary>
+        public enum DeviceType : short
+        {
+            IOStar = 128
+        }
+
+        /// <summary>Whether the panel's web services (Overwatch) login is in use.</summary>
+        [Column] public bool Overwatch_Enabled { get; set; }
+
+        /// <summary>True when the card is stored on this panel.</summary>
+        public bool ContainsCard(long cardNumber)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.Cards.Any(c => c.SCP_ID == SCP_ID && c.Card_Number == cardNumber);
+        }
+    }
+
+    public partial class Channel
+    {
+        public static Channel Read(short channelId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.Channels.FirstOrDefault(c => c.Channel_ID == channelId);
+        }
+    }
+
+    public partial class CardDatabase
+    {
+        /// <summary>The card database of the id, or null (also for no id).</summary>
+        public static CardDatabase Read(short? cardDatabaseId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.CardDatabases.FirstOrDefault(c => c.CardDataBase_ID == cardDatabaseId);
+        }
+    }
+
+    public partial class ControlPoint
+    {
+        public static ControlPoint Read(short controlPointId)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return db.ControlPoints.FirstOrDefault(c => c.ControlPoint_ID == controlPointId);
         }
     }
 
@@ -188,6 +375,26 @@ namespace TelmeVan.Premisys
         public ISingleResult<ID_CardUserLevelBelongResult> ID_CardUserLevelBelong([Parameter(Name = "CardNumber", DbType = "BigInt")] long? cardNumber)
         {
             return (ISingleResult<ID_CardUserLevelBelongResult>)Run((MethodInfo)MethodBase.GetCurrentMethod(), cardNumber).ReturnValue;
+        }
+    }
+}
+
+namespace TelmeVan.Cardholders
+{
+    public partial class Cardholder
+    {
+        /// <summary>True when no card of the system has the number.</summary>
+        public static bool IsCardNumberUnique(long cardNumber)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return !db.Cards.Any(c => c.Card_Number == cardNumber);
+        }
+
+        /// <summary>True when no card of the system carries the encoded data.</summary>
+        public static bool IsCardEncodedDataUnique(string encodedData)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+                return !db.Cards.Any(c => c.EncodedData == encodedData);
         }
     }
 }

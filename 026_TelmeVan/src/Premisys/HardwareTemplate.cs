@@ -20,7 +20,7 @@ namespace TelmeVan.Premisys
         private System.Nullable<int> _SioTypeFlag;
 
         /// <summary>READ - Executes ID_HardwareTemplateRead</summary>
-        public static ID_HardwareTemplateReadResult Read(short namespaceId, int? sioTypeFlag = null)
+        public static ID_HardwareTemplateReadResult Read(int namespaceId, int? sioTypeFlag = null)
         {
             // Returns the first row the procedure yields, or null when it yields none. A null
             // sioTypeFlag reaches the procedure as SQL NULL.
@@ -29,7 +29,7 @@ namespace TelmeVan.Premisys
             {
                 // FirstOrDefault reads the row while the context is still open, so the returned
                 // object stays usable after disposal.
-                result = db.ID_HardwareTemplateRead(namespaceId, sioTypeFlag).FirstOrDefault();
+                result = db.ID_HardwareTemplateRead((short)namespaceId, sioTypeFlag).FirstOrDefault();
             }
             return result;
         }

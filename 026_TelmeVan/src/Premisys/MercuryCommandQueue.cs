@@ -312,6 +312,10 @@ namespace TelmeVan.Premisys
         {
         }
 
+        /// <summary>Where the command stands in the queue (QueueStatus: assigned, retry, ...).</summary>
+        [global::System.Data.Linq.Mapping.ColumnAttribute(DbType="TinyInt NOT NULL")]
+        public byte Status { get; set; }
+
         /// <summary>
         /// Identity key assigned by the database. AutoSync copies it back after insert, which gives
         /// Create's result its index.

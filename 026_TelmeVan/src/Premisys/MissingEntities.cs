@@ -70,6 +70,7 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_Id { get; set; }
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short Namespace_Id { get; set; }
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short Node_Id { get; set; }
+        [Column] public bool IsLockout { get; set; }
     }
 
     [Table(Name = "dbo.Card")]
@@ -79,6 +80,12 @@ namespace TelmeVan.Premisys
         [Column] public short? SCP_ID { get; set; }
         [Column] public long CardHolder_ID { get; set; }
         [Column] public short? Flags { get; set; }
+        [Column] public string EncodedData { get; set; }
+        [Column] public short? NdeFunction { get; set; }
+        [Column] public int? SiteCode { get; set; }
+        [Column] public short? NdeCardFormat { get; set; }
+        [Column] public bool CheckInExempt { get; set; }
+        [Column] public int? EngageIssueCode { get; set; }
         [Column] public short? Issue_Code { get; set; }
         [Column] public string PinNumber { get; set; }
         [Column] public DateTime? Activation_Time { get; set; }
@@ -226,15 +233,17 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short ElevAccessLevel_ID { get; set; }
         [Column] public short RelayNumber { get; set; }
         [Column] public short? TimeZone_ID { get; set; }
-        [Column] public short? OverRideTimeZone_ID { get; set; }
+        [Column] public short OverRideTimeZone_ID { get; set; }
     }
 
-    [Table(Name = "dbo.ElevatorFloor")]
+    [Table(Name = "dbo.ElevatorFloors")]
     public partial class ElevatorFloor
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short ElevatorFloor_ID { get; set; }
+        [Column] public short ElevatorFloor_ID { get; set; }
         [Column] public short ACR_ID { get; set; }
-        [Column] public short Node_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Node_ID { get; set; }
+        [Column] public short? Input_ID { get; set; }
+        [Column] public short? Output_ID { get; set; }
         [Column] public short? FloorNumber { get; set; }
         [Column] public string Name { get; set; }
     }
@@ -253,7 +262,7 @@ namespace TelmeVan.Premisys
     public partial class GlobalActionController
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short GlobalAction_ID { get; set; }
-        [Column] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Controller_ID { get; set; }
         [Association(Storage = "_GlobalAction", ThisKey = "GlobalAction_ID", OtherKey = "GlobalAction_ID", IsForeignKey = true)] public GlobalAction GlobalAction { get { return _GlobalAction.Entity; } set { _GlobalAction.Entity = value; } }
         private EntityRef<GlobalAction> _GlobalAction;
     }
@@ -295,7 +304,9 @@ namespace TelmeVan.Premisys
     public partial class GlobalTriggerController
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short GlobalTrigger_ID { get; set; }
-        [Column] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        /// <summary>The controller under the name the trigger helper reads (SCP_ID).</summary>
+        public short Controller_ID { get { return SCP_ID; } }
         [Association(Storage = "_GlobalTrigger", ThisKey = "GlobalTrigger_ID", OtherKey = "GlobalTrigger_ID", IsForeignKey = true)] public GlobalTrigger GlobalTrigger { get { return _GlobalTrigger.Entity; } set { _GlobalTrigger.Entity = value; } }
         private EntityRef<GlobalTrigger> _GlobalTrigger;
     }
@@ -337,14 +348,14 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.Map_Icon")]
     public partial class Map_Icon
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public int Map_Icon_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Map_Icon_ID { get; set; }
         [Column] public short? Map_ID { get; set; }
         [Column] public short? Node_ID { get; set; }
         [Column] public short? NameSpace_ID { get; set; }
         [Column] public short? SubType_ID { get; set; }
         [Column] public short? SCP_ID { get; set; }
-        [Column] public int? X { get; set; }
-        [Column] public int? Y { get; set; }
+        [Column] public short? X { get; set; }
+        [Column] public short? Y { get; set; }
         [Column] public int? Height { get; set; }
         [Column] public int? Width { get; set; }
         [Column] public int? LabelPosition { get; set; }

@@ -25,6 +25,12 @@ namespace TelmeVan.Premisys
         public NdeGatewayAssociation()
         {
         }
+
+        /// <summary>The reader (ACR) a reader device is linked as: its device node.</summary>
+        public short ACR_ID
+        {
+            get { return Device_Node_ID; }
+        }
         
         /// <summary>
         /// This column is part of the object's identity. LINQ to SQL refuses to submit a change to

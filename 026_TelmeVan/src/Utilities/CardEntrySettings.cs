@@ -8,7 +8,7 @@ namespace TelmeVan.Utilities
     /// </summary>
     public class CardEntrySettings
     {
-        private const string NextCardNumberConfigValue = "CardEntry_NextCardNumber";
+        internal const string NextCardNumberConfigValue = "CardEntry_NextCardNumber";
         private const string Support64BitPlusConfigValue = "CardEntry_Support64BitPlus";
         private const string CardGenerationMethodConfigValue = "CardEntry_CardGenerationMethod";
         private const string CardDataNumberFormatConfigValue = "CardEntry_CardDataNumberFormat";

@@ -26,6 +26,7 @@ using DataGridView = System.Windows.Forms.DataGridView;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs
 {
+    using SCP = TelmeVan.Premisys.SCP;
     public partial class CardProperties : Form
     {
         /// <summary>

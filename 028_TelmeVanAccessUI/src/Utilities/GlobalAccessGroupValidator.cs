@@ -10,6 +10,8 @@ using System.Windows.Forms;
 
 namespace TelmeVan.AccessUI.Utilities
 {
+    using SCP = TelmeVan.Premisys.SCP;
+    using CardDatabase = TelmeVan.Premisys.CardDatabase;
     /// <summary>
     /// Checks a global access group against the current doors, elevators, time zones and
     /// controllers, stopping at the first failed check and leaving its message in ValidationResult.

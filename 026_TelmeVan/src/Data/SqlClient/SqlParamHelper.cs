@@ -64,11 +64,12 @@ namespace TelmeVan.Data.SqlClient
 			}
         }
 
-        public static void SetLong(this SqlParameter param, Int64 val)
+        public static SqlParameter SetLong(this SqlParameter param, Int64 val)
         {
             param.IsNullable = true;
             if (val == -1) param.Value = DBNull.Value;
             else param.Value = val;
+            return param;
         }
 
         public static long GetLong(this object val)

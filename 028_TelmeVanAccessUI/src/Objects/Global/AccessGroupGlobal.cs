@@ -63,7 +63,7 @@ namespace TelmeVan.AccessUI.Objects.Global
         /// <summary>
         /// The controllers of the doors, readers and elevators assigned a time zone.
         /// </summary>
-        public List<SCP> GetAffectedControllers(List<AccessControlReader> allAcrs)
+        public List<Premisys.SCP> GetAffectedControllers(List<AccessControlReader> allAcrs)
         {
             var acrIds = DoorTimeZones.Where(d => d.Value >= 0).Select(d => d.Key)
                 .Concat(RalvariaReaderTimeZones.Where(d => d.Value >= 0).Select(d => d.Key))
