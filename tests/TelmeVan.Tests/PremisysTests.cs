@@ -58,5 +58,57 @@ namespace TelmeVan.Tests
                 sql.CardAccessGroups.Attach(new CardAccessGroup { Card_Number = 1001, AccessGroup_ID = 4 });
             }
         }
+
+        [Fact]
+        public void SavingACardNumberMovesTheNextNumberOnlyForASequence()
+        {
+            using (PremisysDataContextWrapper.UseMemoryContext())
+            {
+                Card.SetNextCardNumber(500, TelmeVan.Utilities.CardGenerationMethod.Increment);
+                Assert.Equal(501, TelmeVan.Utilities.CardEntrySettings.Read().NextCardNumber);
+                Card.SetNextCardNumber(500, TelmeVan.Utilities.CardGenerationMethod.Decrement);
+                Assert.Equal(499, TelmeVan.Utilities.CardEntrySettings.Read().NextCardNumber);
+                Card.SetNextCardNumber(900, TelmeVan.Utilities.CardGenerationMethod.Random);
+                Assert.Equal(499, TelmeVan.Utilities.CardEntrySettings.Read().NextCardNumber);
+
+                var db = PremisysDataContextWrapper.DataContext;
+                db.Cards.InsertOnSubmit(new Card { Card_Number = 500, EncodedData = "AB12" });
+                db.SubmitChanges();
+                Assert.False(TelmeVan.Cardholders.Cardholder.IsCardNumberUnique(500));
+                Assert.True(TelmeVan.Cardholders.Cardholder.IsCardNumberUnique(501));
+                Assert.False(TelmeVan.Cardholders.Cardholder.IsCardEncodedDataUnique("AB12"));
+            }
+        }
+
+        [Fact]
+        public void AnIoBoardGetsAnAddressOnlyWhileNoOtherBoardHoldsIt()
+        {
+            using (PremisysDataContextWrapper.UseMemoryContext())
+            {
+                var address = System.Net.IPAddress.Parse("10.0.0.7");
+                Assert.Equal(address, SIOIpAssignment.ID_SioAssignIp(1, address));
+                // The same board may take its own address again; another board may not.
+                Assert.Equal(address, SIOIpAssignment.ID_SioAssignIp(1, address));
+                Assert.Null(SIOIpAssignment.ID_SioAssignIp(2, address));
+                Assert.Single(PremisysDataContextWrapper.DataContext.SIOIpAssignments.Where(a => a.IpAddress.HasValue));
+            }
+        }
+
+        [Fact]
+        public void AnElevatorRelaysTimeZonesAreStoredAndChangedPerRelay()
+        {
+            using (PremisysDataContextWrapper.UseMemoryContext())
+            {
+                ElevAccessLevelTimeZone.SetTimeZone(3, 0, 10, 11);
+                ElevAccessLevelTimeZone.SetTimeZone(3, 1, 20, 21);
+                ElevAccessLevelTimeZone.SetTimeZone(3, 0, 10, 12);
+
+                var relay0 = ElevAccessLevelTimeZone.Read(3, 0);
+                Assert.Equal((short?)10, relay0.TimeZone_ID);
+                Assert.Equal(12, relay0.OverRideTimeZone_ID);
+                Assert.Equal(21, ElevAccessLevelTimeZone.Read(3, 1).OverRideTimeZone_ID);
+                Assert.Null(ElevAccessLevelTimeZone.Read(3, 2));
+            }
+        }
     }
 }
