@@ -58,17 +58,19 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.Building")]
     public partial class Building
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_Id { get; set; }
         [Column] public string Name { get; set; }
         [Column] public string Description { get; set; }
+        [Column] public int CurrentMode { get; set; }
     }
 
     [Table(Name = "dbo.BuildingMember")]
     public partial class BuildingMember
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public int BuildingMember_ID { get; set; }
-        [Column] public short Building_ID { get; set; }
-        [Column] public short Node_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Building_Id { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Namespace_Id { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Node_Id { get; set; }
+        [Column] public bool IsLockout { get; set; }
     }
 
     [Table(Name = "dbo.Card")]
@@ -78,6 +80,12 @@ namespace TelmeVan.Premisys
         [Column] public short? SCP_ID { get; set; }
         [Column] public long CardHolder_ID { get; set; }
         [Column] public short? Flags { get; set; }
+        [Column] public string EncodedData { get; set; }
+        [Column] public short? NdeFunction { get; set; }
+        [Column] public int? SiteCode { get; set; }
+        [Column] public short? NdeCardFormat { get; set; }
+        [Column] public bool CheckInExempt { get; set; }
+        [Column] public int? EngageIssueCode { get; set; }
         [Column] public short? Issue_Code { get; set; }
         [Column] public string PinNumber { get; set; }
         [Column] public DateTime? Activation_Time { get; set; }
@@ -198,8 +206,9 @@ namespace TelmeVan.Premisys
     public partial class DhcpRange
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int DhcpRange_ID { get; set; }
-        [Column] public string StartAddress { get; set; }
-        [Column] public string EndAddress { get; set; }
+        [Column] public short SCP_ID { get; set; }
+        [Column] public long StartAddress { get; set; }
+        [Column] public long EndAddress { get; set; }
     }
 
     [Table(Name = "dbo.DownloadLog")]
@@ -224,14 +233,17 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short ElevAccessLevel_ID { get; set; }
         [Column] public short RelayNumber { get; set; }
         [Column] public short? TimeZone_ID { get; set; }
+        [Column] public short OverRideTimeZone_ID { get; set; }
     }
 
-    [Table(Name = "dbo.ElevatorFloor")]
+    [Table(Name = "dbo.ElevatorFloors")]
     public partial class ElevatorFloor
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short ElevatorFloor_ID { get; set; }
+        [Column] public short ElevatorFloor_ID { get; set; }
         [Column] public short ACR_ID { get; set; }
-        [Column] public short Node_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Node_ID { get; set; }
+        [Column] public short? Input_ID { get; set; }
+        [Column] public short? Output_ID { get; set; }
         [Column] public short? FloorNumber { get; set; }
         [Column] public string Name { get; set; }
     }
@@ -243,13 +255,14 @@ namespace TelmeVan.Premisys
         [Column] public string Name { get; set; }
         [Column] public string Description { get; set; }
         [Column] public string Directory { get; set; }
+        [Column(Name = "FileshareType_ID")] public TelmeVan.Types.FileshareTypeEnum Type { get; set; }
     }
 
     [Table(Name = "dbo.GlobalActionController")]
     public partial class GlobalActionController
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short GlobalAction_ID { get; set; }
-        [Column] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Controller_ID { get; set; }
         [Association(Storage = "_GlobalAction", ThisKey = "GlobalAction_ID", OtherKey = "GlobalAction_ID", IsForeignKey = true)] public GlobalAction GlobalAction { get { return _GlobalAction.Entity; } set { _GlobalAction.Entity = value; } }
         private EntityRef<GlobalAction> _GlobalAction;
     }
@@ -291,7 +304,9 @@ namespace TelmeVan.Premisys
     public partial class GlobalTriggerController
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short GlobalTrigger_ID { get; set; }
-        [Column] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        /// <summary>The controller under the name the trigger helper reads (SCP_ID).</summary>
+        public short Controller_ID { get { return SCP_ID; } }
         [Association(Storage = "_GlobalTrigger", ThisKey = "GlobalTrigger_ID", OtherKey = "GlobalTrigger_ID", IsForeignKey = true)] public GlobalTrigger GlobalTrigger { get { return _GlobalTrigger.Entity; } set { _GlobalTrigger.Entity = value; } }
         private EntityRef<GlobalTrigger> _GlobalTrigger;
     }
@@ -333,16 +348,20 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.Map_Icon")]
     public partial class Map_Icon
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public int Map_Icon_ID { get; set; }
+        [Column(IsPrimaryKey = true, CanBeNull = false)] public short Map_Icon_ID { get; set; }
         [Column] public short? Map_ID { get; set; }
         [Column] public short? Node_ID { get; set; }
         [Column] public short? NameSpace_ID { get; set; }
         [Column] public short? SubType_ID { get; set; }
         [Column] public short? SCP_ID { get; set; }
-        [Column] public int? X { get; set; }
-        [Column] public int? Y { get; set; }
+        [Column] public short? X { get; set; }
+        [Column] public short? Y { get; set; }
         [Column] public int? Height { get; set; }
         [Column] public int? Width { get; set; }
+        [Column] public int? LabelPosition { get; set; }
+        [Column] public int? IconType { get; set; }
+        [Column] public int? MercuryIndex { get; set; }
+        [Column] public double RotateAngle { get; set; }
     }
 
     [Table(Name = "dbo.MonitorPoint")]
@@ -352,8 +371,8 @@ namespace TelmeVan.Premisys
         [Column] public short? Input_ID { get; set; }
         [Column] public short? SCP_ID { get; set; }
         [Column] public short? Mercury_MonitorPoint_Index { get; set; }
-        [Column] public short MonitorPointMode_ID { get; set; }
-        [Column] public short LogFunctionCode_ID { get; set; }
+        [Column] public short? MonitorPointMode_ID { get; set; }
+        [Column] public short? LogFunctionCode_ID { get; set; }
         [Column] public short? Entry_Delay { get; set; }
         [Column] public short? Exit_Delay { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.MonitorPoint; } }
@@ -366,6 +385,12 @@ namespace TelmeVan.Premisys
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int NdeDbMessage_ID { get; set; }
         [Column] public string LockId { get; set; }
         [Column] public string PropertiesJson { get; set; }
+        [Column] public DateTime? PropertiesJsonTime { get; set; }
+        [Column] public string ConfigJson { get; set; }
+        [Column] public DateTime? ConfigJsonTime { get; set; }
+        [Column] public string DbJson { get; set; }
+        [Column] public DateTime? DbJsonTime { get; set; }
+        [Column] public DateTime? LastSyncTime { get; set; }
     }
 
     [Table(Name = "dbo.NodeViewState")]
@@ -468,7 +493,7 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.SCPAccessArea")]
     public partial class SCPAccessArea
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true)] public short? SCP_ID { get; set; }
         [Column] public short AccessArea_ID { get; set; }
         [Column] public short? DB_ID { get; set; }
         [Column] public short? Mercury_Index { get; set; }
@@ -489,6 +514,7 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
+        [Column] public short? CardFormat_ID { get; set; }
         [Column] public short? Mercury_CardFormat_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -508,6 +534,7 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
+        [Column] public short? Holiday_ID { get; set; }
         [Column] public short? Mercury_Holiday_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -530,9 +557,9 @@ namespace TelmeVan.Premisys
     [Table(Name = "dbo.SCPTimeZone")]
     public partial class SCPTimeZone
     {
-        [Column(IsPrimaryKey = true, CanBeNull = false)] public short SCP_ID { get; set; }
+        [Column(IsPrimaryKey = true)] public short? SCP_ID { get; set; }
         [Column] public short DB_ID { get; set; }
-        [Column] public short TimeZone_ID { get; set; }
+        [Column] public short? TimeZone_ID { get; set; }
         [Column] public short? Mercury_TimeZone_Index { get; set; }
         [Column] public short? Mercury_Index { get; set; }
     }
@@ -570,7 +597,9 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public int SIOIpAssignment_ID { get; set; }
         [Column] public short? SIO_ID { get; set; }
-        [Column] public string IpAddress { get; set; }
+        [Column] public long? IpAddress { get; set; }
+        [Column] public long? MacAddress { get; set; }
+        [Column] public string WiQMacAddress { get; set; }
     }
 
     [Table(Name = "dbo.SyderoBleSecurityToken")]
