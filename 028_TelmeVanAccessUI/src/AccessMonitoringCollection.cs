@@ -17,6 +17,8 @@ using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
+using SIOType = TelmeVan.Access.Common.SIOType;
+using TypeSysComm = TelmeVan.Access.Common.ReplyClasses.TransTypes.TypeSysComm;
 
 namespace TelmeVan.AccessUI
 {

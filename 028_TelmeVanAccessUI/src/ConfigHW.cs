@@ -36,6 +36,9 @@ using TelmeVan.Premisys;
 using TelmeVan.PluginManager;
 using TelmeVan.PluginManager.Services;
 using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
+using SIOType = TelmeVan.Access.Common.SIOType;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
+using Building = TelmeVan.AccessUI.Objects.Global.Building;
 
 namespace TelmeVan.AccessUI
 {

@@ -12,6 +12,7 @@ using TelmeVan.Data.SqlClient;
 using TelmeVan.Data.SqlClient.Extensions;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI
 {

@@ -6,6 +6,7 @@ using TelmeVan.Data;
 using TelmeVan.Premisys;
 using TelmeVan.Extensions;
 using TelmeVan.Security;
+using SIOType = TelmeVan.Access.Common.SIOType;
 
 namespace TelmeVan.AccessUI
 {

@@ -15,6 +15,7 @@ using TelmeVan.Data;
 using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI
 {

@@ -15,6 +15,8 @@ namespace TelmeVan.AccessUI
     using TelmeVan.Data.SqlClient;
     using TelmeVan.Extensions;
     using TelmeVan.Premisys;
+    using SIOType = TelmeVan.Access.Common.SIOType;
+    using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
     public class SIO : AccessBO
     {

@@ -8,6 +8,7 @@ using TelmeVan.Access.Eventing.HardwareStatusing;
 using TelmeVan.Access.Eventing.Transactions;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI
 {

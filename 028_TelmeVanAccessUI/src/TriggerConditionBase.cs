@@ -14,6 +14,7 @@ using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using AppContext = TelmeVan.AppContext;
+using Building = TelmeVan.AccessUI.Objects.Global.Building;
 
 namespace TelmeVan.AccessUI
 {

@@ -29,6 +29,7 @@ using TelmeVan.Utilities;
 using DateTime = System.DateTime;
 using File = System.IO.File;
 using Path = System.IO.Path;
+using Card = TelmeVan.AccessUI.Objects.Card;
 
 #endregion
 

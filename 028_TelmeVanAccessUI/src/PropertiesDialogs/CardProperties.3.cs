@@ -17,6 +17,7 @@ using TelmeVan.Legacy;
 using TelmeVan.Premisys;
 using TelmeVan.Utilities;
 using PresentationControls.ColorButton;
+using Card = TelmeVan.AccessUI.Objects.Card;
 
 #endregion
 

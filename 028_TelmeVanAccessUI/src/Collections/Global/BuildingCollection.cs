@@ -6,6 +6,7 @@ using TelmeVan.AccessUI.Objects.Global;
 using TelmeVan.Common;
 using TelmeVan.Data;
 using TelmeVan.Premisys;
+using Building = TelmeVan.AccessUI.Objects.Global.Building;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {

@@ -8,6 +8,7 @@ using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using TelmeVan.Resolver;
 using Constant = TelmeVan.Access.Common.Constant;
+using ResidentDoorGroup = TelmeVan.AccessUI.Objects.Global.ResidentDoorGroup;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {

@@ -11,6 +11,7 @@ using TelmeVan.Common;
 using TelmeVan.Common.Security;
 using TelmeVan.Data;
 using TelmeVan.Premisys;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 {
