@@ -39,6 +39,7 @@ using DownloadStatus = TelmeVan.Access.Common.DownloadStatus;
 using SIOType = TelmeVan.Access.Common.SIOType;
 using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 using Building = TelmeVan.AccessUI.Objects.Global.Building;
+using TelmeVan.AccessUI.Objects.SystemGenerated;
 
 namespace TelmeVan.AccessUI
 {
@@ -4508,6 +4509,68 @@ namespace TelmeVan.AccessUI
             this.PerformLayout();
 
         }
+        #endregion
+
+        #region Collections of the trees
+
+        /// <summary>The sites collection of the hardware tree.</summary>
+        public LinkNode Sites
+        {
+            get { return FindTreeLinkNode(_treeViewHardware, typeof(SiteCollection)); }
+        }
+
+        /// <summary>The asset collection (time zones, holidays, maps...) of the hardware tree.</summary>
+        public AssetCollection AssetCollection
+        {
+            get { return GetCollection(FindTreeLinkNode(_treeViewHardware, typeof(AssetCollection))) as AssetCollection; }
+        }
+
+        /// <summary>The ENGAGE holidays of the NDE hardware tree; null when the user may not view them.</summary>
+        public LinkNode NdeHolidayCollection
+        {
+            get { return WithCollection(FindTreeLinkNode(_treeViewNdeHardware, typeof(NdeHolidayCollection))); }
+        }
+
+        /// <summary>The ENGAGE time zones of the NDE hardware tree; null when the user may not view them.</summary>
+        public LinkNode NdeTimeZoneCollection
+        {
+            get { return WithCollection(FindTreeLinkNode(_treeViewNdeHardware, typeof(NdeTimeZoneCollection))); }
+        }
+
+        /// <summary>Reads the hardware tree again, so a new time zone or map is in the asset collection.</summary>
+        public void RefreshAssetCollection()
+        {
+            ReloadHardwareTreeView(false);
+        }
+
+        /// <summary>Reads the NDE hardware tree again, with its holidays and time zones.</summary>
+        public void RefreshNdeHardwareCollections()
+        {
+            ReloadNdeHardwareTreeView(false);
+        }
+
+        private static LinkNode FindTreeLinkNode(TreeView tree, Type collectionType)
+        {
+            return tree.Nodes.Cast<TreeNode>().Select(node => node.Tag).OfType<LinkNode>()
+                .SelectMany(LinkNodeManager.Flatten)
+                .FirstOrDefault(node => node.UiId == collectionType.FullName);
+        }
+
+        private static AccessBOCollection GetCollection(LinkNode linkNode)
+        {
+            if (linkNode != null && linkNode.AccessCollectionLink == null)
+            {
+                linkNode.AccessCollectionLink = LinkNodeManager.CreateAccessCollection(linkNode);
+            }
+            return linkNode?.AccessCollectionLink;
+        }
+
+        private static LinkNode WithCollection(LinkNode linkNode)
+        {
+            GetCollection(linkNode);
+            return linkNode;
+        }
+
         #endregion
     }
 }

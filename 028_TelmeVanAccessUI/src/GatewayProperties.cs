@@ -869,7 +869,7 @@ namespace TelmeVan.AccessUI
         {
             try
             {
-                PropertiesDialogs.GlobalGroupProperties.ApplyFilter(_dataGridViewDevices, _ucFilterSearch);
+                TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewDevices, _ucFilterSearch);
             }
             catch (Exception ex)
             {

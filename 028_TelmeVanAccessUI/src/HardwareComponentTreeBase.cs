@@ -108,13 +108,13 @@ namespace TelmeVan.AccessUI
         /// <summary>
         /// The globals tree's link nodes, null until the globals tab is loaded.
         /// </summary>
-        protected List<LinkNode> GlobalLinkNodes { get; set; }
+        protected internal List<LinkNode> GlobalLinkNodes { get; set; }
 
         /// <summary>
         /// The link node of the global triggers (the collection the trigger, procedure, action
         /// group and action wizards share), from the globals tree; null until that is loaded.
         /// </summary>
-        protected LinkNode Triggers
+        protected internal LinkNode Triggers
         {
             get
             {
@@ -196,7 +196,7 @@ namespace TelmeVan.AccessUI
 
         #region Trees
 
-        protected void LoadHardwareTreeView(bool asSecurityAdministrator)
+        protected internal void LoadHardwareTreeView(bool asSecurityAdministrator)
         {
             if (_hardwareRootNode == null)
             {
@@ -215,7 +215,7 @@ namespace TelmeVan.AccessUI
         /// <summary>
         /// The globals tree, with the access settings (alarm acknowledgement) beside it.
         /// </summary>
-        protected void LoadGlobalsTreeView(bool asSecurityAdministrator)
+        protected internal void LoadGlobalsTreeView(bool asSecurityAdministrator)
         {
             if (_globalsRootNode == null)
             {

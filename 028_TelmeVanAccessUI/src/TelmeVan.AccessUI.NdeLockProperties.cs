@@ -222,7 +222,7 @@ namespace TelmeVan.AccessUI
 		{
 			try
 			{
-				GlobalGroupProperties.ApplyFilter(_dataGridViewAccessGroups, _ucFilterSearch);
+				TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewAccessGroups, _ucFilterSearch);
 			}
 			catch (Exception ex)
 			{

@@ -11,6 +11,11 @@ namespace TelmeVan.AccessUI.Controls
     {
         public event EventHandler ItemDoubleClicked;
 
+        /// <summary>
+        /// Whether the window shows plug-in devices in this list (the configuration window does not).
+        /// </summary>
+        public bool ShowPlugins { get; set; } = true;
+
         protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
             base.OnMouseDoubleClick(e);

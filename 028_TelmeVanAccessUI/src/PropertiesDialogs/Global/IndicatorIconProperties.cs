@@ -383,7 +383,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         {
             try
             {
-                GlobalGroupProperties.ApplyFilter(_dataGridViewPoints, _ucFilterSearch);
+                TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewPoints, _ucFilterSearch);
             }
             catch (Exception ex)
             {
