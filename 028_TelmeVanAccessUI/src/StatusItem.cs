@@ -13,7 +13,7 @@ namespace TelmeVan.AccessUI
         /// In milliseconds: 20 seconds.
         /// </summary>
         private const int DefaultTimeSpan = 20000;
-        private const byte DefaultPriority = 100;
+        protected const byte DefaultPriority = 100;
 
         private Guid _identifier = Guid.NewGuid();
         private DateTime _displayUpdated;

@@ -71,6 +71,15 @@ namespace TelmeVan.AccessUI.StatusBar
         }
 
         /// <summary>
+        /// Initializes a new instance of the <see cref="DownloadStatusLinkItem"/> class with the default priority of a status item.
+        /// </summary>
+        public DownloadStatusLinkItem(DownloadStatus.DownloadChangeResult changeResult, bool demoMode, ImageList imageList,
+                            string text, string toolTip)
+            : this(changeResult, demoMode, imageList, text, toolTip, DefaultPriority, null)
+        {
+        }
+
+        /// <summary>
         ///     Display a window allowing the user to view controllers that are both in sync with a particular feature                     
         ///     and controllers that aren't in sync. From this window you can send downloads to 
         ///     individual controllers that aren't in sync.

@@ -199,7 +199,7 @@ namespace TelmeVan.AccessUI.Collections.Global
                     {
                         if (this is AlarmPointGroupCollection)
                         {
-                            _updater = new AlarmPointGroupUpgrader(_IAsi, _groupsToSubscribeTo);
+                            _updater = new MonitorPointGlobalUpgrader(_IAsi, _groupsToSubscribeTo);
                         }
                         else if (this is DoorGroupCollection)
                         {

@@ -66,7 +66,7 @@ namespace TelmeVan.AccessUI.Collections.Global
         /// <summary>
         /// Reads, per controller, the doors of the groups with their Mercury indexes.
         /// </summary>
-        protected Dictionary<short, FilterSpecData> GetFilterSpecData(List<StatusableGlobalGroup> groups)
+        protected virtual Dictionary<short, FilterSpecData> GetFilterSpecData(List<StatusableGlobalGroup> groups)
         {
             var map = new Dictionary<short, FilterSpecData>();
             var points = groups.Where(g => g.Points != null).SelectMany(g => g.Points).Distinct().ToList();
