@@ -93,6 +93,14 @@ namespace TelmeVan.AccessUI
         }
 
         /// <summary>
+        /// Initializes a new instance of the <see cref="AccessArea"/> class with no parent.
+        /// </summary>
+        public AccessArea(int DB_ID)
+            : this(DB_ID, null)
+        {
+        }
+
+        /// <summary>
         /// Initializes a new instance of the <see cref="AccessArea"/> class.
         /// </summary>
         /// <param name="DB_ID">

@@ -52,6 +52,8 @@ namespace TelmeVan.AccessUI
 
         public Door(LinkNode linkNode) : base (linkNode) { }
 
+        public Door(int databaseId) : this(databaseId, null) { }
+
         /// <summary>
         /// The base constructor may already load the time zone, so the lookup runs only when none
         /// is set yet. The first-card flag is loaded only in that same case.

@@ -585,7 +585,7 @@ namespace TelmeVan.AccessUI
                         // precedence; ParentNode is used only when no list was given, and it is
                         // null in that case, so the branch below only runs for dialogs built from
                         // a LinkNode.
-                        TelmeVan.AccessUI.SCP.DownloadPanel(scp.SITE_ID, scp.Channel_ID, scp.SCP_ID, bIsInit, bIsHardware, bIsDownCards, _log);
+                        TelmeVan.AccessUI.SCP.DownloadPanel(scp.SiteId, scp.ChannelId, scp.SCP_ID, bIsInit, bIsHardware, bIsDownCards, _log);
                     }
                 }
                 else
@@ -607,7 +607,7 @@ namespace TelmeVan.AccessUI
                                 TelmeVan.AccessUI.SCP.DownloadPanel(-1, -1, -1, bIsInit, bIsHardware, bIsDownCards, _log);
                                 break;
                             case "TelmeVan.AccessUI.ChannelCollection":
-                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.ChannelCollection)collection).SITE_ID, -1, -1, bIsInit, bIsHardware, bIsDownCards, _log);
+                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.ChannelCollection)collection).SiteId, -1, -1, bIsInit, bIsHardware, bIsDownCards, _log);
                                 break;
                             case "TelmeVan.AccessUI.SCPCollection":
                                 TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.SCPCollection)collection).SITE_ID, ((TelmeVan.AccessUI.SCPCollection)collection).Channel_ID, -1, bIsInit, bIsHardware, bIsDownCards, _log);
@@ -625,18 +625,18 @@ namespace TelmeVan.AccessUI
                         switch (ParentNode.UiId)
                         {
                             case "TelmeVan.AccessUI.Site":
-                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.Site)obj).SITE_ID, -1, -1, bIsInit, bIsHardware, bIsDownCards, _log);
+                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.Site)obj).SiteId, -1, -1, bIsInit, bIsHardware, bIsDownCards, _log);
 
                                 break;
                             case "TelmeVan.AccessUI.Channel":
-                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.Channel)obj).SITE_ID,
-                                  ((TelmeVan.AccessUI.Channel)obj).Channel_ID,
+                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.Channel)obj).SiteId,
+                                  ((TelmeVan.AccessUI.Channel)obj).ChannelId,
                                   -1, bIsInit, bIsHardware, bIsDownCards, _log);
 
                                 break;
                             case "TelmeVan.AccessUI.SCP":
-                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.SCP)obj).SITE_ID,
-                                  ((TelmeVan.AccessUI.SCP)obj).Channel_ID,
+                                TelmeVan.AccessUI.SCP.DownloadPanel(((TelmeVan.AccessUI.SCP)obj).SiteId,
+                                  ((TelmeVan.AccessUI.SCP)obj).ChannelId,
                                   ((TelmeVan.AccessUI.SCP)obj).SCP_ID,
                                   bIsInit, bIsHardware, bIsDownCards, _log);
 

@@ -15,6 +15,8 @@ namespace TelmeVan.AccessUI
 
         public Elevator(int databaseId, object parent) : base(databaseId, parent) { }
 
+        public Elevator(int databaseId) : this(databaseId, null) { }
+
         public Elevator(int databaseId, int mercuryIndex, object parent) : base(databaseId, mercuryIndex, parent) { }
 
         public Elevator(int databaseId, int scpId, int mercuryIndex, int readerConfigurationId, int pairedAcrId, int readerSioId, int readerId, int strikeSioId, int strikeOutputId, int strikeMinimumTime, int strikeMaximumTime, int strikeModeId, int doorSioId, int doorInputId, int doorHoldOpenTime, int rex0SioId, int rex0InputId, int rex1SioId, int rex1InputId, int alternateReaderSioId, int alternateReaderId, int alternateReaderConfigurationId, int cardDataFormatFlag, int antiPassbackModeId, int antiPassbackAreaInId, int antiPassbackAreaToId, int acrControlFlags, int offlineModeId, int defaultModeId, int ledModeId, int preHeldOpenAlarm, int antiPassbackDelay, int adaDoorStrikeTime, int adaDoorHoldOpenTime, int rexTimeZoneMask, int rexTimeZoneLast, int readerFlags, object parent)

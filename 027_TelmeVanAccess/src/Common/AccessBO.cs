@@ -122,6 +122,13 @@ namespace TelmeVan.Access.Common
             _mapGroupIdToSecurity = new Dictionary<int, GroupHardwareSecurity>(); 
         }
 
+        /// <summary>
+        /// A root-level object (no parent) with the given node id.
+        /// </summary>
+        public AccessBO(int nodeId) : this(nodeId, null)
+        {
+        }
+
         public AccessBO(LinkNode linkNode)
         {
             _uiId = linkNode.UiId;

@@ -70,6 +70,13 @@ namespace TelmeVan.Access.Common
         }
 
         /// <summary>
+        /// A collection not yet in the database whose maximum index is not looked up.
+        /// </summary>
+        public AccessBOCollection(int nodeId, object parent) : this(nodeId, parent, null)
+        {
+        }
+
+        /// <summary>
         /// Builds a collection that is not yet in the database. Its UI id is the type's full name
         /// and its timestamps are the helper defaults. A null parent makes a root object with
         /// parent node id -1. A parent of an unrecognised type gets parent node id 0.

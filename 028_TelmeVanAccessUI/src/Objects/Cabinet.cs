@@ -173,6 +173,14 @@ namespace TelmeVan.AccessUI.Objects
             Read();
         }
 
+        /// <summary>
+        /// Initializes a new instance of the Cabinet class with no parent, read from the database.
+        /// </summary>
+        public Cabinet(int databaseId)
+            : this(databaseId, null)
+        {
+        }
+
         public Cabinet(int databaseId, object parent)
             : base(databaseId, parent)
         {

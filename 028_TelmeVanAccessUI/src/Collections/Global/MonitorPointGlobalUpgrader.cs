@@ -21,8 +21,8 @@ namespace TelmeVan.AccessUI.Collections.Global
         public MonitorPointGlobalUpgrader(IAsi asi, List<StatusableGlobalGroup> groupsToSubscribe)
             : base(asi, groupsToSubscribe)
         {
-            _statusReplyTypes = new List<MercurySCPReplyType>() { MercurySCPReplyType.StatusMp };
-            _reportTypes = new List<StatusReportType>() { StatusReportType.MonitorPoint };
+            _statusReplyTypes = new List<MercurySCPReplyType>() { MercurySCPReplyType.MercSCPReplySrMp };
+            _reportTypes = new List<Access.Common.ReplyClasses.StatusReportType>() { Access.Common.ReplyClasses.StatusReportType.MonitorPoint };
         }
 
         /// <summary>
@@ -78,7 +78,7 @@ namespace TelmeVan.AccessUI.Collections.Global
 
         protected override bool ValidReportType(MercurySCPReplyType replyType)
         {
-            return replyType == MercurySCPReplyType.StatusMp;
+            return replyType == MercurySCPReplyType.MercSCPReplySrMp;
         }
 
         protected override void IssueHardwareStatusRequest(short firstIndex, short lastIndex, short namespaceId,
