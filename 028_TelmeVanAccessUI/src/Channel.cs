@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Data;
 using System.Data.SqlClient;
 using TelmeVan.Access.Common;
@@ -52,13 +53,19 @@ namespace TelmeVan.AccessUI
             CommTypeId = commTypeId;
             RtsModeId = rtsModeId;
             BaudRateId = baudRateId;
-            PortNumber = portNumber;
-            ScpReplyTimeout = scpReplyTimeout;
-            TcpRetryConnectInterval = tcpRetryConnectInterval;
+            PortNumber = portNumber.ToString(CultureInfo.InvariantCulture);
+            ScpReplyTimeout = scpReplyTimeout.ToString(CultureInfo.InvariantCulture);
+            TcpRetryConnectInterval = tcpRetryConnectInterval.ToString(CultureInfo.InvariantCulture);
             ModemName = modemName;
             ComputerName = computerName;
             IsRedundant = isRedundant;
             base.Read();
+        }
+
+        /// <summary>The number in the text, or a database null for an empty or non-numeric text.</summary>
+        private static object IntOrNull(string text)
+        {
+            return int.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out int value) ? (object)value : DBNull.Value;
         }
 
         public int ChannelId { get; set; }
@@ -66,9 +73,10 @@ namespace TelmeVan.AccessUI
         public int CommTypeId { get; set; }
         public int RtsModeId { get; set; }
         public int BaudRateId { get; set; }
-        public int PortNumber { get; set; }
-        public int ScpReplyTimeout { get; set; }
-        public int TcpRetryConnectInterval { get; set; }
+        /// <summary>The port, reply timeout and reconnect interval as the properties dialog edits them (text of a number).</summary>
+        public string PortNumber { get; set; }
+        public string ScpReplyTimeout { get; set; }
+        public string TcpRetryConnectInterval { get; set; }
         public string ModemName { get; set; } = string.Empty;
         public string ComputerName { get; set; } = string.Empty;
         public bool IsRedundant { get; set; }
@@ -125,9 +133,9 @@ namespace TelmeVan.AccessUI
                             CommTypeId = dr["CommType_ID"].GetInt();
                             RtsModeId = dr["RTSMode_ID"].GetInt();
                             BaudRateId = dr["BaudRate_ID"].GetInt();
-                            PortNumber = dr["PortNumber"].GetInt();
-                            ScpReplyTimeout = dr["SCPReplyTimeout"].GetInt();
-                            TcpRetryConnectInterval = dr["TCPRetryConnectInterval"].GetInt();
+                            PortNumber = Convert.ToString(dr["PortNumber"], CultureInfo.InvariantCulture);
+                            ScpReplyTimeout = Convert.ToString(dr["SCPReplyTimeout"], CultureInfo.InvariantCulture);
+                            TcpRetryConnectInterval = Convert.ToString(dr["TCPRetryConnectInterval"], CultureInfo.InvariantCulture);
                             ModemName = dr["ModemName"].ToString();
                             ComputerName = dr["ComputerName"].ToString();
                             IsRedundant = SqlParamHelper.GetBool(dr["IsRedundant"], false);
@@ -194,9 +202,9 @@ namespace TelmeVan.AccessUI
                     command.Parameters.Add(new SqlParameter("@CommType_ID", SqlDbType.SmallInt) { Value = CommTypeId });
                     command.Parameters.Add(new SqlParameter("@RTSMode_ID", SqlDbType.SmallInt) { Value = RtsModeId });
                     command.Parameters.Add(new SqlParameter("@BaudRate_ID", SqlDbType.SmallInt) { Value = BaudRateId });
-                    command.Parameters.Add(new SqlParameter("@PortNumber", SqlDbType.Int) { Value = PortNumber });
-                    command.Parameters.Add(new SqlParameter("@SCPReplyTimeout", SqlDbType.Int) { Value = ScpReplyTimeout });
-                    command.Parameters.Add(new SqlParameter("@TCPRetryConnectInterval", SqlDbType.Int) { Value = TcpRetryConnectInterval });
+                    command.Parameters.Add(new SqlParameter("@PortNumber", SqlDbType.Int) { Value = IntOrNull(PortNumber) });
+                    command.Parameters.Add(new SqlParameter("@SCPReplyTimeout", SqlDbType.Int) { Value = IntOrNull(ScpReplyTimeout) });
+                    command.Parameters.Add(new SqlParameter("@TCPRetryConnectInterval", SqlDbType.Int) { Value = IntOrNull(TcpRetryConnectInterval) });
                     command.Parameters.Add(new SqlParameter("@ModemName", SqlDbType.NVarChar, 255) { Value = (object)ModemName ?? DBNull.Value });
                     command.Parameters.Add(new SqlParameter("@ComputerName", SqlDbType.NVarChar, 255) { Value = (object)ComputerName ?? DBNull.Value });
                     command.Parameters.Add(new SqlParameter("@IsRedundant", SqlDbType.Bit) { Value = IsRedundant });

@@ -138,6 +138,19 @@ namespace TelmeVan.AccessUI
         }
         protected abstract AccessHardwareStatusFilterSpec BuildHardwareStatusRequestFilter();
         public abstract void IssueHardwareStatusRequest();
+
+        /// <summary>
+        /// Hands a status report of this status's kind, from the events subscribed to, on to
+        /// <see cref="HandleHardwareStatusReport"/>.
+        /// </summary>
+        private void _HardwareStatusClient_HardwareStatusEventReceived(object sender, AccessHardwareStatusEventArgs args,
+            AccessHardwareStatusEvent statusEvent)
+        {
+            if (statusEvent?.Reply?.ReplyData is T report)
+            {
+                HandleHardwareStatusReport(report);
+            }
+        }
         protected abstract void HandleHardwareStatusReport(T report);
     }
 }

@@ -106,7 +106,7 @@ namespace TelmeVan.AccessUI
 
     protected override void ReadCollectionObjects(SqlConnection connection)
     {
-      using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+      using (TelmeVan.Premisys.PremisysDataContext db = new TelmeVan.Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
       {
         // All namespace 178 nodes are read, with no parent filter, so every holiday is listed
         // whatever the site.

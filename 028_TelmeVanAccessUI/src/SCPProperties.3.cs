@@ -12,6 +12,7 @@ using TelmeVan.Access.Common;
 using TelmeVan.Extensions;
 using TelmeVan.Common;
 using TelmeVan.CustomValidation;
+using Helper = TelmeVan.Access.Common.Helper;
 namespace TelmeVan.AccessUI
 {
 	public partial class SCPProperties : TelmeVan.Access.Common.PropertiesBase

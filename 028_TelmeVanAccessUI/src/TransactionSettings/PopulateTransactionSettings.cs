@@ -160,6 +160,36 @@ namespace TelmeVan.AccessUI
             Save(key, mapIdToSettings.Values.ToDictionary(s => s.ID, s => s.Setting));
         }
 
+        /// <summary>
+        /// Removes a deleted object's id from the choices saved under the key and writes the store.
+        /// </summary>
+        public static void RemoveSavedItem(string key, int id)
+        {
+            lock (_lock)
+            {
+                if (Members.TryGetValue(key, out object value) && value is Dictionary<int, bool> saved && saved.Remove(id))
+                {
+                    new PopulateTransactionSettings().SaveCurrentStateToDB();
+                }
+            }
+        }
+
+        /// <summary>
+        /// Removes every saved key that contains the fragment and writes the store.
+        /// </summary>
+        public static void RemoveSavedKeys(string fragment)
+        {
+            lock (_lock)
+            {
+                List<string> keys = Members.Keys.Where(k => k.Contains(fragment)).ToList();
+                keys.ForEach(k => Members.Remove(k));
+                if (keys.Count > 0)
+                {
+                    new PopulateTransactionSettings().SaveCurrentStateToDB();
+                }
+            }
+        }
+
         public void SaveCurrentStateToDB()
         {
             lock (_lock)

@@ -119,12 +119,17 @@ namespace TelmeVan.CustomValidation
         }
     }
 
+    /// <summary>A validator that compares its control's text as a value of the data type Type.</summary>
+    public abstract class BaseCompareValidator : BaseValidator
+    {
+        public ValidationDataType Type { get; set; } = ValidationDataType.String;
+    }
+
     /// <summary>Valid when its control's text, read as Type, lies between MinimumValue and MaximumValue; an empty text is valid.</summary>
-    public class RangeValidator : BaseValidator
+    public class RangeValidator : BaseCompareValidator
     {
         public string MinimumValue { get; set; }
         public string MaximumValue { get; set; }
-        public ValidationDataType Type { get; set; } = ValidationDataType.String;
 
         protected override bool EvaluateIsValid()
         {

@@ -1,5 +1,6 @@
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using LogHelper;
 using TelmeVan.AccessUI.Exceptions;
 using TelmeVan.AccessUI.Objects.Global;

@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using TelmeVan.Common;
 using TelmeVan.Events;
 using LogHelper;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using LogHelper;
 using TelmeVan.AccessUI.Exceptions;
 using TelmeVan.AccessUI.Objects.Global;

@@ -50,6 +50,33 @@ namespace TelmeVan.AccessUI.Objects.Global
         /// <param name="namespaceId">The node's NameSpace_ID (should be the same as the Global NameSpace)</param>
         /// <param name="nodeId">The node's Node_ID</param>
         /// <returns></returns>
+        /// <summary>
+        /// The controllers of a triggering point: the controller above it in the hardware tree, or
+        /// none when no controller is above it (as for a global group).
+        /// </summary>
+        internal static List<short> GetTriggeringPointControllerIds(PremisysDataContext context, bool isGlobal,
+            short sourceTypeId, short namespaceId, short nodeId)
+        {
+            var controllerIds = new List<short>();
+            var node = context.Nodes.FirstOrDefault(n => n.NameSpace_ID == namespaceId && n.Node_ID == nodeId);
+            while (node != null)
+            {
+                if (node.NameSpace_ID == NameSpace.TelmeVan_AccessUI_SCP)
+                {
+                    controllerIds.Add(node.Node_ID);
+                    break;
+                }
+                if (node.Parent_Node_ID == null)
+                {
+                    break;
+                }
+                var parentUiId = node.Parent_UI_ID;
+                var parentId = node.Parent_Node_ID.Value;
+                node = context.Nodes.FirstOrDefault(n => n.UI_ID == parentUiId && n.Node_ID == parentId);
+            }
+            return controllerIds;
+        }
+
         internal static bool IsGlobal(PremisysDataContext context, short namespaceId, short nodeId)
         {
             // A node counts as global only when a GlobalGroups row matches both its Id and its
