@@ -11,6 +11,7 @@ using TelmeVan.Common;
 using TelmeVan.Common.Security;
 using TelmeVan.Data;
 using TelmeVan.Premisys;
+using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 {
@@ -382,7 +383,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         {
             try
             {
-                GlobalGroupProperties.ApplyFilter(_dataGridViewPoints, _ucFilterSearch);
+                TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewPoints, _ucFilterSearch);
             }
             catch (Exception ex)
             {
