@@ -39,14 +39,5 @@ namespace TelmeVan.Premisys
             eAdaptorPanel = -9,
             eExecutiveSeries = -10,
         }
-
-        // The namespaces of an ENGAGE lock and of the links the lock can have, under the names
-        // EngageLock uses.
-        public const short NameSpaceNdeLock = NameSpaceIdEnum.NdeLock;
-        public const short NameSpaceNdeReaderLink = NameSpaceIdEnum.LinkedNdeLock;
-        public const short NameSpaceNdeSetPointScheduleLink = NameSpaceIdEnum.LinkedSchlageControl;
-        public const short NameSpaceNdeLockLink = NameSpaceIdEnum.LinkedLELock;
-        public const short NameSpaceNdeRmruLink = NameSpaceIdEnum.LinkedRmruLock;
-        public const short NameSpaceNdeCteLink = NameSpaceIdEnum.LinkedCteLock;
     }
 }
