@@ -165,7 +165,7 @@ namespace TelmeVan.AccessUI
         {
             var menu = new ContextMenuStrip();
             AddMenuItem(menu, "Edit", ResUI.Properties, _commands.CommandEdit);
-            AddMenuItem(menu, "Delete", ResUI.Delete, _commands.CommandDelete);
+            AddMenuItem(menu, "Delete", Access.Common.ResUI.Delete, _commands.CommandDelete);
             AddMenuItem(menu, "ZoomIn", ResUI.Zoom_In, _commands.CommandZoomIn);
             AddMenuItem(menu, "ZoomOut", ResUI.Zoom_Out, _commands.CommandZoomOut);
             AddMenuItem(menu, "ZoomDefault", ResUI.Zoom_Default, _commands.CommandZoomDefault);

@@ -4424,15 +4424,6 @@ namespace TelmeVan.AccessUI {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Delete.
-        /// </summary>
-        public static string Delete {
-            get {
-                return ResourceManager.GetString("Delete", resourceCulture);
-            }
-        }
-        
-        /// <summary>
         ///   Looks up a localized string similar to Description for .
         /// </summary>
         public static string Description_for_ {
@@ -4465,15 +4456,6 @@ namespace TelmeVan.AccessUI {
         public static string ENGAGE_Exit_Device {
             get {
                 return ResourceManager.GetString("ENGAGE_Exit_Device", resourceCulture);
-            }
-        }
-        
-        /// <summary>
-        ///   Looks up a localized string similar to Edit.
-        /// </summary>
-        public static string Edit {
-            get {
-                return ResourceManager.GetString("Edit", resourceCulture);
             }
         }
         

@@ -277,7 +277,7 @@ namespace TelmeVan.AccessUI
 				GetNdeCollections();
 
 				_toolStripMenuHolidayCreate.Text = ResUI.Create;
-				_toolStripMenuHolidayEdit.Text = ResUI.Edit;
+				_toolStripMenuHolidayEdit.Text = Access.Common.ResUI.Edit;
 				_toolStripMenuHolidayCreate.Click += ToolStripMenuHolidayCreateOnClick;
 				_toolStripMenuHolidayEdit.Click += ToolStripMenuHolidayEditOnClick;
 
@@ -286,7 +286,7 @@ namespace TelmeVan.AccessUI
 				_checkedListBoxHolidays.ContextMenuStrip = _contextMenuStripHolidays;
 
 				_toolStripMenuAutoUnlockCreate.Text = ResUI.Create;
-				_toolStripMenuAutoUnlockEdit.Text = ResUI.Edit;
+				_toolStripMenuAutoUnlockEdit.Text = Access.Common.ResUI.Edit;
 				_toolStripMenuAutoUnlockCreate.Click += ToolStripMenuAutoUnlockCreateOnClick;
 				_toolStripMenuAutoUnlockEdit.Click += ToolStripMenuAutoUnlockEditOnClick;
 

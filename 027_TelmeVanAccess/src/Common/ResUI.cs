@@ -90,6 +90,7 @@ namespace TelmeVan.Access.Common
         public static string Current_license_version_does_not_support_Rack_Armor => ResourceManager.GetString("Current_license_version_does_not_support_Rack_Armor", Culture);
         public static string CustomContextMenuBuilder_ConfigureNdeDoorContextMenu_Dog => ResourceManager.GetString("CustomContextMenuBuilder_ConfigureNdeDoorContextMenu_Dog", Culture);
         public static string CustomContextMenuBuilder_ConfigureNdeDoorContextMenu_Undog => ResourceManager.GetString("CustomContextMenuBuilder_ConfigureNdeDoorContextMenu_Undog", Culture);
+        public static string Delete => ResourceManager.GetString("Delete", Culture);
         public static string Delete_access_is_denied_ => ResourceManager.GetString("Delete_access_is_denied_", Culture);
         public static string Delete_all_Sydero_IO => ResourceManager.GetString("Delete_all_Sydero_IO", Culture);
         public static string Delete_all_Sydero_IO_and_the_integrated_I_O_board_ => ResourceManager.GetString("Delete_all_Sydero_IO_and_the_integrated_I_O_board_", Culture);

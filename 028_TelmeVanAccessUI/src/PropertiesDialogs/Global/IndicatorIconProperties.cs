@@ -95,7 +95,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
             _ucFilterSearch.CtrlLeave += UcFilterSearchCtrlLeave;
 
             _toolStripMenuItemCreate.Text = ResUI.Create;
-            _toolStripMenuItemEdit.Text = ResUI.Edit;
+            _toolStripMenuItemEdit.Text = Access.Common.ResUI.Edit;
             _toolStripMenuItemAssignAll.Text = ResUI.Assign_All;
             _toolStripMenuItemClearAll.Text = ResUI.Clear_All;
             // Single-row and multi-row menu items are kept apart so the context menu can be loaded
