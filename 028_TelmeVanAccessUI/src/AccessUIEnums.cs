@@ -380,4 +380,11 @@ namespace TelmeVan.AccessUI
     {
         GoTo = ActionTypes.GoTo
     }
+
+    /// <summary>The channel kinds the controller list limits, as CommType numbers them.</summary>
+    public enum AccessCommType : short
+    {
+        CommTypeModem = CommType.ModemDialOut,
+        CommTypeNetwork = CommType.NetworkOut
+    }
 }

@@ -19,15 +19,16 @@ namespace TelmeVan.Logging
         HardwareDownload = 9,
         ServerLog = 10,
 
-        // The names the access UI logs under for the categories above.
-        Info = General,
-        AccessDatabase = DataUpdate,
-        CONFIGURATION = DataUpdate,
-        EventGeneration = DataUpdate,
-        Schedule = DataUpdate,
-        ManagementAction = HardwareDownload,
-        OPERATION = HardwareDownload,
-        Panel = HardwareDownload,
-        User = HardwareDownload
+        // Categories the access UI logs under. The logger writes a category by its name, so
+        // each takes a number of its own (the next free ones).
+        Info = 11,
+        AccessDatabase = 12,
+        CONFIGURATION = 13,
+        EventGeneration = 14,
+        Schedule = 15,
+        ManagementAction = 16,
+        OPERATION = 17,
+        Panel = 18,
+        User = 19
     }
 }
