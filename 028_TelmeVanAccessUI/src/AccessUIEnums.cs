@@ -68,15 +68,20 @@ namespace TelmeVan.AccessUI
         SCPTypeCodeRalvariaController = ScpType.RalvariaController
     }
 
-    /// <summary>The entries a collection hides from its menu, one bit each (next free bits).</summary>
+    /// <summary>
+    /// The menu bits a collection's MenuMask is built from under these names. ConfigHW shows an
+    /// entry whose LinkNode.MenuItem bit is set, and the collections' own cases need these
+    /// numbers to come out right: an empty one offers Add (HideFromEdit), a full one Edit and
+    /// Delete (HideFromRename, HideFromDelete), any other all three (AlwaysVisible).
+    /// </summary>
     [Flags]
     public enum ObjectVisibility
     {
-        AlwaysVisible = 0x0,
-        HideFromAdd = 0x1,
-        HideFromEdit = 0x2,
-        HideFromDelete = 0x4,
-        HideFromRename = 0x8
+        HideFromEdit = LinkNode.MenuItem.Add,
+        HideFromRename = LinkNode.MenuItem.Edit,
+        HideFromDelete = LinkNode.MenuItem.Delete,
+        HideFromAdd = LinkNode.MenuItem.Refresh,
+        AlwaysVisible = LinkNode.MenuItem.Add | LinkNode.MenuItem.Edit | LinkNode.MenuItem.Delete
     }
 
     /// <summary>The results of AccessBO.WasDataChanged.</summary>
