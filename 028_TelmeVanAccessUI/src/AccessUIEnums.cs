@@ -392,4 +392,37 @@ namespace TelmeVan.AccessUI
         CommTypeModem = CommType.ModemDialOut,
         CommTypeNetwork = CommType.NetworkOut
     }
+
+    /// <summary>An id offered in a list of choices.</summary>
+    public class DataSourceDto<T>
+    {
+        public DataSourceDto(T id)
+        {
+            Id = id;
+        }
+
+        public T Id { get; }
+    }
+
+    /// <summary>The kinds of item a credential command is assigned to, as AssignmentType numbers them.</summary>
+    public static class PremisysCredentialCommandAssignmentType
+    {
+        public static readonly DataSourceDto<short> DoorValue =
+            new DataSourceDto<short>((short)CredentialCommands.AssignmentType.Door);
+    }
+
+    /// <summary>The kinds of ENGAGE lock a card reaches, by the namespace of their nodes.</summary>
+    public enum LockType : short
+    {
+        ResidentDoor = NameSpaceIdEnum.ResidentDoor
+    }
+
+    public static class LockTypeExtensions
+    {
+        /// <summary>The namespace of the nodes of this kind of lock.</summary>
+        public static short NameSpaceId(this LockType lockType)
+        {
+            return (short)lockType;
+        }
+    }
 }
