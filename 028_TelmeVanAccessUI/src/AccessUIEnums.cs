@@ -425,4 +425,43 @@ namespace TelmeVan.AccessUI
             return (short)lockType;
         }
     }
+
+    /// <summary>The controller models the reader collection limits.</summary>
+    public enum SCPTypes
+    {
+        PC8000 = ScpType.PC8000,
+        PC8000MTCPU = ScpType.PC8000MTCPU
+    }
+
+    /// <summary>The action types a global action tells apart.</summary>
+    public enum SimpleActionType
+    {
+        Intrusion_DoubleBadCard = ActionTypes.Intrusion_DoubleBadCard
+    }
+
+    /// <summary>
+    /// The value a trigger's Argument4 takes when it requires the reader's trigger mode (see
+    /// TriggerConstants).
+    /// </summary>
+    public enum MercuryTransMode : short
+    {
+        TriggerApply = TriggerConstants.Require_ACR_F_MODE_TRIG_Set
+    }
+
+    /// <summary>The namespace a controller's firmware update status transactions carry: the controller's.</summary>
+    public enum AccessTransactionNamespaceEntries : short
+    {
+        ControllerFirmwareUpdateStatus = NameSpaceIdEnum.SCP
+    }
+
+    /// <summary>The source and kind of an alarm note written by the access UI (the first numbers).</summary>
+    public enum AlarmNoteSourceType
+    {
+        AccessAlarm = 1
+    }
+
+    public enum AlarmNoteType
+    {
+        AccessAlarmResponse = 1
+    }
 }

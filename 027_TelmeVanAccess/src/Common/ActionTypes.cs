@@ -79,4 +79,5 @@ public enum ActionTypes : short
     OnlineLockDriveOpen = 42,
     OnlineLockLock = 43,
     GoTo = 44,
+    Intrusion_DoubleBadCard = 45,
 }

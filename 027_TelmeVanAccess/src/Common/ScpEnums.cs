@@ -489,6 +489,8 @@ namespace TelmeVan.Access.Common
         Omni4EPlus = 65,
         Omni4EPlusWNetworking = 66,
         RalvariaController = 67,
+        PC8000 = 68,
+        PC8000MTCPU = 69,
     }
 
     /// <summary>
