@@ -68,15 +68,20 @@ namespace TelmeVan.AccessUI
         SCPTypeCodeRalvariaController = ScpType.RalvariaController
     }
 
-    /// <summary>The entries a collection hides from its menu, one bit each (next free bits).</summary>
+    /// <summary>
+    /// The menu bits a collection's MenuMask is built from under these names. ConfigHW shows an
+    /// entry whose LinkNode.MenuItem bit is set, and the collections' own cases need these
+    /// numbers to come out right: an empty one offers Add (HideFromEdit), a full one Edit and
+    /// Delete (HideFromRename, HideFromDelete), any other all three (AlwaysVisible).
+    /// </summary>
     [Flags]
     public enum ObjectVisibility
     {
-        AlwaysVisible = 0x0,
-        HideFromAdd = 0x1,
-        HideFromEdit = 0x2,
-        HideFromDelete = 0x4,
-        HideFromRename = 0x8
+        HideFromEdit = LinkNode.MenuItem.Add,
+        HideFromRename = LinkNode.MenuItem.Edit,
+        HideFromDelete = LinkNode.MenuItem.Delete,
+        HideFromAdd = LinkNode.MenuItem.Refresh,
+        AlwaysVisible = LinkNode.MenuItem.Add | LinkNode.MenuItem.Edit | LinkNode.MenuItem.Delete
     }
 
     /// <summary>The results of AccessBO.WasDataChanged.</summary>
@@ -379,5 +384,84 @@ namespace TelmeVan.AccessUI
     public enum GroupActionType : short
     {
         GoTo = ActionTypes.GoTo
+    }
+
+    /// <summary>The channel kinds the controller list limits, as CommType numbers them.</summary>
+    public enum AccessCommType : short
+    {
+        CommTypeModem = CommType.ModemDialOut,
+        CommTypeNetwork = CommType.NetworkOut
+    }
+
+    /// <summary>An id offered in a list of choices.</summary>
+    public class DataSourceDto<T>
+    {
+        public DataSourceDto(T id)
+        {
+            Id = id;
+        }
+
+        public T Id { get; }
+    }
+
+    /// <summary>The kinds of item a credential command is assigned to, as AssignmentType numbers them.</summary>
+    public static class PremisysCredentialCommandAssignmentType
+    {
+        public static readonly DataSourceDto<short> DoorValue =
+            new DataSourceDto<short>((short)CredentialCommands.AssignmentType.Door);
+    }
+
+    /// <summary>The kinds of ENGAGE lock a card reaches, by the namespace of their nodes.</summary>
+    public enum LockType : short
+    {
+        ResidentDoor = NameSpaceIdEnum.ResidentDoor
+    }
+
+    public static class LockTypeExtensions
+    {
+        /// <summary>The namespace of the nodes of this kind of lock.</summary>
+        public static short NameSpaceId(this LockType lockType)
+        {
+            return (short)lockType;
+        }
+    }
+
+    /// <summary>The controller models the reader collection limits.</summary>
+    public enum SCPTypes
+    {
+        PC8000 = ScpType.PC8000,
+        PC8000MTCPU = ScpType.PC8000MTCPU
+    }
+
+    /// <summary>The action types a global action tells apart.</summary>
+    public enum SimpleActionType
+    {
+        Intrusion_DoubleBadCard = ActionTypes.Intrusion_DoubleBadCard
+    }
+
+    /// <summary>
+    /// The value a trigger's Argument4 takes when it requires the reader's trigger mode (see
+    /// TriggerConstants).
+    /// </summary>
+    public enum MercuryTransMode : short
+    {
+        TriggerApply = TriggerConstants.Require_ACR_F_MODE_TRIG_Set
+    }
+
+    /// <summary>The namespace a controller's firmware update status transactions carry: the controller's.</summary>
+    public enum AccessTransactionNamespaceEntries : short
+    {
+        ControllerFirmwareUpdateStatus = NameSpaceIdEnum.SCP
+    }
+
+    /// <summary>The source and kind of an alarm note written by the access UI (the first numbers).</summary>
+    public enum AlarmNoteSourceType
+    {
+        AccessAlarm = 1
+    }
+
+    public enum AlarmNoteType
+    {
+        AccessAlarmResponse = 1
     }
 }
