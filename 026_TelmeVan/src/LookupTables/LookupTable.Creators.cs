@@ -45,6 +45,7 @@ namespace TelmeVan.LookupTables
             SystemLevelSpecificationCache = Lookup<SystemLevelSpecificationTable>("SystemLevelSpecification");
             TaskMenuCache = Lookup<TaskMenuTable>("TaskMenu");
             TimeZoneModeCache = Lookup<IDNameDescriptionLookupTable>("TimeZoneMode");
+            ToneSequenceCache = Lookup<IDNameDescriptionLookupTable>("ToneSequence");
             TimeZoneStatusCache = Lookup<IDDescriptionLookupTable>("TimeZoneStatus");
             TransactionSourceTypeCache = Lookup<TransactionSourceTypeTable>("TransactionSourceType");
             TransactionTypeCache = Lookup<TransactionTypeTable>("TransactionType");

@@ -128,6 +128,9 @@ namespace TelmeVan.LookupTables
         private static readonly CultureCache<IDNameDescriptionLookupTable> TimeZoneModeCache;
         public static IDNameDescriptionLookupTable[] TimeZoneMode { get { return TimeZoneModeCache.Get(); } }
 
+        private static readonly CultureCache<IDNameDescriptionLookupTable> ToneSequenceCache;
+        public static IDNameDescriptionLookupTable[] ToneSequence { get { return ToneSequenceCache.Get(); } }
+
         private static readonly CultureCache<IDDescriptionLookupTable> TimeZoneStatusCache;
         public static IDDescriptionLookupTable[] TimeZoneStatus { get { return TimeZoneStatusCache.Get(); } }
 

@@ -229,6 +229,12 @@ namespace TelmeVan.Premisys
         }
     }
 
+    public partial class AccessGroup
+    {
+        /// <summary>The AccessGroup_ID of an assignment without an access group: the -1 that stands for NULL.</summary>
+        public const short NoneAccessGroupId = DataConstants.NullShort;
+    }
+
     public partial class CardDatabase
     {
         /// <summary>The card database of the id, or null (also for no id).</summary>

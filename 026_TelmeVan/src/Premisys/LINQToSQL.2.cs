@@ -98,6 +98,10 @@ namespace TelmeVan.Premisys
 			}
 		}
 		
+		/// <summary>The ENGAGE issue code of the credential; null when it has none.</summary>
+		[global::System.Data.Linq.Mapping.ColumnAttribute(DbType="Int")]
+		public System.Nullable<int> AssignmentIssueCode { get; set; }
+		
 		/// <summary>
 		/// Null is stored as a database NULL; no format is required.
 		/// </summary>
@@ -351,6 +355,10 @@ namespace TelmeVan.Premisys
 				}
 			}
 		}
+		
+		/// <summary>The ENGAGE issue code of the credential; null when it has none.</summary>
+		[global::System.Data.Linq.Mapping.ColumnAttribute(DbType="Int")]
+		public System.Nullable<int> AssignmentIssueCode { get; set; }
 		
 		[global::System.Data.Linq.Mapping.ColumnAttribute(Storage="_AssignmentFormat", DbType="SmallInt")]
 		public System.Nullable<short> AssignmentFormat

@@ -76,7 +76,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
             if (userLevelHasPermissions)
             {
                 var userLevels =
-                    (from ul in UserLevel.Enumerate()
+                    (from ul in TelmeVan.Premisys.UserLevel.Enumerate()
                      where ul.Node != null
                      select new { ul.Node.Name, ul.Node.Description, ID = ul.UserLevel_ID }).ToList();
 
