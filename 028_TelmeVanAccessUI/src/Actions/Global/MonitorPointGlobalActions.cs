@@ -96,7 +96,7 @@ namespace TelmeVan.AccessUI.Actions.Global
                                                @t.globalPoints.GlobalGroup_ID == this._MonitorPointGlobal.Node_ID)
                                                .Select(t => t.monitorpoints);
 
-                foreach (MonitorPoint selectedFrom in monitorPoint)
+                foreach (Premisys.MonitorPoint selectedFrom in monitorPoint)
                 {
                     if (monitorPointsAffect.ContainsKey(selectedFrom.SCP_ID.Value))
                     {
