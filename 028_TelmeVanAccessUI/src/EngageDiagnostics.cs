@@ -197,12 +197,12 @@ public class EngageDiagnostics : INotifyPropertyChanged
         // archive settings in force when they are added.
         ep.Encryption = EncryptionAlgorithm.WinZipAes128;
         ep.Password = ZipPassword;
-        ep.AddEntry(DefaultFileName + "-Summary.CSV", string.Empty, SummaryDataTable!.ToCsv(true));
-        ep.AddEntry(DefaultFileName + "-Transactions.CSV", string.Empty, TransactionsDataTable!.ToCsv(true));
-        ep.AddEntry(DefaultFileName + "-Audits.CSV", string.Empty, AuditsDataTable!.ToCsv(true));
-        ep.AddEntry(DefaultFileName + "-ConfigJson.TXT", string.Empty, ConfigJson);
-        ep.AddEntry(DefaultFileName + "-DbJson.TXT", string.Empty, DbJson);
-        ep.AddEntry(DefaultFileName + "-PropertiesJson.TXT", string.Empty, PropertiesJson);
+        ep.AddEntry(DefaultFileName + "-Summary.CSV", SummaryDataTable!.ToCsv(true));
+        ep.AddEntry(DefaultFileName + "-Transactions.CSV", TransactionsDataTable!.ToCsv(true));
+        ep.AddEntry(DefaultFileName + "-Audits.CSV", AuditsDataTable!.ToCsv(true));
+        ep.AddEntry(DefaultFileName + "-ConfigJson.TXT", ConfigJson);
+        ep.AddEntry(DefaultFileName + "-DbJson.TXT", DbJson);
+        ep.AddEntry(DefaultFileName + "-PropertiesJson.TXT", PropertiesJson);
         ep.Save(fileName);
     }
 

@@ -1605,7 +1605,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeHolidayCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeHolidayCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;
@@ -1680,7 +1680,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeTimeZoneCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeTimeZoneCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;

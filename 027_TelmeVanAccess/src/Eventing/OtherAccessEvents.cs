@@ -143,7 +143,7 @@ namespace TelmeVan.Access.Eventing.QueuedCommands
     {
         public QueueAction Action { get; set; }
         public string CommandDetails { get; set; }
-        public int CommandNumber { get; set; }
+        public short CommandNumber { get; set; }
         public short ControllerId { get; set; }
         public DateTime DateQueued { get; set; }
         public int QueueIdx { get; set; }

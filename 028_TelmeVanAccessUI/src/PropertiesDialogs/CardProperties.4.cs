@@ -20,12 +20,12 @@ using TelmeVan.UserLevelData;
 using TelmeVan.UserMessages;
 using TelmeVan.Utilities;
 using Card = TelmeVan.AccessUI.Objects.Card;
-using SCP = TelmeVan.Premisys.SCP;
 using TelmeVan.Access.Common;
 using DataGridView = System.Windows.Forms.DataGridView;
 
 namespace TelmeVan.AccessUI.PropertiesDialogs
 {
+    using SCP = TelmeVan.Premisys.SCP;
     public partial class CardProperties : Form
     {
         /// <summary>

@@ -10,6 +10,9 @@ using System.Windows.Forms;
 
 namespace TelmeVan.AccessUI.Utilities
 {
+    // The controllers checked here are the PremiSys rows (type, card database, node), not the tree's SCP objects.
+    using SCP = TelmeVan.Premisys.SCP;
+
     /// <summary>
     /// Checks a global access group against the current doors, elevators, time zones and
     /// controllers, stopping at the first failed check and leaving its message in ValidationResult.

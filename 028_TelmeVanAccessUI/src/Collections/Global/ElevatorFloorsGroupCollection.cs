@@ -9,7 +9,6 @@ using TelmeVan.Access;
 using TelmeVan.Access.Common;
 using TelmeVan.Common.Security;
 using TelmeVan.Premisys;
-using ElevatorFloor = TelmeVan.AccessUI.Objects.Global.ElevatorFloorGroup;
 using System.Windows.Forms;
 using TelmeVan.AccessUI.Properties;
 using TelmeVan.Access.Common.ReplyClasses;
@@ -17,6 +16,7 @@ using TelmeVan.AccessUI.Utilities;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+    using ElevatorFloor = TelmeVan.AccessUI.Objects.Global.ElevatorFloorGroup;
 	/// <summary>
 	/// Collection for ElevatorFloor objects
 	/// </summary>

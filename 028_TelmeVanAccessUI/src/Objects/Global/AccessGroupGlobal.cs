@@ -57,13 +57,13 @@ namespace TelmeVan.AccessUI.Objects.Global
         /// </summary>
         public List<SCP> AffectedControllers
         {
-            get { return AccessGroup.Controllers(AccessGroupID).ToList(); }
+            get { return AccessGroup.Controllers(AccessGroupID).Select(scp => new SCP(scp.SCP_ID)).ToList(); }
         }
 
         /// <summary>
         /// The controllers of the doors, readers and elevators assigned a time zone.
         /// </summary>
-        public List<SCP> GetAffectedControllers(List<AccessControlReader> allAcrs)
+        public List<Premisys.SCP> GetAffectedControllers(List<AccessControlReader> allAcrs)
         {
             var acrIds = DoorTimeZones.Where(d => d.Value >= 0).Select(d => d.Key)
                 .Concat(RalvariaReaderTimeZones.Where(d => d.Value >= 0).Select(d => d.Key))
@@ -104,6 +104,27 @@ namespace TelmeVan.AccessUI.Objects.Global
         {
             AccessGroup.Delete(AccessGroupID);
             base.Delete();
+        }
+
+        /// <summary>
+        /// Deletes the access group of a tree node with no loaded object, its node and the node's
+        /// security; the controllers that held the group need a download.
+        /// </summary>
+        internal static Access.Common.DownloadStatus.DownloadChangeResult Delete(LinkNode linkNode)
+        {
+            var result = new Access.Common.DownloadStatus.DownloadChangeResult();
+            result.ControllersAffected.AddRange(AccessGroup.Controllers(linkNode.Id).Select(scp => (short)scp.SCP_ID));
+            if (result.ControllersAffected.Count > 0)
+            {
+                result.ChangeType = Access.Common.DownloadStatus.DownloadChangeType.DownloadRequired;
+            }
+            AccessGroup.Delete(linkNode.Id);
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                context.ID_NodeDelete(linkNode.UiId, linkNode.Id, AppContext.One.Settings.Username);
+            }
+            linkNode.DeleteSecurity();
+            return result;
         }
 
         /// <summary>

@@ -192,6 +192,30 @@ namespace TelmeVan.AccessUI.Objects.Global
             base.Delete();
         }
 
+        /// <summary>
+        /// Deletes the trigger of a tree node with no loaded object: its rows, its node and the
+        /// node's security. A trigger on one controller makes that controller need a download.
+        /// </summary>
+        internal static Access.Common.DownloadStatus.DownloadChangeResult Delete(LinkNode linkNode)
+        {
+            var result = new Access.Common.DownloadStatus.DownloadChangeResult();
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                var trigger = context.GlobalTriggers.FirstOrDefault(t => t.GlobalTrigger_ID == linkNode.Id);
+                if (trigger != null && !trigger.IsCrossController && trigger.SCP_ID.HasValue && trigger.SCP_ID.Value != -1)
+                {
+                    result.ChangeType = Access.Common.DownloadStatus.DownloadChangeType.DownloadRequired;
+                    result.ControllersAffected.Add(trigger.SCP_ID.Value);
+                }
+                context.GlobalTriggerControllers.DeleteAllOnSubmit(context.GlobalTriggerControllers.Where(c => c.GlobalTrigger_ID == linkNode.Id));
+                context.GlobalTriggers.DeleteAllOnSubmit(context.GlobalTriggers.Where(t => t.GlobalTrigger_ID == linkNode.Id));
+                context.SubmitChanges();
+                context.ID_NodeDelete(linkNode.UiId, linkNode.Id, AppContext.One.Settings.Username);
+                linkNode.DeleteSecurity();
+            }
+            return result;
+        }
+
         [Localizable(false)]
         public override PropertiesBase GetPropertiesDialog()
         {

@@ -92,7 +92,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         public Dictionary<short, Dictionary<short, short>> MapFloorToTimeZone { get; set; }
         public Dictionary<short, Dictionary<short, short>> ElevatorFloorMappingsActual { get; set; }
         public Objects.Global.AccessGroupGlobal MainAccessGroupGlobal { get; set; }
-        public List<TimeZone> WorkingTimeZones { get; set; }
+        public List<Premisys.TimeZone> WorkingTimeZones { get; set; }
         public ImageList BaseImageList { get; set; }
 
         #endregion
@@ -257,7 +257,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
                     _dataGridViewComboBoxColumnForEAL.Items.Add(UNASSIGNED);
                     _dataGridViewComboBoxColumnForEAL.Items.AddRange(_timeZones.ToArray());
 
-                    var timeZones = TimeZone.Enumerate();
+                    var timeZones = Premisys.TimeZone.Enumerate();
                     // ElevatorTimeZoneIdx gives -1 when the ACR or floor has no mapping. Any id
                     // with no matching time zone shows as UNASSIGNED.
                     var floorTimeZoneId = ElevatorTimeZoneIdx(acrID, (short)(floorIndex - 1));
@@ -321,7 +321,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 
                     if (cell.Value != null)
                     {
-                        smcTimeZoneIndex = (short)TimeZone.TimeZoneIndex(cell.Value.ToString());
+                        smcTimeZoneIndex = (short)Premisys.TimeZone.TimeZoneIndex(cell.Value.ToString());
                     }
 
                     // The key comes from the floor number in the first column, not from the row
@@ -408,7 +408,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         private void GetAllTimezones()
         {
             _timeZones.Clear();
-            WorkingTimeZones = TimeZone.Enumerate();
+            WorkingTimeZones = Premisys.TimeZone.Enumerate();
 
             // Only time zones the user may read are offered in the combo lists. WorkingTimeZones
             // is replaced on each call.
@@ -551,7 +551,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
                 var cell = (DataGridViewComboBoxCell)row.Cells[_dataGridViewComboBoxColumnForEAL.Index];
                 if (cell.Value != null)
                 {
-                    var smcTimeZoneIndex = System.Convert.ToInt16(TimeZone.TimeZoneIndex(cell.Value.ToString()));
+                    var smcTimeZoneIndex = System.Convert.ToInt16(Premisys.TimeZone.TimeZoneIndex(cell.Value.ToString()));
                     var newTimeZoneName = string.Empty;
                     var dr = OpenTimeZoneDialog(smcTimeZoneIndex, out newTimeZoneName);
 
@@ -643,7 +643,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 
                     if (e.ColumnIndex == this._dataGridViewComboBoxColumnForEAL.Index)
                     {
-                        int smcValue = TimeZone.TimeZoneIndex(comboboxCell.Value.ToString());
+                        int smcValue = Premisys.TimeZone.TimeZoneIndex(comboboxCell.Value.ToString());
                         SetFloorTimeZone(smcValue, CurrentElevatorACR, e.RowIndex);
                     }
                 }
