@@ -1606,7 +1606,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeHolidayCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeHolidayCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;
@@ -1681,7 +1681,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeTimeZoneCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeTimeZoneCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;
