@@ -39,7 +39,9 @@ namespace TelmeVan.Types
         Unknown = 0x0,
         Clear = 0x1,
         Lockout = 0x2,
-        Lockdown = 0x3
+        Lockdown = 0x3,
+        // The access UI's name for the mode that ends a lockdown.
+        Normal = Clear
     }
 
     public enum CardholderGroupLevelEnum
@@ -89,7 +91,12 @@ namespace TelmeVan.Types
         Developer = 0x0,
         Imaging = 0x1,
         Access = 0x2,
-        ImagingAccess = 0x3
+        ImagingAccess = 0x3,
+        // The further editions the access UI tells apart; they take the next free numbers.
+        Design = 0x4,
+        Enterprise = 0x5,
+        Masterstation = 0x6,
+        SE = 0x7
     }
 
     public enum LogicOperatorEnum

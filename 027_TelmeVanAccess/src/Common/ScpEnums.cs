@@ -400,6 +400,31 @@ namespace TelmeVan.Access.Common
         SchlageLEBEthernet = 205,
         ScpOldOutboardIo = 206,
         ScpOutboardIo = 207,
+        AADirectLock = 208,
+        AccessControlCabinet = 209,
+        Ace20 = 210,
+        AperioHub = 211,
+        AperioLock = 212,
+        Camera = 213,
+        EdgeEvolutionLp1501 = 214,
+        EdgeEvolutionLp1502 = 215,
+        EdgeEvolutionLp1504 = 216,
+        Intercom = 217,
+        IronclassIp64Ui = 218,
+        LanneDexRm = 219,
+        NDELock = 220,
+        Nsc = 221,
+        Pc2Site = 222,
+        Relay = 223,
+        SchlageDLHardwire = 224,
+        SchlageDLWireless = 225,
+        SchlageHardwire = 226,
+        SHIPortalLock = 227,
+        Strike = 228,
+        WiredReader = 229,
+
+        /// <summary>The access UI's name of the "no particular board type" sentinel.</summary>
+        Invalid = ANY,
     }
 
     /// <summary>

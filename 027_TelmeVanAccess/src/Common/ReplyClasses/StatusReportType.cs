@@ -24,6 +24,7 @@ namespace TelmeVan.Access.Common.ReplyClasses
         // The names the access UI's lists and groups cache their reports under.
         Device = ScpId,
         CommunicationStatus = ScpCommStatus,
+        Panel = ScpCommStatus,
         LanneDex = SioStatus,
         AcrGroupReport = Door,
         TimeZone = Timezone,
