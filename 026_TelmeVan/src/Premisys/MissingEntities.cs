@@ -127,8 +127,8 @@ namespace TelmeVan.Premisys
     {
         [Column(IsPrimaryKey = true, CanBeNull = false)] public short CardDataBase_ID { get; set; }
         [Column] public string Name { get; set; }
-        [Column] public int? NumberOfCards { get; set; }
-        [Column] public short? AccessLevelsPerCard { get; set; }
+        [Column] public int NumberOfCards { get; set; }
+        [Column] public short AccessLevelsPerCard { get; set; }
         [Column] public short? PinDigits { get; set; }
     }
 

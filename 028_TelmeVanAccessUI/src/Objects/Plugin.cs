@@ -226,7 +226,7 @@ namespace TelmeVan.AccessUI.Objects
                 // create the plugin device record
                 using (PremisysDataContext context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
                 {
-                    PluginDevice dev = new PluginDevice();
+                    Premisys.PluginDevice dev = new Premisys.PluginDevice();
                     dev.Node_ID = _id;
                     dev.NameSpace_ID = NameSpaceID;
 
@@ -337,7 +337,7 @@ namespace TelmeVan.AccessUI.Objects
                     {
                         // Any() guards First(), so a missing plugin device row leaves the database
                         // untouched rather than throwing.
-                        PluginDevice dev = query.First();
+                        Premisys.PluginDevice dev = query.First();
 
                         // we might get pluginDevice record not found if database version was lower than 4.10.50 - upgrade will create plugin device
                         if (this._configuration == null)

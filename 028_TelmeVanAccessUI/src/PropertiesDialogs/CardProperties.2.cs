@@ -560,7 +560,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs     {    public partial class Card
             {
                 var accessAreas = from areas in ctx.AccessAreas
                                   select areas;
-                foreach (AccessArea accessArea in accessAreas)
+                foreach (Premisys.AccessArea accessArea in accessAreas)
                 {
                     _comboBoxAntipassbackLocation.Items.Add(accessArea.ToString());
                 }

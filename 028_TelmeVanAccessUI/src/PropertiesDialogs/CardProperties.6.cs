@@ -43,7 +43,7 @@ public partial class CardProperties : Form
     /// </summary>
     private class CardDatabasesCache
     {
-        List<CardDatabase> _cardDatabases;
+        List<Premisys.CardDatabase> _cardDatabases;
         public CardDatabasesCache()
         {
             using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
