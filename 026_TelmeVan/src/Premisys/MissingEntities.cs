@@ -274,7 +274,7 @@ namespace TelmeVan.Premisys
         [Column] public short GlobalActionGroup_ID { get; set; }
         [Column] public short GlobalAction_ID { get; set; }
         [Column] public short? ActionTypeNamespaceId { get; set; }
-        [Column] public short? SequenceNumber { get; set; }
+        [Column] public short SequenceNumber { get; set; }
         [Association(Storage = "_GlobalAction", ThisKey = "GlobalAction_ID", OtherKey = "GlobalAction_ID", IsForeignKey = true)] public GlobalAction GlobalAction { get { return _GlobalAction.Entity; } set { _GlobalAction.Entity = value; } }
         private EntityRef<GlobalAction> _GlobalAction;
         [Association(Storage = "_GlobalActionGroup", ThisKey = "GlobalActionGroup_ID", OtherKey = "GlobalActionGroup_ID", IsForeignKey = true)] public GlobalActionGroup GlobalActionGroup { get { return _GlobalActionGroup.Entity; } set { _GlobalActionGroup.Entity = value; } }
