@@ -67,8 +67,8 @@ namespace TelmeVan.API.Tests
                 db.SubmitChanges();
 
                 var controlPoint = new Api.ControlPoint(new Premisys.ControlPoint { ControlPoint_ID = 7, SCP_ID = 2, Mercury_ControlPoint_Index = 0 });
-                var monitorPoint = new Api.MonitorPoint(new Premisys.MonitorPoint { MonitorPoint_ID = 8, SCP_ID = 2, Mercury_MonitorPoint_Index = 1 });
-                var withoutNode = new Api.MonitorPoint(new Premisys.MonitorPoint { MonitorPoint_ID = 9, SCP_ID = 2, Mercury_MonitorPoint_Index = 2 });
+                var monitorPoint = new Api.MonitorPoint(new Premisys.MonitorPoint { MonitorPoint_ID = 8, SCP_ID = 2, Mercury_MonitorPoint_Index = 1, MonitorPointMode_ID = 0, LogFunctionCode_ID = 0 });
+                var withoutNode = new Api.MonitorPoint(new Premisys.MonitorPoint { MonitorPoint_ID = 9, SCP_ID = 2, Mercury_MonitorPoint_Index = 2, MonitorPointMode_ID = 0, LogFunctionCode_ID = 0 });
 
                 Assert.Equal(new[] { ActionType.ControlPointControl }, controlPoint.PossibleActions.ToArray());
                 Assert.Equal(new[] { ActionType.MonitorPointMask }, monitorPoint.PossibleActions.ToArray());
