@@ -593,7 +593,7 @@ namespace TelmeVan.AccessUI
                     if (ParentNode.IsCollection)
                     {
                         // Verify ParentNode.AccessCollectionLink property.
-                        if (ParentNode.AccessCollectionLink == null) ParentNode.AccessCollectionLink = LinkNodeManager.Instance.CreateAccessCollection(ParentNode);
+                        if (ParentNode.AccessCollectionLink == null) ParentNode.AccessCollectionLink = LinkNodeManager.CreateAccessCollection(ParentNode);
 
                         TelmeVan.Access.Common.AccessBOCollection collection = ParentNode.AccessCollectionLink;
                         // The match is on the full type name of the collection. -1 is passed for
@@ -617,7 +617,7 @@ namespace TelmeVan.AccessUI
                     else
                     {
                         // Verify ParentNode.AccessObjectLink property.
-                        if (ParentNode.AccessObjectLink == null) ParentNode.AccessObjectLink = LinkNodeManager.Instance.CreateAccessObject(ParentNode);
+                        if (ParentNode.AccessObjectLink == null) ParentNode.AccessObjectLink = LinkNodeManager.CreateAccessObject(ParentNode);
 
                         TelmeVan.Access.Common.AccessBO obj = ParentNode.AccessObjectLink;
                         // Here the match is on the node's UiId, not on the object's type; the cast

@@ -330,7 +330,7 @@ namespace TelmeVan.AccessUI
 
                 // The panel's transaction log index is set before the SIO firmware command on the
                 // same panel.
-                _Asi.ScpSetTransactionLogIndexCommand(panelID, TRANS_LOG_ENABLE);
+                _Asi.ScpSetTransactionLogIndexCommand(panelID, TRANS_LOG_ENABLE, null);
                 success = _Asi.SioFirmwareCommand(panelID, Convert.ToInt16(sio.MercuryIndex), firmwareFileName, _ComputerName);
             }
             else if (_AccessObject is SCP)

@@ -12,7 +12,6 @@ using TelmeVan.Access.Common;
 using TelmeVan.Extensions;
 using TelmeVan.Common;
 using TelmeVan.CustomValidation;
-using Helper = TelmeVan.Access.Common.Helper;
 namespace TelmeVan.AccessUI
 {
 	public partial class SCPProperties : TelmeVan.Access.Common.PropertiesBase
@@ -1095,7 +1094,7 @@ namespace TelmeVan.AccessUI
 			catch (OverflowException)
 			{
 			}
-			int port = Helper.NetworkHelper.ParsePort(_textBoxPort.Text.Trim());
+			int port = TelmeVan.Access.Common.Helper.NetworkHelper.ParsePort(_textBoxPort.Text.Trim());
 
 			//startAddress and endAddress are not being used, which is why the NetworkDeviceType has to default to Mercury.
 			var discoveryDialog = new OtherDialogs.NetworkDiscoveryDialog(NetworkDeviceType.Mercury,

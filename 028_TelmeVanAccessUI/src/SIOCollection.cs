@@ -53,6 +53,23 @@ namespace TelmeVan.AccessUI
             set { List[index] = value; }
         }
 
+        /// <summary>
+        /// Sets the most I/O boards the collection holds to the count of the controller type (its
+        /// SCPType row); a type with no count leaves it as it is.
+        /// </summary>
+        public void RecalculateMaxIndex(ScpType scpType)
+        {
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                short typeId = Convert.ToInt16(scpType);
+                short? sioCount = context.SCPTypes.Where(t => t.SCPType_ID == typeId).Select(t => t.SIOCnt).FirstOrDefault();
+                if (sioCount.HasValue)
+                {
+                    MaxIndex = sioCount.Value;
+                }
+            }
+        }
+
         public override object AddChild()
         {
             SIO newSio = null;

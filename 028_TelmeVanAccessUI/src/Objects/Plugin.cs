@@ -16,6 +16,8 @@ using TelmeVan.PluginManager.Objects;
 
 namespace TelmeVan.AccessUI.Objects
 {
+    using PluginDevice = TelmeVan.Premisys.PluginDevice;
+
     using PluginManager = TelmeVan.PluginManager.PluginManager;
 
     /// <summary>

@@ -561,7 +561,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs     {    public partial class Card
             {
                 var accessAreas = from areas in ctx.AccessAreas
                                   select areas;
-                foreach (AccessArea accessArea in accessAreas)
+                foreach (var accessArea in accessAreas)
                 {
                     _comboBoxAntipassbackLocation.Items.Add(accessArea.ToString());
                 }

@@ -29,6 +29,8 @@ using CredentialCommand = TelmeVan.AccessUI.CredentialCommands.CredentialCommand
 
 namespace TelmeVan.AccessUI.PropertiesDialogs
 {
+    using CardDatabase = TelmeVan.Premisys.CardDatabase;
+
 public partial class CardProperties : Form
 {
     private static readonly DataGridViewCellStyle AccessGroupTextBoxCellStyle = new DataGridViewCellStyle

@@ -413,6 +413,64 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
             BuildPointGrid();
         }
 
+        /// <summary>
+        /// Lists the doors, elevators and cabinets with their site, channel and controller, each
+        /// ticked and given its map when the indicator icon already holds it.
+        /// </summary>
+        private void BuildPointGrid()
+        {
+            _dataGridViewPoints.Rows.Clear();
+            _dataGridViewComboBoxColum.Items.Clear();
+            _dataGridViewComboBoxColum.Items.Add(Unassigned);
+            List<Map> maps = _assetCollection == null ? new List<Map>() : _assetCollection.Maps.Cast<Map>().ToList();
+            foreach (Map map in maps)
+            {
+                _dataGridViewComboBoxColum.Items.Add(map.Name);
+            }
+
+            var acrNamespaces = new List<short> { (short)Node.NamespaceID.eDoor, (short)Node.NamespaceID.eElevator };
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                var scpIds = _allDoors.Where(acr => acr.SCP_ID.HasValue).Select(acr => acr.SCP_ID.Value).Distinct().ToList();
+                var controllers = context.SCPs.Where(scp => scpIds.Contains(scp.SCP_ID)).ToList();
+                var pointNodes = context.Nodes.Where(n => acrNamespaces.Contains(n.NameSpace_ID)).ToList();
+                var placeNodes = context.Nodes.Where(n => n.NameSpace_ID == (short)Node.NamespaceID.eScp
+                    || n.NameSpace_ID == (short)Node.NamespaceID.eChannel || n.NameSpace_ID == (short)Node.NamespaceID.eSite).ToList();
+                Func<short, short, string> placeName = (namespaceId, id) =>
+                    placeNodes.Where(n => n.NameSpace_ID == namespaceId && n.Node_ID == id).Select(n => n.Name).FirstOrDefault() ?? string.Empty;
+
+                foreach (AccessControlReader acr in _allDoors)
+                {
+                    Node node = pointNodes.FirstOrDefault(n => n.Node_ID == acr.ACR_ID);
+                    if (node == null)
+                    {
+                        continue;
+                    }
+                    var scp = controllers.FirstOrDefault(c => c.SCP_ID == acr.SCP_ID);
+                    short siteId = scp?.SITE_ID ?? -1;
+                    short channelId = scp?.Channel_ID ?? -1;
+                    short controllerId = acr.SCP_ID ?? -1;
+                    AddPointRow(node, siteId, placeName((short)Node.NamespaceID.eSite, siteId), channelId,
+                        placeName((short)Node.NamespaceID.eChannel, channelId), controllerId, placeName((short)Node.NamespaceID.eScp, controllerId), maps);
+                }
+            }
+
+            foreach (Node cabinet in _allCabinets)
+            {
+                AddPointRow(cabinet, -1, string.Empty, -1, string.Empty, -1, string.Empty, maps);
+            }
+        }
+
+        private void AddPointRow(Node node, short siteId, string site, short channelId, string channel, short controllerId, string controller, List<Map> maps)
+        {
+            IndicatorIconPoint? point = (_indicatorIcon.AllPoints ?? new List<IndicatorIconPoint>())
+                .Where(p => p.NodeId == node.Node_ID && p.NamespaceId == node.NameSpace_ID).Cast<IndicatorIconPoint?>().FirstOrDefault();
+            string mapName = point.HasValue ? maps.Where(m => m.MapId == point.Value.MapId).Select(m => m.Name).FirstOrDefault() : null;
+            string pointType = node.UI_ID == null ? string.Empty : node.UI_ID.Substring(node.UI_ID.LastIndexOf('.') + 1);
+            _dataGridViewPoints.Rows.Add(point.HasValue, node.NameSpace_ID, pointType, siteId, site, channelId, channel,
+                controllerId, controller, node.Node_ID, node.Name, mapName ?? Unassigned);
+        }
+
         private void OpenItemPropertiesDialog(LinkNode sitesLinkNode, short siteId, short channelId, short controllerId, short pointId, short namespaceId)
         {
             DialogResult dialogResult = DialogResult.None;
