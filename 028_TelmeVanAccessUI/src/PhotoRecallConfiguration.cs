@@ -251,7 +251,7 @@ namespace TelmeVan.AccessUI
                         retrievedPhotoRecall = BuildObjectFromValues();
 
                         // Stops at the first concurrency conflict instead of trying every change.
-                        photoRecallTable.SubmitChanges(ConflictMode.FailOnFirstConflict);
+                        photoRecallTable.SubmitChanges(System.Data.Linq.ConflictMode.FailOnFirstConflict);
                         base.Update();
                     }
                 }

@@ -6,6 +6,7 @@ using TelmeVan.Access.Common;
 using TelmeVan.Access.Common.ReplyClasses;
 using TelmeVan.Access.Eventing.HardwareStatusing;
 using TelmeVan.Access.Eventing.Transactions;
+using TelmeVan.Data;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;

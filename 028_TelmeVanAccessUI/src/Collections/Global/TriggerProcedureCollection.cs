@@ -39,7 +39,7 @@ namespace TelmeVan.AccessUI.Collections.Global
         public override object AddChild()
         {
             if (Count >= MaxIndex)
-                throw new AddChildLimitExceededException(Resources.ProceduresLimitExceededMsg);
+                throw new TelmeVan.Data.AddChildLimitExceededException(Resources.ProceduresLimitExceededMsg);
 
             TriggerProcedure procedure = null;
             try
