@@ -25,18 +25,23 @@ namespace TelmeVan.AccessUI
         /// </summary>
         public static bool IsPollingEnabledForAccessBo(AccessBO accessBo, int scpId)
         {
-            if (accessBo != null)
+            if (accessBo is SCP controller)
             {
-                object item = accessBo;
-                while (item != null && !(item is SCP))
+                scpId = controller.SCP_ID;
+            }
+            else if (accessBo != null)
+            {
+                // The controller is the SCP node above the object's node in the hardware tree.
+                LinkNode node = accessBo.Link;
+                while (node != null && node.UiId != typeof(SCP).FullName)
                 {
-                    item = item is AccessBO bo ? bo.Parent : (item as AccessBOCollection)?.Parent;
+                    node = node.Parent;
                 }
-                if (item == null)
+                if (node == null)
                 {
                     return true;
                 }
-                scpId = ((SCP)item).SCP_ID;
+                scpId = node.Id;
             }
 
             using (var dataContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))

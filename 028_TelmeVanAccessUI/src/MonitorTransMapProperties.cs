@@ -18,7 +18,10 @@ namespace TelmeVan.AccessUI
             Name = "MonitorTransMapProperties";
             Text = "Map";
             StartPosition = FormStartPosition.CenterParent;
-            Owner = parent;
+            if (parent != null && !parent.IsMdiChild)
+            {
+                Owner = parent;
+            }
 
             var buttonOk = new Button { Text = "OK", DialogResult = DialogResult.OK, Dock = DockStyle.Bottom };
             var buttonCancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Dock = DockStyle.Bottom };
