@@ -263,6 +263,23 @@ namespace TelmeVan.AccessUI.Controls
         }
 
         /// <summary>
+        /// Lists an elevator group's floors, the first item standing for all of them, so that
+        /// ElevatorFloors gives the floors to unlock. An elevator's unlock has no held-open times.
+        /// </summary>
+        [Localizable(false)]
+        public void InitializeControlForElevatorGroup(List<ElevatorGroupFloor> floors)
+        {
+            this._LabelPreAlarm.Visible = false;
+            this._MaskedTextBoxPreAlarm.Visible = false;
+            this._LabelHeldOpen.Visible = false;
+            this._MaskedTextBoxHeldOpen.Visible = false;
+
+            this._ComboBoxFloors.DisplayMember = "OutputPointName";
+            this._ComboBoxFloors.ValueMember = "OutputPointId";
+            this._ComboBoxFloors.DataSource = floors;
+        }
+
+        /// <summary>
         /// All six validators run before any result is combined, so every field shows its error at
         /// once. Hidden or disabled boxes are still checked, which is why defaults write "0" into
         /// them.
