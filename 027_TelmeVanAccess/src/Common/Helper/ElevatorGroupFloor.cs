@@ -1,5 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq;
+using TelmeVan.Premisys;
 
 namespace TelmeVan.Access.Common.Helper
 {
@@ -62,6 +65,35 @@ namespace TelmeVan.Access.Common.Helper
             OutputPointName = outputPointName;
             OutputPointDescription = outputPointDescription;
             FloorCommand = command;
+        }
+    
+
+        /// <summary>
+        /// The floors of an elevator group's elevators, elevator by elevator in floor order, each
+        /// named after its elevator and floor. With allFloorsItem the list starts with the item
+        /// that stands for all of them (output -1), named allFloorsText.
+        /// </summary>
+        public static List<ElevatorGroupFloor> GetElevatorGroupFloorList(IPremisysDataContext db, short elevatorGroupId, bool allFloorsItem, string allFloorsText = null)
+        {
+            var floors = new List<ElevatorGroupFloor>();
+            if (allFloorsItem)
+                floors.Add(new ElevatorGroupFloor { OutputPointId = -1, OutputPointName = allFloorsText, FloorCommand = FloorType.AllFloors });
+            var elevatorIds = db.GlobalGroupPoints
+                .Where(p => p.NameSpace_ID == NameSpaceIdEnum.ElevatorGroup && p.GlobalGroup_ID == elevatorGroupId)
+                .Select(p => p.GlobalGroupPoint_ID).ToList();
+            var elevators = db.AccessControlReaders.Where(a => elevatorIds.Contains(a.ACR_ID)).ToDictionary(a => a.ACR_ID);
+            var elevatorNames = db.Nodes
+                .Where(n => n.NameSpace_ID == NameSpaceIdEnum.Elevator && elevatorIds.Contains(n.Node_ID))
+                .ToDictionary(n => n.Node_ID, n => n.Name);
+            foreach (var floor in db.ElevatorFloors.Where(f => elevatorIds.Contains(f.ACR_ID)).OrderBy(f => f.ACR_ID).ThenBy(f => f.FloorNumber))
+            {
+                var elevator = elevators[floor.ACR_ID];
+                string elevatorName;
+                elevatorNames.TryGetValue(floor.ACR_ID, out elevatorName);
+                floors.Add(new ElevatorGroupFloor(floor.Output_ID ?? -1, elevator.SCP_ID.Value, floor.FloorNumber ?? 0, elevator.ACR_ID,
+                    elevatorName, elevator.Mercury_ACR_Index.Value, elevatorName + " - " + floor.Name, floor.Name, FloorType.SingleFloor));
+            }
+            return floors;
         }
     }
 }

@@ -71,32 +71,10 @@ namespace TelmeVan.AccessUI.Actions.Global
         /// </summary>
         private List<ElevatorGroupFloor> GetGroupFloors()
         {
-            var floors = new List<ElevatorGroupFloor>
-            {
-                new ElevatorGroupFloor { OutputPointId = -1, OutputPointName = _allFloorsText, FloorCommand = ElevatorGroupFloor.FloorType.AllFloors }
-            };
-
             using (var dac = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
-                var elevators = ReadGroupElevators(dac).ToDictionary(a => a.ACR_ID);
-                var elevatorIds = elevators.Keys.ToList();
-                var elevatorNamespaceId = dac.NameSpaces.Where(n => n.UI_ID == typeof(Elevator).ToString()).Select(n => n.NameSpace_ID).First();
-                var elevatorNames = dac.Nodes
-                    .Where(n => n.NameSpace_ID == elevatorNamespaceId && elevatorIds.Contains(n.Node_ID))
-                    .ToDictionary(n => n.Node_ID, n => n.Name);
-
-                foreach (var floor in dac.ElevatorFloors.Where(f => elevatorIds.Contains(f.ACR_ID)).OrderBy(f => f.ACR_ID).ThenBy(f => f.FloorNumber))
-                {
-                    var elevator = elevators[floor.ACR_ID];
-                    string elevatorName;
-                    elevatorNames.TryGetValue(floor.ACR_ID, out elevatorName);
-                    floors.Add(new ElevatorGroupFloor(floor.Output_ID ?? -1, elevator.SCP_ID.Value, floor.FloorNumber ?? 0, elevator.ACR_ID,
-                        elevatorName, elevator.Mercury_ACR_Index.Value, elevatorName + " - " + floor.Name, floor.Name,
-                        ElevatorGroupFloor.FloorType.SingleFloor));
-                }
+                return ElevatorGroupFloor.GetElevatorGroupFloorList(dac, (short)_elevatorGroup.Node_ID, true, _allFloorsText);
             }
-
-            return floors;
         }
 
         protected override void SetActionImageIndex()
