@@ -328,7 +328,7 @@ namespace TelmeVan.AccessUI
                     }
                 }
             }
-            catch (Exceptions.IDDataException idDataEx)
+            catch (TelmeVan.Data.IDDataException idDataEx)
             {
                 //will re-throw or do nothing if error was not handled
                 if (AppContext.One.ExHandler.Handle(idDataEx))
@@ -371,7 +371,7 @@ namespace TelmeVan.AccessUI
                     _comboBoxPanel.Items.Clear();
                 }
             }
-            catch (Exceptions.IDDataException idDataEx)
+            catch (TelmeVan.Data.IDDataException idDataEx)
             {
                 //will re-throw or do nothing if error was not handled
                 if (AppContext.One.ExHandler.Handle(idDataEx))
@@ -427,7 +427,7 @@ namespace TelmeVan.AccessUI
                     _comboBoxArea.Enabled = true;
                 }
             }
-            catch (Exceptions.IDDataException idDataEx)
+            catch (TelmeVan.Data.IDDataException idDataEx)
             {
                 //will re-throw or do nothing if error was not handled
                 if (AppContext.One.ExHandler.Handle(idDataEx))

@@ -12,6 +12,7 @@ using TelmeVan.Access.Common;
 using TelmeVan.Data;
 using TelmeVan.Data.SqlClient;
 using TelmeVan.BusinessObject.Fileshare;
+using Fileshare = TelmeVan.Premisys.Fileshare;
 using TelmeVan.Types;
 using TelmeVan.Utilities;
 using TelmeVan.Extensions;

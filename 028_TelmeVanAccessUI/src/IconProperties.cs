@@ -1,5 +1,6 @@
 using TelmeVan.Access.Common;
 using TelmeVan.BusinessObject.Fileshare;
+using Fileshare = TelmeVan.Premisys.Fileshare;
 using TelmeVan.CustomValidation;
 using TelmeVan.Data;
 using TelmeVan.Extensions;

@@ -11,6 +11,7 @@ namespace TelmeVan.AccessUI
     using System.Windows.Forms;
     using TelmeVan.Access.Common;
     using TelmeVan.BusinessObject.Fileshare;
+    using Fileshare = TelmeVan.Premisys.Fileshare;
     using TelmeVan.CustomValidation;
     using TelmeVan.Data;
     using TelmeVan.Security;

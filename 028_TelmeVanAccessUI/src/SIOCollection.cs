@@ -68,7 +68,7 @@ namespace TelmeVan.AccessUI
                     }
                 }
             }
-            catch (IDDataException idEx)
+            catch (TelmeVan.Data.IDDataException idEx)
             {
                 if (AppContext.One.ExHandler.Handle(idEx))
                     throw;
