@@ -17,6 +17,8 @@ using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
+using SIOType = TelmeVan.Access.Common.SIOType;
+using TypeSysComm = TelmeVan.Access.Common.ReplyClasses.TransTypes.TypeSysComm;
 
 namespace TelmeVan.AccessUI
 {
@@ -800,7 +802,7 @@ namespace TelmeVan.AccessUI
             // calling this method.
             string status1 = (item.ImageIndex == iconIndexForPollingDisabled)
                 ? ResUI.Polling_Manually_Disabled
-                : ResUI.StatusOffline;
+                : TelmeVan.Access.Common.ResUI.StatusOffline;
             string status2 = string.Empty;
 
             if (item.SubItems.ContainsKey(_status1ColumnName))

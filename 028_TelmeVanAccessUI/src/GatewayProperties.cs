@@ -16,6 +16,7 @@ using TelmeVan.Common.Security;
 
 namespace TelmeVan.AccessUI
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     public partial class GatewayProperties : PropertiesBase
     {
         #region Button Event Handlers
@@ -869,7 +870,7 @@ namespace TelmeVan.AccessUI
         {
             try
             {
-                PropertiesDialogs.GlobalGroupProperties.ApplyFilter(_dataGridViewDevices, _ucFilterSearch);
+                TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewDevices, _ucFilterSearch);
             }
             catch (Exception ex)
             {

@@ -1094,7 +1094,7 @@ namespace TelmeVan.AccessUI
 			catch (OverflowException)
 			{
 			}
-			int port = Helper.NetworkHelper.ParsePort(_textBoxPort.Text.Trim());
+			int port = TelmeVan.Access.Common.Helper.NetworkHelper.ParsePort(_textBoxPort.Text.Trim());
 
 			//startAddress and endAddress are not being used, which is why the NetworkDeviceType has to default to Mercury.
 			var discoveryDialog = new OtherDialogs.NetworkDiscoveryDialog(NetworkDeviceType.Mercury,

@@ -1,6 +1,7 @@
 namespace TelmeVan.AccessUI
 {
     using System;
+    using AppContext = TelmeVan.AppContext;
     using System.ComponentModel;
     using System.Data;
     using System.Data.SqlClient;
@@ -15,6 +16,8 @@ namespace TelmeVan.AccessUI
     using TelmeVan.Data.SqlClient;
     using TelmeVan.Extensions;
     using TelmeVan.Premisys;
+    using SIOType = TelmeVan.Access.Common.SIOType;
+    using Cabinet = TelmeVan.AccessUI.Objects.Cabinet;
 
     public class SIO : AccessBO
     {

@@ -6,8 +6,10 @@ using TelmeVan.Access.Common;
 using TelmeVan.Access.Common.ReplyClasses;
 using TelmeVan.Access.Eventing.HardwareStatusing;
 using TelmeVan.Access.Eventing.Transactions;
+using TelmeVan.Data;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
+using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
 
 namespace TelmeVan.AccessUI
 {
@@ -50,6 +52,23 @@ namespace TelmeVan.AccessUI
         {
             get { return (SIO)List[index]; }
             set { List[index] = value; }
+        }
+
+        /// <summary>
+        /// Sets the most I/O boards the collection holds to the count of the controller type (its
+        /// SCPType row); a type with no count leaves it as it is.
+        /// </summary>
+        public void RecalculateMaxIndex(ScpType scpType)
+        {
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                short typeId = Convert.ToInt16(scpType);
+                short? sioCount = context.SCPTypes.Where(t => t.SCPType_ID == typeId).Select(t => t.SIOCnt).FirstOrDefault();
+                if (sioCount.HasValue)
+                {
+                    MaxIndex = sioCount.Value;
+                }
+            }
         }
 
         public override object AddChild()

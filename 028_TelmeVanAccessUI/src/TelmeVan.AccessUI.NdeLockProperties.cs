@@ -24,6 +24,7 @@ using ConfigCard = TelmeVan.Sydero.ConfigCard;
 
 namespace TelmeVan.AccessUI
 {
+	using Resources = TelmeVan.AccessUI.Properties.Resources;
 	internal class NdeLockProperties : PropertiesBase
 	{
 		private const int MaxDeadboltRelockDelay = 60;
@@ -222,7 +223,7 @@ namespace TelmeVan.AccessUI
 		{
 			try
 			{
-				GlobalGroupProperties.ApplyFilter(_dataGridViewAccessGroups, _ucFilterSearch);
+				TelmeVan.AccessUI.PropertiesDialogs.CardProperties.ApplyFilter(_dataGridViewAccessGroups, _ucFilterSearch);
 			}
 			catch (Exception ex)
 			{
@@ -276,7 +277,7 @@ namespace TelmeVan.AccessUI
 				GetNdeCollections();
 
 				_toolStripMenuHolidayCreate.Text = ResUI.Create;
-				_toolStripMenuHolidayEdit.Text = ResUI.Edit;
+				_toolStripMenuHolidayEdit.Text = Access.Common.ResUI.Edit;
 				_toolStripMenuHolidayCreate.Click += ToolStripMenuHolidayCreateOnClick;
 				_toolStripMenuHolidayEdit.Click += ToolStripMenuHolidayEditOnClick;
 
@@ -285,7 +286,7 @@ namespace TelmeVan.AccessUI
 				_checkedListBoxHolidays.ContextMenuStrip = _contextMenuStripHolidays;
 
 				_toolStripMenuAutoUnlockCreate.Text = ResUI.Create;
-				_toolStripMenuAutoUnlockEdit.Text = ResUI.Edit;
+				_toolStripMenuAutoUnlockEdit.Text = Access.Common.ResUI.Edit;
 				_toolStripMenuAutoUnlockCreate.Click += ToolStripMenuAutoUnlockCreateOnClick;
 				_toolStripMenuAutoUnlockEdit.Click += ToolStripMenuAutoUnlockEditOnClick;
 
@@ -1605,7 +1606,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeHolidayCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeHolidayCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;
@@ -1680,7 +1681,7 @@ namespace TelmeVan.AccessUI
 
 			try
 			{
-				AccessBO newBoInstance = _ndeTimeZoneCollection.AddChild();
+				AccessBO newBoInstance = (AccessBO)_ndeTimeZoneCollection.AddChild();
 				if (newBoInstance == null)
 				{
 					return;

@@ -815,9 +815,9 @@ namespace TelmeVan.Premisys
     [global::System.Data.Linq.Mapping.TableAttribute(Name = "dbo.NdeEventScheduleLockAssociations")]
     public class NdeEventScheduleLockAssociation
     {
-        /// <summary>The Event_NameSpace_ID of an ENGAGE holiday and of an ENGAGE time zone.</summary>
-        public const short HolidayNamespaceId = NameSpaceIdEnum.NdeHoliday;
+        // The event namespaces a lock's schedules come from.
         public const short TimeZoneNamespaceId = NameSpaceIdEnum.NdeTimeZone;
+        public const short HolidayNamespaceId = NameSpaceIdEnum.NdeHoliday;
 
         private short _NdeLock_ID;
 

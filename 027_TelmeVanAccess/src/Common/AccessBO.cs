@@ -122,6 +122,13 @@ namespace TelmeVan.Access.Common
             _mapGroupIdToSecurity = new Dictionary<int, GroupHardwareSecurity>(); 
         }
 
+        /// <summary>
+        /// A root-level object (no parent) with the given node id.
+        /// </summary>
+        public AccessBO(int nodeId) : this(nodeId, null)
+        {
+        }
+
         public AccessBO(LinkNode linkNode)
         {
             _uiId = linkNode.UiId;
@@ -651,12 +658,24 @@ namespace TelmeVan.Access.Common
 
         }
 
+        /// <summary>The menu entries of an object's MenuMask, as LinkNode.MenuItem numbers them.</summary>
+        public enum MenuValue
+        {
+            New = LinkNode.MenuItem.Add,
+            Delete = LinkNode.MenuItem.Delete,
+            Download = LinkNode.MenuItem.Download,
+            Monitor = LinkNode.MenuItem.Monitor,
+            Control = LinkNode.MenuItem.Control
+        }
+
         public enum BoardType
         {
             Mercury,
             Id9000,
             Schlage,
-            RackArmor
+            RackArmor,
+            // The board type the input dialog tests to leave board supervision off.
+            SGS
         };
 
         protected static BoardType DetermineBoardType(SIOType sioType)
@@ -1525,7 +1544,7 @@ namespace TelmeVan.Access.Common
         public static void SendUserActionTransaction(
             Dictionary<short, List<short>> deviceDictionary,
             short transCode,
-            MercurySCPTransSrcType sourceType,
+            MercurySCPTransSrcType sourceType = MercurySCPTransSrcType.tranSrcACR,
             IDIdentity userIdentity = null,
             string computerName = "",
             ITransactionHandlingServices transactionHandlingClient = null,

@@ -9,6 +9,7 @@ using TelmeVan.WcfClient.CornwallService;
 
 namespace TelmeVan.AccessUI.Models
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// This model represents a door to be added to a building
     /// </summary>
@@ -96,10 +97,10 @@ namespace TelmeVan.AccessUI.Models
         public string GetModeToolTipText()
         {
             return _lockoutUnsupportedNamespaces.Contains(NamespaceId)
-                ? Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode
+                ? Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode
                 : IsLockout
-                    ? Resources.BuildingDoorModel_GetModeToolTipText_Lockout___Lockdown_mode
-                    : Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode;
+                    ? Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockout___Lockdown_mode
+                    : Properties.Resources.BuildingDoorModel_GetModeToolTipText_Lockdown_mode;
         }
     }
 }

@@ -29,6 +29,7 @@ using TelmeVan.Utilities;
 using DateTime = System.DateTime;
 using File = System.IO.File;
 using Path = System.IO.Path;
+using Card = TelmeVan.AccessUI.Objects.Card;
 
 #endregion
 
@@ -560,7 +561,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs     {    public partial class Card
             {
                 var accessAreas = from areas in ctx.AccessAreas
                                   select areas;
-                foreach (Premisys.AccessArea accessArea in accessAreas)
+                foreach (var accessArea in accessAreas)
                 {
                     _comboBoxAntipassbackLocation.Items.Add(accessArea.ToString());
                 }

@@ -20,7 +20,6 @@ using TelmeVan.UserLevelData;
 using TelmeVan.UserMessages;
 using TelmeVan.Utilities;
 using Card = TelmeVan.AccessUI.Objects.Card;
-using SCP = TelmeVan.Premisys.SCP;
 using TelmeVan.Access.Common;
 using DataGridView = System.Windows.Forms.DataGridView;
 

@@ -15,6 +15,7 @@ using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.Security
 {
+    using GlobalGroup = TelmeVan.Premisys.GlobalGroup;
     /// <summary>
     /// Class for managing application permissions
     /// </summary>
@@ -1448,7 +1449,7 @@ namespace TelmeVan.AccessUI.Security
                         if ((globalTrigger.SourceType_ID.Value ==
                             (short)MercurySCPTransSrcType.AccessControlReader) &&
                             (globalTrigger.TransactionType_ID.Value ==
-                            (short)MercuryTransactionType.AccessGranted))
+                            (short)MercurySCPTransType.AccessGranted))
                         {
                             if (globalTrigger.Argument1.HasValue 
                                 && globalTrigger.Argument2.HasValue

@@ -9,11 +9,13 @@ using TelmeVan.AccessUI.Wpf.Helper;
 using TelmeVan.Extensions;
 using TelmeVan.PluginManager;
 using TelmeVan.PluginManager.Objects;
+using TelmeVan.PluginManager.Enumerations;
 using TelmeVan.Premisys;
 using TelmeVan.Services;
 using Ionic.Zip;
 using static TelmeVan.Access.Common.ResUI;
 using FileInfo = System.IO.FileInfo;
+using TelmeVan.PluginManager.Enumerations;
 
 namespace TelmeVan.AccessUI.Wpf
 {

@@ -20,5 +20,15 @@ namespace TelmeVan.Access.Common.ReplyClasses
         MonitorPointGroup = 12,
         AccessArea = 13,
         ScpCommStatus = 14,
+
+        // The names the access UI's lists and groups cache their reports under.
+        Device = ScpId,
+        CommunicationStatus = ScpCommStatus,
+        Panel = ScpCommStatus,
+        LanneDex = SioStatus,
+        AcrGroupReport = Door,
+        TimeZone = Timezone,
+        ElevatorFloorStatusReport = Timezone,
+        AsiFloorGroupReport = Timezone,
     }
 }

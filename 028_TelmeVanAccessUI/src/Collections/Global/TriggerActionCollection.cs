@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using TelmeVan.Macs;
 using LogHelper;
 using TelmeVan.AccessUI.Exceptions;
@@ -14,6 +15,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global trigger actions; the cap comes from the "MercuryActions" lookup key.
   /// </summary>

@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using TelmeVan.Common;
 using TelmeVan.Events;
 using LogHelper;
@@ -15,6 +16,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global trigger action groups; the cap comes from the "SCPActionGroups" lookup
   /// key.

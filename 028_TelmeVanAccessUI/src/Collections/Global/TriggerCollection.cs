@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
+using TelmeVan.Access.Common.DownloadStatus;
 using LogHelper;
 using TelmeVan.AccessUI.Exceptions;
 using TelmeVan.AccessUI.Objects.Global;
@@ -13,6 +14,7 @@ using TelmeVan.DataAdapter.Shared;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+  using Resources = TelmeVan.AccessUI.Properties.Resources;
   /// <summary>
   /// Collection of global triggers; the cap comes from the "MercuryTriggers" lookup key.
   /// </summary>

@@ -6,6 +6,7 @@ using TelmeVan.AccessUI.Properties;
 
 namespace TelmeVan.AccessUI.Collections.Global
 {
+    using Resources = TelmeVan.AccessUI.Properties.Resources;
     /// <summary>
     /// Collection of global trigger procedures; the cap comes from the "SCPProcedures" lookup.
     /// </summary>
@@ -39,7 +40,7 @@ namespace TelmeVan.AccessUI.Collections.Global
         public override object AddChild()
         {
             if (Count >= MaxIndex)
-                throw new AddChildLimitExceededException(Resources.ProceduresLimitExceededMsg);
+                throw new TelmeVan.Data.AddChildLimitExceededException(Resources.ProceduresLimitExceededMsg);
 
             TriggerProcedure procedure = null;
             try

@@ -57,7 +57,7 @@ namespace TelmeVan.AccessUI.Objects.Global
         /// </summary>
         public List<SCP> AffectedControllers
         {
-            get { return AccessGroup.Controllers(AccessGroupID).ToList(); }
+            get { return AccessGroup.Controllers(AccessGroupID).Select(scp => new SCP(scp.SCP_ID)).ToList(); }
         }
 
         /// <summary>
@@ -104,6 +104,27 @@ namespace TelmeVan.AccessUI.Objects.Global
         {
             AccessGroup.Delete(AccessGroupID);
             base.Delete();
+        }
+
+        /// <summary>
+        /// Deletes the access group of a tree node with no loaded object, its node and the node's
+        /// security; the controllers that held the group need a download.
+        /// </summary>
+        internal static Access.Common.DownloadStatus.DownloadChangeResult Delete(LinkNode linkNode)
+        {
+            var result = new Access.Common.DownloadStatus.DownloadChangeResult();
+            result.ControllersAffected.AddRange(AccessGroup.Controllers(linkNode.Id).Select(scp => (short)scp.SCP_ID));
+            if (result.ControllersAffected.Count > 0)
+            {
+                result.ChangeType = Access.Common.DownloadStatus.DownloadChangeType.DownloadRequired;
+            }
+            AccessGroup.Delete(linkNode.Id);
+            using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                context.ID_NodeDelete(linkNode.UiId, linkNode.Id, AppContext.One.Settings.Username);
+            }
+            linkNode.DeleteSecurity();
+            return result;
         }
 
         /// <summary>
