@@ -317,7 +317,7 @@ namespace TelmeVan.AccessUI.Objects.SystemGenerated
 					Argument3 = doorMode.Item2,
 					IsControllerSelectionAutomatic = true
 				});
-				dataContext.GlobalActionControllers.InsertOnSubmit(new GlobalActionController { GlobalAction_ID = actionId, SCP_ID = scpId });
+				dataContext.GlobalActionControllers.InsertOnSubmit(new GlobalActionController { GlobalAction_ID = actionId, Controller_ID = scpId });
 				dataContext.GlobalActionGroupActions.InsertOnSubmit(new GlobalActionGroupAction
 				{
 					GlobalActionGroupAction_ID = actionId,
