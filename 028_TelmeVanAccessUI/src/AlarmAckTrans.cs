@@ -1718,16 +1718,31 @@ namespace TelmeVan.AccessUI
         /// </summary>
         protected List<Plugin> GetAssociatedPluginItems(AlarmAckTransactionRecord tranRecord)
         {
+            // Narrowing casts: ids outside the short range wrap around.
+            return GetAssociatedPluginItems((short)tranRecord.SourceTypeID, (short)tranRecord.NameSpaceID, (short)tranRecord.SourceDBID,
+                tranRecord.TranCode, tranRecord.TransactionTypeID, tranRecord.ParentNameSpaceId);
+        }
+
+        /// <summary>
+        /// The same for a row of the transactions grid, read from the row's columns; the grid has
+        /// no parent namespace column.
+        /// </summary>
+        protected List<Plugin> GetAssociatedPluginItems(DataGrid.DataGridViewPluginComboBoxCell cell, short sourceTypeId, short nameSpaceId,
+            short sourceDbId, short tranCode, short transactionTypeId)
+        {
+            return GetAssociatedPluginItems(sourceTypeId, nameSpaceId, sourceDbId, tranCode, transactionTypeId, null);
+        }
+
+        private List<Plugin> GetAssociatedPluginItems(short sourceTypeId, short nameSpaceId, short sourceDbId, int tranCode,
+            int transactionTypeId, int? parentNameSpaceId)
+        {
             const short controllerNamespaceId = 154;
 
             var items = new List<Plugin>();
 
-            var nameSpaceId = (short)tranRecord.NameSpaceID;
-            // Narrowing casts: ids outside the short range wrap around.
-            var sourceDbId = (short)tranRecord.SourceDBID;
 
             var supported = false;
-            switch ((short)tranRecord.SourceTypeID)
+            switch (sourceTypeId)
             {
                 case 7:
                 case 8:
@@ -1750,11 +1765,11 @@ namespace TelmeVan.AccessUI
             {
                 var userId = ((IMainFormAccessMethods)MdiParent).CurrentlyLoggedInUserIdentity.UserId;
                 // alarms raised by the controller itself are linked through the controller name space
-                var deviceMappings = (tranRecord.ParentNameSpaceId == controllerNamespaceId
-                    || tranRecord.TransactionTypeID == 191 && (tranRecord.TranCode == 3 || tranRecord.TranCode == 4)
-                    || tranRecord.TransactionTypeID == 190
-                    && (tranRecord.TranCode == 5 || tranRecord.TranCode == 6
-                    || tranRecord.TranCode == 7 || tranRecord.TranCode == 8))
+                var deviceMappings = (parentNameSpaceId == controllerNamespaceId
+                    || transactionTypeId == 191 && (tranCode == 3 || tranCode == 4)
+                    || transactionTypeId == 190
+                    && (tranCode == 5 || tranCode == 6
+                    || tranCode == 7 || tranCode == 8))
                 ? PluginPointDeviceLink.GetLinkedDevicesWithName(userId, controllerNamespaceId, sourceDbId)
                 : PluginPointDeviceLink.GetLinkedDevicesWithName(userId, nameSpaceId, sourceDbId);
                 

@@ -1268,7 +1268,7 @@ namespace TelmeVan.AccessUI
                 var configWindow = new PluginWindow(plugin, pluginMapping, control);
 
                 var imageIndex = UIHelper.GetPluginImageIndex(PluginManager.PluginManager.Instance, MasterLargeImageList,
-                    _masterSmallImageList, plugin.NameSpaceID, (short)plugin.DefaultIcon);
+                    _masterSmallImageList, plugin.NameSpaceID, (short)plugin.DefaultIcon, PluginManager.Enumerations.PluginDeviceStates.Unknown);
 
                 if (imageIndex >= 0)
                 {
@@ -3928,7 +3928,7 @@ namespace TelmeVan.AccessUI
                     {
                         var scpIds = dataContext.SCPs
                             .Where(s => s.SCPType_ID != (int)Constant.amazonSCP &&
-                                        s.IsPolling).Select(s => s.SCP_ID)
+                                        s.IsPolling).Select(s => (int)s.SCP_ID)
                             .ToList();
                         ShowSCPDownloadDialog(scpIds);
                     }

@@ -1,3 +1,4 @@
+using System.Collections.Generic;
 using System.ComponentModel;
 using TelmeVan.Access.Common;
 using TelmeVan.Common.Security;
@@ -22,6 +23,22 @@ namespace TelmeVan.AccessUI
         public Elevator(int databaseId, int scpId, int mercuryIndex, int readerConfigurationId, int pairedAcrId, int readerSioId, int readerId, int strikeSioId, int strikeOutputId, int strikeMinimumTime, int strikeMaximumTime, int strikeModeId, int doorSioId, int doorInputId, int doorHoldOpenTime, int rex0SioId, int rex0InputId, int rex1SioId, int rex1InputId, int alternateReaderSioId, int alternateReaderId, int alternateReaderConfigurationId, int cardDataFormatFlag, int antiPassbackModeId, int antiPassbackAreaInId, int antiPassbackAreaToId, int acrControlFlags, int offlineModeId, int defaultModeId, int ledModeId, int preHeldOpenAlarm, int antiPassbackDelay, int adaDoorStrikeTime, int adaDoorHoldOpenTime, int rexTimeZoneMask, int rexTimeZoneLast, int readerFlags, object parent)
             : base(databaseId, scpId, mercuryIndex, readerConfigurationId, pairedAcrId, readerSioId, readerId, strikeSioId, strikeOutputId, strikeMinimumTime, strikeMaximumTime, strikeModeId, doorSioId, doorInputId, doorHoldOpenTime, rex0SioId, rex0InputId, rex1SioId, rex1InputId, alternateReaderSioId, alternateReaderId, alternateReaderConfigurationId, cardDataFormatFlag, antiPassbackModeId, antiPassbackAreaInId, antiPassbackAreaToId, acrControlFlags, offlineModeId, defaultModeId, ledModeId, preHeldOpenAlarm, antiPassbackDelay, adaDoorStrikeTime, adaDoorHoldOpenTime, rexTimeZoneMask, rexTimeZoneLast, readerFlags, parent)
         {
+        }
+
+        /// <summary>The relay (output) of each floor, in floor order, as a rack's reader sets them up.</summary>
+        public List<int> Outputs { get; set; }
+
+        /// <summary>Per floor (zero-based relay) the time zone of the standard, offline and facility-code schedules.</summary>
+        public Dictionary<short, short> TimeZonesStandard { get; set; }
+
+        public Dictionary<short, short> TimeZonesOffline { get; set; }
+
+        public Dictionary<short, short> TimeZonesFacilityCode { get; set; }
+
+        /// <summary>Updates the elevator's reader record alone, as a rack does for its readers.</summary>
+        public void BaseUpdate()
+        {
+            base.Update();
         }
 
         /// <summary>
