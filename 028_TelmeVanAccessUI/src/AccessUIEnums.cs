@@ -323,6 +323,9 @@ namespace TelmeVan.AccessUI
     public static class DataChangedFlag
     {
         public const int IsDeleted = (int)DataChangeState.Deleted;
+
+        /// <summary>The record stands as this copy last read or wrote it (ObjectChangedState.Existing).</summary>
+        public const int EntityUpdatedLocally = (int)DataChangeState.NotModified;
     }
 
     /// <summary>The code an overridden DataChanged gives for an object not stored yet (4).</summary>
@@ -463,5 +466,122 @@ namespace TelmeVan.AccessUI
     public enum AlarmNoteType
     {
         AccessAlarmResponse = 1
+    }
+
+    /// <summary>
+    /// The credential commands a card rewrites when its number changes: an assignment of the card
+    /// itself to a door or group is the Add command, whose CredentialAssignment is the card's own
+    /// number.
+    /// </summary>
+    public static class AccessCommand
+    {
+        public const int EngageCardAssignment = CredentialCommandType.Add;
+    }
+
+    /// <summary>The backup link types a controller model allows, as CommType numbers them.</summary>
+    public enum CommunicationType : short
+    {
+        Network = CommType.Network,
+
+        // No connection type chosen: no enum numbers it; the next free number after CommType's.
+        NotSelected = 7
+    }
+
+    /// <summary>
+    /// The transaction types whose alarms are linked through the controller, as the alarm window
+    /// numbers them (191 with codes 3 and 4, 190 with codes 5 to 8).
+    /// </summary>
+    public enum DBTransactionType : short
+    {
+        ValidationError = 190,
+        Communications = 191
+    }
+
+    /// <summary>The icon sets of the indicator icons, by the namespace of the points they show.</summary>
+    public static class HardwareIcon
+    {
+        public enum GetIconSet : short
+        {
+            DoorIcons = NameSpaceIdEnum.Door
+        }
+    }
+
+    /// <summary>
+    /// Menu bits of an ENGAGE holiday, as LinkNode.MenuItem numbers them: properties, and the
+    /// delete its site and time zone siblings offer beside it (AccessMenuMask).
+    /// </summary>
+    public static class MenuItemEnable
+    {
+        public const int Properties = (int)LinkNode.MenuItem.Edit;
+        public const int Context = (int)LinkNode.MenuItem.Delete;
+    }
+
+    /// <summary>The codes of a door input's change of state (3 secure, 4 alarm), as the trigger wizard reads them.</summary>
+    public enum MercurySCPTransCode : short
+    {
+        CommandPointSecureChanged = 3,
+        CommandPointAlarmChanged = 4
+    }
+
+    /// <summary>The namespaces of the ENGAGE locks and the doors they are associated with.</summary>
+    public enum NDEReaders : short
+    {
+        NdeLockAssociation = NameSpaceIdEnum.NdeLock,
+        NdeReaderAssociation = NameSpaceIdEnum.LinkedNdeLock,
+        SetPointAssociation = NameSpaceIdEnum.LinkedSchlageControl,
+        LockAssociation = NameSpaceIdEnum.LinkedLELock,
+        ResidentDoorAssociation = NameSpaceIdEnum.ResidentDoor,
+        RmruAssociation = NameSpaceIdEnum.LinkedRmruLock,
+        CteAssociation = NameSpaceIdEnum.LinkedCteLock
+    }
+
+    /// <summary>
+    /// The image the download dialog shows from the host's image list. No file numbers that
+    /// list's images; the ribbon takes the first index.
+    /// </summary>
+    public enum OFFLINE_IMAGES
+    {
+        RIBBON = 0
+    }
+
+    /// <summary>The offline mode a new ENGAGE lock gets: 0, as the gateway gives its new devices.</summary>
+    public enum PredefinedACR : short
+    {
+        U900Online = 0
+    }
+
+    /// <summary>
+    /// The source types of log and assignment records: a building as MercurySCPTransSrcType
+    /// numbers it, a resident door group as a credential command's AssignmentType does.
+    /// </summary>
+    public static class SystemLogEntry
+    {
+        public enum Sources : byte
+        {
+            ResidentDoorGroup = CredentialCommands.AssignmentType.DoorGroup,
+            Building = (byte)MercurySCPTransSrcType.Building
+        }
+    }
+
+    /// <summary>
+    /// The reader modes a gateway is put in to link devices and back to work. No enum numbers
+    /// them; they take the next free numbers after the reader modes ACRDoorModes uses.
+    /// </summary>
+    public enum SystemMode : short
+    {
+        Programming = 10,
+        Run = 11
+    }
+
+    // The reader limits of the licence tiers. The editions' figures are not in the code base; 0
+    // keeps the limit in force, so no doors are generated beyond it.
+    public static class IDGlobals
+    {
+        public const int ID_MAX_NUM_ACR = 0;
+    }
+
+    public static class GlobalConstants
+    {
+        public const int AccessControlReaderMaxCountIDAccessEntree = 0;
     }
 }

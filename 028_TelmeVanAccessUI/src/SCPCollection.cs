@@ -16,6 +16,7 @@ using TelmeVan.Data.SqlClient;
 using TelmeVan.Extensions;
 using TelmeVan.Premisys;
 using StatusReportType = TelmeVan.Access.Common.ReplyClasses.StatusReportType;
+using ChangeType = TelmeVan.AccessUI.DataChangedFlag;
 
 namespace TelmeVan.AccessUI
 {

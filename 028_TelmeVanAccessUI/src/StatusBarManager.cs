@@ -105,7 +105,7 @@ namespace TelmeVan.AccessUI
 
             // The plugin-device button and its event handler exist only outside Enterprise.
             // Elsewhere _pluginDeviceStateLink stays null, which SetupStatusStripItems checks.
-            if (Scsf.Shell.AppContext.One.Settings.InstalledProduct != Types.IAProductVersion.Enterprise)
+            if (TelmeVan.AppContext.One.Settings.InstalledProduct != Types.IAProductVersion.Enterprise)
             {
                 _pluginDeviceStateLink = new ToolStripButton(string.Empty, TelmeVan.Properties.Resources.Flag_system_red, PluginDevices_Click);
                 _pluginDeviceStateLink.ToolTipText = Properties.Resources.OfflinePluginDevices;

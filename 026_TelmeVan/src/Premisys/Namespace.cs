@@ -14,7 +14,7 @@ namespace TelmeVan.Premisys
     /// ids are followed by their single-item id at the next value, such as 18 and 19 for outputs.
     /// </summary>
     [Table(Name = "dbo.NameSpace")]
-    public class NameSpace : INotifyPropertyChanging, INotifyPropertyChanged
+    public partial class NameSpace : INotifyPropertyChanging, INotifyPropertyChanged
     {
         /// <summary>
         /// Namespace Id for AccessUI_SiteCollection.

@@ -13,7 +13,7 @@ namespace TelmeVan.Premisys
     /// primary key, so the same SourceType_ID can appear once for each Culture value.
     /// </summary>
     [global::System.Data.Linq.Mapping.TableAttribute(Name="dbo.TransactionSourceType")]
-    public class TransactionSourceType : INotifyPropertyChanging, INotifyPropertyChanged
+    public partial class TransactionSourceType : INotifyPropertyChanging, INotifyPropertyChanged
     {
         private static PropertyChangingEventArgs emptyChangingEventArgs = new PropertyChangingEventArgs(String.Empty);
         

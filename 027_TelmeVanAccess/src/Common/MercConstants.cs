@@ -307,6 +307,7 @@ namespace TelmeVan.Access.Common
         SiteIOControl = 157,
         SiteIOInput = 158,
         SiteIOOutput = 159,
+        Property = 160,
     }
 
     /// <summary>

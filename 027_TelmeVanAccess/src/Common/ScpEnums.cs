@@ -516,6 +516,10 @@ namespace TelmeVan.Access.Common
         RalvariaController = 67,
         PC8000 = 68,
         PC8000MTCPU = 69,
+
+        // The panels of the global access areas and the card encoders: the next free numbers.
+        AccessArea = 70,
+        Encoder = 71,
     }
 
     /// <summary>

@@ -58,7 +58,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             List<Premisys.SCP> scpList = Premisys.SCP.Enumerate();
             // Encoder panels and panels whose polling is disabled are never listed. A SCPType_ID
             // of null becomes -1, so such panels stay in the list.
-            scpList = scpList.Where(s => ((s.SCPType_ID ?? -1) != (Int16) TelmeVan.AccessUI.Common.SCPType.Encoder) &&
+            scpList = scpList.Where(s => ((s.SCPType_ID ?? -1) != (Int16) TelmeVan.Access.Common.ScpType.Encoder) &&
                                          MonitorHW.IsPollingEnabledForAccessBo(null, s.SCP_ID))
                                          .ToList();
             foreach (Premisys.SCP scp in scpList)
