@@ -6,6 +6,7 @@ using TelmeVan.WcfClient;
 using TelmeVan.AccessUI.Properties;
 using TelmeVan.Common.Security;
 using TelmeVan.WcfClient.CornwallService;
+using TelmeVan.Premisys;
 
 namespace TelmeVan.AccessUI.Models
 {
@@ -87,6 +88,45 @@ namespace TelmeVan.AccessUI.Models
                     .Where(l => isSecurityAdmin ||
                     GroupSecurity.UserHasObjectPermission(l.NodeId, NamespaceClassNameMap[l.NamespaceId], Common.Security.AccessPermissionType.Read))
                     .ToList();
+            }
+        }
+
+        /// <summary>
+        /// The controllers' doors (namespace 70, as the lockdown procedures read them) as building
+        /// members: with allDoors every door, selected when it belongs to the building, else the
+        /// building's doors alone. Security administrators see every door; other users the doors
+        /// they may read.
+        /// </summary>
+        public static IEnumerable<BuildingDoorModel> GetMercuryDoors(short buildingId, bool allDoors)
+        {
+            var isSecurityAdmin = Thread.CurrentPrincipal.IsInRole(RoleName.SecurityAdministrator);
+            using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            {
+                var members = db.BuildingMembers.Where(m => m.Building_Id == buildingId && m.Namespace_Id == NameSpaceIdEnum.Door).ToDictionary(m => m.Node_Id);
+                var names = db.Nodes.Where(n => n.NameSpace_ID == NameSpaceIdEnum.Door || n.NameSpace_ID == NameSpaceIdEnum.SCP || n.NameSpace_ID == NameSpaceIdEnum.Site)
+                    .ToList().ToDictionary(n => System.Tuple.Create(n.NameSpace_ID, n.Node_ID), n => n.Name);
+                var siteOfScp = db.SCPs.ToList().ToDictionary(s => s.SCP_ID, s => s.SITE_ID);
+                var doors = new List<BuildingDoorModel>();
+                foreach (var acr in db.AccessControlReaders.ToList())
+                {
+                    string name;
+                    if (!names.TryGetValue(System.Tuple.Create(NameSpaceIdEnum.Door, acr.ACR_ID), out name))
+                        continue;
+                    BuildingMember member;
+                    var isMember = members.TryGetValue(acr.ACR_ID, out member);
+                    if (!allDoors && !isMember)
+                        continue;
+                    if (!isSecurityAdmin && !GroupSecurity.UserHasObjectPermission(acr.ACR_ID, typeof(Door).ToString(), Common.Security.AccessPermissionType.Read))
+                        continue;
+                    var scpId = acr.SCP_ID ?? -1;
+                    string controller, site = null;
+                    names.TryGetValue(System.Tuple.Create(NameSpaceIdEnum.SCP, scpId), out controller);
+                    short? siteId;
+                    if (siteOfScp.TryGetValue(scpId, out siteId) && siteId.HasValue)
+                        names.TryGetValue(System.Tuple.Create(NameSpaceIdEnum.Site, siteId.Value), out site);
+                    doors.Add(new BuildingDoorModel(isMember, acr.ACR_ID, NameSpaceIdEnum.Door, name, site, controller, isMember && member.IsLockout));
+                }
+                return doors;
             }
         }
 

@@ -75,7 +75,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
         public void LaunchDataEntryScreen(long cardHolderId)
         {
             var dataEntryScreenId = BusinessObject.ScreenHelper.GetDefaultScreenDesignForUser((IDIdentity)System.Threading.Thread.CurrentPrincipal.Identity);
-            _accessMethods.OpenCardholderInRunner(dataEntryScreenId, cardHolderId);
+            _accessMethods.OpenCardholderInRunner(dataEntryScreenId, cardHolderId, false);
         }
     }
 }

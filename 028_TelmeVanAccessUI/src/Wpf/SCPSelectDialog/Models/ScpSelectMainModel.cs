@@ -150,8 +150,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 			List<Int16> acrIds = new List<short>();
 			// Keeps Premisys panels that have exactly one access-control-cabinet SIO.
 			IEnumerable<IGrouping<Int16, Premisys.SIO>> scpSioGrouping = Premisys.SIO.Enumerate()
-				.Where(a => ScpList.Where(t => t.Scp.SCPType_ID == (Int16)SCPType.Premisys).Select(s => s.Scp.SCP_ID).Contains(a.SCP_ID) && a.SIOType_ID == (Int16)SIOType.AccessControlCabinet)
-				.GroupBy(b => b.SCP_ID).Where(z => z.Count() == 1);
+				.Where(a => ScpList.Where(t => t.Scp.SCPType_ID == (Int16)SCPType.Premisys).Select(s => s.Scp.SCP_ID).Contains(a.SCP_ID.Value) && a.SIOType_ID == (Int16)SIOType.AccessControlCabinet)
+				.GroupBy(b => b.SCP_ID.Value).Where(z => z.Count() == 1);
 			List<AccessControlReader> acrsList;
 			using (PremisysDataContext dbContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 			{
@@ -163,7 +163,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 					return result;
 				}
 				acrsList = dbContext.AccessControlReaders.ToList();
-				foreach (SIO item in scpSioGrouping.SelectMany(grouping => grouping))
+				foreach (Premisys.SIO item in scpSioGrouping.SelectMany(grouping => grouping))
 				{
 					readerIds.AddRange(dbContext.Readers.Where(s => s.SIO_ID == item.SIO_ID && s.SCP_ID == item.SCP_ID).Select(s => s.Reader_ID).Distinct().ToList());
 					// readerIds builds up across SIOs, so each pass also matches readers found in
