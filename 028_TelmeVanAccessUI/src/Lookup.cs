@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
+using System.Linq;
 using TelmeVan.Access.Common;
 using TelmeVan.Common.DBConstant;
 using TelmeVan.Data.SqlClient;
@@ -214,12 +215,10 @@ namespace TelmeVan.AccessUI
                 new LookupParameter("@NameSpace_ID", SqlDbType.SmallInt, nameSpaceId));
         }
 
-        /// <summary>The readers that sit on I/O boards of the given types.</summary>
+        /// <summary>The readers (doors) whose reader sits on an I/O board of the given types.</summary>
         private static int CountDoorsOnIoBoards(short sioTypeId, short otherSioTypeId = -1)
         {
-            return ExecuteCount("SELECT COUNT(*) FROM AccessControlReader a JOIN SIO s ON s.SIO_ID = a.SIO_ID WHERE s.SIOType_ID IN (@SIOType_ID, @OtherSIOType_ID)",
-                new LookupParameter("@SIOType_ID", SqlDbType.SmallInt, sioTypeId),
-                new LookupParameter("@OtherSIOType_ID", SqlDbType.SmallInt, otherSioTypeId));
+            return Premisys.AccessControlReader.AcrToSioTypeList().Values.Count(t => t == sioTypeId || t == otherSioTypeId);
         }
 
         private static int ExecuteCount(string sql, params LookupParameter[] parameters)
