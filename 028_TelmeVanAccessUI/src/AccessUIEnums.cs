@@ -573,15 +573,15 @@ namespace TelmeVan.AccessUI
         Run = 11
     }
 
-    // The reader limits of the licence tiers. The editions' figures are not in the code base; 0
-    // keeps the limit in force, so no doors are generated beyond it.
+    // The door limits of the licence tiers, the figures 026's LicenseActivationBO.DoorLimitExceedLicense
+    // refuses an activation over: 40 doors for ID Access (with or without badging), 8 for Access Entree.
     public static class IDGlobals
     {
-        public const int ID_MAX_NUM_ACR = 0;
+        public const int ID_MAX_NUM_ACR = 40;
     }
 
     public static class GlobalConstants
     {
-        public const int AccessControlReaderMaxCountIDAccessEntree = 0;
+        public const int AccessControlReaderMaxCountIDAccessEntree = 8;
     }
 }

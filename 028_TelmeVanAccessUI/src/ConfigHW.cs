@@ -3717,14 +3717,14 @@ namespace TelmeVan.AccessUI
                     }
                 }
             }
-            catch (IDDataException dbex)
-            {
-                var fde = new FatalDataException(dbex.Message, dbex);
-                throw fde;
-            }
             catch (AccessAddChildException adex)
             {
                 var fde = new FatalDataException(adex.Message, adex);
+                throw fde;
+            }
+            catch (IDDataException dbex)
+            {
+                var fde = new FatalDataException(dbex.Message, dbex);
                 throw fde;
             }
             catch (MissingFeatureException mfe)

@@ -404,3 +404,44 @@ namespace TelmeVan.Cardholders
         }
     }
 }
+
+namespace TelmeVan.Premisys
+{
+    /// <summary>A controller download's log row: who ran it from where, when it began and ended, and whether cards went down.</summary>
+    public partial class DownloadLog
+    {
+        [Column] public string User_Name { get; set; }
+        [Column] public string PC_Name { get; set; }
+        [Column] public DateTime? Start_Time { get; set; }
+        [Column] public DateTime? End_Time { get; set; }
+        [Column] public bool? Cards_Downloaded { get; set; }
+
+        /// <summary>Records the start of a controller's download and returns the log row's id.</summary>
+        public static long Start(short scpId, string userName, string pcName)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                var row = new DownloadLog
+                {
+                    DownloadLog_ID = db.DownloadLogs.Select(l => (int?)l.DownloadLog_ID).Max().GetValueOrDefault() + 1,
+                    SCP_ID = scpId, User_Name = userName, PC_Name = pcName, Start_Time = DateTime.UtcNow
+                };
+                db.DownloadLogs.InsertOnSubmit(row);
+                db.SubmitChanges();
+                return row.DownloadLog_ID;
+            }
+        }
+
+        /// <summary>Records the end of the download begun under logId, and whether cards were sent.</summary>
+        public static void MarkLogItemFinished(long logId, bool cardsDownloaded)
+        {
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                var row = db.DownloadLogs.First(l => l.DownloadLog_ID == logId);
+                row.End_Time = DateTime.UtcNow;
+                row.Cards_Downloaded = cardsDownloaded;
+                db.SubmitChanges();
+            }
+        }
+    }
+}

@@ -10,7 +10,7 @@ namespace TelmeVan.Data
 	/// Serializable exception for Add Child Exception Errors
 	/// </summary>
 	[Serializable]
-	public class AccessAddChildException : TelmeVanException
+	public class AccessAddChildException : IDDataException
 	{
 		/// <summary>
 		/// Constructs a new exception with a default message.
