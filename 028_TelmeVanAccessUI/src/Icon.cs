@@ -464,7 +464,7 @@ namespace TelmeVan.AccessUI
                 {
                     // A cleared image shows the default icon so the list entry never keeps a stale
                     // picture.
-                    m_MasterList.Images[m_Icon_ID] = Access.Common.Constant.DefaultIcon;
+                    m_MasterList.Images[m_Icon_ID] = (System.Drawing.Image)Access.Common.Constant.DefaultIcon;
                 }
             }
 			catch (UpdateDataException dataException)
@@ -512,7 +512,7 @@ namespace TelmeVan.AccessUI
 
                 //#95792 Icon list does not update thumbnail in list view immediately
                 if (m_MasterList != null)
-                    m_MasterList.Images[m_Icon_ID] = Access.Common.Constant.DefaultIcon;
+                    m_MasterList.Images[m_Icon_ID] = (System.Drawing.Image)Access.Common.Constant.DefaultIcon;
             
 		    }
 			catch (DeleteDataException dataException)

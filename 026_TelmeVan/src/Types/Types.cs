@@ -77,7 +77,13 @@ namespace TelmeVan.Types
         CardDesign = 0x4,
         Photo = 0x5,
         Signature = 0x6,
-        FileCallUp = 0x7
+        FileCallUp = 0x7,
+        // The names the access UI reads the icon and map image shares under.
+        Icons = Icon,
+        MapImageLocation = Map,
+        Images = Map,
+        // A share given as a local absolute path: the next free number.
+        LocalAbsolute = 0x8
     }
 
     public enum GroupTypeEnum
