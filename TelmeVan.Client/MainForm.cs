@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using TelmeVan.Access;
 using TelmeVan.Access.Common;
 using TelmeVan.AccessUI;
+using TelmeVan.AccessUI.PropertiesDialogs;
 using TelmeVan.Common.Security;
 
 namespace TelmeVan.Client
