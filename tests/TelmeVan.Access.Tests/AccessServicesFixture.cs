@@ -6,6 +6,10 @@ using TelmeVan.AccessServices;
 using TelmeVan.Services;
 using Xunit;
 
+// Mono's test host crashed now and then when the services' channels, the WCF host and the separate
+// domain of the preferences test ran side by side: the classes run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace TelmeVan.Access.Tests
 {
     /// <summary>

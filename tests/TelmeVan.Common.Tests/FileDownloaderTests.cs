@@ -9,6 +9,9 @@ using TelmeVan.Common.DataContracts;
 using TelmeVan.Common.FileDownload;
 using Xunit;
 
+// Mono's test host crashed now and then when this test's HTTP server ran beside the other classes: they run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace TelmeVan.Common.Tests
 {
     /// <summary>
