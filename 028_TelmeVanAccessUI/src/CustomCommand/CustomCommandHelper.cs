@@ -12,9 +12,10 @@ namespace TelmeVan.AccessUI.CustomCommand
     public static class CustomCommandHelper
     {
         /// <summary>
-        /// Get all the controllers and doors of a door group.
+        /// Get all the controllers and doors of a door group (or the elevators of an elevator
+        /// group: both are readers).
         /// </summary>
-        public static Dictionary<short, List<short>> GetControllerDoorsToAffect(DoorGroup doorGroup)
+        public static Dictionary<short, List<short>> GetControllerDoorsToAffect(Objects.Global.GlobalGroup doorGroup)
         {
             // The group's doors are reread from the database on every action. A change to group
             // membership applies from the next click without reopening the form.

@@ -45,24 +45,10 @@ namespace TelmeVan.AccessUI.Actions.Global
             _TabControlActions.TabPages.Remove(_TabPageStatus);
         }
 
-        /// <summary>The group's elevators (their readers).</summary>
-        private List<AccessControlReader> ReadGroupElevators(PremisysDataContext dac)
-        {
-            var elevatorIds = dac.GlobalGroupPoints
-                .Where(p => p.NameSpace_ID == _elevatorGroup.NameSpaceID && p.GlobalGroup_ID == _elevatorGroup.Node_ID)
-                .Select(p => p.GlobalGroupPoint_ID).ToList();
-            return dac.AccessControlReaders.Where(a => elevatorIds.Contains(a.ACR_ID)).ToList();
-        }
-
         /// <summary>For each controller the Mercury indexes of the group's elevators on it.</summary>
         private Dictionary<short, List<short>> GetControllerElevatorsToAffect()
         {
-            using (var dac = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
-            {
-                return ReadGroupElevators(dac)
-                    .GroupBy(a => a.SCP_ID.Value)
-                    .ToDictionary(g => g.Key, g => g.Select(a => a.Mercury_ACR_Index.Value).ToList());
-            }
+            return CustomCommand.CustomCommandHelper.GetControllerDoorsToAffect(_elevatorGroup);
         }
 
         /// <summary>
@@ -139,15 +125,24 @@ namespace TelmeVan.AccessUI.Actions.Global
             return filter;
         }
 
+        /// <summary>
+        /// Empty: a group's status is not requested (its status tab is removed).
+        /// </summary>
         protected override void IssueHardwareStatusRequest()
         {
         }
 
+        /// <summary>
+        /// Every report may be unsubscribed: the group keeps no status subscriptions.
+        /// </summary>
         protected override bool CanUnsubscribe(MercurySCPReplyType replyType, SCPReplyStatusReportBase report)
         {
             return true;
         }
 
+        /// <summary>
+        /// Empty: a group shows no status, so its reports are ignored.
+        /// </summary>
         protected override void HandleHardwareStatusReport(SCPReplyStatusReportBase report)
         {
         }
