@@ -94,6 +94,9 @@ namespace TelmeVan.AccessUI.Actions.Global
             return filter;
         }
 
+        /// <summary>
+        /// Empty: a group's status is not requested (its status tab is removed).
+        /// </summary>
         protected override void IssueHardwareStatusRequest()
         {
         }
