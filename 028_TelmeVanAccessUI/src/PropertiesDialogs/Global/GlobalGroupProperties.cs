@@ -24,10 +24,6 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         protected DataGridView _dataGridViewPoints;
         protected CustomValidator _customValidatorSelection;
 
-        protected GlobalGroupProperties() : this(null)
-        {
-        }
-
         protected GlobalGroupProperties(GlobalGroup globalGroup) : base(globalGroup)
         {
             _globalGroup = globalGroup;
@@ -47,10 +43,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
 
             _customValidatorSelection = new CustomValidator { ControlToValidate = _dataGridViewPoints };
 
-            if (_TabPageMain != null)
-                _TabPageMain.Controls.Add(_dataGridViewPoints);
-            else
-                Controls.Add(_dataGridViewPoints);
+            _TabPageMain.Controls.Add(_dataGridViewPoints);
         }
 
         /// <summary>
@@ -69,8 +62,6 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         /// </summary>
         protected void PopulateGroupControls()
         {
-            if (_globalGroup == null)
-                return;
             var members = _globalGroup.Points ?? new List<short>();
             _dataGridViewPoints.Rows.Clear();
             using (var context = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
@@ -92,8 +83,6 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         protected override void GetControls()
         {
             base.GetControls();
-            if (_globalGroup == null)
-                return;
             _globalGroup.Points = _dataGridViewPoints.Rows.Cast<DataGridViewRow>()
                 .Where(r => r.Tag is short && Convert.ToBoolean(r.Cells[ColumnSelected].Value))
                 .Select(r => (short)r.Tag).ToList();
