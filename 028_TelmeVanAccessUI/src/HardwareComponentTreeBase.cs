@@ -88,7 +88,7 @@ namespace TelmeVan.AccessUI
             _tabControlMain.SelectedIndexChanged += (sender, e) => HandleTabControlSelectedIndexChangedEvent(sender, e);
 
             _listViewItems.Dock = DockStyle.Fill;
-            _listViewItems.DoubleClick += (sender, e) => HandleListViewItemDoubleClicked(sender, e);
+            _listViewItems.ItemDoubleClicked += (sender, e) => HandleListViewItemDoubleClicked(sender, e);
             _listViewItems.MouseUp += ChildMouseUp;
 
             _splitContainer.Dock = DockStyle.Fill;
