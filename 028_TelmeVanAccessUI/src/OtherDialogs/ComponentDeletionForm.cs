@@ -10,6 +10,10 @@ namespace TelmeVan.AccessUI.OtherDialogs
 	/// </summary>
 	public partial class ComponentDeletionForm
 	{
+		/// <summary>
+		/// Empty here: this form holds no object of its own; the single and collection deletion
+		/// forms override it with the objects they were given.
+		/// </summary>
 		protected virtual void LoadRelatedItems()
 		{
 		}
