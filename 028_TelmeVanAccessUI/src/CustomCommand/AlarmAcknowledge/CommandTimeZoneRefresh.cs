@@ -32,7 +32,7 @@ namespace TelmeVan.AccessUI.CustomCommand.AlarmAcknowledge
             List<short> timeZones = null; 
             // Collects the distinct time zones assigned to the given controllers, skipping rows
             // with no controller.
-            using (var dcDatabase = new PremisysDataContext(TelmeVan.AppContext.One.Settings.SystemDBConnStr))
+            using (var dcDatabase = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
                 timeZones = (from st in dcDatabase.SCPTimeZones
                              where st.SCP_ID.HasValue && scpIds.Contains(st.SCP_ID.Value)
@@ -58,7 +58,7 @@ namespace TelmeVan.AccessUI.CustomCommand.AlarmAcknowledge
             }
             catch (Exception ex)
             {
-                TelmeVan.AppContext.One.ExHandler.Handle(ex);
+                AppContext.One.ExHandler.Handle(ex);
             }
         }
     }
