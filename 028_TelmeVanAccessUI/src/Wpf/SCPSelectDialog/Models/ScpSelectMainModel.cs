@@ -276,8 +276,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             // set a list for it and never null.
             if (stopped.Count > 0)
             {
-                Log.AddHeader(String.Format("{0} {1}", Properties.Resources.SCPDownload_LogHeader, stopped.Count.ToString(CultureInfo.InvariantCulture)));
-                Log.AddSubHeader(Properties.Resources.SCPDownload_LogSubHeader);
+                Log.AddHeader(String.Format("{0} {1}", Resources.SCPDownload_LogHeader, stopped.Count.ToString(CultureInfo.InvariantCulture)));
+                Log.AddSubHeader(Resources.SCPDownload_LogSubHeader);
             }
             foreach (Premisys.SCP scp in stopped)
             {
@@ -454,7 +454,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
                     {
                         // A Failed status is always logged as a timed-out operation, whatever the
                         // server reported as the cause.
-                        Log.WriteFailure(Properties.Resources.OperationTimedOut);
+                        Log.WriteFailure(Resources.OperationTimedOut);
                         _resetEventDownloadFinished.Set();
                         _downloadTimeOutTimer.Stop();
                         break;
