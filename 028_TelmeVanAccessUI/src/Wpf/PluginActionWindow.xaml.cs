@@ -15,7 +15,6 @@ using TelmeVan.Services;
 using Ionic.Zip;
 using static TelmeVan.Access.Common.ResUI;
 using FileInfo = System.IO.FileInfo;
-using TelmeVan.PluginManager.Enumerations;
 
 namespace TelmeVan.AccessUI.Wpf
 {
