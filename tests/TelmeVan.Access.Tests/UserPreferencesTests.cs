@@ -15,7 +15,7 @@ namespace TelmeVan.Access.Tests
     {
         private static void SignIn(string name)
         {
-            Thread.CurrentPrincipal = new RolePrincipal(new IDIdentity(name, Guid.NewGuid()));
+            Thread.CurrentPrincipal = new RolePrincipal(new IDIdentity(name, Guid.NewGuid(), true, "Keystone", DateTime.MinValue, DateTime.MinValue, int.MinValue));
         }
 
         /// <summary>

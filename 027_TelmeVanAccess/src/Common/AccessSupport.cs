@@ -91,12 +91,6 @@ namespace TelmeVan.Common.Security
     [Serializable]
     public class IDIdentity : GenericIdentity
     {
-        public IDIdentity(string name, Guid userId)
-            : base(name, "TelmeVan")
-        {
-            UserId = userId;
-        }
-
         /// <summary>A logged-in user as the login and re-authentication dialogs make it.</summary>
         public IDIdentity(string name, Guid userId, bool isAuthenticated, string authenticationType,
             DateTime expires, DateTime activation, int screenDesignId)
@@ -109,11 +103,11 @@ namespace TelmeVan.Common.Security
             ScreenDesignId = screenDesignId;
         }
 
-        private readonly bool? _isAuthenticated;
+        private readonly bool _isAuthenticated;
 
         public Guid UserId { get; private set; }
 
-        public override bool IsAuthenticated => _isAuthenticated ?? base.IsAuthenticated;
+        public override bool IsAuthenticated => _isAuthenticated;
 
         /// <summary>DateTime.MinValue when the account has no expiry.</summary>
         public DateTime Expires { get; private set; }
