@@ -8,19 +8,17 @@ using System.Windows.Forms;
 
 namespace TelmeVan.Scheduling.UI.SchedulingWizard
 {
-    /// <summary>A named value handed to a wizard's step panel (PanelType) or chosen on it.</summary>
+    /// <summary>A named value handed to a wizard's step panel or chosen on it.</summary>
     public class WizardParameter
     {
         public WizardParameter(string key, object value, Type panelType)
         {
             Key = key;
             Value = value;
-            PanelType = panelType;
         }
 
         public string Key { get; private set; }
         public object Value { get; private set; }
-        public Type PanelType { get; private set; }
     }
 
     /// <summary>A step of the wizard: the parameters it was handed and the values chosen on it.</summary>
@@ -28,11 +26,9 @@ namespace TelmeVan.Scheduling.UI.SchedulingWizard
     {
         public WizardPanel(WizardPanel parent, WizardParameter[] parameters)
         {
-            ParentPanel = parent;
             Parameters = parameters ?? new WizardParameter[0];
         }
 
-        public WizardPanel ParentPanel { get; private set; }
         public WizardParameter[] Parameters { get; private set; }
 
         public virtual IEnumerable<WizardParameter> ChosenValues
