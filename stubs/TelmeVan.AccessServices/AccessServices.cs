@@ -174,9 +174,10 @@ namespace TelmeVan.AccessServices
         /// <summary>The download status a finished card download reports (a try sets it).</summary>
         public int CardDownloadFinishedStatus { get; set; }
 
+        /// <summary>The items a download of the panels sends, counted in the system database by the access layer.</summary>
         public int GetDownloadPointsCount(List<short> panels, bool isCardDownload)
         {
-            return 0;
+            return new TelmeVan.Access.AccessSystemInterface().GetPanelsItemsCount(panels, isCardDownload);
         }
 
         public void ServerLog(List<KeyValuePair<string, string>> logProperties) { }
