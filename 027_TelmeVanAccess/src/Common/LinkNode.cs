@@ -21,27 +21,28 @@ namespace TelmeVan.Access.Common
 	public class LinkNode
 	{
 		/// <summary>
-		/// The bits of a node's MenuMask: which menu entries the hardware explorer shows for it.
-		/// A collection starts with Add | Edit (3), an object with Edit | Delete (6), a
-		/// system-generated object with Edit (2).
+		/// The bits of a node's MenuMask: which menu entries the hardware explorer shows for it,
+		/// Constant's menu flags (a reader or relay's 8 is Download). A collection starts with
+		/// Add | Edit (3), an object with Edit | Delete (6), a system-generated object with Edit (2).
+		/// The entries Constant has no flag for take bits above the menu flags of HostMenus.
 		/// </summary>
 		[Flags]
 		public enum MenuItem
 		{
-			Add = 0x001,
-			Edit = 0x002,
-			Delete = 0x004,
-			Refresh = 0x008,
-			Download = 0x010,
-			Firmware = 0x020,
-			DoorElevatorRemove = 0x040,
-			Statistics = 0x080,
-			Diagnostics = 0x100,
-			Monitor = 0x200,
-			Control = 0x400,
-			Global = 0x800,
-			Trigger = 0x1000,
-			Report = 0x2000
+			Add = Constant.MenuAdd,
+			Edit = Constant.MenuEdit,
+			Delete = Constant.MenuDelete,
+			Refresh = Constant.MenuRefresh,
+			Download = Constant.MenuDownload,
+			Firmware = Constant.MenuFirmware,
+			DoorElevatorRemove = Constant.MenuDeleteDoorElevator,
+			Statistics = Constant.MenuStatistics,
+			Diagnostics = Constant.MenuDiagnostics,
+			Monitor = 0x100000,
+			Control = 0x200000,
+			Global = 0x400000,
+			Trigger = 0x800000,
+			Report = 0x1000000
 		}
 
 		public string Name { get; set; }
