@@ -98,10 +98,7 @@ namespace TelmeVan.Common.Security
 
         public override MembershipUser GetUser(string username, bool userIsOnline)
         {
-            using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
-            {
-                return db.SysUsers.FirstOrDefault(u => u.Name == username)?.ToMembershipUser();
-            }
+            return SysUser.Read(username)?.ToMembershipUser();
         }
 
         public override MembershipUser GetUser(object providerUserKey, bool userIsOnline)
