@@ -105,6 +105,7 @@ namespace TelmeVan.Access.Common.ReplyClasses
 
         public override void UpdateStatusIcon()
         {
+            // Nothing asks a status report for its icons; like the driver and area reports, this one sets none.
         }
     }
 }
