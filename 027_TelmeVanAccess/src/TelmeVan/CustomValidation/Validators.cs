@@ -47,6 +47,7 @@ namespace TelmeVan.CustomValidation
 
         protected abstract bool EvaluateIsValid();
 
+        // The designer brackets its property settings with these; the validator reads its settings when it validates.
         public void BeginInit() { }
         public void EndInit() { }
 
@@ -87,6 +88,7 @@ namespace TelmeVan.CustomValidation
             Summarize?.Invoke(this, new SummarizeEventArgs(failed.Select(v => v.ErrorMessage).ToList()));
         }
 
+        // The designer brackets its property settings with these; the validator reads its settings when it validates.
         public void BeginInit() { }
         public void EndInit() { }
     }
