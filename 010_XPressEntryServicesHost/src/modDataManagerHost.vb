@@ -176,7 +176,9 @@ Public Module modDataManagerHost
         Try
             Using conn = NewDBConnection(g_sConn, g_iConnType)
                 conn.Open()
-                Using trans = conn.BeginTransaction()
+                ' On SQLite the save takes the write lock as it begins (Serializable: BEGIN IMMEDIATE). Begun
+                ' deferred, it reads first and then cannot write when another connection (a log line) wrote in between.
+                Using trans = If(g_iConnType = DB_TYPES.SQLITE, conn.BeginTransaction(IsolationLevel.Serializable), conn.BeginTransaction())
                     fn(conn, trans)
                     trans.Commit()
                 End Using
