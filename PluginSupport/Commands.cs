@@ -1,38 +1,20 @@
-// The host's commands that bind plug-in views to their view models.
+// The host's commands that bind plug-in views to their view models: the TelmeVan WPF commands
+// (TelmeVan.Common.Wpf) under the names the plug-ins use.
 using System;
-using System.Windows.Input;
 
 namespace PluginSupport.Commands
 {
-    public class RelayCommand : ICommand
+    public class RelayCommand : TelmeVan.Common.Wpf.RelayCommand
     {
-        private readonly Action _execute;
-
-        public RelayCommand(Action execute)
+        public RelayCommand(Action execute) : base(execute)
         {
-            _execute = execute ?? throw new ArgumentNullException(nameof(execute));
         }
-
-        public event EventHandler CanExecuteChanged;
-
-        public bool CanExecute(object parameter) => true;
-
-        public void Execute(object parameter) => _execute();
     }
 
-    public class RelayCommand<T> : ICommand
+    public class RelayCommand<T> : TelmeVan.Common.Wpf.RelayCommand<T>
     {
-        private readonly Action<T> _execute;
-
-        public RelayCommand(Action<T> execute)
+        public RelayCommand(Action<T> execute) : base(execute)
         {
-            _execute = execute ?? throw new ArgumentNullException(nameof(execute));
         }
-
-        public event EventHandler CanExecuteChanged;
-
-        public bool CanExecute(object parameter) => true;
-
-        public void Execute(object parameter) => _execute((T)parameter);
     }
 }

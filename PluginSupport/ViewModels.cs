@@ -1,16 +1,9 @@
-// The host's view-model bases that the video plug-ins derive from.
-using System.ComponentModel;
-
+// The host's view-model bases that the video plug-ins derive from: the TelmeVan WPF base
+// (TelmeVan.Common.Wpf) under the names the plug-ins use.
 namespace PluginSupport.ViewModels
 {
-    public abstract class NotifyPropertyChangedBase : INotifyPropertyChanged
+    public abstract class NotifyPropertyChangedBase : TelmeVan.Common.Wpf.NotifyPropertyChangedBase
     {
-        public event PropertyChangedEventHandler PropertyChanged;
-
-        protected virtual void OnPropertyChanged(string propertyName)
-        {
-            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
-        }
     }
 
     /// <summary>View model of a window that the host can lock and unlock.</summary>
