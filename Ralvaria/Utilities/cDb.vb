@@ -130,10 +130,7 @@ Namespace Ralvaria.Utilities
 
         ''' <summary>sReturnField of the sTable row whose sField (a record's external_id unless named) is sValue; oDefault when there is none.</summary>
         Public Function GetFieldFromField(sValue As String, sTable As String, sReturnField As String, Optional oDefault As Object = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing, Optional sField As String = "external_id") As Object
-            Dim lst As New List(Of DbParameter) From {NewDbParameter("@value", DbType.String, sValue)}
-            Dim dt = GetDataTableBySQL("SELECT " & sReturnField & " FROM " & sTable & " WHERE " & sField & " = @value", lst, conn, trans)
-            If dt Is Nothing OrElse dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return oDefault
-            Return dt.Rows(0)(0)
+            Return Run(conn, Function(c) modDatabase.GetFieldFromID(sValue, sTable, sReturnField, "", c, trans, sField, oDefault))
         End Function
 
         Public Function TestConnection(ByRef sErr As String) As Boolean
