@@ -1,4 +1,3 @@
-Imports System.Data.Common
 Imports System.IO
 Imports System.Net.Mail
 Imports System.Text.RegularExpressions
@@ -74,18 +73,9 @@ Namespace XPressReports
         ''' byResult; False, with sErr set, when the query fails.
         ''' </summary>
         Public Function GenerateReport(ri As ReportInformation, rv As XPRReportValues, eMode As GenerationModes, ByRef byResult As Byte(), sFile As String, bShow As Boolean, ByRef sErr As String) As Boolean Implements IXPressReports.GenerateReport
-            Dim dt As DataTable
-            Using conn = m_db.CreateDbConnection()
-                conn.Open()
-                Dim lstParams As New List(Of DbParameter)
-                For Each f In rv.lstFilterDatas
-                    Dim p = conn.CreateCommand().CreateParameter()
-                    p.ParameterName = "@" & f.name.Trim().ToLower().Replace(" ", "_")
-                    p.Value = If(String.IsNullOrEmpty(f.sValue), CObj(DBNull.Value), f.sValue)
-                    lstParams.Add(p)
-                Next
-                dt = GetDataTableBySQL(ri.sSQL, lstParams, conn, Nothing, sErr)
-            End Using
+            Dim lstParams = rv.lstFilterDatas.Select(Function(f) NewDbParameter("@" & f.name.Trim().ToLower().Replace(" ", "_"), DbType.String,
+                                                                               If(String.IsNullOrEmpty(f.sValue), Nothing, f.sValue))).ToList()
+            Dim dt = m_db.GetDataTableBySQL(ri.sSQL, lstParams, sErr:=sErr)
             If dt Is Nothing Then Return False
             byResult = RenderPDF(ri.name, rv, dt)
             Return True
