@@ -6,7 +6,8 @@ using System.Windows.Input;
 namespace MilestoneVideo.UI.Commands
 {
     /// <summary>
-    /// Replay context menu commands; each one is bound but its action does nothing.
+    /// Replay context menu commands; each one is bound but its action does nothing, as in 034's
+    /// replay commands, whose bodies the product's own code leaves empty.
     /// </summary>
     public class ReplayVideoContextMenuComands : IReplayVideoContextMenuCommands
     {
