@@ -6,6 +6,9 @@ using TelmeVan.Settings;
 using TelmeVan.Utilities;
 using Xunit;
 
+// Mono's test host crashed now and then when this test's socket server ran beside the other classes: they run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace TelmeVan.Tests
 {
     public class AppContextTests
