@@ -103,9 +103,7 @@ namespace TelmeVan.AccessUI
     /// <summary>The AckCleared_ID values the alarm window reads.</summary>
     public enum AckClearedEnum
     {
-        Acknowledged = AlarmAcknowledgementStatusId.Acknowledged,
-        NotAcknowledgedAndCleared = AlarmAcknowledgementStatusId.Cleared,
-        ClearedAndAcknowledged = AlarmAcknowledgementStatusId.ClearedAndAcknowledged
+        NotAcknowledgedAndCleared = AlarmAcknowledgementStatusId.Cleared
     }
 
     /// <summary>The action types an action group tells apart.</summary>
@@ -276,7 +274,6 @@ namespace TelmeVan.AccessUI
     /// <summary>The kinds of point a controller offers, by the namespace of the point.</summary>
     public enum PointType
     {
-        Input = AssetDataTypes.SCPInput,
         Output = AssetDataTypes.SCPRelay,
         Reader = AssetDataTypes.SCPReader
     }

@@ -433,48 +433,28 @@ namespace TelmeVan.AccessUI
         }
 
         /// <summary>
-        /// The descriptions of the transaction types, read once.
+        /// The descriptions of the transaction types, from the look-up tables (LookupTable caches
+        /// them per culture).
         /// </summary>
         protected class TransactionTypeCache
         {
-            private Dictionary<short, string> _descriptions;
-
             public string GetType(MercurySCPTransType transactionType)
             {
-                if (_descriptions == null)
-                {
-                    using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
-                    {
-                        _descriptions = db.TransactionTypes.ToList().GroupBy(t => t.TransactionType_ID).ToDictionary(g => g.Key, g => g.First().Description ?? g.First().Name);
-                    }
-                }
-                return _descriptions.TryGetValue((short)transactionType, out string description) ? description : transactionType.ToString();
+                var type = LookupTables.LookupTable.TransactionType.FirstOrDefault(t => t.TransactionTypeId == (short)transactionType);
+                return type == null ? transactionType.ToString() : type.Description ?? type.Name;
             }
         }
 
         /// <summary>
-        /// The descriptions of the transaction codes per source type and transaction type, read
-        /// once; the user's own description goes before the shipped one.
+        /// The descriptions of the transaction codes per source type and transaction type, from
+        /// the transaction codes LookupData reads once.
         /// </summary>
         protected class TransactionCodeDescriptionCache
         {
-            private Dictionary<Tuple<short, short, short>, string> _descriptions;
-
             public string GetDescription(short sourceTypeId, short transactionTypeId, short tranCode)
             {
-                if (_descriptions == null)
-                {
-                    using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
-                    {
-                        _descriptions = (from code in db.TransactionCodes
-                                         join description in db.TransactionCodeDescriptions on code.TransactionCodeDescription_ID equals description.TransactionCodeDescription_ID
-                                         select new { code.SourceType_ID, code.TransactionType_ID, code.Tran_Code, Text = description.UserDescription ?? description.Description })
-                                        .ToList()
-                                        .GroupBy(c => Tuple.Create(c.SourceType_ID, c.TransactionType_ID, c.Tran_Code))
-                                        .ToDictionary(g => g.Key, g => g.First().Text);
-                    }
-                }
-                return _descriptions.TryGetValue(Tuple.Create(sourceTypeId, transactionTypeId, tranCode), out string text) ? text : string.Empty;
+                var code = LookupData.TransactionCodes.FirstOrDefault(c => c.SourceType_ID == sourceTypeId && c.TransactionType_ID == transactionTypeId && c.Tran_Code == tranCode);
+                return code == null ? string.Empty : code.Description;
             }
         }
     }
