@@ -1,5 +1,7 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
+using System.IO;
 using System.Linq;
 using System.Web.Security;
 using System.Windows.Forms;
@@ -90,10 +92,28 @@ namespace TelmeVan.Client
             return _smallImageList;
         }
 
+        /// <summary>
+        /// Fills both lists with the icons of the system database's Icon table, each at the index
+        /// of its Icon_ID (the links' IconId is that index); an id without an image holds a blank.
+        /// </summary>
         public void RefreshImageLists()
         {
             _largeImageList.Images.Clear();
             _smallImageList.Images.Clear();
+            using (var db = PremisysDataContextWrapper.DataContext)
+            {
+                var icons = db.Icons.ToList().ToDictionary(icon => (int)icon.Icon_ID);
+                for (int id = 0; icons.Count > 0 && id <= icons.Keys.Max(); id++)
+                {
+                    Image image = new Bitmap(1, 1);
+                    if (icons.TryGetValue(id, out var icon) && icon.DBStore == true && icon.IconImage != null)
+                        image = Image.FromStream(new MemoryStream(icon.IconImage.ToArray()));
+                    else if (icon != null && icon.DBStore != true && File.Exists(icon.FullPath))
+                        image = Image.FromFile(icon.FullPath);
+                    _largeImageList.Images.Add(image);
+                    _smallImageList.Images.Add(image);
+                }
+            }
         }
 
         /// <summary>The access system interface is made once, on first use.</summary>

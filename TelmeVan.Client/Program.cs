@@ -28,6 +28,7 @@ namespace TelmeVan.Client
                     mainForm.CurrentlyLoggedInUserIdentity = signIn.UserIDentity;
                     mainForm.CurrentlyLoggedInUserPrincipal = signIn.UserPrincipal;
                 }
+                mainForm.RefreshImageLists();
             }
             catch (AppSettingsInitializationException ex)
             {

@@ -51,6 +51,33 @@ namespace TelmeVan.AccessUI.Tests
         }
 
         /// <summary>
+        /// The main window's image lists hold each icon of the Icon table at the index of its id
+        /// (the index the hardware tree's nodes take), a blank where no icon has the id.
+        /// </summary>
+        [Fact]
+        public void MainWindowImageListsHoldTheIconsAtTheirIds()
+        {
+            using (PremisysDataContextWrapper.UseMemoryContext())
+            using (var main = new MainForm())
+            using (var red = new System.Drawing.Bitmap(16, 16))
+            using (var png = new System.IO.MemoryStream())
+            {
+                System.Drawing.Graphics.FromImage(red).Clear(System.Drawing.Color.Red);
+                red.Save(png, System.Drawing.Imaging.ImageFormat.Png);
+                var db = PremisysDataContextWrapper.DataContext;
+                db.Icons.InsertOnSubmit(new Premisys.Icon { Icon_ID = 2, DBStore = true, IconImage = png.ToArray() });
+                db.SubmitChanges();
+
+                main.RefreshImageLists();
+
+                var images = main.SmallImageList().Images;
+                Assert.Equal(3, images.Count);
+                Assert.Equal(System.Drawing.Color.Red.ToArgb(), ((System.Drawing.Bitmap)images[2]).GetPixel(8, 8).ToArgb());
+                Assert.NotEqual(System.Drawing.Color.Red.ToArgb(), ((System.Drawing.Bitmap)images[0]).GetPixel(8, 8).ToArgb());
+            }
+        }
+
+        /// <summary>
         /// Each dialog shows the object's name, then reads the permissions from the system
         /// database: that fails here, so the dialog reports the load error and closes with Cancel.
         /// </summary>
