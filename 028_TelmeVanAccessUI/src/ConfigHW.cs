@@ -4514,12 +4514,6 @@ namespace TelmeVan.AccessUI
 
         #region Collections of the trees
 
-        /// <summary>The sites collection of the hardware tree.</summary>
-        public LinkNode Sites
-        {
-            get { return FindTreeLinkNode(_treeViewHardware, typeof(SiteCollection)); }
-        }
-
         /// <summary>The asset collection (time zones, holidays, maps...) of the hardware tree.</summary>
         public AssetCollection AssetCollection
         {
