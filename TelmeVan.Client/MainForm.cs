@@ -33,6 +33,8 @@ namespace TelmeVan.Client
             var access = new ToolStripMenuItem("&Access");
             access.DropDownItems.Add("&Hardware Configuration", null, (sender, e) => OpenHardwareConfiguration());
             access.DropDownItems.Add("&Alarms", null, (sender, e) => OpenAlarms());
+            access.DropDownItems.Add("&Monitor Hardware", null, (sender, e) => ShowChild(new MonitorHW()));
+            access.DropDownItems.Add("Monitor &Transactions", null, (sender, e) => ShowChild(new MonitorTrans()));
             access.DropDownItems.Add("&Dashboard", null, (sender, e) => OpenDashboard());
             menu.Items.Add(access);
             MainMenuStrip = menu;

@@ -51,6 +51,29 @@ namespace TelmeVan.AccessUI.Tests
         }
 
         /// <summary>
+        /// The Access menu opens the transaction monitor as a child of the main window, once.
+        /// </summary>
+        [Fact]
+        public void MainWindowOpensTheTransactionMonitor()
+        {
+            using (PremisysDataContextWrapper.UseMemoryContext())
+            using (var main = new MainForm())
+            {
+                main.Show();
+                var access = (ToolStripMenuItem)main.MainMenuStrip.Items[0];
+                var item = access.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == "Monitor &Transactions");
+                MessageBoxes.ClosedWhile(() =>
+                {
+                    item.PerformClick();
+                    item.PerformClick();
+                });
+
+                Assert.IsType<MonitorTrans>(Assert.Single(main.MdiChildren));
+                main.Close();
+            }
+        }
+
+        /// <summary>
         /// The main window's image lists hold each icon of the Icon table at the index of its id
         /// (the index the hardware tree's nodes take), a blank where no icon has the id.
         /// </summary>
