@@ -293,7 +293,7 @@ Public Class MapInformation
             End If
             If bMap Is Nothing Then Throw New Exception("Invalid Map Image")
 
-            If thisMap.Image Is Nothing Then thisMap.Image = bMap
+            thisMap.Image = bMap
 
             'Save current scroll
             scrollXValue = thisPanel.HorizontalScroll.Value

@@ -83,4 +83,25 @@ Public Class MapInformationTests
         Assert.Same(b, map.HitDetectZoneRects(New Point(250, 120)))
     End Sub
 
+    <Fact>
+    Public Sub UpdateMap_AfterZoomingInDrawsTheZonesThatOnlyTheLargerMapHolds()
+        Dim map As New MapInformation()
+        map.SetOriginalImage(WhiteMap(1600, 1000))
+        Dim zone1 = Zone(1200, 800, 5)
+        map.lstMapZoneRect.Add(zone1)
+        Dim pic As New PictureBox With {.SizeMode = PictureBoxSizeMode.AutoSize}
+        Dim pnl As New CustomPanel With {.Size = New Size(800, 600)}
+        pnl.Controls.Add(pic)
+        pnl.CreateControl()
+        map.ZoomImage(25)
+        map.UpdateMap(pnl, pic, 25)
+        Assert.Equal(New Size(400, 250), pic.Size)
+
+        map.ZoomImage(50)
+        map.UpdateMap(pnl, pic, 50)
+        Assert.Equal(New Size(800, 500), pic.Size)
+        Assert.Equal(New RectangleF(600, 400, 100, 60), zone1.rectangle)
+        Assert.Equal(Color.Red.ToArgb(), DirectCast(pic.Image, Bitmap).GetPixel(601, 401).ToArgb())
+    End Sub
+
 End Class
