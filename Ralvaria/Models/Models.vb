@@ -133,6 +133,10 @@ Namespace Ralvaria.Models
         Public Sub New(dr As DataRow)
             Fill(dr)
         End Sub
+
+        Public Overrides Function ToString() As String
+            Return name
+        End Function
     End Class
 
     Public Class DoorData
@@ -150,6 +154,10 @@ Namespace Ralvaria.Models
         Public Sub New(dr As DataRow)
             Fill(dr)
         End Sub
+
+        Public Overrides Function ToString() As String
+            Return name
+        End Function
     End Class
 
     Public Class BadgeData
@@ -176,6 +184,10 @@ Namespace Ralvaria.Models
         Public name As String = ""
         Public description As String = ""
         Public zone_occupancy As Integer
+
+        Public Overrides Function ToString() As String
+            Return name
+        End Function
     End Class
 
     ''' <summary>A stored fingerprint of a user, a row of table fingerprints.</summary>

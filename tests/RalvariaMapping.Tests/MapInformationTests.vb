@@ -104,4 +104,12 @@ Public Class MapInformationTests
         Assert.Equal(Color.Red.ToArgb(), DirectCast(pic.Image, Bitmap).GetPixel(601, 401).ToArgb())
     End Sub
 
+    <Fact>
+    Public Sub Labels_ShowTheNamesOfTheZonesReadersAndDoors()
+        Dim zoneLabel As New MapZoneRect(New PointF(10, 10), New MapViewObjectData With {.RecordData = New ZoneData With {.name = "Lobby"}}, 4)
+        Assert.Equal("Lobby", zoneLabel.Name())
+        Assert.Equal("Reader 1", New MapPointNames(New PointF(5, 5), New ReaderData With {.name = "Reader 1"}).Name())
+        Assert.Equal("Main door", New MapPointNames(New PointF(5, 5), New DoorData With {.name = "Main door"}).Name())
+    End Sub
+
 End Class
