@@ -1,7 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Reflection;
+using System.Runtime.Serialization;
 using System.Xml.Linq;
+using TelmeVan.Access.Common;
+using TelmeVan.AccessUI;
+using TelmeVan.AccessUI.Objects;
 using TelmeVan.PluginManager;
 using TelmeVan.PluginManager.Enumerations;
 using TelmeVan.PluginManager.Objects;
@@ -84,6 +89,24 @@ namespace TelmeVan.PluginManager.Tests
             Color corner = offline.GetPixel(1, 1);
             Assert.True(corner.R > 200 && corner.G < 60 && corner.B < 60, corner.ToString());
             Assert.NotEqual(Color.FromArgb(255, 0, 0).ToArgb(), online.GetPixel(1, 1).ToArgb());
+        }
+
+        [Fact]
+        public void Refreshing_a_server_matches_its_stored_cameras_as_cameras()
+        {
+            // the server's camera collection as the tree holds it, and as the plug-in discovers it again
+            var cameras = new LinkNode { IsCollection = true, AccessCollectionLink = (AccessBOCollection)FormatterServices.GetUninitializedObject(typeof(PluginCollection)) };
+            var stored = new LinkNode { AccessObjectLink = new Plugin { NameSpaceID = CameraNamespaceId, Configuration = Camera("Lobby", "cam-7") } };
+            cameras.Children.Add(stored);
+            var discovered = new PluginNode { Namespace_ID = 1113, IsCollection = true };
+            discovered.Children.Add(new PluginNode { Namespace_ID = CameraNamespaceId, Configuration = Camera("Lobby (renamed)", "cam-7").Root });
+            var server = new Plugin { NameSpaceID = 1114 };
+
+            MethodInfo refresh = typeof(Plugin).GetMethod("Refresh", BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { typeof(LinkNode), typeof(PluginNode) }, null);
+            var gone = (List<LinkNode>)refresh.Invoke(server, new object[] { cameras, discovered });
+
+            Assert.Empty(gone);
+            Assert.Empty(discovered.Children);
         }
     }
 }

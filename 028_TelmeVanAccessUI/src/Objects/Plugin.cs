@@ -604,7 +604,7 @@ namespace TelmeVan.AccessUI.Objects
                         // Matching uses the plugin's own equality over configurations. Each
                         // matched discovered node is removed, so what remains in
                         // newParent.Children is new to the tree.
-                        PluginNode nodeExisting = newParent.Children.FirstOrDefault(c => Equal(new XDocument(c.Configuration), (node.AccessObjectLink as Plugin).Configuration));
+                        PluginNode nodeExisting = newParent.Children.FirstOrDefault(c => (node.AccessObjectLink as Plugin).Equal(new XDocument(c.Configuration), (node.AccessObjectLink as Plugin).Configuration));
 
                         if (nodeExisting != null)
                         {
