@@ -5,6 +5,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Threading;
+using System.Windows.Forms;
 using System.Xml.Linq;
 using TelmeVan.PluginManager;
 using TorviTra.Actions;
@@ -14,6 +15,7 @@ using TorviTra.Enums;
 using TorviTra.Licensing;
 using TorviTra.Models;
 using TorviTra.UI.ViewModels;
+using TorviTra.UI.WinFormControls;
 using MjpegProcessor;
 using Xunit;
 
@@ -185,6 +187,19 @@ namespace TorviTra.Tests
             Assert.True(frames.Count >= 2);
             Assert.Equal(160, frames[1].Bitmap.Width);
             Assert.Equal(0xd9, frames[1].FrameBuffer.Last());
+        }
+
+        [Fact]
+        public void Live_video_context_menu_offers_the_replay_offsets()
+        {
+            using (var menu = new LiveVideoContextMenuStrip(null, _fixture.Camera("cam-2")))
+            {
+                var replay = Assert.IsType<ToolStripMenuItem>(Assert.Single(menu.Items));
+                var offsets = replay.DropDownItems.Cast<ToolStripItem>().ToList();
+
+                Assert.Equal(new[] { "Pre", "Post" }, offsets.Select(o => o.Text));
+                Assert.All(offsets, o => Assert.Equal(30, ((ReplayOffset)o.Tag).Offset));
+            }
         }
 
         [Fact]
