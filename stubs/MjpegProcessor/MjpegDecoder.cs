@@ -1,5 +1,5 @@
 // Stand-in for the MjpegProcessor library (not served): reads a multipart/x-mixed-replace
-// stream of JPEG frames and raises FrameReady for each frame, Error when the stream fails.
+// stream of JPEG frames and raises FrameReady for each frame, Error when the stream fails or does not open.
 using System;
 using System.Drawing;
 using System.IO;
@@ -59,8 +59,8 @@ namespace MjpegProcessor
             try
             {
                 var request = (HttpWebRequest)asyncResult.AsyncState;
-                _response = request.EndGetResponse(asyncResult);
                 _streamActive = true;
+                _response = request.EndGetResponse(asyncResult);
                 using (Stream stream = _response.GetResponseStream())
                 {
                     var buffer = new byte[64 * 1024];

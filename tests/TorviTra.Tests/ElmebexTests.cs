@@ -190,6 +190,19 @@ namespace TorviTra.Tests
         }
 
         [Fact]
+        public void Live_view_of_an_offline_camera_raises_the_decoders_error()
+        {
+            var decoder = new CustomMjpegDecoder();
+            string error = null;
+            decoder.Error += (sender, e) => error = e.Message;
+
+            Assert.Equal(PlayResult.Success, new ElmebexApiWrapper().PlayLiveVideo(IntPtr.Zero, _fixture.Camera("cam-2"), decoder));
+            WaitFor(() => error != null);
+
+            Assert.Contains("404", error);
+        }
+
+        [Fact]
         public void Live_video_context_menu_offers_the_replay_offsets()
         {
             using (var menu = new LiveVideoContextMenuStrip(null, _fixture.Camera("cam-2")))
