@@ -19,6 +19,8 @@ Public Module modDataManagerHost
     ''' <summary>The running data managers with their settings entries.</summary>
     Private ReadOnly m_lstDataManagers As New List(Of KeyValuePair(Of cBaseDataManager, Hashtable))
     Private ReadOnly m_lock As New Object
+    ''' <summary>The services' host, which saves the activities the data managers raise (one of its own while the services do not run).</summary>
+    Private m_serviceHost As cXPEServiceHost
 
     ''' <summary>
     ''' The plug-in classes (a cBaseDataManager subclass in a .dll of the folder) by the
@@ -55,6 +57,7 @@ Public Module modDataManagerHost
     ''' <summary>Loads and starts the enabled data managers.</summary>
     Public Sub StartDataManagers()
         StopDataManagers()
+        m_serviceHost = If(g_cXPEServiceHost, New cXPEServiceHost(g_sConn, g_iConnType))
         Dim db As New cDb(g_sConn, cDb.GetDbConnNameType(g_iConnType))
         Dim dictTypes = LoadDataManagerPlugins()
         SyncLock m_lock
@@ -249,9 +252,21 @@ Public Module modDataManagerHost
             End Sub)
     End Sub
 
-    ''' <summary>The access-control system's activities, into table badge_activities.</summary>
+    ''' <summary>
+    ''' The access-control system's activities, saved as the services save an entry of their own
+    ''' readers (cXPEServiceHost.SaveEntryActivity: the user moves into the end zone). One flagged
+    ''' ignore_occupancy_update is only recorded in badge_activities, and leaves the user where he is.
+    ''' </summary>
     Private Sub OnActivitiesAdded(dm As cBaseDataManager, lst As List(Of BaseData))
-        SaveRecords("badge_activities", lst, True)
+        SaveRecords("badge_activities", lst.Where(Function(d) CType(d, ActivityData).ignore_occupancy_update).ToList(), True)
+        InTransaction("badge_activities",
+            Sub(conn, trans)
+                For Each d In lst.OfType(Of ActivityData)().Where(Function(x) Not x.ignore_occupancy_update)
+                    Dim sErr As String = "", act As ActivityData = Nothing
+                    If Not m_serviceHost.SaveEntryActivity(d.user_id, d.user_name, d.badge_id, d.badge_no, d.entry_granted, d.reader_id, d.door_id, d.timestamp, d.zone_start_id, d.zone_end_id,
+                                                           act, d.notes, -1, 0, "", "", conn, trans, sErr, "", d.full_text, d.external_data, -1) Then Throw New Exception(sErr)
+                Next
+            End Sub)
     End Sub
 
     ''' <summary>The zones users were last seen in, into table user_occupancy (id = the user's id); with bUpdateLastSeenOnly the current zone stays.</summary>

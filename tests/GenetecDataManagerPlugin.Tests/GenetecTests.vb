@@ -203,15 +203,30 @@ Public Class GenetecTests
         Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM software_event_queue WHERE processed = 0")))
     End Sub
 
-    <Fact>
-    Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities()
-        Start(Settings("secret", "dm_watch_tables", True))
-        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
-        Dim ev As New Genetec.Sdk.Events.Cardholder.CardholderAccessGrantedEvent With {.CardholderGuid = m_pat.Guid, .SourceEntity = m_in.Guid, .Timestamp = DateTime.UtcNow}
+    ''' <summary>Pat granted at the Lobby's entry side at dt, then the partial sync that takes the event in.</summary>
+    Private Sub GrantPatAtLobby(dt As DateTime)
+        Dim ev As New Genetec.Sdk.Events.Cardholder.CardholderAccessGrantedEvent With {.CardholderGuid = m_pat.Guid, .SourceEntity = m_in.Guid, .Timestamp = dt}
         ev.Credentials.Add(m_badge.Guid)
         SecurityCenter.RaiseEvent(ev)
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
-        Assert.Equal("345|Lobby : In|Lee, Pat", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name FROM badge_activities a JOIN readers r ON r.id = a.reader_id"))
+    End Sub
+
+    <Fact>
+    Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities_AndMovesTheCardholderUnlessTheDoorHasNoZones()
+        Start(Settings("secret", "dm_watch_tables", True))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        ExecuteNonQuery("INSERT INTO zones (name) VALUES ('Street')")
+        ExecuteNonQuery("UPDATE doors SET zone_1_id = (SELECT id FROM zones WHERE name = 'Street'), zone_2_id = (SELECT id FROM zones WHERE name = 'Building') WHERE name = 'Lobby'")
+        Dim dt = DateTime.UtcNow.AddMinutes(-1)
+        GrantPatAtLobby(dt)
+        Assert.Equal("345|Lobby : In|Lee, Pat|Building", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name || '|' || z.name FROM badge_activities a JOIN readers r ON r.id = a.reader_id JOIN zones z ON z.id = a.zone_end_id"))
+        Assert.Equal("Building", Scalar("SELECT z.name FROM user_occupancy o JOIN users u ON u.id = o.id JOIN zones z ON z.id = o.current_zone_id WHERE u.first_name = 'Pat'"))
+
+        ' A door without zones: the activity is kept, flagged, and the cardholder stays where he is.
+        ExecuteNonQuery("UPDATE doors SET zone_1_id = NULL, zone_2_id = NULL WHERE name = 'Lobby'")
+        GrantPatAtLobby(dt.AddSeconds(30))
+        Assert.Equal("0,1", Scalar("SELECT GROUP_CONCAT(ignore_occupancy_update) FROM (SELECT ignore_occupancy_update FROM badge_activities ORDER BY timestamp)"))
+        Assert.Equal("Building", Scalar("SELECT z.name FROM user_occupancy o JOIN zones z ON z.id = o.current_zone_id"))
     End Sub
 
     <Fact>
