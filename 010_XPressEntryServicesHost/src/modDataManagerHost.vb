@@ -269,11 +269,16 @@ Public Module modDataManagerHost
             End Sub)
     End Sub
 
-    ''' <summary>The zones users were last seen in, into table user_occupancy (id = the user's id); with bUpdateLastSeenOnly the current zone stays.</summary>
+    ''' <summary>
+    ''' The zones users were last seen in, into table user_occupancy (id = the user's id, or else the
+    ''' id of the user of its external_id; one of no user is left out); with bUpdateLastSeenOnly the current zone stays.
+    ''' </summary>
     Private Sub OnUsersLastZoneUpdated(dm As cBaseDataManager, lst As List(Of BaseData), bUpdateLastSeenOnly As Boolean)
         InTransaction("user_occupancy",
             Sub(conn, trans)
                 For Each d As UserLastZoneData In lst.OfType(Of UserLastZoneData)()
+                    If d.id <= 0 Then d.id = GetIDFromField(d.external_id, "users", "external_id", -1, True, conn, trans)
+                    If d.id <= 0 Then Continue For
                     Dim sErr As String = ""
                     Dim lstParams As New List(Of DbParameter) From {Param("@id", d.id), Param("@zone", d.current_zone_id), Param("@reader", d.last_seen_reader_id),
                         Param("@seen", d.last_seen_timestamp), Param("@now", UtcNowForDBInsert())}

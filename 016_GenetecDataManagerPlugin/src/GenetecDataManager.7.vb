@@ -228,7 +228,7 @@ Partial Public Class GenetecDataManager
                                 params2.Add(g_dbConn.NewDbParameter("timestamp_before", DbType.DateTime, dtTimestamp.AddSeconds(-1)))
                                 params2.Add(g_dbConn.NewDbParameter("timestamp_after", DbType.DateTime, dtTimestamp.AddSeconds(+1)))
 
-                                Dim sSQL2b As String = "select id from users where id=@user_id AND " +
+                                Dim sSQL2b As String = "select id from user_occupancy where id=@user_id AND " +
                                     "current_zone_timestamp>@timestamp_before AND current_zone_timestamp<@timestamp_after " +
                                     "LIMIT 1"
 

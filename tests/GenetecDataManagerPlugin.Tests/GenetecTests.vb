@@ -211,22 +211,48 @@ Public Class GenetecTests
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
     End Sub
 
+    ''' <summary>The Lobby door leads from the local zone Street (outside) into the synced zone Building.</summary>
+    Private Shared Sub SetLobbyZones()
+        ExecuteNonQuery("INSERT INTO zones (name) VALUES ('Street')")
+        ExecuteNonQuery("UPDATE doors SET zone_1_id = (SELECT id FROM zones WHERE name = 'Street'), zone_2_id = (SELECT id FROM zones WHERE name = 'Building') WHERE name = 'Lobby'")
+    End Sub
+
+    ''' <summary>The zone user_occupancy puts Pat in.</summary>
+    Private Shared Function PatsZone() As Object
+        Return Scalar("SELECT z.name FROM user_occupancy o JOIN users u ON u.id = o.id JOIN zones z ON z.id = o.current_zone_id WHERE u.first_name = 'Pat'")
+    End Function
+
     <Fact>
     Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities_AndMovesTheCardholderUnlessTheDoorHasNoZones()
         Start(Settings("secret", "dm_watch_tables", True))
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
-        ExecuteNonQuery("INSERT INTO zones (name) VALUES ('Street')")
-        ExecuteNonQuery("UPDATE doors SET zone_1_id = (SELECT id FROM zones WHERE name = 'Street'), zone_2_id = (SELECT id FROM zones WHERE name = 'Building') WHERE name = 'Lobby'")
+        SetLobbyZones()
         Dim dt = DateTime.UtcNow.AddMinutes(-1)
         GrantPatAtLobby(dt)
         Assert.Equal("345|Lobby : In|Lee, Pat|Building", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name || '|' || z.name FROM badge_activities a JOIN readers r ON r.id = a.reader_id JOIN zones z ON z.id = a.zone_end_id"))
-        Assert.Equal("Building", Scalar("SELECT z.name FROM user_occupancy o JOIN users u ON u.id = o.id JOIN zones z ON z.id = o.current_zone_id WHERE u.first_name = 'Pat'"))
+        Assert.Equal("Building", PatsZone())
 
         ' A door without zones: the activity is kept, flagged, and the cardholder stays where he is.
         ExecuteNonQuery("UPDATE doors SET zone_1_id = NULL, zone_2_id = NULL WHERE name = 'Lobby'")
         GrantPatAtLobby(dt.AddSeconds(30))
         Assert.Equal("0,1", Scalar("SELECT GROUP_CONCAT(ignore_occupancy_update) FROM (SELECT ignore_occupancy_update FROM badge_activities ORDER BY timestamp)"))
-        Assert.Equal("Building", Scalar("SELECT z.name FROM user_occupancy o JOIN zones z ON z.id = o.current_zone_id"))
+        Assert.Equal("Building", PatsZone())
+    End Sub
+
+    <Fact>
+    Public Sub OccupancySync_PutsTheCardholderOfADoorActivityInItsEndZone_AndSkipsOneWithinASecondOfHisZoneTime()
+        Start(Settings("secret", "get_activities", False))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        SetLobbyZones()
+        Dim dt = DateTime.UtcNow.AddMinutes(-10)
+        For Each side In {m_in, m_out}
+            SecurityCenter.AddDoorActivity(New DoorActivity With {.Timestamp = dt, .EventType = EventType.CardholderAccessGranted,
+                                           .Door = m_door.Guid, .AccessPoint = side.Guid, .Credential = m_badge.Guid, .Cardholder = m_pat.Guid})
+            modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.ZoneOccupancy)
+            Assert.Equal("Building", PatsZone())
+            dt = dt.AddMilliseconds(500)
+        Next
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM user_occupancy")))
     End Sub
 
     <Fact>
