@@ -232,7 +232,27 @@ Public Module modDataManagerHost
     End Sub
 
     Private Sub OnRecordsUpdated(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))
-        SaveRecords(sTable, lst, False)
+        If sTable = "pictures" Then SavePictures(lst) Else SaveRecords(sTable, lst, False)
+    End Sub
+
+    ''' <summary>
+    ''' Pictures: one without its user's id belongs to the user of its external_id (016 keys a
+    ''' cardholder's picture by the cardholder); each user then points at his picture
+    ''' (users.picture_id), where the program finds it.
+    ''' </summary>
+    Private Sub SavePictures(lst As List(Of BaseData))
+        For Each p In lst.OfType(Of PictureData)().Where(Function(x) x.user_id <= 0)
+            p.user_id = GetIDFromField(p.external_id, "users", "external_id", -1, True)
+        Next
+        SaveRecords("pictures", lst, False)
+        InTransaction("users.picture_id",
+            Sub(conn, trans)
+                For Each p In lst.OfType(Of PictureData)().Where(Function(x) x.user_id > 0 AndAlso x.id > 0)
+                    Dim sErr As String = ""
+                    Dim lstParams As New List(Of DbParameter) From {Param("@picture_id", p.id), Param("@now", UtcNowForDBInsert()), Param("@id", p.user_id)}
+                    If ExecuteNonQuery("UPDATE users SET picture_id = @picture_id, updated_at = @now WHERE id = @id", lstParams, sErr, conn, trans) < 0 Then Throw New Exception(sErr)
+                Next
+            End Sub)
     End Sub
 
     Private Sub OnRecordsRemoved(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))

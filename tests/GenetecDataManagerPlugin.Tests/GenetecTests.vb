@@ -126,6 +126,14 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub FullSync_SavesACardholdersPictureWithItsUser_WhoThenPointsAtIt()
+        m_pat.Picture = New Drawing.Bitmap(4, 4)
+        Start(Settings())
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Assert.Equal("Pat|Pat", Scalar("SELECT u.first_name || '|' || o.first_name FROM pictures p JOIN users u ON u.id = p.user_id JOIN users o ON o.picture_id = p.id"))
+    End Sub
+
+    <Fact>
     Public Sub PartialSync_TakesChangedGroupsAndDoors_SingleTableSync_TakesUsersAndRemovesTheGone()
         Start(Settings())
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
