@@ -233,6 +233,27 @@ Public Module modDataManagerHost
 
     Private Sub OnRecordsUpdated(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))
         If sTable = "pictures" Then SavePictures(lst) Else SaveRecords(sTable, lst, False)
+        If sTable = "users" Then SaveUserCustomFields(lst)
+    End Sub
+
+    ''' <summary>
+    ''' The users' custom field values (UserData.htCustomFields: UDF number → value) into table
+    ''' users_udfs, one row a user and UDF (user_id, udf_id, value), as migration 227 fills it.
+    ''' </summary>
+    Private Sub SaveUserCustomFields(lst As List(Of BaseData))
+        InTransaction("users_udfs",
+            Sub(conn, trans)
+                For Each u In lst.OfType(Of UserData)().Where(Function(x) x.id > 0 AndAlso x.htCustomFields IsNot Nothing)
+                    For Each oUDF In u.htCustomFields.Keys
+                        Dim sErr As String = ""
+                        Dim lstParams As New List(Of DbParameter) From {Param("@user_id", u.id), Param("@udf_id", CInt(oUDF)), Param("@value", modGeneral.NullToString(u.htCustomFields(oUDF))),
+                            Param("@external_id", u.id & "_" & CInt(oUDF)), Param("@now", UtcNowForDBInsert())}
+                        Dim iRows = ExecuteNonQuery("UPDATE users_udfs SET value = @value, updated_at = @now, deleted_at = NULL WHERE user_id = @user_id AND udf_id = @udf_id", lstParams, sErr, conn, trans)
+                        If iRows = 0 Then iRows = ExecuteNonQuery("INSERT INTO users_udfs (external_id, user_id, udf_id, value, created_at, updated_at) VALUES (@external_id, @user_id, @udf_id, @value, @now, @now)", lstParams, sErr, conn, trans)
+                        If iRows < 0 Then Throw New Exception(sErr)
+                    Next
+                Next
+            End Sub)
     End Sub
 
     ''' <summary>

@@ -134,6 +134,14 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub FullSync_SavesTheCustomFieldsMappedToUDFs_IntoUsersUdfs()
+        SecurityCenter.SystemConfiguration.CustomFieldService.SetValue("Department", m_pat.Guid, "Sales")
+        Start(Settings("secret", "customFields", New Hashtable From {{"Department", "Department (UDF3)"}}))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Assert.Equal("Pat|3|Sales", Scalar("SELECT u.first_name || '|' || uu.udf_id || '|' || uu.value FROM users_udfs uu JOIN users u ON u.id = uu.user_id"))
+    End Sub
+
+    <Fact>
     Public Sub PartialSync_TakesChangedGroupsAndDoors_SingleTableSync_TakesUsersAndRemovesTheGone()
         Start(Settings())
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
