@@ -6,11 +6,12 @@ Imports Ralvaria.Utilities
 
 ''' <summary>
 ''' The service side of the XPressEntry API calls (IXPEAPIService), answered from the program's
-''' database through modXpressEntry and the services' host.
+''' database through modXpressEntry and the services' host; also the server's API as a data manager
+''' sees it (IXPressEntryAPI), which the data-manager host hands to each plug-in as xpe_api_instance.
 ''' </summary>
 <ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Multiple)>
 Public Class cXPEAPIService
-    Implements IXPEAPIService
+    Implements IXPEAPIService, XPressEntry.IXPressEntryAPI
 
     Private ReadOnly m_host As cXPEServiceHost
 
@@ -54,6 +55,20 @@ Public Class cXPEAPIService
         Return m_host.SaveEntryActivity(iUserID, (NullToString(dr("first_name")) & " " & NullToString(dr("last_name"))).Trim(), NullToInteger(dr("badge_id"), -1),
                                         NullToString(dr("badge_no")), True, iReaderID, iDoorID, UtcNowForDBInsert(), iZoneID, iOutsideID, act, sNotes, -1, 0, "", "",
                                         Nothing, Nothing, sError, "", "", "", -1)
+    End Function
+
+    ''' <summary>The handhelds: the readers that are neither server nor external readers.</summary>
+    Public Function GetAllHandhelds(ByRef sErr As String) As List(Of ReaderData) Implements XPressEntry.IXPressEntryAPI.GetAllHandhelds
+        Dim rows = GetDataRowsBySQL("SELECT id, name, door_id, last_ip_address FROM readers WHERE deleted_at IS NULL AND server_reader = 0 AND external_reader = 0 ORDER BY name", sErr:=sErr)
+        Return If(rows Is Nothing, New List(Of ReaderData), rows.Cast(Of DataRow)().Select(Function(dr) New ReaderData(dr)).ToList())
+    End Function
+
+    ''' <summary>
+    ''' The handhelds whose reader stream is connected: none, as nothing in these parts connects a
+    ''' reader stream (the server window's ReaderStreamConnected has no caller).
+    ''' </summary>
+    Public Function GetConnectedReaderStreams() As List(Of ReaderData) Implements XPressEntry.IXPressEntryAPI.GetConnectedReaderStreams
+        Return New List(Of ReaderData)
     End Function
 
     Public Sub DataManagerSync(gDataManager As Guid, eSyncType As modXPEModelDataTypes.SyncType) Implements IXPEAPIService.DataManagerSync

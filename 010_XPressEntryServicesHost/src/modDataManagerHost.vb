@@ -60,6 +60,7 @@ Public Module modDataManagerHost
         m_serviceHost = If(g_cXPEServiceHost, New cXPEServiceHost(g_sConn, g_iConnType))
         Dim db As New cDb(g_sConn, cDb.GetDbConnNameType(g_iConnType))
         Dim dictTypes = LoadDataManagerPlugins()
+        Dim api As New cXPEAPIService(m_serviceHost)
         SyncLock m_lock
             For Each ht In g_Settings.DataManagerSettingsList
                 If Not modGeneral.NullToBoolean(ht("enable_data_manager")) Then Continue For
@@ -77,6 +78,7 @@ Public Module modDataManagerHost
                     AddHandler dm.ActivitiesAdded, AddressOf OnActivitiesAdded
                     AddHandler dm.UsersLastZoneUpdated, AddressOf OnUsersLastZoneUpdated
                     AddHandler dm.TableStateChanged, AddressOf OnTableStateChanged
+                    ht("xpe_api_instance") = api
                     dm.SetSettings(ht, db)
                     Dim sErr As String = ""
                     If dm.GetStatus(sErr) Then
@@ -144,9 +146,11 @@ Public Module modDataManagerHost
         End SyncLock
     End Sub
 
-    ''' <summary>Writes one entry of g_Settings.DataManagerSettingsList back (the one of the same dm_guid).</summary>
+    ''' <summary>Writes one entry of g_Settings.DataManagerSettingsList back (the one of the same dm_guid), without the xpe_api_instance handed to the plug-in.</summary>
     Private Sub SaveDataManagerSettings(ht As Hashtable)
         Try
+            ht = CType(ht.Clone(), Hashtable)
+            ht.Remove("xpe_api_instance")
             Dim lst = g_Settings.DataManagerSettingsList
             Dim i = lst.FindIndex(Function(x) modGeneral.NullToString(x("dm_guid")) = modGeneral.NullToString(ht("dm_guid")))
             If i < 0 Then lst.Add(ht) Else lst(i) = ht

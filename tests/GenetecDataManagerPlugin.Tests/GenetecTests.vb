@@ -205,6 +205,32 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub RioDoorThread_AsksTheServicesForHandheldsAndConnectedStreams_AndPostsTheDoorsOfNoConnectedStreamOffline()
+        Start(Settings())
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Dim iLobby = CInt(Scalar("SELECT id FROM doors WHERE name = 'Lobby'"))
+        ExecuteNonQuery("INSERT INTO readers (name, door_id) VALUES ('Handheld 1', " & iLobby & ")")
+        Dim rio = {"rio_enabled", True, "rio_server_ip", m_rio.Address, "rio_login", "rio", "rio_password", "riopw", "rio_accept_untrusted_cert", True}
+        Dim dm As Object = NewDataManager(Settings("secret", rio))
+        Dim sErr = ""
+        Assert.True(dm.GetStatus(sErr), sErr)
+        dm.SetupRIOSettingsFromDoors(New List(Of String) From {"Lobby"})
+        dm.sdkLogOff()
+
+        Start(Settings("secret", rio.Concat({"dm_watch_tables", True, "genetec_door_list", CStr(iLobby)}).ToArray()))
+        Dim sw = Diagnostics.Stopwatch.StartNew()
+        While Not m_rio.Connected.ContainsKey("Lobby") AndAlso sw.Elapsed.TotalSeconds < 15
+            Threading.Thread.Sleep(200)
+        End While
+        Assert.False(m_rio.Connected("Lobby"))
+        ' The services' API is handed in, not saved with the settings.
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
+        Dim htSaved = modXpressEntry.g_Settings.DataManagerSettingsList.Single()
+        Assert.True(htSaved.ContainsKey("data_manager_partial_sync_last_run"))
+        Assert.False(htSaved.ContainsKey("xpe_api_instance"))
+    End Sub
+
+    <Fact>
     Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers()
         Start(Settings("secret", "dm_watch_tables", True))
         Threading.Thread.Sleep(4000) ' the plug-in caches the entities, then listens to additions
