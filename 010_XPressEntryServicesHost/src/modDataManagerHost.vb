@@ -21,6 +21,9 @@ Public Module modDataManagerHost
     Private ReadOnly m_lock As New Object
     ''' <summary>The services' host, which saves the activities the data managers raise (one of its own while the services do not run).</summary>
     Private m_serviceHost As cXPEServiceHost
+    ''' <summary>Starts the syncs that are due, once a minute while the data managers run.</summary>
+    Private m_tmrSyncs As Threading.Timer
+    Private m_iCheckingSyncs As Integer
 
     ''' <summary>
     ''' The plug-in classes (a cBaseDataManager subclass in a .dll of the folder) by the
@@ -93,6 +96,37 @@ Public Module modDataManagerHost
                 End Try
             Next
         End SyncLock
+        m_tmrSyncs = New Threading.Timer(AddressOf RunDueSyncs, Nothing, 0, 60000)
+    End Sub
+
+    Private Function SyncKind(eSyncType As SyncType) As String
+        Return If(eSyncType = SyncType.ZoneOccupancy, "occupancy", eSyncType.ToString().ToLower())
+    End Function
+
+    ''' <summary>
+    ''' Runs the syncs whose time has come, through DataManagerSync: each kind of sync of a data
+    ''' manager whose dm_&lt;kind&gt;_sync_frequency (minutes; migration 210 writes it, empty when
+    ''' none was set) is a number runs that many minutes after its data_manager_&lt;kind&gt;_sync_last_run.
+    ''' </summary>
+    Private Sub RunDueSyncs(state As Object)
+        If Threading.Interlocked.Exchange(m_iCheckingSyncs, 1) = 1 Then Return
+        Try
+            Dim lst As List(Of Hashtable)
+            SyncLock m_lock
+                lst = m_lstDataManagers.Select(Function(kv) kv.Value).ToList()
+            End SyncLock
+            For Each ht In lst
+                For Each eSyncType In {SyncType.Full, SyncType.Partial, SyncType.ZoneOccupancy, SyncType.Activity}
+                    Dim iMinutes = modGeneral.NullToInteger(ht("dm_" & SyncKind(eSyncType) & "_sync_frequency"))
+                    Dim dtLast As DateTime
+                    If iMinutes > 0 AndAlso (Not DateTime.TryParse(modGeneral.NullToString(ht("data_manager_" & SyncKind(eSyncType) & "_sync_last_run")), dtLast) OrElse dtLast.AddMinutes(iMinutes) <= DateTime.Now) Then
+                        DataManagerSync(Guid.Parse(modGeneral.NullToString(ht("dm_guid"))), eSyncType)
+                    End If
+                Next
+            Next
+        Finally
+            m_iCheckingSyncs = 0
+        End Try
     End Sub
 
     ''' <summary>Runs the sync that the services were asked for on one data manager (Guid.Empty: all).</summary>
@@ -118,7 +152,7 @@ Public Module modDataManagerHost
                     LogDataManager(eSyncType.ToString() & " sync of " & dm.GetDataManagerType().ToString() & " failed: " & modGeneral.GetExceptionText(ex), LOG_TYPE.ERR)
                 End Try
                 If bOK Then
-                    Dim sKey = "data_manager_" & If(eSyncType = SyncType.ZoneOccupancy, "occupancy", eSyncType.ToString().ToLower()) & "_sync_last_run"
+                    Dim sKey = "data_manager_" & SyncKind(eSyncType) & "_sync_last_run"
                     kv.Value(sKey) = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                     SaveDataManagerSettings(kv.Value)
                 End If
@@ -128,6 +162,8 @@ Public Module modDataManagerHost
 
     ''' <summary>Stops the data managers.</summary>
     Public Sub StopDataManagers()
+        m_tmrSyncs?.Dispose()
+        m_tmrSyncs = Nothing
         SyncLock m_lock
             For Each kv In m_lstDataManagers
                 Try

@@ -76,4 +76,26 @@ Public Class DataManagerHostTests
         Assert.NotEqual("", CStr(g_Settings.DataManagerSettingsList.Single()("data_manager_full_sync_last_run")))
     End Sub
 
+    <Fact>
+    Public Sub StartedDataManagers_RunTheSyncsTheirFrequenciesMakeDue_NotOnesRunLately_NorOnesOfNoFrequency()
+        Put("Personnel", "ObjectID", "P1", "FirstName", "Pat", "LastName", "Lee")
+        Dim sPartialRun = DateTime.Now.AddMinutes(-5).ToString("yyyy-MM-dd HH:mm:ss")
+        g_Settings.DataManagerSettingsList = New List(Of Hashtable) From {New Hashtable From {
+            {"data_manager_type", CInt(DataManagerBase.modDataManagerEnums.DATAMANAGER_TYPE.CCURE_9000)}, {"dm_guid", Guid.NewGuid()}, {"enable_data_manager", True},
+            {"server_ip", m_ccure.Address}, {"login", "xpe"}, {"password", "secret"}, {"dm_full_sync_frequency", "60"},
+            {"dm_partial_sync_frequency", "60"}, {"data_manager_partial_sync_last_run", sPartialRun}, {"dm_occupancy_sync_frequency", ""}, {"dm_activity_sync_frequency", "60"}}}
+        StartDataManagers()
+        ' The syncs run in the order full, partial, occupancy, activity: the activity sync's last run ends the check.
+        Dim ht As Hashtable = Nothing
+        Dim sw = Diagnostics.Stopwatch.StartNew()
+        Do
+            Threading.Thread.Sleep(200)
+            ht = CType(Ralvaria.Utilities.modGeneral.DeSerializeDataFromB64(CStr(Scalar("SELECT value FROM settings WHERE name = 'DataManagerSettingsList'"))), List(Of Hashtable)).Single()
+        Loop Until ht.ContainsKey("data_manager_activity_sync_last_run") OrElse sw.Elapsed.TotalSeconds > 15
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM users WHERE external_id = 'CCURE_9000_P1'")))
+        Assert.True(ht.ContainsKey("data_manager_full_sync_last_run"))
+        Assert.Equal(sPartialRun, ht("data_manager_partial_sync_last_run"))
+        Assert.False(ht.ContainsKey("data_manager_occupancy_sync_last_run"))
+    End Sub
+
 End Class
