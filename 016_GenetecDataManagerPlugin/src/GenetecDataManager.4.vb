@@ -103,7 +103,7 @@ Partial Public Class GenetecDataManager
                                 Try
                                     Dim oCredential As Genetec.Sdk.Entities.Credential = CType(_sdk.GetEntity(cred), Credential)
 
-                                    Dim badge As BadgeData = GenetecMapBadge(oCredential, conn, trans, Nothing)
+                                    Dim badge As BadgeData = GenetecMapBadge(oCredential, conn, trans, lstUsers)
                                     If badge IsNot Nothing Then
                                         lstBadges.Add(badge)
                                     End If

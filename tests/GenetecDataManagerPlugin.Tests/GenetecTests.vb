@@ -231,13 +231,20 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
-    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers()
+    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers_WithTheirCredentials()
+        Dim card = SecurityCenter.Add(New Credential With {.Format = New WiegandStandardCredentialFormat(12, 678)})
         Start(Settings("secret", "dm_watch_tables", True))
         Threading.Thread.Sleep(4000) ' the plug-in caches the entities, then listens to additions
-        Dim ana = SecurityCenter.Add(New Cardholder With {.FirstName = "Ana", .LastName = "Ruiz"})
+        Dim ana As New Cardholder With {.FirstName = "Ana", .LastName = "Ruiz"}
+        ana.Credentials.Add(card.Guid)
+        ana.AccessRules.Add(m_rule.Guid)
+        SecurityCenter.Add(ana)
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM software_event_queue WHERE processed = 0")))
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
         Assert.Equal("Ruiz", Scalar("SELECT last_name FROM users WHERE deleted_at IS NULL AND external_id = " & Ext(ana)))
+        Assert.Equal("Ruiz", Scalar("SELECT u.last_name FROM badges b JOIN users u ON u.id = b.user_id WHERE b.external_id = " & Ext(card)))
+        Dim sAnasRules = "SELECT COUNT(*) FROM groups_users gu JOIN users u ON u.id = gu.user_id WHERE gu.deleted_at IS NULL AND u.external_id = " & Ext(ana)
+        Assert.Equal(1L, CLng(Scalar(sAnasRules)))
 
         SecurityCenter.Remove(ana.Guid)
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
