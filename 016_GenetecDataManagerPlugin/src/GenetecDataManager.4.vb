@@ -161,7 +161,7 @@ Partial Public Class GenetecDataManager
                             End If
                         End If
 
-                        Dim sGroupUserExternalID As String = GetExternalIDPrefix() & u.external_id.ToString
+                        Dim sGroupUserExternalID As String = u.external_id.ToString
                         ' Single quotes in the id are doubled so that the value stays inside the
                         ' SQL string literal. Only rows that are not soft-deleted are read.
                         Dim sSQL_UserGroup As String = "SELECT external_id FROM groups_users " & _

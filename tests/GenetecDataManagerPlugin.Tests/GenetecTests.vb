@@ -231,7 +231,7 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
-    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers_WithTheirCredentials()
+    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers_WithTheirCredentialsAndAccessRules()
         Dim card = SecurityCenter.Add(New Credential With {.Format = New WiegandStandardCredentialFormat(12, 678)})
         Start(Settings("secret", "dm_watch_tables", True))
         Threading.Thread.Sleep(4000) ' the plug-in caches the entities, then listens to additions
@@ -245,6 +245,11 @@ Public Class GenetecTests
         Assert.Equal("Ruiz", Scalar("SELECT u.last_name FROM badges b JOIN users u ON u.id = b.user_id WHERE b.external_id = " & Ext(card)))
         Dim sAnasRules = "SELECT COUNT(*) FROM groups_users gu JOIN users u ON u.id = gu.user_id WHERE gu.deleted_at IS NULL AND u.external_id = " & Ext(ana)
         Assert.Equal(1L, CLng(Scalar(sAnasRules)))
+
+        ana.AccessRules.Remove(m_rule.Guid)
+        SecurityCenter.Invalidate(ana)
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
+        Assert.Equal(0L, CLng(Scalar(sAnasRules)))
 
         SecurityCenter.Remove(ana.Guid)
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
