@@ -18,8 +18,9 @@ Public Class ctlOnguardCustomFields
 
     ''' <summary>
     ''' Shows the custom fields of sTable with the OnGuard fields of htFields (local field → OnGuard
-    ''' field): the UDFs of lstUdfs (keyed by UDF id), else lstLocalFields, else the fields htFields holds.
-    ''' lstSourceFields, when given, are offered as OnGuard fields.
+    ''' field): the UDFs of lstUdfs (keyed by UDF id), else lstLocalFields, else the columns of sTable
+    ''' (in the program's database) and any other field htFields holds. lstSourceFields, when given,
+    ''' are offered as OnGuard fields.
     ''' </summary>
     Public Sub LoadDictionaryOfCustomFieldsGeneric(htFields As Hashtable, sTable As String, lstSourceFields As List(Of String), lstLocalFields As List(Of String), lstUdfs As List(Of UDFData))
         m_pnl.Controls.Clear()
@@ -32,7 +33,7 @@ Public Class ctlOnguardCustomFields
         ElseIf lstLocalFields IsNot Nothing Then
             lstRows.AddRange(lstLocalFields.Select(Function(s) New KeyValuePair(Of String, String)(s, s)))
         Else
-            lstRows.AddRange(htFields.Keys.Cast(Of Object)().Select(Function(k) New KeyValuePair(Of String, String)(CStr(k), CStr(k))))
+            lstRows.AddRange(Ralvaria.DatabaseSync.modDatabase.GetTableFieldsList(sTable).Union(htFields.Keys.Cast(Of Object)().Select(Function(k) CStr(k))).Select(Function(k) New KeyValuePair(Of String, String)(k, k)))
         End If
         For Each kv In lstRows
             Dim cbo As New ComboBox With {.Name = "cboSource_" & kv.Key, .Width = 200, .Text = CStr(htFields(kv.Key))}

@@ -95,6 +95,19 @@ Public Class OnGuardSettingsTests
     End Sub
 
     <Fact>
+    Public Sub BadgeCustomMapping_ListsTheBadgesFields_AndOKSavesTheOnGuardFieldMappedToOne()
+        Dim ht = Settings()
+        Dim dm = LoadPlugin(DATAMANAGER_TYPE.ONGUARD, ht, m_db)
+        Dim rc = ShowSettings(dm, m_lstMessages,
+            Sub(f)
+                Ctl(Of ComboBox)(f, "cboSource_badge_no").Text = "CARDNUM"
+                Click(f, "btnOK")
+            End Sub)
+        Assert.Equal(DialogResult.OK, rc)
+        Assert.Equal("badge_no=CARDNUM", String.Join(",", CType(ht("customBadgeFields"), Hashtable).Cast(Of DictionaryEntry)().Select(Function(e) e.Key & "=" & e.Value)))
+    End Sub
+
+    <Fact>
     Public Sub TestConnect_ConnectsToOpenAccessInTheDirectoryPicked_AndAWrongPasswordIsRefused()
         Dim dm = LoadPlugin(DATAMANAGER_TYPE.ONGUARD, Settings("open_access_directory_id", Nothing, "open_access_directory_name", Nothing), m_db)
         Dim sGood = "", sBad = ""
