@@ -175,18 +175,9 @@ Public Class frmBioStarDataManager
                 chkTestDBConn.Checked = False
             End If
 
-            '----Device Type
-            If m_htOptions.ContainsKey("selected_devicetype") Then
-                For Each isk As ItemWithID In cboDeviceType.Items
-                    If isk.ID.Equals(m_htOptions("selected_devicetype")) Then
-                        cboDeviceType.SelectedItem = isk
-                    Else
-                        cboDeviceType.SelectedIndex = -1
-                    End If
-                Next
-            End If
-
         End If
+        ' The saved device type is selected once the list is loaded below (CreateOrLoadTestConnect rebuilds m_htOptions from the controls).
+        Dim oSavedDeviceType As Object = m_htOptions?("selected_devicetype")
 
 
         '------Device Prefix
@@ -208,6 +199,11 @@ Public Class frmBioStarDataManager
 
         '---- Load device types
         LoadDeviceList()
+
+        '----Device Type
+        For Each isk As ItemWithID In cboDeviceType.Items
+            If isk.ID.Equals(oSavedDeviceType) Then cboDeviceType.SelectedItem = isk
+        Next
 
         '----Load device group
         LoadDeviceGroup()

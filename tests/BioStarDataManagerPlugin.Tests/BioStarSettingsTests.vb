@@ -45,20 +45,24 @@ Public Class BioStarSettingsTests
 
     <Fact>
     Public Sub SettingsDialog_LoadsTheSettingsItIsHanded_AndOKSavesThemIntoTheDataManagersSettings()
-        Dim ht = Settings("template_type", 3, "concurrent_threads", 4, "dbuser", "bio", "download_pictures", False)
+        Put("device_types", "1", "BioStation 2")
+        Put("device_types", "27", "XPressEntry Handheld")
+        Put("device_types", "30", "FaceStation F2")
+        Dim ht = Settings("template_type", 3, "concurrent_threads", 4, "dbuser", "bio", "download_pictures", False, "selected_devicetype", "27")
         Dim dm = LoadPlugin(DATAMANAGER_TYPE.BIOSTAR, ht, m_db)
         Dim sLoaded = ""
         Dim rc = ShowSettings(dm, m_lstMessages,
             Sub(f)
                 sLoaded = Ctl(Of TextBox)(f, "txtServerURL").Text & "|" & Ctl(Of ComboBox)(f, "cboTemplateType").Text & "|" & Ctl(Of NumericUpDown)(f, "nudConcurrentThreads").Value &
-                          "|" & Ctl(Of TextBox)(f, "txtDbUser").Text & "|" & Ctl(Of TextBox)(f, "txtDbPassword").Text & "|" & Ctl(Of CheckBox)(f, "chkDownloadPictures").Checked
+                          "|" & Ctl(Of TextBox)(f, "txtDbUser").Text & "|" & Ctl(Of TextBox)(f, "txtDbPassword").Text & "|" & Ctl(Of CheckBox)(f, "chkDownloadPictures").Checked &
+                          "|" & Ctl(Of ComboBox)(f, "cboDeviceType").Text
                 Ctl(Of TextBox)(f, "txtDBName").Text = "biostar2_ac"
                 Click(f, "btnOK")
             End Sub)
-        Assert.Equal("http://127.0.0.1|ISO 19794-2|4|bio|admin123|False", sLoaded)
+        Assert.Equal("http://127.0.0.1|ISO 19794-2|4|bio|admin123|False|XPressEntry Handheld", sLoaded)
         Assert.Equal(DialogResult.OK, rc)
         Assert.Equal("biostar2_ac", ht("dbname"))
-        Assert.Equal("3", ht("template_type"))
+        Assert.Equal("3|27", ht("template_type") & "|" & ht("selected_devicetype"))
         Assert.Equal(CInt(DATAMANAGER_TYPE.BIOSTAR), ht("data_manager_type"))
     End Sub
 
