@@ -67,27 +67,29 @@ Public Class BioStarSettingsTests
     End Sub
 
     <Fact>
-    Public Sub TestConnect_LogsInToTheAPI_ReportsTheDatabaseWhenAsked_AndRefusesAWrongPassword()
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim iClosedPort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
-        Dim dm = LoadPlugin(DATAMANAGER_TYPE.BIOSTAR, Settings("dbserver", "127.0.0.1", "dbport", CStr(iClosedPort), "dbname", "biostar2_ac"), m_db)
-        Dim lst As New List(Of String)
-        ShowSettings(dm, m_lstMessages,
-            Sub(f)
-                Click(f, "btnTestConnect")
-                lst.Add(Status(f))
-                Ctl(Of CheckBox)(f, "chkTestDBConn").Checked = True
-                Click(f, "btnTestConnect")
-                lst.Add(Status(f))
-                Ctl(Of TextBox)(f, "txtPassword").Text = "wrong"
-                Click(f, "btnTestConnect")
-                lst.Add(Status(f))
-            End Sub)
-        Assert.EndsWith(" : Connection Success!", lst(0))
-        Assert.Contains(" : Connection Success! Database Failure! ", lst(1))
-        Assert.EndsWith(" : Connection Failure! Database Failure! " & vbCrLf & "Login failed: wrong login id or password", lst(2))
+    Public Sub TestConnect_LogsInToTheAPI_ConnectsToTheDatabaseWhenAsked_AndRefusesAWrongPasswordOfEach()
+        Using mariaDb As New MariaDbServer()
+            Dim dm = LoadPlugin(DATAMANAGER_TYPE.BIOSTAR, Settings("dbserver", "127.0.0.1", "dbport", CStr(mariaDb.Port), "dbname", "biostar2_ac", "dbuser", "bio", "dbpassword", "biopw"), m_db)
+            Dim lst As New List(Of String)
+            ShowSettings(dm, m_lstMessages,
+                Sub(f)
+                    Click(f, "btnTestConnect")
+                    lst.Add(Status(f))
+                    Ctl(Of CheckBox)(f, "chkTestDBConn").Checked = True
+                    Click(f, "btnTestConnect")
+                    lst.Add(Status(f))
+                    Ctl(Of TextBox)(f, "txtDbPassword").Text = "wrong"
+                    Click(f, "btnTestConnect")
+                    lst.Add(Status(f))
+                    Ctl(Of TextBox)(f, "txtPassword").Text = "wrong"
+                    Click(f, "btnTestConnect")
+                    lst.Add(Status(f))
+                End Sub)
+            Assert.EndsWith(" : Connection Success!", lst(0))
+            Assert.EndsWith(" : Connection Success! Database Success!", lst(1))
+            Assert.Contains(" : Connection Success! Database Failure! " & vbCrLf & "Access denied for user 'bio'", lst(2))
+            Assert.EndsWith(" : Connection Failure! Database Failure! " & vbCrLf & "Login failed: wrong login id or password", lst(3))
+        End Using
     End Sub
 
     <Fact>
@@ -134,4 +136,49 @@ Public Class BioStarSettingsTests
                      CType(dev("device_group_id"), Dictionary(Of String, Object))("id") & "|" & CType(dev("lan"), Dictionary(Of String, Object))("ip"))
     End Sub
 
+End Class
+
+''' <summary>
+''' A MariaDB server of the test's own (Debian's mariadb-server) in a new data folder, on 127.0.0.1 and
+''' a free port, with an invented BioStar database biostar2_ac that user bio (password biopw) may use.
+''' </summary>
+Public NotInheritable Class MariaDbServer
+    Implements IDisposable
+
+    Private ReadOnly m_sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mariadb_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_proc As Process
+    Public ReadOnly Port As Integer
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(m_sDir)
+        Using install = Process.Start(New ProcessStartInfo("mariadb-install-db", $"--no-defaults --datadir=""{m_sDir}/data"" --auth-root-authentication-method=normal --skip-test-db --user={Environment.UserName}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            install.StandardOutput.ReadToEnd()
+            install.WaitForExit()
+        End Using
+        ' The server runs its init file one statement a line.
+        IO.File.WriteAllLines(IO.Path.Combine(m_sDir, "init.sql"), {"CREATE DATABASE biostar2_ac;", "CREATE TABLE biostar2_ac.t_usr (USRUID INT PRIMARY KEY, NM VARCHAR(48));",
+                                                               "CREATE USER 'bio'@'%' IDENTIFIED BY 'biopw';", "GRANT ALL ON biostar2_ac.* TO 'bio'@'%';"})
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        m_proc = Process.Start(New ProcessStartInfo("mariadbd", $"--no-defaults --datadir=""{m_sDir}/data"" --socket=""{m_sDir}/sock"" --pid-file=""{m_sDir}/pid"" --log-error=""{m_sDir}/err.log"" " &
+                                                                $"--init-file=""{m_sDir}/init.sql"" --skip-log-bin --bind-address=127.0.0.1 --port={Port} --user={Environment.UserName}") With {.UseShellExecute = False})
+        Dim sw = Stopwatch.StartNew()
+        Do
+            Try
+                Using c As New Net.Sockets.TcpClient("127.0.0.1", Port)
+                    Return
+                End Using
+            Catch ex As Net.Sockets.SocketException When sw.Elapsed.TotalSeconds < 30 AndAlso Not m_proc.HasExited
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_proc.Kill()
+        m_proc.WaitForExit(5000)
+        IO.Directory.Delete(m_sDir, True)
+    End Sub
 End Class
