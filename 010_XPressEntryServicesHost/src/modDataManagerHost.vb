@@ -19,6 +19,11 @@ Public Module modDataManagerHost
     ''' <summary>The running data managers with their settings entries.</summary>
     Private ReadOnly m_lstDataManagers As New List(Of KeyValuePair(Of cBaseDataManager, Hashtable))
     Private ReadOnly m_lock As New Object
+    ''' <summary>The services' host, which saves the activities the data managers raise (one of its own while the services do not run).</summary>
+    Private m_serviceHost As cXPEServiceHost
+    ''' <summary>Starts the syncs that are due, once a minute while the data managers run.</summary>
+    Private m_tmrSyncs As Threading.Timer
+    Private m_iCheckingSyncs As Integer
 
     ''' <summary>
     ''' The plug-in classes (a cBaseDataManager subclass in a .dll of the folder) by the
@@ -55,8 +60,10 @@ Public Module modDataManagerHost
     ''' <summary>Loads and starts the enabled data managers.</summary>
     Public Sub StartDataManagers()
         StopDataManagers()
+        m_serviceHost = If(g_cXPEServiceHost, New cXPEServiceHost(g_sConn, g_iConnType))
         Dim db As New cDb(g_sConn, cDb.GetDbConnNameType(g_iConnType))
         Dim dictTypes = LoadDataManagerPlugins()
+        Dim api As New cXPEAPIService(m_serviceHost)
         SyncLock m_lock
             For Each ht In g_Settings.DataManagerSettingsList
                 If Not modGeneral.NullToBoolean(ht("enable_data_manager")) Then Continue For
@@ -74,6 +81,7 @@ Public Module modDataManagerHost
                     AddHandler dm.ActivitiesAdded, AddressOf OnActivitiesAdded
                     AddHandler dm.UsersLastZoneUpdated, AddressOf OnUsersLastZoneUpdated
                     AddHandler dm.TableStateChanged, AddressOf OnTableStateChanged
+                    ht("xpe_api_instance") = api
                     dm.SetSettings(ht, db)
                     Dim sErr As String = ""
                     If dm.GetStatus(sErr) Then
@@ -88,6 +96,37 @@ Public Module modDataManagerHost
                 End Try
             Next
         End SyncLock
+        m_tmrSyncs = New Threading.Timer(AddressOf RunDueSyncs, Nothing, 0, 60000)
+    End Sub
+
+    Private Function SyncKind(eSyncType As SyncType) As String
+        Return If(eSyncType = SyncType.ZoneOccupancy, "occupancy", eSyncType.ToString().ToLower())
+    End Function
+
+    ''' <summary>
+    ''' Runs the syncs whose time has come, through DataManagerSync: each kind of sync of a data
+    ''' manager whose dm_&lt;kind&gt;_sync_frequency (minutes; migration 210 writes it, empty when
+    ''' none was set) is a number runs that many minutes after its data_manager_&lt;kind&gt;_sync_last_run.
+    ''' </summary>
+    Private Sub RunDueSyncs(state As Object)
+        If Threading.Interlocked.Exchange(m_iCheckingSyncs, 1) = 1 Then Return
+        Try
+            Dim lst As List(Of Hashtable)
+            SyncLock m_lock
+                lst = m_lstDataManagers.Select(Function(kv) kv.Value).ToList()
+            End SyncLock
+            For Each ht In lst
+                For Each eSyncType In {SyncType.Full, SyncType.Partial, SyncType.ZoneOccupancy, SyncType.Activity}
+                    Dim iMinutes = modGeneral.NullToInteger(ht("dm_" & SyncKind(eSyncType) & "_sync_frequency"))
+                    Dim dtLast As DateTime
+                    If iMinutes > 0 AndAlso (Not DateTime.TryParse(modGeneral.NullToString(ht("data_manager_" & SyncKind(eSyncType) & "_sync_last_run")), dtLast) OrElse dtLast.AddMinutes(iMinutes) <= DateTime.Now) Then
+                        DataManagerSync(Guid.Parse(modGeneral.NullToString(ht("dm_guid"))), eSyncType)
+                    End If
+                Next
+            Next
+        Finally
+            m_iCheckingSyncs = 0
+        End Try
     End Sub
 
     ''' <summary>Runs the sync that the services were asked for on one data manager (Guid.Empty: all).</summary>
@@ -113,7 +152,7 @@ Public Module modDataManagerHost
                     LogDataManager(eSyncType.ToString() & " sync of " & dm.GetDataManagerType().ToString() & " failed: " & modGeneral.GetExceptionText(ex), LOG_TYPE.ERR)
                 End Try
                 If bOK Then
-                    Dim sKey = "data_manager_" & If(eSyncType = SyncType.ZoneOccupancy, "occupancy", eSyncType.ToString().ToLower()) & "_sync_last_run"
+                    Dim sKey = "data_manager_" & SyncKind(eSyncType) & "_sync_last_run"
                     kv.Value(sKey) = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                     SaveDataManagerSettings(kv.Value)
                 End If
@@ -123,6 +162,8 @@ Public Module modDataManagerHost
 
     ''' <summary>Stops the data managers.</summary>
     Public Sub StopDataManagers()
+        m_tmrSyncs?.Dispose()
+        m_tmrSyncs = Nothing
         SyncLock m_lock
             For Each kv In m_lstDataManagers
                 Try
@@ -141,9 +182,11 @@ Public Module modDataManagerHost
         End SyncLock
     End Sub
 
-    ''' <summary>Writes one entry of g_Settings.DataManagerSettingsList back (the one of the same dm_guid).</summary>
+    ''' <summary>Writes one entry of g_Settings.DataManagerSettingsList back (the one of the same dm_guid), without the xpe_api_instance handed to the plug-in.</summary>
     Private Sub SaveDataManagerSettings(ht As Hashtable)
         Try
+            ht = CType(ht.Clone(), Hashtable)
+            ht.Remove("xpe_api_instance")
             Dim lst = g_Settings.DataManagerSettingsList
             Dim i = lst.FindIndex(Function(x) modGeneral.NullToString(x("dm_guid")) = modGeneral.NullToString(ht("dm_guid")))
             If i < 0 Then lst.Add(ht) Else lst(i) = ht
@@ -229,7 +272,48 @@ Public Module modDataManagerHost
     End Sub
 
     Private Sub OnRecordsUpdated(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))
-        SaveRecords(sTable, lst, False)
+        If sTable = "pictures" Then SavePictures(lst) Else SaveRecords(sTable, lst, False)
+        If sTable = "users" Then SaveUserCustomFields(lst)
+    End Sub
+
+    ''' <summary>
+    ''' The users' custom field values (UserData.htCustomFields: UDF number → value) into table
+    ''' users_udfs, one row a user and UDF (user_id, udf_id, value), as migration 227 fills it.
+    ''' </summary>
+    Private Sub SaveUserCustomFields(lst As List(Of BaseData))
+        InTransaction("users_udfs",
+            Sub(conn, trans)
+                For Each u In lst.OfType(Of UserData)().Where(Function(x) x.id > 0 AndAlso x.htCustomFields IsNot Nothing)
+                    For Each oUDF In u.htCustomFields.Keys
+                        Dim sErr As String = ""
+                        Dim lstParams As New List(Of DbParameter) From {Param("@user_id", u.id), Param("@udf_id", CInt(oUDF)), Param("@value", modGeneral.NullToString(u.htCustomFields(oUDF))),
+                            Param("@external_id", u.id & "_" & CInt(oUDF)), Param("@now", UtcNowForDBInsert())}
+                        Dim iRows = ExecuteNonQuery("UPDATE users_udfs SET value = @value, updated_at = @now, deleted_at = NULL WHERE user_id = @user_id AND udf_id = @udf_id", lstParams, sErr, conn, trans)
+                        If iRows = 0 Then iRows = ExecuteNonQuery("INSERT INTO users_udfs (external_id, user_id, udf_id, value, created_at, updated_at) VALUES (@external_id, @user_id, @udf_id, @value, @now, @now)", lstParams, sErr, conn, trans)
+                        If iRows < 0 Then Throw New Exception(sErr)
+                    Next
+                Next
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Pictures: one without its user's id belongs to the user of its external_id (016 keys a
+    ''' cardholder's picture by the cardholder); each user then points at his picture
+    ''' (users.picture_id), where the program finds it.
+    ''' </summary>
+    Private Sub SavePictures(lst As List(Of BaseData))
+        For Each p In lst.OfType(Of PictureData)().Where(Function(x) x.user_id <= 0)
+            p.user_id = GetIDFromField(p.external_id, "users", "external_id", -1, True)
+        Next
+        SaveRecords("pictures", lst, False)
+        InTransaction("users.picture_id",
+            Sub(conn, trans)
+                For Each p In lst.OfType(Of PictureData)().Where(Function(x) x.user_id > 0 AndAlso x.id > 0)
+                    Dim sErr As String = ""
+                    Dim lstParams As New List(Of DbParameter) From {Param("@picture_id", p.id), Param("@now", UtcNowForDBInsert()), Param("@id", p.user_id)}
+                    If ExecuteNonQuery("UPDATE users SET picture_id = @picture_id, updated_at = @now WHERE id = @id", lstParams, sErr, conn, trans) < 0 Then Throw New Exception(sErr)
+                Next
+            End Sub)
     End Sub
 
     Private Sub OnRecordsRemoved(dm As cBaseDataManager, sTable As String, lst As List(Of BaseData))
@@ -249,16 +333,33 @@ Public Module modDataManagerHost
             End Sub)
     End Sub
 
-    ''' <summary>The access-control system's activities, into table badge_activities.</summary>
+    ''' <summary>
+    ''' The access-control system's activities, saved as the services save an entry of their own
+    ''' readers (cXPEServiceHost.SaveEntryActivity: the user moves into the end zone). One flagged
+    ''' ignore_occupancy_update is only recorded in badge_activities, and leaves the user where he is.
+    ''' </summary>
     Private Sub OnActivitiesAdded(dm As cBaseDataManager, lst As List(Of BaseData))
-        SaveRecords("badge_activities", lst, True)
+        SaveRecords("badge_activities", lst.Where(Function(d) CType(d, ActivityData).ignore_occupancy_update).ToList(), True)
+        InTransaction("badge_activities",
+            Sub(conn, trans)
+                For Each d In lst.OfType(Of ActivityData)().Where(Function(x) Not x.ignore_occupancy_update)
+                    Dim sErr As String = "", act As ActivityData = Nothing
+                    If Not m_serviceHost.SaveEntryActivity(d.user_id, d.user_name, d.badge_id, d.badge_no, d.entry_granted, d.reader_id, d.door_id, d.timestamp, d.zone_start_id, d.zone_end_id,
+                                                           act, d.notes, -1, 0, "", "", conn, trans, sErr, "", d.full_text, d.external_data, -1) Then Throw New Exception(sErr)
+                Next
+            End Sub)
     End Sub
 
-    ''' <summary>The zones users were last seen in, into table user_occupancy (id = the user's id); with bUpdateLastSeenOnly the current zone stays.</summary>
+    ''' <summary>
+    ''' The zones users were last seen in, into table user_occupancy (id = the user's id, or else the
+    ''' id of the user of its external_id; one of no user is left out); with bUpdateLastSeenOnly the current zone stays.
+    ''' </summary>
     Private Sub OnUsersLastZoneUpdated(dm As cBaseDataManager, lst As List(Of BaseData), bUpdateLastSeenOnly As Boolean)
         InTransaction("user_occupancy",
             Sub(conn, trans)
                 For Each d As UserLastZoneData In lst.OfType(Of UserLastZoneData)()
+                    If d.id <= 0 Then d.id = GetIDFromField(d.external_id, "users", "external_id", -1, True, conn, trans)
+                    If d.id <= 0 Then Continue For
                     Dim sErr As String = ""
                     Dim lstParams As New List(Of DbParameter) From {Param("@id", d.id), Param("@zone", d.current_zone_id), Param("@reader", d.last_seen_reader_id),
                         Param("@seen", d.last_seen_timestamp), Param("@now", UtcNowForDBInsert())}

@@ -126,6 +126,22 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub FullSync_SavesACardholdersPictureWithItsUser_WhoThenPointsAtIt()
+        m_pat.Picture = New Drawing.Bitmap(4, 4)
+        Start(Settings())
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Assert.Equal("Pat|Pat", Scalar("SELECT u.first_name || '|' || o.first_name FROM pictures p JOIN users u ON u.id = p.user_id JOIN users o ON o.picture_id = p.id"))
+    End Sub
+
+    <Fact>
+    Public Sub FullSync_SavesTheCustomFieldsMappedToUDFs_IntoUsersUdfs()
+        SecurityCenter.SystemConfiguration.CustomFieldService.SetValue("Department", m_pat.Guid, "Sales")
+        Start(Settings("secret", "customFields", New Hashtable From {{"Department", "Department (UDF3)"}}))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Assert.Equal("Pat|3|Sales", Scalar("SELECT u.first_name || '|' || uu.udf_id || '|' || uu.value FROM users_udfs uu JOIN users u ON u.id = uu.user_id"))
+    End Sub
+
+    <Fact>
     Public Sub PartialSync_TakesChangedGroupsAndDoors_SingleTableSync_TakesUsersAndRemovesTheGone()
         Start(Settings())
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
@@ -189,13 +205,51 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
-    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers()
+    Public Sub RioDoorThread_AsksTheServicesForHandheldsAndConnectedStreams_AndPostsTheDoorsOfNoConnectedStreamOffline()
+        Start(Settings())
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Dim iLobby = CInt(Scalar("SELECT id FROM doors WHERE name = 'Lobby'"))
+        ExecuteNonQuery("INSERT INTO readers (name, door_id) VALUES ('Handheld 1', " & iLobby & ")")
+        Dim rio = {"rio_enabled", True, "rio_server_ip", m_rio.Address, "rio_login", "rio", "rio_password", "riopw", "rio_accept_untrusted_cert", True}
+        Dim dm As Object = NewDataManager(Settings("secret", rio))
+        Dim sErr = ""
+        Assert.True(dm.GetStatus(sErr), sErr)
+        dm.SetupRIOSettingsFromDoors(New List(Of String) From {"Lobby"})
+        dm.sdkLogOff()
+
+        Start(Settings("secret", rio.Concat({"dm_watch_tables", True, "genetec_door_list", CStr(iLobby)}).ToArray()))
+        Dim sw = Diagnostics.Stopwatch.StartNew()
+        While Not m_rio.Connected.ContainsKey("Lobby") AndAlso sw.Elapsed.TotalSeconds < 15
+            Threading.Thread.Sleep(200)
+        End While
+        Assert.False(m_rio.Connected("Lobby"))
+        ' The services' API is handed in, not saved with the settings.
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
+        Dim htSaved = modXpressEntry.g_Settings.DataManagerSettingsList.Single()
+        Assert.True(htSaved.ContainsKey("data_manager_partial_sync_last_run"))
+        Assert.False(htSaved.ContainsKey("xpe_api_instance"))
+    End Sub
+
+    <Fact>
+    Public Sub CardholderAddedAndRemoved_GoThroughTheSoftwareEventQueue_IntoTheUsers_WithTheirCredentialsAndAccessRules()
+        Dim card = SecurityCenter.Add(New Credential With {.Format = New WiegandStandardCredentialFormat(12, 678)})
         Start(Settings("secret", "dm_watch_tables", True))
         Threading.Thread.Sleep(4000) ' the plug-in caches the entities, then listens to additions
-        Dim ana = SecurityCenter.Add(New Cardholder With {.FirstName = "Ana", .LastName = "Ruiz"})
+        Dim ana As New Cardholder With {.FirstName = "Ana", .LastName = "Ruiz"}
+        ana.Credentials.Add(card.Guid)
+        ana.AccessRules.Add(m_rule.Guid)
+        SecurityCenter.Add(ana)
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM software_event_queue WHERE processed = 0")))
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
         Assert.Equal("Ruiz", Scalar("SELECT last_name FROM users WHERE deleted_at IS NULL AND external_id = " & Ext(ana)))
+        Assert.Equal("Ruiz", Scalar("SELECT u.last_name FROM badges b JOIN users u ON u.id = b.user_id WHERE b.external_id = " & Ext(card)))
+        Dim sAnasRules = "SELECT COUNT(*) FROM groups_users gu JOIN users u ON u.id = gu.user_id WHERE gu.deleted_at IS NULL AND u.external_id = " & Ext(ana)
+        Assert.Equal(1L, CLng(Scalar(sAnasRules)))
+
+        ana.AccessRules.Remove(m_rule.Guid)
+        SecurityCenter.Invalidate(ana)
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
+        Assert.Equal(0L, CLng(Scalar(sAnasRules)))
 
         SecurityCenter.Remove(ana.Guid)
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
@@ -203,15 +257,56 @@ Public Class GenetecTests
         Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM software_event_queue WHERE processed = 0")))
     End Sub
 
-    <Fact>
-    Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities()
-        Start(Settings("secret", "dm_watch_tables", True))
-        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
-        Dim ev As New Genetec.Sdk.Events.Cardholder.CardholderAccessGrantedEvent With {.CardholderGuid = m_pat.Guid, .SourceEntity = m_in.Guid, .Timestamp = DateTime.UtcNow}
+    ''' <summary>Pat granted at the Lobby's entry side at dt, then the partial sync that takes the event in.</summary>
+    Private Sub GrantPatAtLobby(dt As DateTime)
+        Dim ev As New Genetec.Sdk.Events.Cardholder.CardholderAccessGrantedEvent With {.CardholderGuid = m_pat.Guid, .SourceEntity = m_in.Guid, .Timestamp = dt}
         ev.Credentials.Add(m_badge.Guid)
         SecurityCenter.RaiseEvent(ev)
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Partial)
-        Assert.Equal("345|Lobby : In|Lee, Pat", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name FROM badge_activities a JOIN readers r ON r.id = a.reader_id"))
+    End Sub
+
+    ''' <summary>The Lobby door leads from the local zone Street (outside) into the synced zone Building.</summary>
+    Private Shared Sub SetLobbyZones()
+        ExecuteNonQuery("INSERT INTO zones (name) VALUES ('Street')")
+        ExecuteNonQuery("UPDATE doors SET zone_1_id = (SELECT id FROM zones WHERE name = 'Street'), zone_2_id = (SELECT id FROM zones WHERE name = 'Building') WHERE name = 'Lobby'")
+    End Sub
+
+    ''' <summary>The zone user_occupancy puts Pat in.</summary>
+    Private Shared Function PatsZone() As Object
+        Return Scalar("SELECT z.name FROM user_occupancy o JOIN users u ON u.id = o.id JOIN zones z ON z.id = o.current_zone_id WHERE u.first_name = 'Pat'")
+    End Function
+
+    <Fact>
+    Public Sub AccessGranted_GoesThroughTheSoftwareEventQueue_IntoTheActivities_AndMovesTheCardholderUnlessTheDoorHasNoZones()
+        Start(Settings("secret", "dm_watch_tables", True))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        SetLobbyZones()
+        Dim dt = DateTime.UtcNow.AddMinutes(-1)
+        GrantPatAtLobby(dt)
+        Assert.Equal("345|Lobby : In|Lee, Pat|Building", Scalar("SELECT a.badge_no || '|' || r.name || '|' || a.user_name || '|' || z.name FROM badge_activities a JOIN readers r ON r.id = a.reader_id JOIN zones z ON z.id = a.zone_end_id"))
+        Assert.Equal("Building", PatsZone())
+
+        ' A door without zones: the activity is kept, flagged, and the cardholder stays where he is.
+        ExecuteNonQuery("UPDATE doors SET zone_1_id = NULL, zone_2_id = NULL WHERE name = 'Lobby'")
+        GrantPatAtLobby(dt.AddSeconds(30))
+        Assert.Equal("0,1", Scalar("SELECT GROUP_CONCAT(ignore_occupancy_update) FROM (SELECT ignore_occupancy_update FROM badge_activities ORDER BY timestamp)"))
+        Assert.Equal("Building", PatsZone())
+    End Sub
+
+    <Fact>
+    Public Sub OccupancySync_PutsTheCardholderOfADoorActivityInItsEndZone_AndSkipsOneWithinASecondOfHisZoneTime()
+        Start(Settings("secret", "get_activities", False))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        SetLobbyZones()
+        Dim dt = DateTime.UtcNow.AddMinutes(-10)
+        For Each side In {m_in, m_out}
+            SecurityCenter.AddDoorActivity(New DoorActivity With {.Timestamp = dt, .EventType = EventType.CardholderAccessGranted,
+                                           .Door = m_door.Guid, .AccessPoint = side.Guid, .Credential = m_badge.Guid, .Cardholder = m_pat.Guid})
+            modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.ZoneOccupancy)
+            Assert.Equal("Building", PatsZone())
+            dt = dt.AddMilliseconds(500)
+        Next
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM user_occupancy")))
     End Sub
 
     <Fact>
