@@ -386,7 +386,15 @@ Partial Public Class frmMain
     Private Sub AttemptAutoLoginFromSID()
         Dim winIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
         Dim winName As String = winIdentity.Name
-        Dim winSID As String = winIdentity.User.Value
+        Dim winSID As String
+        Try
+            winSID = winIdentity.User.Value
+        Catch ex As NotImplementedException
+            ' The runtime has no SID (Mono): as when no login matches it.
+            LoggedInUser.ClearLogin()
+            SetLoginInfoToForm(False)
+            Return
+        End Try
 
 
         Dim lsTest3Par As New List(Of DbParameter)

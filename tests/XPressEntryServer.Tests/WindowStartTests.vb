@@ -1,0 +1,60 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports XPressEntry.modLoggedInUser
+Imports XPressEntryServer
+Imports XPressEntryServicesHost.modXpressEntry
+Imports Xunit
+
+''' <summary>The window's start-up behind the licence check (RefreshFormAfterSetDBLocation), on a new database.</summary>
+Public Class WindowStartTests
+
+    Private Shared Function Member(Of T)(frm As Form, sName As String) As T
+        Return CType(frm.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
+    End Function
+
+    ''' <summary>Logs in on the login dialog, when it opens, with the admin login that the database tool seeds.</summary>
+    Private Class LoginAnswerer
+        Implements IDisposable
+        Public Shown As Boolean
+        Private ReadOnly m_tmr As New Timer With {.Interval = 100}
+
+        Public Sub New()
+            AddHandler m_tmr.Tick, Sub()
+                                       For Each frm In Application.OpenForms.OfType(Of frmLogin)().Where(Function(f) f.Visible).ToList()
+                                           Shown = True
+                                           Member(Of TextBox)(frm, "txtUserName").Text = "admin"
+                                           Member(Of TextBox)(frm, "txtPassword").Text = "DEFAULT_ADMIN_PASSWORD"
+                                           Member(Of Button)(frm, "btnOK").PerformClick()
+                                       Next
+                                   End Sub
+            m_tmr.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_tmr.Dispose()
+            LoggedInUser.ClearLogin()
+        End Sub
+    End Class
+
+    ''' <summary>The start-up after the licence check, the window its main window (frmMain_Load sets it before the check).</summary>
+    Private Shared Function Start(frm As frmMain) As Boolean
+        g_frmMainReference = frm
+        Try
+            Return frm.RefreshFormAfterSetDBLocation(False)
+        Finally
+            g_frmMainReference = Nothing
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub StartWithAdminLogins_WithoutAWindowsSIDGoesOnToTheLoginDialog()
+        TreeTests.NewDatabase()
+        ServicesTests.SetSynchronizer(2)
+        Using login As New LoginAnswerer(), frm As New frmMain()
+            Assert.True(Start(frm))
+            Assert.True(login.Shown)
+            Assert.True(LoggedInUser.IsAdmin())
+        End Using
+    End Sub
+
+End Class
