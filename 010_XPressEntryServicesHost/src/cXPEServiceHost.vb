@@ -25,6 +25,12 @@ Public Class cXPEServiceHost
         End Get
     End Property
 
+    ''' <summary>A data manager's sync begins (bRunning) or ends (bUpdate: with its records updated).</summary>
+    Public Event SyncStatusChanged(gDataManager As Guid, eSyncType As modXPEModelDataTypes.SyncType, bRunning As Boolean, bUpdate As Boolean)
+    Public Sub RaiseSyncStatusChanged(gDataManager As Guid, eSyncType As modXPEModelDataTypes.SyncType, bRunning As Boolean, bUpdate As Boolean)
+        RaiseEvent SyncStatusChanged(gDataManager, eSyncType, bRunning, bUpdate)
+    End Sub
+
     ''' <summary>Starts the report engine (g_xpr) and the RFID readers of table rfid_readers.</summary>
     Public Sub Start()
         g_xpr = New XPressReports.cXPressReports()
@@ -74,7 +80,7 @@ Public Class cXPEServiceHost
             Dim sPairErr As String = ""
             ProcessBadgeActivityPairing(iNewID, iUserID, iZoneEndID, bGranted, conn, trans, sPairErr)
         End If
-        act = New ActivityData With {.id = iNewID, .user_id = iUserID, .user_name = sUserName, .badge_no = sBadgeNo, .entry_granted = bGranted, .timestamp = dtTimeStamp,
+        act = New BadgeActivityData With {.id = iNewID, .user_id = iUserID, .user_name = sUserName, .badge_no = sBadgeNo, .entry_granted = bGranted, .timestamp = dtTimeStamp,
             .notes = sNotes, .full_text = sFullText,
             .reader_name = NullToString(GetFieldFromID(iReaderID, "readers", "name", "", conn, trans)),
             .door_name = NullToString(GetFieldFromID(iDoorID, "doors", "name", "", conn, trans)),

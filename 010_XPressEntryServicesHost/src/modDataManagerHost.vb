@@ -97,6 +97,9 @@ Public Module modDataManagerHost
                 If gDataManager <> Guid.Empty AndAlso modGeneral.NullToString(kv.Value("dm_guid")) <> gDataManager.ToString() Then Continue For
                 Dim dm = kv.Key
                 Dim bOK As Boolean = False
+                Dim gDM As Guid
+                Guid.TryParse(modGeneral.NullToString(kv.Value("dm_guid")), gDM)
+                g_cXPEServiceHost?.RaiseSyncStatusChanged(gDM, eSyncType, True, False)
                 Try
                     Select Case eSyncType
                         Case SyncType.Full
@@ -112,6 +115,7 @@ Public Module modDataManagerHost
                 Catch ex As Exception
                     LogDataManager(eSyncType.ToString() & " sync of " & dm.GetDataManagerType().ToString() & " failed: " & modGeneral.GetExceptionText(ex), LOG_TYPE.ERR)
                 End Try
+                g_cXPEServiceHost?.RaiseSyncStatusChanged(gDM, eSyncType, False, bOK)
                 If bOK Then
                     Dim sKey = "data_manager_" & If(eSyncType = SyncType.ZoneOccupancy, "occupancy", eSyncType.ToString().ToLower()) & "_sync_last_run"
                     kv.Value(sKey) = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")

@@ -33,6 +33,7 @@ Partial Public Class frmMain
         Dim APIState As APIServicesState = StartupOrConnectToXPEServices(sResultMessage)
         If APIState = APIServicesState.SomeError Then AddToAppSpecificDatabaseLog(GetLocalizedResource("frmMain_1213_Error_Connecting_to_Service") & sResultMessage, Ralvaria.Utilities.Logging.LOG_TYPE.ltError)
         DisplayServiceState(CType(APIState, Integer), sResultMessage)
+        If APIState = APIServicesState.RunningLocal Then JoinLocalServices()
 
         g_UDFs = GetListOfUDFs(Nothing, Nothing)
 

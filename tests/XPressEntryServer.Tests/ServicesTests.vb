@@ -1,5 +1,6 @@
 Imports System.Data.Common
 Imports System.Net
+Imports System.Windows.Forms
 Imports Ralvaria.DatabaseSync.modDatabase
 Imports XPressEntryServer
 Imports XPressEntryServicesHost.modXpressEntry
@@ -36,15 +37,19 @@ Public Class ServicesTests
         Insert("groups_users", "group_id", CInt(ExecuteScalarQuery("SELECT id FROM groups WHERE name = 'All Access'")), "user_id", m_iUserID)
         Dim iRFID = Insert("rfid_readers", "name", "Gate", "rfid_reader_type_id", CInt(Ralvaria.RFID.modRFIDHelpers.RFID_READER_TYPES.UHF_AWID), "ip_address", "127.0.0.1", "port", 5084, "enabled", True)
         m_iReaderID = Insert("readers", "name", "Gate antenna", "door_id", CInt(ExecuteScalarQuery("SELECT id FROM doors WHERE name = 'Test Door'")), "rfid_reader_id", iRFID, "antenna_port", 1, "rfid_entry_mode", 1)
-        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        m_iWebPort = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        m_iWebPort = FreePort()
         Insert("settings", "name", "ServerPort", "value", CStr(m_iWebPort))
         SetSynchronizer(1)
         Dim sMessage As String = ""
         Assert.True(APIServicesState.RunningLocal = StartupOrConnectToXPEServices(sMessage), sMessage)
     End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
 
     ''' <summary>The server's settings as its switches set them: 1 serviceserver, 2 remoteserver=localhost.</summary>
     Friend Shared Sub SetSynchronizer(iMethod As Integer)
@@ -89,6 +94,39 @@ Public Class ServicesTests
         Dim reader = CType(g_cXPEServiceHost.RFID.GetRFIDReaderList().Values.Single(), RFIDReaderDrivers.UHF_AWID)
         reader.ScanTags("1001")
         Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(id) FROM badge_activities WHERE entry_granted = 1 AND badge_id = " & m_iBadgeID & " AND zone_end_id = " & m_iBuildingID)))
+    End Sub
+
+    <Fact>
+    Public Sub WindowStartedWithTheServices_ShowsTheirScansLogEntriesAndSyncs()
+        ' A CCURE 9000 data manager whose server does not answer: its syncs run and fail.
+        g_Settings.DataManagerSettingsList = New List(Of Hashtable) From {New Hashtable From {{"data_manager_type", CInt(DataManagerBase.modDataManagerEnums.DATAMANAGER_TYPE.CCURE_9000)},
+            {"dm_guid", Guid.NewGuid()}, {"enable_data_manager", True}, {"server_ip", "127.0.0.1:" & FreePort()}, {"login", "xpe"}, {"password", "secret"}}}
+        Using login As New WindowStartTests.LoginAnswerer(), frm As New frmMain()
+            Assert.True(WindowStartTests.Start(frm))
+            ' The window shows itself after its start (frmMain_Load).
+            RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmMain_Load"), EventHandler)
+            frm.Show()
+            Dim tabServerActivity = WindowStartTests.Member(Of TabPage)(frm, "tabServerActivity")
+            WindowStartTests.Member(Of TabControl)(frm, "tcMainTabs").SelectedTab = tabServerActivity
+            WindowStartTests.Run(frm, "tcMainTabs_Selecting", frm, New TabControlCancelEventArgs(tabServerActivity, 0, False, TabControlAction.Selecting))
+            Dim reader = CType(g_cXPEServiceHost.RFID.GetRFIDReaderList().Values.Single(), RFIDReaderDrivers.UHF_AWID)
+            reader.ScanTags("1001")
+            ' Seen again in the zone it entered: not saved, which the services log.
+            reader.ScanTags("1001")
+            Dim tsLblPartial = WindowStartTests.Member(Of ToolStripItem)(frm, "tsLblPartial")
+            Dim lstColors As New List(Of Drawing.Color)
+            AddHandler tsLblPartial.BackColorChanged, Sub() lstColors.Add(tsLblPartial.BackColor)
+            WindowStartTests.Run(frm, "tsLblPartial_DoubleClick", frm, EventArgs.Empty)
+            ' The sync reports from the services' thread; the window takes its reports in its own.
+            Dim swWait = Stopwatch.StartNew()
+            Do
+                Application.DoEvents()
+            Loop Until lstColors.Count = 2 OrElse swWait.ElapsedMilliseconds > 5000
+            Assert.Equal("Pat Lee", WindowStartTests.Member(Of DataGridView)(frm, "dgvRecentAct").Rows(0).Cells(0).Value)
+            Assert.Contains(WindowStartTests.Member(Of DataGridView)(frm, "dgvServerLog").Rows.Cast(Of DataGridViewRow)(),
+                            Function(r) CStr(CType(r.DataBoundItem, DataRowView)("Data")).StartsWith("Activity was not saved"))
+            Assert.Equal({Drawing.Color.LimeGreen, Drawing.Color.Transparent}, lstColors)
+        End Using
     End Sub
 
     <Fact>

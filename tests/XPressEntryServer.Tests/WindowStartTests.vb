@@ -8,12 +8,16 @@ Imports Xunit
 ''' <summary>The window's start-up behind the licence check (RefreshFormAfterSetDBLocation), on a new database.</summary>
 Public Class WindowStartTests
 
-    Private Shared Function Member(Of T)(frm As Form, sName As String) As T
+    Friend Shared Function Member(Of T)(frm As Form, sName As String) As T
         Return CType(frm.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
     End Function
 
+    Friend Shared Function Run(frm As Form, sName As String, ParamArray args As Object()) As Object
+        Return frm.GetType().GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    End Function
+
     ''' <summary>Logs in on the login dialog, when it opens, with the admin login that the database tool seeds.</summary>
-    Private Class LoginAnswerer
+    Friend Class LoginAnswerer
         Implements IDisposable
         Public Shown As Boolean
         Private ReadOnly m_tmr As New Timer With {.Interval = 100}
@@ -37,7 +41,7 @@ Public Class WindowStartTests
     End Class
 
     ''' <summary>The start-up after the licence check, the window its main window (frmMain_Load sets it before the check).</summary>
-    Private Shared Function Start(frm As frmMain) As Boolean
+    Friend Shared Function Start(frm As frmMain) As Boolean
         g_frmMainReference = frm
         Try
             Return frm.RefreshFormAfterSetDBLocation(False)
