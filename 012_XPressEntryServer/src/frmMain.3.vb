@@ -86,6 +86,7 @@ Partial Public Class frmMain
             If bLoading Then UpdateSplashStatus(GetLocalizedResource("frmMain_1004_Filling_Filters_and_Settings"))
             chkShowImagesFilteredAct.Checked = My.Settings._display_filtered_activity_images
             chkShowImagesRecentAct.Checked = My.Settings._display_recent_activity_images
+            txtRecentMaxRecords.Text = My.Settings._recent_activity_max_records.ToString
             lsvFilteredAct.Visible = My.Settings._display_filtered_activity_images
             dgvFilteredAct.Visible = Not My.Settings._display_filtered_activity_images
 

@@ -43,7 +43,7 @@ Public Class ActivityTests
     End Class
 
     ''' <summary>A badge activity of a new user, from the outside zone into the building, a minute ago.</summary>
-    Private Shared Function NewActivity(sLastName As String, sBadgeNo As String) As Integer
+    Friend Shared Function NewActivity(sLastName As String, sBadgeNo As String) As Integer
         Dim sErr As String = "", iUserID As Integer = -1, iID As Integer = -1
         Assert.True(InsertRecord(New List(Of String) From {"first_name", "last_name"}, New List(Of Object) From {"Ann", sLastName}, "users", g_sConn, 0, Nothing, Nothing, sErr, True, iUserID), sErr)
         Dim lstFields As New List(Of String) From {"user_id", "user_name", "badge_no", "entry_granted", "zone_start_id", "zone_end_id", "timestamp"}

@@ -53,10 +53,14 @@ Public Class ServicesTests
 
     ''' <summary>The server's settings as its switches set them: 1 serviceserver, 2 remoteserver=localhost.</summary>
     Friend Shared Sub SetSynchronizer(iMethod As Integer)
-        Dim settings = CType(GetType(frmMain).Assembly.GetType("XPressEntryServer.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
-        settings("SynchronizerMachineName") = "localhost"
-        settings("SynchronizerMethod") = iMethod
+        Settings("SynchronizerMachineName") = "localhost"
+        Settings("SynchronizerMethod") = iMethod
     End Sub
+
+    ''' <summary>The window's user settings (My.Settings).</summary>
+    Friend Shared Function Settings() As System.Configuration.ApplicationSettingsBase
+        Return CType(GetType(frmMain).Assembly.GetType("XPressEntryServer.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         StopXPEServices()

@@ -61,4 +61,18 @@ Public Class WindowStartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RecentActivityRefresh_AfterTheStartKeepsTheSavedNumberOfRecords()
+        TreeTests.NewDatabase()
+        ServicesTests.SetSynchronizer(2)
+        ActivityTests.NewActivity("Recent", "1234")
+        ServicesTests.Settings()("_recent_activity_max_records") = 200
+        Using login As New LoginAnswerer(), frm As New frmMain()
+            Assert.True(Start(frm))
+            Run(frm, "btnExitEntryActivityRefresh_Click", frm, EventArgs.Empty)
+            Assert.Equal(200, ServicesTests.Settings()("_recent_activity_max_records"))
+            Assert.Equal("Recent, Ann", Member(Of DataGridView)(frm, "dgvRecentAct").Rows(0).Cells(0).Value)
+        End Using
+    End Sub
+
 End Class
