@@ -397,7 +397,8 @@ Partial Public Class frmMain
 
 
     Private Sub UpdateAlarmsCount()
-        If Not m_bAlarmsTabOn Then
+        ' Without the services (not started or out of reach) there is no alarm count to ask for.
+        If Not m_bAlarmsTabOn OrElse g_cXPEAPIServiceClient Is Nothing Then
             Call UpdateMessagesAlert()
             Exit Sub
         End If

@@ -16,10 +16,14 @@ Public Class WindowStartTests
         Return frm.GetType().GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
     End Function
 
-    ''' <summary>Logs in on the login dialog, when it opens, with the admin login that the database tool seeds.</summary>
+    ''' <summary>
+    ''' Logs in on the login dialog, when it opens, with the admin login that the database tool
+    ''' seeds; other dialogs are closed with OK and their titles kept.
+    ''' </summary>
     Friend Class LoginAnswerer
         Implements IDisposable
         Public Shown As Boolean
+        Public ReadOnly OtherDialogs As New List(Of String)
         Private ReadOnly m_tmr As New Timer With {.Interval = 100}
 
         Public Sub New()
@@ -29,6 +33,10 @@ Public Class WindowStartTests
                                            Member(Of TextBox)(frm, "txtUserName").Text = "admin"
                                            Member(Of TextBox)(frm, "txtPassword").Text = "DEFAULT_ADMIN_PASSWORD"
                                            Member(Of Button)(frm, "btnOK").PerformClick()
+                                       Next
+                                       For Each frm In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso TypeOf f IsNot frmLogin).ToList()
+                                           OtherDialogs.Add(frm.Text)
+                                           frm.DialogResult = DialogResult.OK
                                        Next
                                    End Sub
             m_tmr.Start()
@@ -72,6 +80,18 @@ Public Class WindowStartTests
             Run(frm, "btnExitEntryActivityRefresh_Click", frm, EventArgs.Empty)
             Assert.Equal(200, ServicesTests.Settings()("_recent_activity_max_records"))
             Assert.Equal("Recent, Ann", Member(Of DataGridView)(frm, "dgvRecentAct").Rows(0).Cells(0).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartWithTheAlarmsTab_ServicesOutOfReachShowsTheServiceErrorAndGoesOn()
+        TreeTests.NewDatabase()
+        ServicesTests.SetSynchronizer(2)
+        g_Settings.MainAppFunction = "Entry / Exit,Alarms"
+        Using login As New LoginAnswerer(), frm As New frmMain()
+            Assert.True(Start(frm))
+            Assert.Empty(login.OtherDialogs)
+            Assert.Equal("Service Error", Member(Of ToolStripItem)(frm, "tsServiceStatus").Text)
         End Using
     End Sub
 
