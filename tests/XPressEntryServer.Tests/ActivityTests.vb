@@ -54,7 +54,7 @@ Public Class ActivityTests
     End Function
 
     <Runtime.InteropServices.DllImport("libc")>
-    Private Shared Sub tzset()
+    Friend Shared Sub tzset()
     End Sub
 
     <Fact>

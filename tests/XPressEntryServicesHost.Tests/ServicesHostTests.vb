@@ -48,6 +48,10 @@ Public Class ServicesHostTests
         m_host = New cXPEServiceHost(g_sConn, DB_TYPES.SQLITE)
     End Sub
 
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Sub tzset()
+    End Sub
+
     Private Function SaveEntry(iFrom As Integer, iTo As Integer, dt As DateTime) As ActivityData
         Dim act As ActivityData = Nothing, sErr As String = ""
         Assert.True(m_host.SaveEntryActivity(m_iUserID, "Pat Lee", m_iBadgeID, "1001", True, m_iReaderID, m_iDoorID, dt, iFrom, iTo, act, "", -1, 1, "", "", Nothing, Nothing, sErr, "", "", "", -1), sErr)
@@ -143,13 +147,22 @@ Public Class ServicesHostTests
             Dim iUnmailedSite = Insert("muster_sites", "name", "Yard")
             Dim iSite = Insert("muster_sites", "name", "Plant", "admin_emails", "safety@example.com,chief@example.com")
             Dim iOtherUser = Insert("users", "first_name", "Sam", "last_name", "Roe")
-            For Each muster In {(iUnmailedSite, iOtherUser, "Sam Roe"), (iSite, m_iUserID, "Pat Lee")}
-                Dim iMuster = Insert("musters", "name", "Drill", "muster_site_id", muster.Item1, "date_start", DateTime.UtcNow)
-                Dim act As ActivityData = Nothing, sErr As String = ""
-                Assert.True(m_host.SaveMusterActivity(m_iReaderID, -1, "", DateTime.UtcNow, muster.Item2, m_iDoorID, muster.Item3, m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
-                ExecuteNonQuery("UPDATE musters SET date_end = @p0 WHERE id = @p1", Params(DateTime.UtcNow.ToString("s"), iMuster), sErr)
-                EmailFinishedMuster(iMuster, muster.Item1)
-            Next
+            Dim dtCheckIn As DateTime = DateTime.UtcNow
+            ' On a machine five hours behind UTC.
+            Environment.SetEnvironmentVariable("TZ", "EST5")
+            tzset()
+            Try
+                For Each muster In {(iUnmailedSite, iOtherUser, "Sam Roe"), (iSite, m_iUserID, "Pat Lee")}
+                    Dim iMuster = Insert("musters", "name", "Drill", "muster_site_id", muster.Item1, "date_start", DateTime.UtcNow)
+                    Dim act As ActivityData = Nothing, sErr As String = ""
+                    Assert.True(m_host.SaveMusterActivity(m_iReaderID, -1, "", dtCheckIn, muster.Item2, m_iDoorID, muster.Item3, m_iOutsideID, m_iBuildingID, -1, act, "Safe", Nothing, Nothing, sErr), sErr)
+                    ExecuteNonQuery("UPDATE musters SET date_end = @p0 WHERE id = @p1", Params(DateTime.UtcNow.ToString("s"), iMuster), sErr)
+                    EmailFinishedMuster(iMuster, muster.Item1)
+                Next
+            Finally
+                Environment.SetEnvironmentVariable("TZ", Nothing)
+                tzset()
+            End Try
             m_host.Stop()
 
             Dim mail = MimeKit.MimeMessage.Load(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(smtp.ReceivedEmail.Single().Data)))
@@ -160,7 +173,7 @@ Public Class ServicesHostTests
                 pdf.Content.DecodeTo(ms)
                 Using doc = UglyToad.PdfPig.PdfDocument.Open(ms.ToArray())
                     Dim sText As String = String.Join(" ", doc.GetPages().SelectMany(Function(p) p.GetWords()).Select(Function(w) w.Text))
-                    Assert.Contains("Pat Lee Building Safe", sText)
+                    Assert.EndsWith("Pat Lee Building Safe " & dtCheckIn.AddHours(-5).ToString("yyyy-MM-dd HH:mm"), sText)
                     Assert.DoesNotContain("Roe", sText)
                 End Using
             End Using
