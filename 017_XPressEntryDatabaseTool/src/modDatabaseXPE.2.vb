@@ -219,7 +219,7 @@ Partial Module modDatabaseXPE
         g_htTableCreateStatements.Add("reader_profiles_json", "(id INTEGER PRIMARY KEY, external_id VARCHAR(255), external_data VARCHAR(255), name VARCHAR(255) COLLATE NOCASE,settings TEXT DEFAULT '',created_at TICKS, updated_at TICKS, deleted_at TICKS) ")
 
         g_htTableVersions("server_activities") = 2
-        g_htTableCreateStatements.Add("server_activities", "(id INTEGER PRIMARY KEY, user_id INTEGER(11),login VARCHAR(255),source_ip VARCHAR(255),source_app VARCHAR(255),in_or_out BOOLEAN DEFAULT 0,login_type INTEGER(11),success BOOLEAN DEFAULT 0,timestamp TICKS,created_at TICKS,updated_at TICKS,active INTEGER(1))")
+        g_htTableCreateStatements.Add("server_activities", "(id INTEGER PRIMARY KEY, user_id INTEGER(11),login VARCHAR(255),source_ip VARCHAR(255),source_app VARCHAR(255),in_or_out BOOLEAN DEFAULT 0,login_type INTEGER(11),success BOOLEAN DEFAULT 0,timestamp TICKS,booted_at TICKS,checked_in_at TICKS,created_at TICKS,updated_at TICKS,active INTEGER(1))")
 
         g_htTableVersions("zones") = 4
         ' parent_zone_id uses NULL, not the -1 used elsewhere, so a zone without a parent is found

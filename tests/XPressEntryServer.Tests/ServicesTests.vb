@@ -107,9 +107,7 @@ Public Class ServicesTests
             {"dm_guid", Guid.NewGuid()}, {"enable_data_manager", True}, {"server_ip", "127.0.0.1:" & FreePort()}, {"login", "xpe"}, {"password", "secret"}}}
         Using login As New WindowStartTests.LoginAnswerer(), frm As New frmMain()
             Assert.True(WindowStartTests.Start(frm))
-            ' The window shows itself after its start (frmMain_Load).
-            RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmMain_Load"), EventHandler)
-            frm.Show()
+            WindowStartTests.ShowAfterStart(frm)
             Dim tabServerActivity = WindowStartTests.Member(Of TabPage)(frm, "tabServerActivity")
             WindowStartTests.Member(Of TabControl)(frm, "tcMainTabs").SelectedTab = tabServerActivity
             WindowStartTests.Run(frm, "tcMainTabs_Selecting", frm, New TabControlCancelEventArgs(tabServerActivity, 0, False, TabControlAction.Selecting))

@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports Ralvaria.DatabaseSync.modDatabase
 Imports XPressEntry.modLoggedInUser
 Imports XPressEntryServer
 Imports XPressEntryServicesHost.modXpressEntry
@@ -58,6 +59,12 @@ Public Class WindowStartTests
         End Try
     End Function
 
+    ''' <summary>Shows the window as it shows itself after its start (frmMain_Load, the start before the licence check, taken off).</summary>
+    Friend Shared Sub ShowAfterStart(frm As frmMain)
+        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmMain_Load"), EventHandler)
+        frm.Show()
+    End Sub
+
     <Fact>
     Public Sub StartWithAdminLogins_WithoutAWindowsSIDGoesOnToTheLoginDialog()
         TreeTests.NewDatabase()
@@ -93,6 +100,18 @@ Public Class WindowStartTests
             Assert.Empty(login.OtherDialogs)
             Assert.Equal("Service Error", Member(Of ToolStripItem)(frm, "tsServiceStatus").Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindow_RecordsWhenTheServerStopped()
+        TreeTests.NewDatabase()
+        ServicesTests.SetSynchronizer(2)
+        Using login As New LoginAnswerer(), frm As New frmMain()
+            Assert.True(Start(frm))
+            ShowAfterStart(frm)
+            frm.Close()
+        End Using
+        Assert.Equal(1L, CLng(ExecuteScalarQuery("SELECT COUNT(id) FROM server_activities WHERE checked_in_at IS NOT NULL")))
     End Sub
 
 End Class
