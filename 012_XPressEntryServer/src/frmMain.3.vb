@@ -33,6 +33,7 @@ Partial Public Class frmMain
         Dim APIState As APIServicesState = StartupOrConnectToXPEServices(sResultMessage)
         If APIState = APIServicesState.SomeError Then AddToAppSpecificDatabaseLog(GetLocalizedResource("frmMain_1213_Error_Connecting_to_Service") & sResultMessage, Ralvaria.Utilities.Logging.LOG_TYPE.ltError)
         DisplayServiceState(CType(APIState, Integer), sResultMessage)
+        If APIState = APIServicesState.RunningLocal Then JoinLocalServices()
 
         g_UDFs = GetListOfUDFs(Nothing, Nothing)
 
@@ -85,6 +86,7 @@ Partial Public Class frmMain
             If bLoading Then UpdateSplashStatus(GetLocalizedResource("frmMain_1004_Filling_Filters_and_Settings"))
             chkShowImagesFilteredAct.Checked = My.Settings._display_filtered_activity_images
             chkShowImagesRecentAct.Checked = My.Settings._display_recent_activity_images
+            txtRecentMaxRecords.Text = My.Settings._recent_activity_max_records.ToString
             lsvFilteredAct.Visible = My.Settings._display_filtered_activity_images
             dgvFilteredAct.Visible = Not My.Settings._display_filtered_activity_images
 
