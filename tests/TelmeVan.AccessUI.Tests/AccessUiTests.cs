@@ -29,6 +29,20 @@ namespace TelmeVan.AccessUI.Tests
             }
         }
 
+        /// <summary>
+        /// The client's own configuration file holds the settings store's LocalConfig section, so
+        /// the store goes on to the system database it names (no SQL Server runs here).
+        /// </summary>
+        [Fact]
+        public void ShippedConfigurationLeadsTheSettingsStoreToTheSystemDatabase()
+        {
+            var config = typeof(MainForm).Assembly.Location + ".config";
+
+            var error = Assert.Throws<TelmeVan.Settings.AppSettingsInitializationException>(() => ((TelmeVan.AppContext)TelmeVan.AppContext.One).Initialize(config));
+
+            Assert.StartsWith("AppSettings SQL initialization error for localhost;PremiSys;", error.Message);
+        }
+
         [Fact]
         public void MainWindowOpensTheDashboardAsItsChildAndRunsAsADemo()
         {
