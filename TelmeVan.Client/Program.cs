@@ -18,6 +18,13 @@ namespace TelmeVan.Client
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
             var mainForm = new MainForm();
+            // A window that fails on the UI thread is handled as the start's own failure: the
+            // main window stays and says what failed.
+            Application.ThreadException += (sender, e) =>
+            {
+                AppContext.One.ExHandler.Handle(e.Exception);
+                mainForm.Status = e.Exception.Message;
+            };
             try
             {
                 AppContext.One.Initialize();

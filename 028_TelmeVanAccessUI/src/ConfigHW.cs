@@ -4010,8 +4010,9 @@ namespace TelmeVan.AccessUI
             }
 
             // The transaction client is disconnected on every Dispose call, including
-            // finalizer-path calls where disposing is false.
-            _transactionHandlingClient.Disconnect();
+            // finalizer-path calls where disposing is false; a form whose constructor failed
+            // before making it has none.
+            _transactionHandlingClient?.Disconnect();
             base.Dispose(disposing);
         }
 

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using TelmeVan.Access.Common;
 using TelmeVan.AccessUI.PropertiesDialogs;
@@ -41,6 +42,98 @@ namespace TelmeVan.AccessUI.Tests
             var error = Assert.Throws<TelmeVan.Settings.AppSettingsInitializationException>(() => ((TelmeVan.AppContext)TelmeVan.AppContext.One).Initialize(config));
 
             Assert.StartsWith("AppSettings SQL initialization error for localhost;PremiSys;", error.Message);
+        }
+
+        /// <summary>
+        /// A window of the Access menu that fails to open (Hardware Configuration reads the absent
+        /// settings), clicked in the running program: the start handles the exception, the main
+        /// window stays and its status line says what failed.
+        /// </summary>
+        [Fact]
+        public void AccessMenuWindowThatFailsLeavesTheRunningMainWindowSayingWhy()
+        {
+            string status = null;
+
+            RunClient(main => status = main.Status, "&Hardware Configuration");
+
+            Assert.StartsWith("Object reference not set to an instance of an object", status);
+        }
+
+        /// <summary>
+        /// Starts the client as its program does, clicks the items of its Access menu one after
+        /// another and, while the main window is still open, hands it to <paramref name="whileOpen"/>;
+        /// then closes it (again on each tick, should a child's closing have stopped it).
+        /// </summary>
+        private static void RunClient(Action<MainForm> whileOpen, params string[] clicks)
+        {
+            var step = 0;
+            var earlier = Application.OpenForms.OfType<MainForm>().ToList();
+            using (var timer = new Timer { Interval = 200 })
+            {
+                timer.Tick += (sender, e) =>
+                {
+                    var main = Application.OpenForms.OfType<MainForm>().Except(earlier).SingleOrDefault();
+                    if (main == null)
+                        return;
+                    var access = (ToolStripMenuItem)main.MainMenuStrip.Items[0];
+                    if (step < clicks.Length)
+                    {
+                        var text = clicks[step++];
+                        access.ShowDropDown();
+                        Click(access.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == text));
+                        return;
+                    }
+                    if (step++ == clicks.Length)
+                        whileOpen(main);
+                    main.Close();
+                };
+                timer.Start();
+                typeof(MainForm).Assembly.EntryPoint.Invoke(null, null);
+            }
+        }
+
+        /// <summary>
+        /// Clicks a menu item as the mouse does: the move, press and release messages are posted
+        /// to its menu's window and reach it through the running message loop (Mono's XplatUI).
+        /// </summary>
+        private static void Click(ToolStripItem item)
+        {
+            var winforms = typeof(Control).Assembly;
+            var msg = winforms.GetType("System.Windows.Forms.Msg");
+            var post = winforms.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", BindingFlags.NonPublic | BindingFlags.Static, null, new[] { typeof(IntPtr), msg, typeof(IntPtr), typeof(IntPtr) }, null);
+            var at = (IntPtr)((item.Bounds.Y + item.Bounds.Height / 2) << 16 | (item.Bounds.X + item.Bounds.Width / 2));
+            foreach (var message in new[] { 0x200, 0x201, 0x202 }) // WM_MOUSEMOVE, WM_LBUTTONDOWN, WM_LBUTTONUP
+                post.Invoke(null, new object[] { item.Owner.Handle, Enum.ToObject(msg, message), (IntPtr)(message == 0x201 ? 1 : 0), at });
+        }
+
+        /// <summary>A hardware configuration window that keeps itself once its base makes its handle.</summary>
+        private class HalfBuiltConfigHW : ConfigHW
+        {
+            public static HalfBuiltConfigHW Last;
+
+            protected override void OnHandleCreated(EventArgs e)
+            {
+                Last = this;
+                base.OnHandleCreated(e);
+            }
+
+            public void DisposeAsTheFinalizerDoes()
+            {
+                Dispose(false);
+            }
+        }
+
+        /// <summary>
+        /// Hardware Configuration whose constructor fails (it reads the absent settings) leaves a
+        /// half-built form, which the finalizer disposes: that must not throw, as an exception on
+        /// the finalizer thread ends the program.
+        /// </summary>
+        [Fact]
+        public void HardwareConfigurationThatFailsToOpenIsFinalizedQuietly()
+        {
+            Assert.Throws<NullReferenceException>(() => new HalfBuiltConfigHW());
+
+            HalfBuiltConfigHW.Last.DisposeAsTheFinalizerDoes();
         }
 
         [Fact]
