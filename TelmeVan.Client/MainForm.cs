@@ -23,6 +23,7 @@ namespace TelmeVan.Client
         private readonly ImageList _smallImageList = new ImageList { ImageSize = new System.Drawing.Size(16, 16), ColorDepth = ColorDepth.Depth32Bit };
         private readonly ToolStripStatusLabel _status = new ToolStripStatusLabel();
         private IAsi _asi;
+        private WebBrowser _dashBoardWebBrowser;
 
         public MainForm()
         {
@@ -66,7 +67,7 @@ namespace TelmeVan.Client
 
         public DashBoard OpenDashboard()
         {
-            return ShowChild(new DashBoard { AccessMethods = this });
+            return ShowChild(new DashBoard { AccessMethods = this, DashBoardWebBrowser = _dashBoardWebBrowser ?? (_dashBoardWebBrowser = new WebBrowser()) });
         }
 
         /// <summary>An open window of the same type is brought forward instead of opening twice.</summary>

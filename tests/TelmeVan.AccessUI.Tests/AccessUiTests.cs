@@ -136,25 +136,30 @@ namespace TelmeVan.AccessUI.Tests
             HalfBuiltConfigHW.Last.DisposeAsTheFinalizerDoes();
         }
 
+        /// <summary>
+        /// The dashboard opens once as the running main window's child, in the web browser that
+        /// the main window hands it (its page's address then needs the absent settings).
+        /// </summary>
         [Fact]
         public void MainWindowOpensTheDashboardAsItsChildAndRunsAsADemo()
         {
-            using (PremisysDataContextWrapper.UseMemoryContext())
-            using (var main = new MainForm())
-            {
-                main.Show();
-                var access = (ToolStripMenuItem)main.MainMenuStrip.Items[0];
-                access.DropDownItems.Cast<ToolStripItem>().Last().PerformClick();
-                access.DropDownItems.Cast<ToolStripItem>().Last().PerformClick();
+            MainForm host = null;
+            Form[] children = null;
+            Control[] controls = null;
+            var demo = false;
 
-                var dashboard = Assert.Single(main.MdiChildren);
-                Assert.IsType<DashBoard>(dashboard);
-                Assert.True(dashboard.Visible);
-                Assert.Same(main, ((DashBoard)dashboard).AccessMethods);
-                Assert.True(main.IsInDemo());
-                dashboard.Close();
-                main.Close();
-            }
+            RunClient(main =>
+            {
+                host = main;
+                children = main.MdiChildren;
+                controls = children[0].Controls.Cast<Control>().ToArray();
+                demo = main.IsInDemo();
+            }, "&Dashboard", "&Dashboard");
+
+            var dashboard = Assert.IsType<DashBoard>(Assert.Single(children));
+            Assert.Same(host, dashboard.AccessMethods);
+            Assert.IsType<WebBrowser>(Assert.Single(controls));
+            Assert.True(demo);
         }
 
         /// <summary>
