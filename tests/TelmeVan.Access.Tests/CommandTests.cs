@@ -70,6 +70,21 @@ namespace TelmeVan.Access.Tests
             Assert.False(manager.HasPending);
         }
 
+        /// <summary>
+        /// The daylight saving times of a year are its summer's, as the zone gives them, also
+        /// where the runtime (Mono) splits the year into a winter and a summer rule.
+        /// </summary>
+        [Fact]
+        public void DaylightSavingTimesOfAYearAreItsSummerTransitions()
+        {
+            var daylight = DateTimeHelper.GetDaylightSavingsTimes(2027, TimeZoneInfo.FindSystemTimeZoneById("America/Chicago"));
+
+            Assert.Equal(new DateTime(2027, 3, 14, 2, 0, 0), daylight.Start);
+            // Mono gives the end as the last second of daylight time, Windows as its end
+            Assert.Equal(new DateTime(2027, 11, 7, 2, 0, 0), daylight.End, TimeSpan.FromSeconds(1));
+            Assert.Equal(TimeSpan.FromHours(1), daylight.Delta);
+        }
+
         /// <summary>A command the panel refuses ends in the failures with the NAK reason the panel gave.</summary>
         [Fact]
         public void RefusedCommandEndsInTheFailuresWithThePanelsReason()

@@ -31,9 +31,10 @@ namespace TelmeVan.Access.Common
         private static TimeZoneInfo.AdjustmentRule GetAdjustment(IEnumerable<TimeZoneInfo.AdjustmentRule> adjustments, int year)
         {
             var rules = adjustments as List<TimeZoneInfo.AdjustmentRule> ?? adjustments.ToList();
-            // Falls back to the last rule when no rule covers the year; an empty rule list makes
-            // Last throw.
-            return rules.FirstOrDefault(adjustment => adjustment.DateStart.Year <= year && adjustment.DateEnd.Year >= year) ?? rules.Last();
+            // The year's rule with a daylight delta: a runtime that splits the year into a winter
+            // and a summer rule (Mono) gives the summer one. Falls back to the last rule when no
+            // such rule covers the year; an empty rule list makes Last throw.
+            return rules.FirstOrDefault(adjustment => adjustment.DaylightDelta != TimeSpan.Zero && adjustment.DateStart.Year <= year && adjustment.DateEnd.Year >= year) ?? rules.Last();
         }
 
         private static TimeZoneInfo.TransitionTime ToFixed(this TimeZoneInfo.TransitionTime transition, int year, Calendar calendar)
