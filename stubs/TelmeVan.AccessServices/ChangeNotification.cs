@@ -71,8 +71,10 @@ namespace TelmeVan.AccessServices
                 {
                     subscriber.SendUpdateCallBack(changeType, details);
                 }
-                catch (CommunicationException)
+                catch (Exception)
                 {
+                    // The subscriber has left (Mono throws ObjectDisposedException for its closed
+                    // channel): it is dropped, the others are still served.
                     lock (_subscribers)
                         _subscribers.Remove(subscriber);
                 }

@@ -113,7 +113,19 @@ namespace TelmeVanApiServer
 				subscribers = m_subscribers.ToArray();
 			}
 			foreach (var subscriber in subscribers)
-				subscriber.OnStatusEvent(status);
+			{
+				try
+				{
+					subscriber.OnStatusEvent(status);
+				}
+				catch (Exception)
+				{
+					// The subscriber has left (its channel closed or aborted): it is dropped, the
+					// others are still served.
+					lock (m_lock)
+						m_subscribers.Remove(subscriber);
+				}
+			}
 			return true;
 		}
 

@@ -163,5 +163,43 @@ namespace TelmeVan.APIClient.Tests
             Assert.Equal((short)0x21, status.Flags.Value);
             Assert.True(status.AltReaderStatus.IsOffline);
         }
+
+        /// <summary>
+        /// A subscription that has left (its channel aborted) is dropped when the server's
+        /// callback to it fails; the request still succeeds and reaches the later subscription.
+        /// </summary>
+        [Fact]
+        public void ASubscriptionAfterOneThatLeftStillReceivesTheRequestedStatus()
+        {
+            var door = Node(NameSpaceIdEnum.Door, 6, "Back door");
+            _server.SetStatus(new StandIn.StatusEventArgs
+            {
+                MessageType = StatusMessageType.Door,
+                Node = new[] { door },
+                ShortStatusAttribs = new short[] { 5, 1, 1, 1, 0x0004, 0, 0, 0x21, 0x0008 },
+                StringStatusAttribs = new[] { "LedMode2" },
+                IntStatusAttribs = new int[0],
+                BooleanStatusAttribs = new bool[0],
+            });
+            var arrived = new ManualResetEventSlim();
+            StatusCallbackEventHandler handler = e => arrived.Set();
+            StatusService.Instance.StatusReceived += handler;
+            // Aborted, not unsubscribed: Mono's WCF times out closing a duplex session (one minute).
+            StatusService.Instance.Abort();
+            try
+            {
+                StatusService.Instance.Subscribe("api", "secret");
+                StatusService.Instance.Abort();
+                StatusService.Instance.Subscribe("api", "secret");
+
+                Assert.True(StatusService.Instance.RequestDoorStatus("api", "secret", door));
+                Assert.True(arrived.Wait(TimeSpan.FromSeconds(20)));
+            }
+            finally
+            {
+                StatusService.Instance.StatusReceived -= handler;
+                StatusService.Instance.Abort();
+            }
+        }
     }
 }

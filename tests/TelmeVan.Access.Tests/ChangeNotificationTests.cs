@@ -46,5 +46,28 @@ namespace TelmeVan.Access.Tests
                 subscriber.Abort();
             }
         }
+
+        /// <summary>
+        /// A client that has left (its channel aborted) is dropped when its callback fails; the
+        /// clients subscribed after it still receive the updates.
+        /// </summary>
+        [Fact]
+        public void ClientsSubscribedAfterOneThatLeftStillReceiveTheUpdates()
+        {
+            using (var service = new ChangeNotificationHost(0))
+            {
+                var left = new ChangeNotificationServiceClient(new InstanceContext(this), "NetTcpBinding_IChangeNotification", new EndpointAddress(service.Url));
+                left.Subscribe();
+                left.Abort();
+                var subscriber = new ChangeNotificationServiceClient(new InstanceContext(this), "NetTcpBinding_IChangeNotification", new EndpointAddress(service.Url));
+                subscriber.Subscribe();
+
+                subscriber.SendUpdate(ChangeNotificationType.BuildingMode, "4");
+
+                Assert.True(_received.Wait(10000));
+                Assert.Equal(Tuple.Create(ChangeNotificationType.BuildingMode, "4"), _update);
+                subscriber.Abort();
+            }
+        }
     }
 }
