@@ -1,5 +1,7 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -213,8 +215,10 @@ namespace TelmeVan.AccessUI.Tests
         }
 
         /// <summary>
-        /// Each dialog shows the object's name, then reads the permissions from the system
-        /// database: that fails here, so the dialog reports the load error and closes with Cancel.
+        /// Each dialog shows the object's name, then asks whether the object's namespace can have
+        /// a default (an object whose namespace is not set is no single person input, whose SIO
+        /// would be read first) from the system database: that fails here, so the dialog reports
+        /// the load error and closes with Cancel.
         /// </summary>
         [Fact]
         public void PropertiesDialogsShowTheirObjectThenReportTheUnreadableDatabase()
@@ -224,11 +228,17 @@ namespace TelmeVan.AccessUI.Tests
             foreach (var bo in objects)
             {
                 using (var dialog = bo.GetPropertiesDialog())
+                using (var traced = new StringWriter())
                 {
+                    var listener = new TextWriterTraceListener(traced);
+                    Trace.Listeners.Add(listener);
                     var boxes = MessageBoxes.ClosedWhile(() => dialog.Show());
+                    Trace.Listeners.Remove(listener);
 
                     Assert.Equal(bo.Name, dialog.Text);
                     Assert.Equal(new[] { Constant.HeaderLoadError }, boxes);
+                    Assert.Contains("NameSpace.CanDefault", traced.ToString());
+                    Assert.DoesNotContain("InputPoint.Read", traced.ToString());
                     Assert.Equal(DialogResult.Cancel, dialog.DialogResult);
                     Assert.False(dialog.Visible);
                 }

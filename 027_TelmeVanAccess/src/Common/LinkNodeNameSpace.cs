@@ -159,18 +159,20 @@ namespace TelmeVan.Access.Common
 {
     /// <summary>
     /// The node namespaces PropertiesBase tells apart, numbered as NameSpaceIdEnum and NameSpace
-    /// number them; the kinds neither lists get negative values, which no node has.
+    /// number them; the kinds neither lists get negative values that no node has and no other
+    /// placeholder uses (-1 is the id of an AccessBO whose namespace is not set, LinkNodeNameSpace
+    /// goes down to -25).
     /// </summary>
     public enum NodeType : short
     {
         Holiday = NameSpaceIdEnum.Holiday,
         VideoCamera = NameSpace.Plugin_ExacqVideoCamera,
-        SinglePersonInput = -1,
-        SinglePersonOutput = -2,
-        Terminal = -3,
-        HubTerminal = -4,
-        Mask = -5,
-        Locale = -6,
-        SpecialFunction = -7
+        SinglePersonInput = -101,
+        SinglePersonOutput = -102,
+        Terminal = -103,
+        HubTerminal = -104,
+        Mask = -105,
+        Locale = -106,
+        SpecialFunction = -107
     }
 }
