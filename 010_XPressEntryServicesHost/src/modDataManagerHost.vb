@@ -303,7 +303,8 @@ Public Module modDataManagerHost
     ''' <summary>
     ''' Pictures: one without its user's id belongs to the user of its external_id (016 keys a
     ''' cardholder's picture by the cardholder); each user then points at his picture
-    ''' (users.picture_id), where the program finds it.
+    ''' (users.picture_id), where the program finds it, and StoreImageInDB gives it the thumbnails
+    ''' that the program shows.
     ''' </summary>
     Private Sub SavePictures(lst As List(Of BaseData))
         For Each p In lst.OfType(Of PictureData)().Where(Function(x) x.user_id <= 0)
@@ -316,6 +317,7 @@ Public Module modDataManagerHost
                     Dim sErr As String = ""
                     Dim lstParams As New List(Of DbParameter) From {Param("@picture_id", p.id), Param("@now", UtcNowForDBInsert()), Param("@id", p.user_id)}
                     If ExecuteNonQuery("UPDATE users SET picture_id = @picture_id, updated_at = @now WHERE id = @id", lstParams, sErr, conn, trans) < 0 Then Throw New Exception(sErr)
+                    If Not StoreImageInDB(p.picture, p.user_id, p.id, False, sErr, conn, trans) Then Throw New Exception(sErr)
                 Next
             End Sub)
     End Sub

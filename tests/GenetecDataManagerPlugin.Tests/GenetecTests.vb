@@ -130,7 +130,7 @@ Public Class GenetecTests
         m_pat.Picture = New Drawing.Bitmap(4, 4)
         Start(Settings())
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
-        Assert.Equal("Pat|Pat", Scalar("SELECT u.first_name || '|' || o.first_name FROM pictures p JOIN users u ON u.id = p.user_id JOIN users o ON o.picture_id = p.id"))
+        Assert.Equal("Pat|Pat", Scalar("SELECT u.first_name || '|' || o.first_name FROM pictures p JOIN users u ON u.id = p.user_id JOIN users o ON o.picture_id = p.id WHERE p.thumbnail IS NOT NULL"))
     End Sub
 
     <Fact>
