@@ -122,11 +122,9 @@ namespace TelmeVan.APIClient.Tests
             Assert.Contains("ExecuteAction_MomentaryUnlock 70/5 floor=-1 strike=5 heldOpen=30 preAlarm=20 device=desk", _server.Actions);
         }
 
-        [Fact]
-        public void ASubscriptionReceivesTheRequestedDoorStatusDecoded()
+        /// <summary>The door's status on the server: mode Card, reader active, strike active, door open, access word forced open, REX idle, flags 0x21, alternate reader offline.</summary>
+        private void SetDoorStatus(Api.Node door)
         {
-            var door = Node(NameSpaceIdEnum.Door, 5, "Front door");
-            // mode Card, reader active, strike active, door open, access word forced open, REX idle, flags 0x21, alternate reader offline
             _server.SetStatus(new StandIn.StatusEventArgs
             {
                 MessageType = StatusMessageType.Door,
@@ -136,6 +134,13 @@ namespace TelmeVan.APIClient.Tests
                 IntStatusAttribs = new int[0],
                 BooleanStatusAttribs = new bool[0],
             });
+        }
+
+        [Fact]
+        public void ASubscriptionReceivesTheRequestedDoorStatusDecoded()
+        {
+            var door = Node(NameSpaceIdEnum.Door, 5, "Front door");
+            SetDoorStatus(door);
             var received = new List<StatusBase>();
             var arrived = new ManualResetEventSlim();
             StatusCallbackEventHandler handler = e => { lock (received) received.Add(e.Status); arrived.Set(); };
@@ -172,15 +177,7 @@ namespace TelmeVan.APIClient.Tests
         public void ASubscriptionAfterOneThatLeftStillReceivesTheRequestedStatus()
         {
             var door = Node(NameSpaceIdEnum.Door, 6, "Back door");
-            _server.SetStatus(new StandIn.StatusEventArgs
-            {
-                MessageType = StatusMessageType.Door,
-                Node = new[] { door },
-                ShortStatusAttribs = new short[] { 5, 1, 1, 1, 0x0004, 0, 0, 0x21, 0x0008 },
-                StringStatusAttribs = new[] { "LedMode2" },
-                IntStatusAttribs = new int[0],
-                BooleanStatusAttribs = new bool[0],
-            });
+            SetDoorStatus(door);
             var arrived = new ManualResetEventSlim();
             StatusCallbackEventHandler handler = e => arrived.Set();
             StatusService.Instance.StatusReceived += handler;
