@@ -51,6 +51,7 @@ namespace TelmeVan.APIClient.Tests
         }
     }
 
+    [Collection("API server")]
     public class APIClientTests : IClassFixture<ApiServerFixture>
     {
         private readonly StandIn.TelmeVanApiServer _server;
@@ -60,7 +61,7 @@ namespace TelmeVan.APIClient.Tests
             _server = fixture.Server;
         }
 
-        private static Api.Node Node(short namespaceId, short nodeId, string name)
+        internal static Api.Node Node(short namespaceId, short nodeId, string name)
         {
             return new Api.Node(new Premisys.Node { NameSpace_ID = namespaceId, Node_ID = nodeId, Name = name, Parent_NameSpace_ID = NameSpaceIdEnum.SCP, Parent_Node_ID = 4 });
         }
@@ -123,9 +124,9 @@ namespace TelmeVan.APIClient.Tests
         }
 
         /// <summary>The door's status on the server: mode Card, reader active, strike active, door open, access word forced open, REX idle, flags 0x21, alternate reader offline.</summary>
-        private void SetDoorStatus(Api.Node door)
+        internal static void SetDoorStatus(StandIn.TelmeVanApiServer server, Api.Node door)
         {
-            _server.SetStatus(new StandIn.StatusEventArgs
+            server.SetStatus(new StandIn.StatusEventArgs
             {
                 MessageType = StatusMessageType.Door,
                 Node = new[] { door },
@@ -140,7 +141,7 @@ namespace TelmeVan.APIClient.Tests
         public void ASubscriptionReceivesTheRequestedDoorStatusDecoded()
         {
             var door = Node(NameSpaceIdEnum.Door, 5, "Front door");
-            SetDoorStatus(door);
+            SetDoorStatus(_server, door);
             var received = new List<StatusBase>();
             var arrived = new ManualResetEventSlim();
             StatusCallbackEventHandler handler = e => { lock (received) received.Add(e.Status); arrived.Set(); };
@@ -168,32 +169,51 @@ namespace TelmeVan.APIClient.Tests
             Assert.Equal((short)0x21, status.Flags.Value);
             Assert.True(status.AltReaderStatus.IsOffline);
         }
+    }
+
+    /// <summary>
+    /// A server of its own: under Mono a client aborted with its duplex session open can leave the
+    /// server's net.tcp listener waiting on a connection that never sends its preamble (seen now and
+    /// then under load), so no later subscription to that server is accepted. The classes run one after another (same collection):
+    /// the client services are singletons.
+    /// </summary>
+    [Collection("API server")]
+    public class StatusSubscriberLeavesTests : IClassFixture<ApiServerFixture>
+    {
+        private readonly StandIn.TelmeVanApiServer _server;
+
+        public StatusSubscriberLeavesTests(ApiServerFixture fixture)
+        {
+            _server = fixture.Server;
+        }
 
         /// <summary>
-        /// A subscription that has left (its channel aborted) is dropped when the server's
-        /// callback to it fails; the request still succeeds and reaches the later subscription.
+        /// A subscriber that has left (its channel aborted) is dropped when the server's callback
+        /// to it fails; the request still succeeds and the other subscription still receives it.
         /// </summary>
         [Fact]
-        public void ASubscriptionAfterOneThatLeftStillReceivesTheRequestedStatus()
+        public void ASubscriptionStillReceivesTheRequestedStatusAfterAnotherOneLeft()
         {
-            var door = Node(NameSpaceIdEnum.Door, 6, "Back door");
-            SetDoorStatus(door);
+            var door = APIClientTests.Node(NameSpaceIdEnum.Door, 6, "Back door");
+            APIClientTests.SetDoorStatus(_server, door);
             var arrived = new ManualResetEventSlim();
             StatusCallbackEventHandler handler = e => arrived.Set();
             StatusService.Instance.StatusReceived += handler;
             // Aborted, not unsubscribed: Mono's WCF times out closing a duplex session (one minute).
-            StatusService.Instance.Abort();
+            // Both subscribe before the other one leaves (see the class).
+            var leaving = new StatusAPI.StatusAPIClient(new InstanceContext(new StatusCallback()), "StatusAPIEndpoint", new EndpointAddress(StatusService.Instance.HostAddress));
             try
             {
+                leaving.Subscribe("api", "secret");
                 StatusService.Instance.Subscribe("api", "secret");
-                StatusService.Instance.Abort();
-                StatusService.Instance.Subscribe("api", "secret");
+                leaving.Abort();
 
                 Assert.True(StatusService.Instance.RequestDoorStatus("api", "secret", door));
                 Assert.True(arrived.Wait(TimeSpan.FromSeconds(20)));
             }
             finally
             {
+                leaving.Abort();
                 StatusService.Instance.StatusReceived -= handler;
                 StatusService.Instance.Abort();
             }
