@@ -222,14 +222,12 @@ Partial Public Class GenetecDataManager
                                 'First check to see if we already have a later event for this cardholder
                                 Dim params2 As New List(Of DbParameter)
                                 params2.Add(g_dbConn.NewDbParameter("user_id", DbType.Int32, iUserID))
-                                ' This is the same one-second window as the activity check. Only a
-                                ' current_zone_timestamp that close to this event suppresses the
-                                ' update. An older or newer zone time does not.
+                                ' A current_zone_timestamp later than one second before this event
+                                ' suppresses the update: this event itself, or a newer one.
                                 params2.Add(g_dbConn.NewDbParameter("timestamp_before", DbType.DateTime, dtTimestamp.AddSeconds(-1)))
-                                params2.Add(g_dbConn.NewDbParameter("timestamp_after", DbType.DateTime, dtTimestamp.AddSeconds(+1)))
 
                                 Dim sSQL2b As String = "select id from user_occupancy where id=@user_id AND " +
-                                    "current_zone_timestamp>@timestamp_before AND current_zone_timestamp<@timestamp_after " +
+                                    "current_zone_timestamp>@timestamp_before " +
                                     "LIMIT 1"
 
                                 Dim tmp2b As DataTable = g_dbConn.GetDataTableBySQL(sSQL2b, params2, conn, trans, sErr)

@@ -294,18 +294,23 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
-    Public Sub OccupancySync_PutsTheCardholderOfADoorActivityInItsEndZone_AndSkipsOneWithinASecondOfHisZoneTime()
+    Public Sub OccupancySync_PutsTheCardholderInTheEndZoneOfHisNewestDoorActivity_AndSkipsOlderOnesAndOneWithinASecondOfHisZoneTime()
         Start(Settings("secret", "get_activities", False))
         modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
         SetLobbyZones()
-        Dim dt = DateTime.UtcNow.AddMinutes(-10)
-        For Each side In {m_in, m_out}
-            SecurityCenter.AddDoorActivity(New DoorActivity With {.Timestamp = dt, .EventType = EventType.CardholderAccessGranted,
+        Dim pass = Sub(side As DoorSide, dt As DateTime) SecurityCenter.AddDoorActivity(New DoorActivity With {.Timestamp = dt, .EventType = EventType.CardholderAccessGranted,
                                            .Door = m_door.Guid, .AccessPoint = side.Guid, .Credential = m_badge.Guid, .Cardholder = m_pat.Guid})
+        Dim dtIn = DateTime.UtcNow.AddMinutes(-10)
+        pass(m_out, dtIn.AddMinutes(-10))
+        pass(m_in, dtIn)
+        ' Each sync reads the last hours again: the older exit moves him back on none of them.
+        For i = 1 To 2
             modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.ZoneOccupancy)
             Assert.Equal("Building", PatsZone())
-            dt = dt.AddMilliseconds(500)
         Next
+        pass(m_out, dtIn.AddMilliseconds(500))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.ZoneOccupancy)
+        Assert.Equal("Building", PatsZone())
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM user_occupancy")))
     End Sub
 
