@@ -417,6 +417,11 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 				throw new Exception("APIClientContext: expired or invalid GMS license");
 			// ------------------------------------------------------------
 
+			if (!m_operatorPrivs.CanSaveCard())
+			{
+				return eCardOperationResult.NoRights;
+			}
+
 			try
 			{
 				NamedIDManager manager = new NamedIDManager();
@@ -471,6 +476,11 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 			if (License.CheckGmsLicence() != License.tGmsLicenseValidity.GmsLicenseValid)
 				throw new Exception("APIClientContext: expired or invalid GMS license");
 			// ------------------------------------------------------------
+
+			if (!m_operatorPrivs.CanSaveCard())
+			{
+				return eCardholderOperationResult.NoRights;
+			}
 
 			try
 			{
@@ -562,6 +572,11 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 			if (License.CheckGmsLicence() != License.tGmsLicenseValidity.GmsLicenseValid)
 				throw new Exception("APIClientContext: expired or invalid GMS license");
 			// ------------------------------------------------------------
+
+			if (!m_operatorPrivs.CanCreateCard())
+			{
+				return eCardOperationResult.NoRights;
+			}
 
 			try
 			{
