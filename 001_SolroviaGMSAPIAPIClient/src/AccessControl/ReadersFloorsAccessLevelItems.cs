@@ -220,6 +220,10 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 
 		public bool DeleteGRG(Passport aGRG)
 		{
+			if (!m_operatorPrivs.CanDeleteReaderAccessItems()) {
+				throw new OperatorPrivilegesException();
+			}
+
 			return GMS_Gate.GetInstance().DeleteGRG(aGRG, m_sourceOfAction);
 		}
 
@@ -274,7 +278,7 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 
 			if (falPassport.ID != 0 && falPassport.Name == "")
 			{
-				falPassport.Name = FloorAccessGroup.GetFagNameById(falPassport.ID);
+				falPassport.Name = FloorAccessGroup.GetFalNameById(falPassport.SiteID, falPassport.ID);
 				if (falPassport.Name == string.Empty) return null;
 			}
 
