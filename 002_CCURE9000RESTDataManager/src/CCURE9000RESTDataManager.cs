@@ -85,10 +85,13 @@ namespace CCURE9000RESTDataManager
                                 // The removal set is worked out from the list built across all
                                 // clearances, not from one batch. Running it per clearance would
                                 // flag every other clearance's pairs as removed.
-                                var deletedRecords = GetDeletedRecords("groups_users", lstGroupsUsers, true, null);
-                                if (deletedRecords != null && deletedRecords.Count > 0)
-                                    RaiseGroupsUsersRemoved(deletedRecords);
-                                deletedRecords.Clear();
+                                if (!bPartial)
+                                {
+                                    var deletedRecords = GetDeletedRecords("groups_users", lstGroupsUsers, true, null);
+                                    if (deletedRecords != null && deletedRecords.Count > 0)
+                                        RaiseGroupsUsersRemoved(deletedRecords);
+                                    deletedRecords.Clear();
+                                }
                                 // The key is written to three places: the in-memory table, the
                                 // settings table, and a state-change notification. They must get
                                 // the same value so the next partial sync reads one consistent
@@ -363,9 +366,10 @@ namespace CCURE9000RESTDataManager
                     result = UpdateGeneric("Schedule", "timezones", new RaiseUpdated(RaiseTimezonesUpdated), new RaiseRemoved(RaiseTimezonesRemoved), false, ref lstTimezones, ref sErr, MapTimezone, null, m_lTimezoneDisplayProperties);
                 if (result)
                     result = UpdateGeneric("Time Interval", "timezone_intervals", new RaiseUpdated(RaiseTimezoneIntervalsUpdated), new RaiseRemoved(RaiseTimezoneIntervalsRemoved), false, ref lstTimezoneIntervals, ref sErr, MapTimeZoneInterval);
-                // This line replaces result without checking it first, so it decides whether the
-                // user pull runs even when an earlier table pull failed.
-                result = UpdateCompanies(false, false, ref sErr, ref lstPersonnelTypes, ref lstUsers);
+                // This line runs only when every earlier table pull succeeded, and its result
+                // decides whether the user pull runs.
+                if (result)
+                    result = UpdateCompanies(false, false, ref sErr, ref lstPersonnelTypes, ref lstUsers);
 
 
                 if (result)

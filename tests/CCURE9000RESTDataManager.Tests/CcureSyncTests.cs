@@ -119,6 +119,10 @@ public class CcureSyncTests : IDisposable
         Assert.Null(Scalar(pairs + "'CCURE_9000_G2'"));
         Assert.Equal("Staff Doors:Pat", Scalar(pairs + "'CCURE_9000_G1'"));
         Assert.Equal("Lab Doors:Ana", Scalar(pairs + "'CCURE_9000_G3'"));
+
+        // A partial pull brings only changed pairs, so the unchanged ones stay.
+        Assert.True(dm.UpdateSingleTable(null, LISTS.groups_users, true, ref sErr, ref oPrevious), sErr);
+        Assert.Equal("Staff Doors:Pat", Scalar(pairs + "'CCURE_9000_G1'"));
     }
 
     [Fact]
