@@ -152,8 +152,7 @@ namespace VelocityDoorGroups.Doors
         }
 
         /// <summary>
-        /// The door list is loaded on first use, so a group opened only to rename it never reads
-        /// its doors.
+        /// The door list is loaded on first use, or when an existing group is saved.
         /// </summary>
         public IEnumerator<IDoorGroupDoor> Doors
         {
@@ -354,6 +353,12 @@ namespace VelocityDoorGroups.Doors
                                     _DoorFunctions.VelocityClient.SendMessage("Deleted", "Door Group", _DoorGroupID.ToString(), _DoorGroupName, 1056);
                                 }
                             }
+                            else
+                            {
+                                _ModifyResult.FailMessage = "Unable to delete door group. There were locks on relevant user credentials and/or function groups.";
+                                _ModifyResult.Success = false;
+                                return _ModifyResult;
+                            }
 
                             ReleaseLocks(command);
                             _DoorFunctions.ReleaseComponent(DoorGroupComponentType, _DoorGroupID, "");
@@ -489,6 +494,8 @@ namespace VelocityDoorGroups.Doors
 
                 if (!_IsNew)
                 {
+                    if (!_CollectionInit) InitializeDGDoorCollection();
+
                     // When the doors and zone settings are unchanged, only the group row is
                     // written and no controller download is queued.
                     if (!AccessZoneChanged(command))
