@@ -42,38 +42,42 @@ namespace VelocityDoorGroups.Doors
             //Open connection, database: velocity, for reading
             ISQLConnect isqConn = dFunctions.GetConnection();
 
-            //Open command
-            SqlCommand sqlCmd = isqConn.Connection.CreateCommand();
-            sqlCmd.CommandText = "Select * From [DoorGroupDoors] Where [DoorGroupDoorsID] = " + iDoorGroupDoorId.ToString();
-
-            SqlDataReader sqlDReader = sqlCmd.ExecuteReader();
-
-            // If no row matches, the constructor throws VelocityException. So a constructed
-            // existing door always has IsNew false and a real ID.
-            if (sqlDReader.HasRows)
+            SqlDataReader sqlDReader = null;
+            try
             {
-                // If more than one row matched, the values from the last row read would win.
-                while (sqlDReader.Read())
+                //Open command
+                SqlCommand sqlCmd = isqConn.Connection.CreateCommand();
+                sqlCmd.CommandText = "Select * From [DoorGroupDoors] Where [DoorGroupDoorsID] = " + iDoorGroupDoorId.ToString();
+
+                sqlDReader = sqlCmd.ExecuteReader();
+
+                // If no row matches, the constructor throws VelocityException. So a constructed
+                // existing door always has IsNew false and a real ID.
+                if (sqlDReader.HasRows)
                 {
-                    //Set properties to values
-                    _DoorGroupID = int.Parse(sqlDReader["DoorGroupID"].ToString());
-                    _Reader = new Reader(int.Parse(sqlDReader["ReaderID"].ToString()), dFunctions);
-                    this.TimeZone = new VelocityDoorGroups.TimeZones.TimeZone(int.Parse(sqlDReader["GenericTimeZoneID"].ToString()), dFunctions);
+                    // If more than one row matched, the values from the last row read would win.
+                    while (sqlDReader.Read())
+                    {
+                        //Set properties to values
+                        _DoorGroupID = int.Parse(sqlDReader["DoorGroupID"].ToString());
+                        _Reader = new Reader(int.Parse(sqlDReader["ReaderID"].ToString()), dFunctions);
+                        this.TimeZone = new VelocityDoorGroups.TimeZones.TimeZone(int.Parse(sqlDReader["GenericTimeZoneID"].ToString()), dFunctions);
+                    }
+
+                    _DoorGroupDoorID = iDoorGroupDoorId;
+                    _IsNew = false;
                 }
-
-                // The reader and the connection are released on both branches, before the fields
-                // are stored or the exception is thrown.
-                sqlDReader.Close();
-                dFunctions.ReleaseConnection(isqConn);
-
-                _DoorGroupDoorID = iDoorGroupDoorId;
-                _IsNew = false;
+                else
+                {
+                    throw new VelocityException("Door Group Door ID [" + iDoorGroupDoorId.ToString() + "] does not exist.");
+                }
             }
-            else
+            finally
             {
-                sqlDReader.Close();
+                // The reader and the connection are released on every path.
+                if (sqlDReader != null)
+                    sqlDReader.Close();
                 dFunctions.ReleaseConnection(isqConn);
-                throw new VelocityException("Door Group Door ID [" + iDoorGroupDoorId.ToString() + "] does not exist.");
             }
         }
 
