@@ -336,6 +336,7 @@ namespace VelocityDoorGroups.MasterDoors
                 // through to the failed result below.
                 if (MasterDoorGroupSupport.LockMasterDoorGroup(_DoorFunctions, _MasterDoorGroupID))
                 {
+                    bComponentGranted = true;
                     int UsersAffected = 0;
                     int FunctionGroupsAffected = 0;
 
@@ -526,10 +527,13 @@ namespace VelocityDoorGroups.MasterDoors
                 }
                 ResetResults();
                 UtilityFunctions.LogInfo("Validating Master Door Group '{0}' name......", _MasterDoorGroupName);
-                // The return value is not checked. An empty or overlong name only sets FailMessage
-                // and continues, while a duplicate name throws.
-                ValidateMasterDoorGroupName(command);
+                // An empty or overlong name sets FailMessage and returns the failed result, while
+                // a duplicate name throws.
+                if (!ValidateMasterDoorGroupName(command))
+                    return this._ModifyResult;
                 UtilityFunctions.LogInfo("Master Door Group Name '{0}' valid!", _MasterDoorGroupName);
+                if (!_IsNew && !_CollectionInit)
+                    InitializeDoorGroupCollection();
                 sDoorGroupList = BuildDoorGroupList();
 
 
@@ -553,6 +557,7 @@ namespace VelocityDoorGroups.MasterDoors
 
                 // Must run before CheckZoneAvailability, CheckFGIndexSlotAvailability and
                 // SetMasterAccessZoneData, which all read _AfterMAZ.
+                this._AfterMAZ.Clear();
                 BuildAfterMasterAccessZone(command, sDoorGroupList);
                 
                 CheckZoneAvailability(command);
@@ -1234,7 +1239,7 @@ namespace VelocityDoorGroups.MasterDoors
                         continue;
 
 
-                    bFound = false;
+                    bFound = true;
                     for (int j = 0; j < iOriginalLength; j++)
                     {
                         // Only this group's own earlier zone on the controller is looked at. If
