@@ -692,13 +692,21 @@ namespace VelocityDoorGroups.MasterDoors
                     dgMasterDoorGroup.BuildAfterMasterAccessZone(cmd);
 
                     // Lock the credentials and function groups of the master door group.
-                    ObtainLocks(dFunctions, dgMasterDoorGroup.MasterDoorGroupID, dgMasterDoorGroup.MasterDoorGroupName);
+                    if (!ObtainLocks(dFunctions, dgMasterDoorGroup.MasterDoorGroupID, dgMasterDoorGroup.MasterDoorGroupName))
+                    {
+                        throw new Exception(string.Format("Unable to obtain credential and function group locks for Master Door Group [ID={0}] '{1}'.", dgMasterDoorGroup.MasterDoorGroupID, dgMasterDoorGroup.MasterDoorGroupName));
+                    }
 
-                    // Build Access Zones.
-                    dgMasterDoorGroup.SetMasterAccessZoneData(cmd);
-
-                    // Release the locks on the credentials and function groups.
-                    ReleaseLocks(dFunctions, dgMasterDoorGroup.MasterDoorGroupID, dgMasterDoorGroup.MasterDoorGroupName);
+                    try
+                    {
+                        // Build Access Zones.
+                        dgMasterDoorGroup.SetMasterAccessZoneData(cmd);
+                    }
+                    finally
+                    {
+                        // Release the locks on the credentials and function groups.
+                        ReleaseLocks(dFunctions, dgMasterDoorGroup.MasterDoorGroupID, dgMasterDoorGroup.MasterDoorGroupName);
+                    }
                 }
 
                 // Optimize the transactions
@@ -787,10 +795,9 @@ namespace VelocityDoorGroups.MasterDoors
                 SqlDataReader sdr = cmd.ExecuteReader();
                 while (sdr.Read())
                 {
-                    // A new transaction starts only when this row's ControllerID or its DeviceType
-                    // has not appeared in an earlier row. The two lists are checked separately,
-                    // and rows arrive ordered by ControllerID, then DeviceType.
-                    if (!alControllers.Contains(sdr["ControllerID"]) || !alDeviceTypes.Contains(sdr["DeviceType"]))
+                    // A new transaction starts when this row's ControllerID and DeviceType differ
+                    // from the last pair begun. Rows arrive ordered by ControllerID, then DeviceType.
+                    if (alControllers.Count == 0 || !alControllers[alControllers.Count - 1].Equals(sdr["ControllerID"]) || !alDeviceTypes[alDeviceTypes.Count - 1].Equals(sdr["DeviceType"]))
                     {
                         iTransactionId = dFunctions.VelocityClient.BeginTransaction();
                         alControllers.Add(sdr["ControllerID"]);
