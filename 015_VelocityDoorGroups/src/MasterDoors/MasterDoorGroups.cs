@@ -101,8 +101,9 @@ namespace VelocityDoorGroups.MasterDoors
         /// <returns></returns>
         public IEnumerator GetEnumerator()
         {
-            // The collection is its own enumerator, so all callers share one cursor. A second
-            // foreach continues from wherever the last one stopped unless Reset is called first.
+            // The collection is its own enumerator, so all callers share one cursor. The cursor
+            // is reset here so that each foreach starts from the first entry.
+            Reset();
             return this;
         }
 
