@@ -23,44 +23,46 @@ namespace VelocityDoorGroups.TimeZones
             System.Data.SqlClient.SqlDataReader myReader = null;
 
             ISQLConnect myConnect = dFunctions.GetConnection();
-
-            command = myConnect.Connection.CreateCommand();
-            command.CommandText = "Select * From GenericTimeZones Where [GenericTimeZoneID] = " + iTimeZoneID.ToString();
-            command.CommandType = System.Data.CommandType.Text;
-            myReader = command.ExecuteReader();
-
-            if (myReader.HasRows)
+            try
             {
-                while (myReader.Read())
+                command = myConnect.Connection.CreateCommand();
+                command.CommandText = "Select * From GenericTimeZones Where [GenericTimeZoneID] = " + iTimeZoneID.ToString();
+                command.CommandType = System.Data.CommandType.Text;
+                myReader = command.ExecuteReader();
+
+                if (myReader.HasRows)
                 {
-                    _Name = myReader[@"Name"].ToString();
+                    while (myReader.Read())
+                    {
+                        _Name = myReader[@"Name"].ToString();
 
-                    // Throws when Type is not an integer. The connection is then never released
-                    // and stays marked Used.
-                    nTZType = int.Parse(myReader[@"Type"].ToString());
+                        // Throws when Type is not an integer. The reader is then closed and the
+                        // connection released before the exception propagates.
+                        nTZType = int.Parse(myReader[@"Type"].ToString());
 
-                    if (nTZType == 0)
-                    {
-                        _TimeZoneType = TimeZoneType.STANDARD;
+                        if (nTZType == 0)
+                        {
+                            _TimeZoneType = TimeZoneType.STANDARD;
+                        }
+                        else if (nTZType == 1)
+                        {
+                            _TimeZoneType = TimeZoneType.MASTER;
+                        }
+                        else if (nTZType == 2)
+                        {
+                            _TimeZoneType = TimeZoneType.GRAND_MASTER;
+                        }
                     }
-                    else if (nTZType == 1)
-                    {
-                        _TimeZoneType = TimeZoneType.MASTER;
-                    }
-                    else if (nTZType == 2)
-                    {
-                        _TimeZoneType = TimeZoneType.GRAND_MASTER;
-                    }
+
+                    _TimeZoneID = iTimeZoneID;
                 }
-
-                myReader.Close();
-                dFunctions.ReleaseConnection(myConnect);
-
-                _TimeZoneID = iTimeZoneID;
             }
-            else
+            finally
             {
-                myReader.Close();
+                if (myReader != null)
+                {
+                    myReader.Close();
+                }
                 dFunctions.ReleaseConnection(myConnect);
             }
         }
