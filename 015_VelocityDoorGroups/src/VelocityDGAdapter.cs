@@ -238,10 +238,10 @@ namespace VelocityDoorGroups
             System.Data.SqlClient.SqlCommand SQLCmd = oConn.Connection.CreateCommand();
             SQLCmd.CommandText = sSQLQuery;
             SQLCmd.CommandType = System.Data.CommandType.Text;
-            // The command runs after its connection has been handed back to the pool, so it
-            // depends on that connection still being open.
+            // The command runs before its connection is handed back to the pool.
+            int iCount = Int32.Parse(SQLCmd.ExecuteScalar().ToString());
             _DoorFunctions.ReleaseConnection(oConn);
-            return Int32.Parse(SQLCmd.ExecuteScalar().ToString());
+            return iCount;
         }
 
         #endregion
