@@ -238,6 +238,10 @@ namespace Solrovia.GMS_API.GMS_Legacy.Files
 						"\\" + GmsIniFolder +
 						"\\" + "GMS32_common.ini";
 					break;
+				case GMS_FILE_TYPE.CDFTemplate:
+					path=GetPathInFolder(GMSMonitor.GetInstance().ActiveServerSharePath + "\\" + 
+						GmsCdfFolder, FileName);
+					break;
 				case GMS_FILE_TYPE.AnyFile:
 					path=GetPathInFolder(GMSMonitor.GetInstance().ActiveServerSharePath + "\\" + GmsRoot, FileName);
 					break;
