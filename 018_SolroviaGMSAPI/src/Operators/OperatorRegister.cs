@@ -96,6 +96,10 @@ namespace Solrovia.GMS_API.Operators
 					string message = string.Format("Failed in GetCurrentOperator: {0}", e.Message);
 					throw new ApplicationException(message);
 				}
+				if(nBytesRead != nItemSize)
+				{
+					throw new ApplicationException("OPERATOR.CFG record could not be read");
+				}
 				// The buffer is pinned while the existing instance is filled field by field from
 				// the packed layout.
 				fixed(void * buf = localBuffer) Marshal.PtrToStructure((IntPtr)buf, gmsOperatorInfo);
