@@ -58,12 +58,12 @@ namespace Solrovia.GMS_API.Web2GMS
         {
             m_operatorID = operatorID;
 
-            lock (this)
+            lock (typeof(WebToGms_Command))
             {
                 // The file name is a non-negative hash of the current time with the running
                 // counter appended, e.g. hash 123456 and counter 7 give "1234567". The lock is on
-                // this instance, so two commands built at once on different threads can still read
-                // the same counter value.
+                // the type, so two commands built at once on different threads read different
+                // counter values.
                 m_timestamp = ( (ulong)DateTime.Now.GetHashCode()).ToString() + m_commandsCounter.ToString();
                 // The counter is static and only ever grows, so within one process two commands
                 // with an equal time hash still get different names. Past uint.MaxValue it wraps
