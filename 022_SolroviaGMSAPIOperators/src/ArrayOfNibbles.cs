@@ -56,7 +56,7 @@ namespace Solrovia.GMS_API.Operators
 		}
 		public ArrayOfNibbles( byte[] v )
 		{
-			bytes = new byte[v.Length*2];
+			bytes = new byte[v.Length];
 			int j = 0;
 			for( int i=0; i<v.Length; i++ )
 			{
