@@ -6,7 +6,7 @@ namespace Solrovia.GMS_API.Operators
 	/// Values are stored least significant byte first. Nibble 2k is the low half of byte k and
 	/// nibble 2k+1 the high half. Example: uint 0xA5 gives nibbles 5, A, 0, 0.
 	/// </summary>
-	internal class ArrayOfNibbles
+	[Serializable] internal class ArrayOfNibbles
 	{
 		private byte[] bytes;
 

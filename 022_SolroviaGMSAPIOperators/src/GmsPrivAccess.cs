@@ -18,7 +18,7 @@ namespace Solrovia.GMS_API.Operators
 	/// Wraps one nibble value. Each Can method tests a single bit, so none implies another; edit
 	/// without view is possible.
 	/// </summary>
-	public class OperatorPrivilege
+	[Serializable] public class OperatorPrivilege
 	{
 		private byte m_value;
 
