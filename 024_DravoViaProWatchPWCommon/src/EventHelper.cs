@@ -160,7 +160,7 @@ namespace DravoVia.ProWatch.PWCommon
             logDev.Location = dr["LOCATION"].ToString();
             pwEvent.LogicalDevice = logDev;      
             PwCard card = new PwCard();
-            card.CardNumber = (string)dr["CARDNO"];
+            card.CardNumber = dr["CARDNO"].ToString();
             string statcode = dr["STAT_COD"].ToString();  
             if (!String.IsNullOrEmpty(statcode))  
                 switch (statcode)                

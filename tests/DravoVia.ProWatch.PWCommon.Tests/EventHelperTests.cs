@@ -105,5 +105,9 @@ public class EventHelperTests
         Assert.Equal(PwCard.pwCardStatus.pwValid, pwEvent.Card.CardStatus);
         Assert.Equal(DateTime.MinValue, pwEvent.Card.IssueDate);
         Assert.Null(pwEvent.Card.Company.CompanyID);
+
+        // A door or panel alarm carries no card.
+        row["CARDNO"] = DBNull.Value;
+        Assert.Equal("", EventHelper.FormatServerEvent(row).Card.CardNumber);
     }
 }
