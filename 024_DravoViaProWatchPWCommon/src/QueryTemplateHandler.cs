@@ -545,7 +545,7 @@ namespace DravoVia.ProWatch.PWCommon
 
                 for (int i = 0; i < array.Count(); i++)
                 {
-                    if (!string.IsNullOrEmpty(value))
+                    if (!string.IsNullOrEmpty(array[i]))
                     {
 
                         if (firstFlag)

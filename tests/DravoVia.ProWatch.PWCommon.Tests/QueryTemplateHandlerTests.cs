@@ -18,6 +18,9 @@ public class QueryTemplateHandlerTests
         Assert.Contains("WHERE CARDSTATUS.DESCRP LIKE 'Active' AND DATEDIFF(dd,ISSUE_DATE,GETDATE()) <= 30", filter);
         Assert.Contains("BADGE.LNAME LIKE '%O''Neil%'", filter);
         Assert.Equal(string.Empty, QueryTemplateHandler.FormSqlFilter("unknown", new[] { "x" }));
+
+        // An empty part of the free-form text adds no condition that matches every badge.
+        Assert.DoesNotContain("'%%'", QueryTemplateHandler.FormSqlFilter(ExtendedSearch, new[] { "Smith;", "", "", "", "", "", "" }));
     }
 
     [Fact]
