@@ -431,6 +431,10 @@ namespace DravoVia.ProWatch.PWCommon
                 // input.
                 tnImage.Save(thumbnail, photo.RawFormat);
                 thumbnailBlob = thumbnail.ToArray();
+                tnImage.Dispose();
+                thumbnail.Dispose();
+                photo.Dispose();
+                ms.Dispose();
 
             }
             else
