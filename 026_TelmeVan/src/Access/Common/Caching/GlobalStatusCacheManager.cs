@@ -202,11 +202,9 @@ namespace TelmeVan.Access.Common.Caching
                 }
             }
 
-            // When the key is cached, Read returns the stored instance, so these entries are
-            // appended to that instance's list. Otherwise they go to a new Unknown/Unknown object.
-            statusObject.StatusList.AddRange(statusList);
-
-            return statusObject;
+            // These entries go to a new object that carries the statuses Read returns, so the
+            // stored instance is not changed. A key that is not cached gives Unknown/Unknown.
+            return new GlobalStatusObject(statusObject.StatusOne, statusObject.StatusTwo, statusList);
         }
 
         public static GlobalStatusObject GetRolledUpControlPointGroupStatus(GlobalStatusCacheKey key)
