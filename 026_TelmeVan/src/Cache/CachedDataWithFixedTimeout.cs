@@ -30,11 +30,14 @@ namespace TelmeVan.Cache {
 
         private T GetData() {
             return DoActionIfCacheIsDirty(() => {
-                // The expiry moves before the fetch runs. With 30 seconds, a load at time t is
-                // served until t+30. If the fetch throws, the previous value (default of T before
+                // The expiry moves once the fetch has finished. With 30 seconds, a load finishing at
+                // time t is served until t+30. If the fetch throws, the previous value (default of T before
                 // any success) is returned until then.
-                _nextDataTime = DateTime.Now + _timeout;
-                _lastData = _getDataAction.Invoke();
+                try {
+                    _lastData = _getDataAction.Invoke();
+                } finally {
+                    _nextDataTime = DateTime.Now + _timeout;
+                }
             });
         }
 
