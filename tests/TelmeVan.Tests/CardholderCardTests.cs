@@ -1,3 +1,4 @@
+using System.Linq;
 using TelmeVan.Cardholders;
 using Xunit;
 
@@ -20,6 +21,22 @@ namespace TelmeVan.Tests
 
                 Assert.Null(Cardholder_Card.Read(1001));
                 Assert.Equal(7, Cardholder_Card.Read(1002).CardHolder_ID);
+            }
+        }
+
+        [Fact]
+        public void DeletingAHoldersCardKeepsTheSameNumberOfAnotherHolder()
+        {
+            using (CardholdersDataContextWrapper.UseMemoryContext())
+            {
+                var db = CardholdersDataContextWrapper.DataContext;
+                db.Cardholder_Cards.InsertOnSubmit(new Cardholder_Card { Card_Number = 1001, CardHolder_ID = 7 });
+                db.Cardholder_Cards.InsertOnSubmit(new Cardholder_Card { Card_Number = 1001, CardHolder_ID = 8 });
+                db.SubmitChanges();
+
+                new Cardholder_Card { Card_Number = 1001, CardHolder_ID = 8 }.Delete();
+
+                Assert.Equal(new long[] { 7 }, db.Cardholder_Cards.Where(c => c.Card_Number == 1001).Select(c => c.CardHolder_ID));
             }
         }
     }

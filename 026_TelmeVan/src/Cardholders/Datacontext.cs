@@ -1002,11 +1002,21 @@ public class Cardholder_Card : INotifyPropertyChanging, INotifyPropertyChanged
 	}
 	
 	/// <summary>
-	/// Goes through the static overload, which matches on Card_Number alone.
+	/// Matches on both Card_Number and CardHolder_ID, so only this holder's card is removed.
 	/// </summary>
 	public void Delete()
 	{
-		Delete(Card_Number);
+		long cardNumber = Card_Number;
+		long cardholderId = CardHolder_ID;
+		using (var db = CardholdersDataContextWrapper.DataContext)
+		{
+			var card = db.Cardholder_Cards.FirstOrDefault(c => c.Card_Number == cardNumber && c.CardHolder_ID == cardholderId);
+			if (card != null)
+			{
+				db.Cardholder_Cards.DeleteOnSubmit(card);
+				db.SubmitChanges();
+			}
+		}
 	}
 
 	/// <summary>
@@ -1050,7 +1060,7 @@ public class Cardholder_Card : INotifyPropertyChanging, INotifyPropertyChanged
 	}
 
 	/// <summary>
-	/// Does nothing when no card has this number. Otherwise it clears the flag on the holder's
+	/// Does nothing when the holder has no card with this number. Otherwise it clears the flag on the holder's
 	/// other cards and sets it on the found card. Everything is saved in one SubmitChanges, which
 	/// runs in one transaction, so the holder is never left with two primaries from this call.
 	/// Example: holder 7 has cards 100, 200 and 300, with 200 primary. SetPrimary(300, 7) leaves
@@ -1060,7 +1070,7 @@ public class Cardholder_Card : INotifyPropertyChanging, INotifyPropertyChanged
 	{
 		using (var db = new CardholdersDataContext(AppContext.One.Settings.CardholdersDBConnStr))
 		{
-			var card = db.Cardholder_Cards.FirstOrDefault(c => c.Card_Number == cardNumber);
+			var card = db.Cardholder_Cards.FirstOrDefault(c => c.Card_Number == cardNumber && c.CardHolder_ID == cardholderId);
 			if (card != null)
 			{
 				// The two filters combine as AND: every card of this holder except the chosen
