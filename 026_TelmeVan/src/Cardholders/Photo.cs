@@ -309,10 +309,8 @@ namespace TelmeVan.Cardholders
                     {
                         byte[] imageBack = imageBytes.ToArray();
 
-                        using (MemoryStream ms = new MemoryStream(imageBack))
-                        {
-                            sysImage = sys.Image.FromStream(ms);
-                        }    
+                        MemoryStream ms = new MemoryStream(imageBack);
+                        sysImage = sys.Image.FromStream(ms);
                     }
                     catch(Exception)
                     {}                    
@@ -604,7 +602,7 @@ namespace TelmeVan.Cardholders
 
         public static RasterImage CreateThumbnail(RasterImage sourceImage, sys.Size maxSize)
         {
-            RasterImage child = new RasterImage(RasterMemoryFlags.Conventional, 64, 64, sourceImage.BitsPerPixel, sourceImage.Order, sourceImage.ViewPerspective, sourceImage.GetPalette(), IntPtr.Zero, 0);
+            RasterImage child = new RasterImage(RasterMemoryFlags.Conventional, maxSize.Width, maxSize.Height, sourceImage.BitsPerPixel, sourceImage.Order, sourceImage.ViewPerspective, sourceImage.GetPalette(), IntPtr.Zero, 0);
             return sourceImage.ScaleToFit(child, true, true, sys.Color.White);
         }
 
