@@ -31,6 +31,14 @@ namespace TelmeVan.Collections
 
 		protected ExceptionCollectionException(SerializationInfo info, StreamingContext context) : base(info, context)
 			{
+			_list = (List<Exception>)info.GetValue("ExceptionCollection", typeof(List<Exception>)) ?? new List<Exception>();
+			}
+
+		[SecurityPermission(SecurityAction.Demand, SerializationFormatter = true)]
+		public override void GetObjectData(SerializationInfo info, StreamingContext context)
+			{
+			base.GetObjectData(info, context);
+			info.AddValue("ExceptionCollection", _list);
 			}
 
     #region Properties
