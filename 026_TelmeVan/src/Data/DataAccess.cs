@@ -277,6 +277,7 @@ namespace TelmeVan.Data
                             {
                                 System.Diagnostics.Trace.WriteLine("System.Data.DBConcurrencyException Error");
                                 System.Diagnostics.Trace.WriteLine("Source:" + ex.Source + ", Description:" + ex.Message);
+                                throw;
                             }
                             catch (Exception ex)
                             {
@@ -495,7 +496,7 @@ namespace TelmeVan.Data
                 {
                     var dataType = row[SpColumnsTypeName].ToString().ToLower();
                     var columnName = row[SpColumnsColumnName].ToString();
-                    var defaultValue = String.Empty;
+                    string defaultValue = null;
                     switch (dataType)
                     {
                         case "bit":
@@ -511,17 +512,17 @@ namespace TelmeVan.Data
                         case "nchar":
                         case "varchar":
                         case "nvarchar":
-                            defaultValue = row[SpColumnsColumnDef].ToString()
-                                   .Replace("(", String.Empty)
-                                   .Replace(")", String.Empty);
-                            var firstQuoteLoc = defaultValue.IndexOf('\'');
-                            defaultValue = defaultValue.Remove(firstQuoteLoc, 1);
-                            var lastQuoteLoc = defaultValue.LastIndexOf('\'');
-                            defaultValue = defaultValue.Remove(lastQuoteLoc, 1);
-                            defaultValue = defaultValue.Replace("''", "'");
+                            var literal = row[SpColumnsColumnDef].ToString().Trim('(', ')');
+                            var firstQuoteLoc = literal.IndexOf('\'');
+                            var lastQuoteLoc = literal.LastIndexOf('\'');
+                            if (firstQuoteLoc >= 0 && firstQuoteLoc <= 1 && lastQuoteLoc > firstQuoteLoc && lastQuoteLoc == literal.Length - 1)
+                            {
+                                defaultValue = literal.Substring(firstQuoteLoc + 1, lastQuoteLoc - firstQuoteLoc - 1).Replace("''", "'");
+                            }
                             break;
                     }
-                    dataSetToAddTableTo.Tables[tableName].Columns[columnName].DefaultValue = defaultValue;
+                    if (defaultValue != null)
+                        dataSetToAddTableTo.Tables[tableName].Columns[columnName].DefaultValue = defaultValue;
                 }
             }
         }
