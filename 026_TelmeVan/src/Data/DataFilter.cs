@@ -35,7 +35,7 @@ namespace TelmeVan.Data
                 // Split the table name into the schema and table name.
                 char[] delimiter = CHAR_DELIMITER.ToCharArray();    // delimiter between schema and table_name
                 string[] split = value.Split(delimiter,2);          // only split once, for schema & table_name
-                m_sTablename = split[0];
+                m_sTablename = split[split.Length - 1];
             }
 			get {return m_sTablename;}
 		}
