@@ -57,7 +57,7 @@ namespace TelmeVan.Data
                 // systypes names are matched to SqlDbType members ignoring case; a name with no
                 // member is skipped.
                 List<String> sqlDbTypeNamesSupported = new List<string>(Enum.GetNames(typeof(SqlDbType)));
-                _dataTypes = new List<SqlDbTypeExtended>();
+                List<SqlDbTypeExtended> dataTypes = new List<SqlDbTypeExtended>();
 
                 // Always reads from the system database in the application settings; a failure to
                 // connect or query throws out of Enumerate.
@@ -84,7 +84,7 @@ namespace TelmeVan.Data
                                     short? prec = 0;
                                     if (!reader.IsDBNull(3)) prec = reader.GetInt16(3);
 
-                                    _dataTypes.Add(new SqlDbTypeExtended(baseType, isVariable, length, prec));
+                                    dataTypes.Add(new SqlDbTypeExtended(baseType, isVariable, length, prec));
                                 }
                             }
                             reader.Close();
@@ -92,6 +92,7 @@ namespace TelmeVan.Data
                     }
 
                 }
+                _dataTypes = dataTypes;
             }
             return _dataTypes;
         }
