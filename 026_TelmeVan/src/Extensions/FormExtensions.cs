@@ -10,9 +10,8 @@ namespace TelmeVan.Extensions
         public static System.Windows.Forms.DialogResult ShowDialog(this Form f, Form mdiParent, FormStartPosition startupPosition)
         {
             f.StartPosition = startupPosition;
-            f.MdiParent = mdiParent;
 
-            return f.ShowDialog();
+            return f.ShowDialog(mdiParent);
         }
 
         /// <summary>
