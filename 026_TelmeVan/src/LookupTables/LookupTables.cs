@@ -32,6 +32,11 @@ namespace TelmeVan.LookupTables
             private T[] _cached;
 
             /// <summary>
+            /// Guards the culture ID and the cached objects so they are read and replaced together.
+            /// </summary>
+            private readonly object _sync = new object();
+
+            /// <summary>
             /// Initializes a new instance of the <see cref="CultureCache{T}"/> class.
             /// </summary>
             public CultureCache(Func<T[]> creator)
@@ -48,15 +53,20 @@ namespace TelmeVan.LookupTables
                 // Rebuilds only when the adjusted LCID of the current UI culture differs from the
                 // cached one. _cultureId starts at zero, so the first call builds for any culture
                 // whose adjusted ID is non-zero.
-                if (this._cultureId != Thread.CurrentThread.CurrentUICulture.AdjustedLCID())
+                lock (this._sync)
                 {
-                    this._cultureId = Thread.CurrentThread.CurrentUICulture.AdjustedLCID();
-                    // The creator takes no culture argument. It must read the current UI culture
-                    // itself for its result to match the ID stored above.
-                    this._cached = this._creator();
-                }
+                    var cultureId = Thread.CurrentThread.CurrentUICulture.AdjustedLCID();
+                    if (this._cultureId != cultureId)
+                    {
+                        // The creator takes no culture argument. It must read the current UI culture
+                        // itself for its result to match the ID stored below.
+                        var cached = this._creator();
+                        this._cached = cached;
+                        this._cultureId = cultureId;
+                    }
 
-                return this._cached;
+                    return this._cached;
+                }
             }
         }
     }
