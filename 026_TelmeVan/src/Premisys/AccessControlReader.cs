@@ -416,9 +416,8 @@ namespace TelmeVan.Premisys
             var acr = Read(acrID);
 
             // A null SCP_ID never equals a controller ID, so such a reader ends in an empty
-            // result. Read returns null for an unknown acrID, and this lambda then throws as soon
-            // as any controller exists.
-            var controller = scps.FirstOrDefault(scp => scp.SCP_ID == acr.SCP_ID);
+            // result. Read returns null for an unknown acrID, which also gives an empty result.
+            var controller = acr == null ? null : scps.FirstOrDefault(scp => scp.SCP_ID == acr.SCP_ID);
             if (controller != null)
             {
                 var controllerNode = nodes.FirstOrDefault(n => n.NameSpace_ID == (short) Node.NamespaceID.eScp && n.Node_ID == controller.SCP_ID);
@@ -573,9 +572,9 @@ namespace TelmeVan.Premisys
 		    var isDoor = false;
 			using (PremisysDataContext dataContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 			{
-			    // This counts configurations up to 2 only, while the instance IsDoor accepts
-			    // anything below 4. A reader with configuration 3 is a door there but false here.
-			    var count = dataContext.AccessControlReaders.Where(acr => acr.ACR_ID == acrId).Where(acr => acr.Reader_Cfg_ID <= 2).Count();
+			    // Matches configurations below 4, the same range as the instance IsDoor and the
+			    // eDoor branch of NamespaceId.
+			    var count = dataContext.AccessControlReaders.Where(acr => acr.ACR_ID == acrId).Where(acr => acr.Reader_Cfg_ID < 4).Count();
 			    if (count == 1)
 			    {
 			        isDoor = true;
