@@ -462,6 +462,11 @@ namespace TelmeVan.Premisys
         {
             AccessGroup accessGroup = AccessGroup.Read(accessGroupId);
 
+            if (accessGroup == null)
+            {
+                return new List<TimeZone>();
+            }
+
             return accessGroup.TimeZones();
         }
 
