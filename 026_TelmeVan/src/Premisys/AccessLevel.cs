@@ -137,7 +137,8 @@ namespace TelmeVan.Premisys
                 }
 
             }
-            AppContext.One.Logger.ServerLog(String.Format("The AccessLevel (ID={0}) is created.", result.AccessLvl_ID), TelmeVan.Logging.Category.DataUpdate);
+            if (result != null)
+                AppContext.One.Logger.ServerLog(String.Format("The AccessLevel (ID={0}) is created.", result.AccessLvl_ID), TelmeVan.Logging.Category.DataUpdate);
             return result;
         }
         /// <summary>
