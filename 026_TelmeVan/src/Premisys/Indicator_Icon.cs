@@ -145,17 +145,17 @@ namespace TelmeVan.Premisys
             using (PremisysDataContext db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
                 // Every row selected has Point_Node_ID equal to PointNodeId, so each dictionary
-                // holds at most that one key. Two rows linking it in the same namespace make
-                // ToDictionary or Add throw.
+                // holds at most that one key. Several rows linking it in the same namespace
+                // collapse into that one key.
                 var acrData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == 70).ToList()
                               join acr in db.AccessControlReaders on pointnode.Point_Node_ID equals acr.ACR_ID
                               select new { pointnode, acr };
-                Dictionary<short, AccessControlReader> acrDict = acrData.ToDictionary(acrpoint => acrpoint.pointnode.Point_Node_ID, acrpoint => acrpoint.acr);
+                Dictionary<short, AccessControlReader> acrDict = acrData.GroupBy(acrpoint => acrpoint.pointnode.Point_Node_ID).ToDictionary(g => g.Key, g => g.First().acr);
 
                 var monitorPointData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == 27).ToList()
                                        join monitorPoint in db.MonitorPoints on pointnode.Point_Node_ID equals monitorPoint.MonitorPoint_ID
                                        select new { pointnode, monitorPoint };
-                Dictionary<short, MonitorPoint> monitorPointDict = monitorPointData.ToDictionary(mppoint => mppoint.pointnode.Point_Node_ID, mppoint => mppoint.monitorPoint);
+                Dictionary<short, MonitorPoint> monitorPointDict = monitorPointData.GroupBy(mppoint => mppoint.pointnode.Point_Node_ID).ToDictionary(g => g.Key, g => g.First().monitorPoint);
 
                 Dictionary<short, Node> rackDict = new Dictionary<short, Node>();
                 Dictionary<short, short> rackMPCountDict = new Dictionary<short, short>();
@@ -170,8 +170,8 @@ namespace TelmeVan.Premisys
                         if (rack.Node_ID == rackIndicator.Point_Node_ID)
                         {
                             Cabinet cabinet = Cabinet.Read(rack.Node_ID);
-                            rackMPCountDict.Add(rack.Node_ID, (short)cabinet.MonitorPointDictionary.Count);
-                            rackDict.Add(rackIndicator.Point_Node_ID, rack);
+                            rackMPCountDict[rack.Node_ID] = (short)cabinet.MonitorPointDictionary.Count;
+                            rackDict[rackIndicator.Point_Node_ID] = rack;
                             break;
                         }
                     }
