@@ -465,6 +465,7 @@ namespace TelmeVan.Premisys
                     items = (from globalgroup in db.GlobalActionGroups
                              join actions in db.GlobalActionGroupActions on globalgroup.GlobalActionGroup_ID equals actions.GlobalActionGroup_ID
                              join action in db.GlobalActions on actions.GlobalAction_ID equals action.GlobalAction_ID
+                             where globalgroup.GlobalActionGroup_ID == this.GlobalActionGroup_ID
                              select action).ToList();
                 }
                 return items;
