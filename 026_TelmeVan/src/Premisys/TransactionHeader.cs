@@ -1536,13 +1536,13 @@ namespace TelmeVan.Premisys {
                     // Increase the query execution timeout
                     dc.CommandTimeout = 10 * 60;
 
-                    // BETWEEN includes both bounds. Each bound is passed as .Date, so both are
-                    // midnight at the start of their day. A lastDate of 15:00 gives an upper bound
-                    // of 00:00 on that same day.
+                    // BETWEEN includes both bounds. The lower bound is midnight at the start of
+                    // firstDate's day and the upper bound is the end of lastDate's day, matching
+                    // the window used by Count.
                     dc.ExecuteCommand("DELETE FROM TransactionHeader WHERE Record_Time"
                         + " BETWEEN {0}"
                         + " AND {1}",
-                        firstDate.Date, lastDate.Date
+                        firstDate.Date, lastDate.EndOfDay()
                         );
                 }
                 catch
