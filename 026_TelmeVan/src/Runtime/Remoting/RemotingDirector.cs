@@ -178,7 +178,7 @@ namespace TelmeVan.Runtime.Remoting {
                 if (!_initializedRemotingFromAppConfig) {
                     RemotingConfiguration.Configure(appConfigPath, false);
 
-                    _initializedRemotingProgrammatically = true;
+                    _initializedRemotingFromAppConfig = true;
                 }
             }
         }
