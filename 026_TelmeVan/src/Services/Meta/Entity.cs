@@ -822,10 +822,8 @@ namespace TelmeVan.Services.Meta
         protected override void SetState(IIndexibleValue_get<string, object> provider)
         {
             _servicesServer_ID = SqlParamHelper.GetInt(provider[__ServicesServer.ServicesServerID_Column]);
-            // The Host column is not read here. Every server loaded from a reader or row takes its
-            // host from the ServerOnly_ServicesServerHost setting, so all loaded servers report
-            // the same host.
-            _host = AppContext.One.Settings.ServerOnly_ServicesServerHost;
+            // Each server loaded from a reader or row takes its host from its own Host column.
+            _host = SqlParamHelper.GetString(provider[__ServicesServer.Host_Column]);
             _description = SqlParamHelper.GetString(provider[__ServicesServer.Description_Column]);
         }
 
