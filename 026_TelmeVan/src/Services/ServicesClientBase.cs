@@ -631,6 +631,7 @@ namespace TelmeVan.Services
 					serverRestarted = true;
 					_services = GetServicesProxy();
 					Services.TestConnection();
+					_currentUri = uri;
 				}
 				SetServicesAvailability(ServicesAvailabilityState.Available, serverRestarted);
 			}
