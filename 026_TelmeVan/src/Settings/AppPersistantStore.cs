@@ -167,9 +167,12 @@ namespace TelmeVan.Settings
                 sectionName = reader.IsDBNull(sectionNameColumn) ? string.Empty : reader.GetString(sectionNameColumn);
                 sectionTypeStr = reader.IsDBNull(sectionTypeColumn) ? string.Empty : reader.GetString(sectionTypeColumn);
 
-                // Enum.Parse is case-sensitive and throws on empty or unknown type text. This ends
-                // initialization through the outer catch.
-                sectionType = (ConfigurationSectionType) Enum.Parse(typeof (ConfigurationSectionType), sectionTypeStr);
+                // Empty type text is treated as Unknown and the row is skipped. Enum.Parse is
+                // case-sensitive and throws on unknown type text. This ends initialization through
+                // the outer catch.
+                sectionType = sectionTypeStr == string.Empty
+                  ? ConfigurationSectionType.Unknown
+                  : (ConfigurationSectionType) Enum.Parse(typeof (ConfigurationSectionType), sectionTypeStr);
 
                 if (sectionName != string.Empty && sectionTypeStr != string.Empty && sectionType != ConfigurationSectionType.Unknown)
                 {
