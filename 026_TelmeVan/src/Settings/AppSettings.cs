@@ -259,7 +259,7 @@ namespace TelmeVan.Settings
 
                 return _jpegQualityFactor;
             }
-            set { Premisys.ConfigValue.WriteValue("JPeqQuailtyFactory", value); }
+            set { Premisys.ConfigValue.WriteValue("JPeqQuailtyFactory", value); _jpegQualityFactor = value; }
         }
         #endregion
         #region NavigatorView
