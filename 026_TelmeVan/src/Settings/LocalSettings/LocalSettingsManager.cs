@@ -55,10 +55,6 @@ namespace TelmeVan.Settings.LocalSettings
                 {
                     if (_dictionaryNameToValue.ContainsKey(itemName) == true)
                     {
-                        // Memory is updated before the file is touched. If the load or save below
-                        // fails, memory and file disagree and the failure is only traced.
-                        _dictionaryNameToValue[itemName] = value;
-
                         // The file is reloaded so that other content changed on disk since startup
                         // is kept; only this one attribute is rewritten.
                         XDocument document = XDocument.Load(_pathName);
@@ -70,12 +66,17 @@ namespace TelmeVan.Settings.LocalSettings
 
                             document.Save(_pathName);
                         }
+
+                        // Memory is updated only after the file has been written. If the load or
+                        // save above fails, memory keeps the old value and the failure is rethrown.
+                        _dictionaryNameToValue[itemName] = value;
                     }
                 }
             }
             catch
             {
                 Trace.WriteLine(string.Format("LocalSettingsManager could not update the value for the item:  {0}, to value:  {1}", itemName, value));
+                throw;
             }
         }
 
