@@ -116,6 +116,7 @@ namespace TelmeVan.Settings.StorageProviders
             string connStr = SqlConnectionInfo.CreateConnectionString(sqlDBServer, sqlDBName, sqlDBUserName, sqlDBPassword);
              
             SqlConnection conn = new SqlConnection(connStr);
+            SqlTransaction tran = null;
 
             try
             {
@@ -131,6 +132,8 @@ namespace TelmeVan.Settings.StorageProviders
 
                     // Perform the request
                     conn.Open();
+                    tran = conn.BeginTransaction();
+                    cmd.Transaction = tran;
                     cmd.ExecuteNonQuery();
                 }
 
@@ -139,6 +142,7 @@ namespace TelmeVan.Settings.StorageProviders
                 {
                     // Setup the parameters and their values
                     cmd.CommandType = CommandType.StoredProcedure;
+                    cmd.Transaction = tran;
 
                     SqlParameter param = new SqlParameter("@section_name", SqlDbType.NVarChar);
                     param.Value = this.CurrentSectionName;
@@ -162,10 +166,12 @@ namespace TelmeVan.Settings.StorageProviders
                         param_item_value.Value = de.Value.ToString().Trim();
                         cmd.ExecuteNonQuery();
                     }
+                    tran.Commit();
                 }
             }
             catch (Exception ex)
             {
+                if (tran != null) { try { tran.Rollback(); } catch (Exception) { } }
                 // Unlike Read, the rethrown message also carries the original stack trace.
                 throw new Exception(ex.Message + System.Environment.NewLine + ex.StackTrace);
             }
