@@ -202,14 +202,14 @@ namespace TelmeVan.Settings
         public override string SystemDB_Server
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Server"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Server"] = value; }
+            set { SetWebAppSetting("SystemDB_Server", value); }
         }
 
         [Localizable(false)]
         public override string SystemDB_Database
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Database"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Database"] = value; }
+            set { SetWebAppSetting("SystemDB_Database", value); }
         }
 
         [Localizable(false)]
@@ -218,13 +218,13 @@ namespace TelmeVan.Settings
             // The user name and password are stored encrypted in appSettings. The getter decrypts
             // on every read, and the setter encrypts before storing.
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_UserName"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_UserName"] = EncryptString(value); }
+            set { SetWebAppSetting("SystemDB_UserName", EncryptString(value)); }
         }
         [Localizable(false)]
         public override string SystemDB_Password
         {
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Password"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["SystemDB_Password"] = EncryptString(value); }
+            set { SetWebAppSetting("SystemDB_Password", EncryptString(value)); }
         }
         public ISqlConnectionInfo CardholdersDBConnectionInfo { get { throw new NotImplementedException(); } }
         /// <summary>
@@ -259,25 +259,25 @@ namespace TelmeVan.Settings
         public override string CardholdersDB_Server
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Server"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Server"] = value; }
+            set { SetWebAppSetting("CardholdersDB_Server", value); }
         }
         [Localizable(false)]
         public override string CardholdersDB_Database
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Database"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Database"] = value; }
+            set { SetWebAppSetting("CardholdersDB_Database", value); }
         }
         [Localizable(false)]
         public override string CardholdersDB_UserName
         {
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_UserName"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_UserName"] = EncryptString(value); }
+            set { SetWebAppSetting("CardholdersDB_UserName", EncryptString(value)); }
         }
         [Localizable(false)]
         public override string CardholdersDB_Password
         {
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Password"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings["CardholdersDB_Password"] = EncryptString(value); }
+            set { SetWebAppSetting("CardholdersDB_Password", EncryptString(value)); }
         }
 
         public ISqlConnectionInfo LookupDBConnectionInfo { get { throw new NotImplementedException(); } }
@@ -309,26 +309,26 @@ namespace TelmeVan.Settings
         public override string LookupDB_Server
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["LookupDB_Server"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings.Set("LookupDB_Server", value); }
+            set { SetWebAppSetting("LookupDB_Server", value); }
         }
         [Localizable(false)]
         public override string LookupDB_Database
         {
             get { return System.Web.Configuration.WebConfigurationManager.AppSettings["LookupDB_Database"]; }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings.Set("LookupDB_Database", value); }
+            set { SetWebAppSetting("LookupDB_Database", value); }
         }
 
         [Localizable(false)]
         public override string LookupDB_UserName
         {
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["LookupDB_UserName"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings.Set("LookupDB_UserName", EncryptString(value)); }
+            set { SetWebAppSetting("LookupDB_UserName", EncryptString(value)); }
         }
         [Localizable(false)]
         public override string LookupDB_Password
         {
             get { return DecryptString(System.Web.Configuration.WebConfigurationManager.AppSettings["LookupDB_Password"]); }
-            set { System.Web.Configuration.WebConfigurationManager.AppSettings.Set("LookupDB_Password", EncryptString(value)); }
+            set { SetWebAppSetting("LookupDB_Password", EncryptString(value)); }
         }
         public string Username { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
         public string ApiUsername { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
@@ -356,6 +356,22 @@ namespace TelmeVan.Settings
         public ServicesUrl ImagingEventServicesUrl { get { throw new NotImplementedException(); } }
         public ServicesUrl TestServicesUrl { get { throw new NotImplementedException(); } }
         #endregion
+        private static void SetWebAppSetting(string key, string value)
+        {
+            var config = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~");
+            var settings = config.AppSettings.Settings;
+            if (settings[key] == null)
+            {
+                settings.Add(key, value);
+            }
+            else
+            {
+                settings[key].Value = value;
+            }
+            config.Save(ConfigurationSaveMode.Modified);
+            ConfigurationManager.RefreshSection("appSettings");
+        }
+
         /// <summary>
         /// Returns the first matching item_value. The query has no ordering, so when several rows
         /// share a name, which one wins is up to the database. Returns String.Empty when no row
