@@ -120,6 +120,7 @@ namespace TelmeVan.Utilities
             }
              
             private byte[] BufferBitmap(Bitmap sourceImage) {
+                using (sourceImage) {
                 var ms = new MemoryStream();
                 long gifLen = -1;
                 long jpegLen = -1;
@@ -145,6 +146,7 @@ namespace TelmeVan.Utilities
                 }
                      
                 return ms.ToArray();
+                }
             }
              
             public byte[] BestFitToBuffer(Size FitToSize, System.Drawing.Color Backcolor) {
