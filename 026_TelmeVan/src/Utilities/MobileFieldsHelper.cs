@@ -30,6 +30,9 @@ namespace TelmeVan.Utilities
         {
             using (var db = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
+                db.Connection.Open();
+                db.Transaction = db.Connection.BeginTransaction();
+
                 var currentList = db.MobileFields.ToList();
                 db.MobileFields.DeleteAllOnSubmit(currentList);
                 db.SubmitChanges();
@@ -49,6 +52,7 @@ namespace TelmeVan.Utilities
                 }
 
                 db.SubmitChanges();
+                db.Transaction.Commit();
             }
         }
 
