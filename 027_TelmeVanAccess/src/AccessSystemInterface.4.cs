@@ -914,8 +914,8 @@ namespace TelmeVan.Access
 		}
 
 		/// <summary>
-		/// Single-card shortcut that wraps one structure in a list and uses the batch sender, so it
-		/// also blocks until results return.
+		/// Single-card shortcut that wraps one structure in a list and uses the batch sender, so its
+		/// results also arrive through resultHandler.
 		/// </summary>
 		public bool CardAccessExceptionListCommand(short scpId, long cardNumber, List<short> entryList, AsyncCallback resultHandler)
 		{
@@ -973,9 +973,9 @@ namespace TelmeVan.Access
 					cmdMgr.Add(cmdStats);
 				}
 
-				// Unlike the other commands this waits synchronously up to 30000 ms and ignores
-				// resultHandler, so the caller blocks until results return or the wait ends.
-				cmdMgr.SendCommandsGetResults(30000);
+				// Like the other commands this returns once sending starts; results arrive later
+				// through resultHandler, with a 30000 ms wait.
+				cmdMgr.SendCommandsGetResultsAsync(30000, resultHandler);
 
 				bReturnVal = true;
 			}
