@@ -204,11 +204,13 @@ namespace TelmeVan.Access
 
          PanelInformation persistedPanelInfo = ASMClient.GetPanelInformation(nPanelId, sPanelServiceComputer);
 
-         // Commands are added straight to the manager, but CreateChannelsAndPanel never sends
-         // them. Only the channel and panel setup is queued, and the service records are updated.
+         // Commands are added straight to the manager and sent once the channel and panel setup
+         // is queued, and the service records are updated.
          var allChannels = InitializeCreateChannel(nPanelId, sPanelServiceComputer, cmdManager.Add);
 
          InitializeCreatePanel(nPanelId, allChannels, sPanelServiceComputer, persistedPanelInfo, cmdManager.Add);
+
+         cmdManager.SendCommandsGetResults(MAX_TIMEOUT);
       }
 
       /// <summary> InitializePanel </summary>
@@ -454,6 +456,7 @@ namespace TelmeVan.Access
                         };
 
                         cmd = new MercuryCmd(nPanelId, MercuryCfgCmnd.MercuryCmdCreateChannel, cmdStruct, sPanelServiceComputer, "Create Channel Command(12)");
+                        bChannelConfigReset = false;
 
                         //Verify with Panel; Let Admit determine if an update is required
                         ChannelInformation persistedChannelInfo = ASMClient.GetChannelInformation(cmdStruct.ChannelID, sPanelServiceComputer);
@@ -484,8 +487,8 @@ namespace TelmeVan.Access
                            //create channel 
                            bChannelConfigReset = true;
                         }
-                        // bChannelConfigReset is never cleared inside the loop. Once one channel
-                        // needs recreating, every later row is also detached, queued and stored.
+                        // bChannelConfigReset is cleared for each row, so only channels that need
+                        // recreating are detached, queued and stored.
                         if (bChannelConfigReset)
                         {
                            //get a list of all panels attached to this channel
