@@ -453,10 +453,10 @@ namespace TelmeVan.Access.Common
         {
             get
             {
-                // The count comes from the link node's children, not from the CollectionBase list.
-                // It can differ from the items enumerated by foreach, and it throws when no link
-                // node is set.
-                return _linkNode.Children.Count;
+                // The count comes from the link node's children, which is where collections such
+                // as the buildings keep their children; a collection built without a link node
+                // counts its CollectionBase list.
+                return _linkNode != null ? _linkNode.Children.Count : this.InnerList.Count;
             }
         }
 
