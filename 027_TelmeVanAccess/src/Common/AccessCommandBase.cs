@@ -171,6 +171,11 @@ namespace TelmeVan.Access.Common
         /// </summary>
         protected void HandleCommandExecutionError()
         {
+            if (this.InvokeRequired)
+            {
+                this.Invoke(new MethodInvoker(HandleCommandExecutionError));
+                return;
+            }
             InCommand(false);
             MessageBox.Show(Constant.CmdError, Constant.CmdResult, MessageBoxButtons.OK, MessageBoxIcon.Hand);
             DialogResult = DialogResult.Cancel;
