@@ -47,6 +47,7 @@ namespace TelmeVan.Access.Common.Helper
                     gfx.Transform = fmtx;
 
                     gfx.DrawImage(bmpImg, pts);
+                    bmpImg.Dispose();
 
                     return bmpOut;
                 }
