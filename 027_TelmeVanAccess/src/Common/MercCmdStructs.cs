@@ -118,12 +118,14 @@ namespace TelmeVan.Access.Common
 			{
 				if(this.ScpNumber == structToCompare.ScpNumber &&
 				this.HardwareAddress == structToCompare.HardwareAddress && 
+				this.CommAccess == structToCompare.CommAccess && 
 				this.RetryCount == structToCompare.RetryCount && 
 				this.PollDelay == structToCompare.PollDelay && 
 				this.CommunicationsString == structToCompare.CommunicationsString && 
 				this.PasswordString == structToCompare.PasswordString && 
 				this.OfflineTime == structToCompare.OfflineTime &&
 				this.AltPortEnable == structToCompare.AltPortEnable &&
+				this.AltPortCommAccess == structToCompare.AltPortCommAccess &&
 				this.AltPortRetryCount == structToCompare.AltPortRetryCount &&
 				this.AltPollDelay == structToCompare.AltPollDelay &&
 				this.AltPortCommunicationsString == structToCompare.AltPortCommunicationsString)
