@@ -418,6 +418,7 @@ namespace TelmeVan.Access.Common {
                 case MercuryCfgCmnd.MercuryCmdDemandPollMode:
                 case MercuryCfgCmnd.MercuryCmdReset:
                 case MercuryCfgCmnd.MercuryCmdScpDaylight:
+                case MercuryCfgCmnd.MercuryCmdMercuryReply:
                     bExpectingResult = false;
                     break;
 
