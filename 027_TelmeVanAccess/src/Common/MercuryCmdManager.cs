@@ -356,8 +356,11 @@ namespace TelmeVan.Access.Common
                 // When every command has already been processed during the posts, or nothing was
                 // queued, this is the only place that finishes. With an empty queue this raises
                 // FinishedProcessing with Success true.
-                if (_pendingMercCmds.Count == 0)
-                    FinishProcessing();
+                lock (_cmdProcessingLock)
+                {
+                    if (_pendingMercCmds.Count == 0 && !_bFinished)
+                        FinishProcessing();
+                }
 
             }
             catch (Exception e)
