@@ -410,6 +410,7 @@ namespace TelmeVan.Access.Common
                         // Derived dialogs override this to show the tab that holds the invalid
                         // field. The base shows the main tab.
                         SelectTabInError();
+                        DialogResult = DialogResult.None;
                     }
                 }
                 else
