@@ -258,9 +258,9 @@ namespace TelmeVan.Access.Common.ReplyClasses
 		{
 			short nStatus = 0;
 			
-			// Armed requires at least one active point and no masks; anything else maps to
+			// Armed requires no masks; anything else maps to
 			// disarmed.
-			if( _NumActivePoints > 0 && _MaskCount == 0)
+			if( _MaskCount == 0)
 			{
 				nStatus = STATUS_ARMED;	// Armed
 			}
@@ -303,8 +303,7 @@ namespace TelmeVan.Access.Common.ReplyClasses
 			statusOne = string.Empty;
 			statusTwo = string.Empty;
 
-			// The text checks only the mask count, so with zero active points it can read Armed
-			// while the icon shows disarmed.
+			// The text checks only the mask count, as the icon does.
 			if( _MaskCount == 0)
 			{
 				statusOne = ResUI.StatusMpgArmed;
