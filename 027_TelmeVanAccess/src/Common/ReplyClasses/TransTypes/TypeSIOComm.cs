@@ -52,10 +52,9 @@ namespace TelmeVan.Access.Common.ReplyClasses.TransTypes
         private const int INDEX_OEM_CODE = INDEX_FIRMWARE_APP_CODE + 2;
         private const int INDEX_ENC_CONFIG = INDEX_OEM_CODE + 2;
         /// <summary>
-        /// The key status offset is only one byte past encryption config, at 43, so the two 16-bit
-        /// reads overlap on byte 43.
+        /// The key status offset follows the two-byte encryption config, at 44.
         /// </summary>
-        private const int INDEX_ENCKEY_STATUS = INDEX_ENC_CONFIG + 1;
+        private const int INDEX_ENCKEY_STATUS = INDEX_ENC_CONFIG + 2;
 
         // Data Properties
 
@@ -257,7 +256,7 @@ namespace TelmeVan.Access.Common.ReplyClasses.TransTypes
         }
 
         /// <summary>
-        /// The last read covers bytes 43 and 44, so any buffer of at least 45 bytes, including this
+        /// The last read covers bytes 44 and 45, so any buffer of at least 46 bytes, including this
         /// zeroed 120-byte default, parses without error.
         /// </summary>
         public TypeSIOComm() : this(-1, new byte[120])
