@@ -225,44 +225,54 @@ namespace TelmeVan.Access.Common.ReplyClasses.TransTypes
                     // Key count matches, compare each key
                     Boolean match = true;
 
-                    // Position i maps to a fixed slot: 0-1 are the first argument's key and digit,
-                    // 2-3 the second's, 4-5 the third's, 6-7 the fourth's. When an argument has no
-                    // digit, the later positions do not shift to fill the gap.
+                    // Slots: 0-1 are the first argument's key and digit, 2-3 the second's,
+                    // 4-5 the third's, 6-7 the fourth's. Position i maps to the i-th slot that
+                    // holds a key, so empty slots do not leave a gap in the entered keys.
+                    String[] slotKeys = { McKey, McMatchValue, SDKey, SDMatchValue, IHKey, IHMatchValue, BMKey, BMMatchValue };
+                    List<Int32> usedSlots = new List<Int32>();
+                    for (int s = 0; s < slotKeys.Length; s++)
+                    {
+                        if (slotKeys[s].Length > 0)
+                        {
+                            usedSlots.Add(s);
+                        }
+                    }
                     for (int i = 0; i < this._numberOfKeys && match; i++)
                     {
                         // Indexes the 16-character string read in the constructor. A key count
                         // above 16 would throw here, but the count must first equal matchCount,
                         // which is at most 8.
                         String value = this._keysEntered[i].ToString();
-                        if (i == 0 && value != McKey)
+                        Int32 slot = usedSlots[i];
+                        if (slot == 0 && value != McKey)
                         {
                             match = false;
                         }
-                        else if (i == 1 && value != McMatchValue)
+                        else if (slot == 1 && value != McMatchValue)
                         {
                             match = false;
                         }
-                        else if (i == 2 && value != SDKey)
+                        else if (slot == 2 && value != SDKey)
                         {
                             match = false;
                         }
-                        else if (i == 3 && value != SDMatchValue)
+                        else if (slot == 3 && value != SDMatchValue)
                         {
                             match = false;
                         }
-                        else if (i == 4 && value != IHKey)
+                        else if (slot == 4 && value != IHKey)
                         {
                             match = false;
                         }
-                        else if (i == 5 && value != IHMatchValue)
+                        else if (slot == 5 && value != IHMatchValue)
                         {
                             match = false;
                         }
-                        else if (i == 6 && value != BMKey)
+                        else if (slot == 6 && value != BMKey)
                         {
                             match = false;
                         }
-                        else if (i == 7 && value != BMMatchValue)
+                        else if (slot == 7 && value != BMMatchValue)
                         {
                             match = false;
                         }
