@@ -18,6 +18,8 @@ namespace TelmeVan.Access.Common
         private readonly object _lock = new object();
 
         private TI _channel = null;
+        private string _channelUsername = null;
+        private string _channelPassword = null;
 		public Borrowed< TI> CheckoutService()
 		{
 			return CheckoutService(TelmeVan.AppContext.One.Settings.ApiUsername, TelmeVan.AppContext.One.Settings.ApiPassword);
@@ -27,9 +29,11 @@ namespace TelmeVan.Access.Common
         {
             lock (this._lock)
             {
-                if (this._channel == null)
+                if (this._channel == null || this._channelUsername != username || this._channelPassword != password)
                 {
                     this._channel = this.CreateNewServiceClient(username, password);
+                    this._channelUsername = username;
+                    this._channelPassword = password;
                 }
 
                 if (((IClientChannel)this._channel).State == CommunicationState.Faulted)
@@ -60,7 +64,7 @@ namespace TelmeVan.Access.Common
             var service = CreateNewServiceClient(address);
             
             service.ClientCredentials.ServiceCertificate.Authentication
-                .CertificateValidationMode = X509CertificateValidationMode.None;
+                .CertificateValidationMode = X509CertificateValidationMode.PeerOrChainTrust;
             
             service.ClientCredentials.UserName.UserName = username;
             service.ClientCredentials.UserName.Password = password;
