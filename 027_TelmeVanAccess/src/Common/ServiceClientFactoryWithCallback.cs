@@ -19,6 +19,8 @@ namespace TelmeVan.Access.Common
         private readonly object _lock = new object();
 
         private TI _channel = null;
+        private string _channelUsername = null;
+        private string _channelPassword = null;
         public Borrowed< TI> CheckoutService()
         {
             return CheckoutService(TelmeVan.AppContext.One.Settings.ApiUsername, TelmeVan.AppContext.One.Settings.ApiPassword);
@@ -28,9 +30,11 @@ namespace TelmeVan.Access.Common
         {
             lock (this._lock)
             {
-                if (this._channel == null)
+                if (this._channel == null || this._channelUsername != username || this._channelPassword != password)
                 {
                     this._channel = this.CreateNewServiceClient(username, password, new DoNothing());
+                    this._channelUsername = username;
+                    this._channelPassword = password;
                 }
 
                 if (((IClientChannel)this._channel).State == CommunicationState.Faulted)
@@ -38,8 +42,8 @@ namespace TelmeVan.Access.Common
                     ((IClientChannel)this._channel).Abort();
                     this._channel = this.CreateNewServiceClient(username, password, new DoNothing());
                 }
+                return new Borrowed<TI>(this._channel, Return);
             }
-            return new Borrowed<TI>(this._channel, Return);
         }
 
         public TI GetServiceWithCallBack(IChangeNotificationServiceCallback callback)
@@ -74,7 +78,7 @@ namespace TelmeVan.Access.Common
             var service = CreateNewServiceClient(context, address);
 
             service.ClientCredentials.ServiceCertificate.Authentication
-                .CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.None;
+                .CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.PeerOrChainTrust;
 
             service.ClientCredentials.UserName.UserName = username;
             service.ClientCredentials.UserName.Password = password;
