@@ -32,7 +32,7 @@ namespace TelmeVan.Access.Common
 			InitializeComponent();
 			_imgList = list;
 
-			if ((selectedIndex > 0) && selectedIndex < _imgList.Images.Count - 1)
+			if ((selectedIndex > 0) && selectedIndex < _imgList.Images.Count)
 			{
 				SelectedIndex = selectedIndex;
 			}
