@@ -228,6 +228,7 @@ namespace TelmeVan.Access.Common
 
 			// write INI file
 			dataTable.AcceptChanges();
+			Directory.CreateDirectory(Path.GetDirectoryName(_iniFilePath));
 			_dataSet.WriteXml(_iniFilePath);
 		}
 		#endregion
