@@ -58,5 +58,28 @@ namespace TelmeVan.Access.Tests
             subscriber.Disconnect(false);
             notifier.Disconnect(false);
         }
+
+        /// <summary>
+        /// A client that leaves the SQL connection updates receives none after, and still receives
+        /// the elevator floor updates it subscribed to.
+        /// </summary>
+        [Fact]
+        public void LeavingTheSqlConnectionUpdatesKeepsTheElevatorFloorUpdates()
+        {
+            var received = new List<string>();
+            var client = new BunchCommandsEventClient(_services.Url("AccessEventServices"));
+            client.Connect(true);
+            client.ElevatorFloorUpdateEventReceived += (sender, args) => { lock (received) received.Add("floor " + args.Event.PointID); };
+            client.SqlConnectionUpdateEventReceived += (sender, args) => { lock (received) received.Add("sql " + args.Event.HasConnection); };
+            client.SubscribeToElevatorFloorUpdateEvents();
+            client.SubscribeToSqlConnectionUpdateEvents();
+
+            client.UnsubscribeToSqlConnectionUpdateEvents();
+            client.NotifySqlConnectionUpdateEvent(false);
+            client.NotifyElevatorFloorUpdateEvent(4, true);
+
+            Assert.Equal(new[] { "floor 4" }, received);
+            client.Disconnect(false);
+        }
     }
 }

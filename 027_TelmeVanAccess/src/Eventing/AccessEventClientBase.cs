@@ -404,8 +404,7 @@ namespace TelmeVan.Access.Eventing
         #region SQL Connection methods/IAccessSQLConnectionUpdateEventListener
 
         /// <summary>
-        /// The unsubscribe below sends the elevator floor unsubscribe, not one for SQL connection
-        /// updates.
+        /// The unsubscribe below sends the SQL connection update unsubscribe.
         /// </summary>
         public void SubscribeToSqlConnectionUpdateEvents()
         {
@@ -416,7 +415,7 @@ namespace TelmeVan.Access.Eventing
         public void UnsubscribeToSqlConnectionUpdateEvents()
         {
             GetAssertedServices("Unsubscribe to SQLConnection Update")
-                    .UnsubscribeToElevatorFloorUpdateEvents(this);
+                    .UnsubscribeToSqlConnectionUpdateEvents(this);
         }
 
         public void NotifySqlConnectionUpdateEvent(bool hasConnection)
