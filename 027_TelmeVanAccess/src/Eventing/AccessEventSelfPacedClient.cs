@@ -30,7 +30,7 @@ namespace TelmeVan.Access.Eventing
 
         /// <summary>
         /// One entry per consumer. Subscribing again replaces that consumer's filter and keeps its
-        /// handler. These reads and writes take no lock, unlike the photo-recall map.
+        /// handler. These reads and writes lock the dictionary itself.
         /// </summary>
         private readonly Dictionary<IAccessTransactionConsumer, SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler>> _transactionSubscribers;
 
@@ -83,13 +83,16 @@ namespace TelmeVan.Access.Eventing
                         // implementations of the interface are rejected.
                         throw new Exception("ispec must be an instance of AccessTransactionSubscriptionFilterSpec (interface is short term hack only).");
                     }
-                    if (_transactionSubscribers.ContainsKey(consumer))
+                    lock (_transactionSubscribers)
                     {
-                        _transactionSubscribers[consumer].FilterSpec = spec;
-                    }
-                    else
-                    {
-                        _transactionSubscribers.Add(consumer, new SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler>(spec, new AccessTransactionHandler(consumer.HandleTransaction)));
+                        if (_transactionSubscribers.ContainsKey(consumer))
+                        {
+                            _transactionSubscribers[consumer].FilterSpec = spec;
+                        }
+                        else
+                        {
+                            _transactionSubscribers.Add(consumer, new SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler>(spec, new AccessTransactionHandler(consumer.HandleTransaction)));
+                        }
                     }
                 }
                 else
@@ -108,9 +111,13 @@ namespace TelmeVan.Access.Eventing
         {
             // Removing a consumer that is not registered does nothing, and the service
             // subscription is left alone.
-            if (_transactionSubscribers.ContainsKey(consumer))
+            bool isRemoved;
+            lock (_transactionSubscribers)
             {
-                _transactionSubscribers.Remove(consumer);
+                isRemoved = _transactionSubscribers.Remove(consumer);
+            }
+            if (isRemoved)
+            {
                 this.UpdateTransactionCompositeFilterSpec();
                 this.SubscribeToTransactionEvents(this.TransactionCompositeFilterSpec);
             }
@@ -292,20 +299,22 @@ namespace TelmeVan.Access.Eventing
 
         private void RaisePhotoRecallEvents<T>(Delegate handler, Dictionary<T, AccessTransactionSubscriptionFilterSpec> mapSubscribers, Dictionary<T, string> mapJsonTransactions, Dictionary<T, string> mapJsonImagePaths)
         {
-            // Only the first key of the subscriber's map is checked against the event. If the map
-            // is empty, Current is the default pair and its key is looked up.
+            // Every key of the subscriber's map is checked against the event. If the map is
+            // empty, nothing is raised.
             var itr = mapSubscribers.GetEnumerator();
-            itr.MoveNext();
-            var kvp = (itr.Current);
-            T key = kvp.Key;
-
-            // The image-path map is read with the same key without a check, so it must hold every
-            // key the transaction map holds.
-            if (mapJsonTransactions.ContainsKey(key))
+            while (itr.MoveNext())
             {
-                var evt_transaction = mapJsonTransactions[key];
-                var evt_photoPath = mapJsonImagePaths[key];
-                RaiseEventSynchronousMarshalled(new Delegate[] { handler }, new object[] { evt_transaction, evt_photoPath }, this.IsStoppableReader);
+                var kvp = (itr.Current);
+                T key = kvp.Key;
+
+                // The image-path map is read with the same key without a check, so it must hold every
+                // key the transaction map holds.
+                if (mapJsonTransactions.ContainsKey(key))
+                {
+                    var evt_transaction = mapJsonTransactions[key];
+                    var evt_photoPath = mapJsonImagePaths[key];
+                    RaiseEventSynchronousMarshalled(new Delegate[] { handler }, new object[] { evt_transaction, evt_photoPath }, this.IsStoppableReader);
+                }
             }
         }
 
@@ -325,11 +334,14 @@ namespace TelmeVan.Access.Eventing
             AccessTransactionSubscriptionFilterSpec compositeSpec = null;
             List<AccessTransactionSubscriptionFilterSpec> allSpecs = new List<AccessTransactionSubscriptionFilterSpec>();
             // With no subscribers the composite stays null, and null is still set and announced.
-            if (_transactionSubscribers.Count > 0)
+            lock (_transactionSubscribers)
             {
-                foreach (SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler> sah in _transactionSubscribers.Values)
+                if (_transactionSubscribers.Count > 0)
                 {
-                    allSpecs.Add(sah.FilterSpec);
+                    foreach (SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler> sah in _transactionSubscribers.Values)
+                    {
+                        allSpecs.Add(sah.FilterSpec);
+                    }
                 }
             }
 
@@ -483,20 +495,23 @@ namespace TelmeVan.Access.Eventing
             try
             {
                 var _consumers = new List<Delegate>();
-                foreach (SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler> sah in _transactionSubscribers.Values)
+                lock (_transactionSubscribers)
                 {
-                    // continue if we are not interested in this transaction
-                    if (fields.TransactionID != INVALID_TRANSACTION_ID)
-                        if (!sah.FilterSpec.Matches(fields))
-                            continue;
-                    
-                    //Skip consumers who do not want to have special cases of the transaction sent to them.
-                    if (isSpecialCase && isSpecialCase == ((IAccessTransactionConsumer)(sah.Handler.Target)).IgnoreSpecialCases)
+                    foreach (SpecAndHandler<AccessTransactionSubscriptionFilterSpec, AccessTransactionHandler> sah in _transactionSubscribers.Values)
                     {
-                        continue;
+                        // continue if we are not interested in this transaction
+                        if (fields.TransactionID != INVALID_TRANSACTION_ID)
+                            if (!sah.FilterSpec.Matches(fields))
+                                continue;
+                        
+                        //Skip consumers who do not want to have special cases of the transaction sent to them.
+                        if (isSpecialCase && isSpecialCase == ((IAccessTransactionConsumer)(sah.Handler.Target)).IgnoreSpecialCases)
+                        {
+                            continue;
+                        }
+                        
+                        _consumers.Add(sah.Handler);
                     }
-                    
-                    _consumers.Add(sah.Handler);
                 }
 
                 results = _consumers.ToArray();
