@@ -51,9 +51,9 @@ namespace TelmeVan.Access.Eventing
         var candidateNodes = dataContext.Nodes.Where(n =>
           n.NameSpace_ID == 184 || n.NameSpace_ID == 182 || n.NameSpace_ID == 186 || n.NameSpace_ID == 210 ||
           n.NameSpace_ID == 212);
-        // Parent_Node_ID.Value throws if a candidate node has no parent, and a duplicate
+        // Candidate nodes with no parent are left out of the map, and a duplicate
         // (namespace, node) pair would make ToDictionary throw, failing the whole load.
-        return candidateNodes.Select(p =>
+        return candidateNodes.Where(p => p.Parent_Node_ID.HasValue).Select(p =>
             new KeyValuePair<Tuple<short, short>, short>(Tuple.Create(p.NameSpace_ID, p.Node_ID),
               p.Parent_Node_ID.Value)).AsEnumerable()
           .ToDictionary(kvp => kvp.Key,
