@@ -41,10 +41,12 @@ namespace TelmeVan.Access.Eventing.PhotoRecall
         
         using (var gz = new GZipStream(compressedMemoryStream, CompressionMode.Decompress, true))
         {
-          // A single Read may return fewer bytes than requested; the return value is ignored, so
-          // any shortfall is left as zeros in the buffer and reaches the deserializer.
+          // A single Read may return fewer bytes than requested, so reads repeat until the
+          // buffer is full or the stream ends.
           Byte[] bytes = new Byte[OriginalLength];
-          gz.Read(bytes, 0, bytes.Length);
+          int total = 0, read;
+          while (total < bytes.Length && (read = gz.Read(bytes, total, bytes.Length - total)) > 0)
+            total += read;
           gz.Close();
           
           using (var memoryStream = new MemoryStream())
