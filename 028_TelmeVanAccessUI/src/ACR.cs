@@ -673,10 +673,9 @@ namespace TelmeVan.AccessUI
 
           // @ReaderFlags smallint
           parameter = new SqlParameter("@ReaderFlags", SqlDbType.SmallInt);
-          // Only the ReaderFlagOverRide setting, default "0", is written on create. Any
-          // ReaderFlags already set on the object, for example by SetDefault from a template, are
-          // not passed.
-          SqlParamHelper.SetInt(parameter, Convert.ToInt32(ConfigValue.ReadValue("ReaderFlagOverRide", "0")));
+          // The ReaderFlagOverRide setting, default "0", is OR'd with any ReaderFlags already set
+          // on the object, for example by SetDefault from a template.
+          SqlParamHelper.SetInt(parameter, Convert.ToInt32(ConfigValue.ReadValue("ReaderFlagOverRide", "0")) | this.ReaderFlags);
           command.Parameters.Add(parameter);
 
           connection.Open();
@@ -1043,8 +1042,8 @@ namespace TelmeVan.AccessUI
           // @ReaderFlags smallint
           parameter = new SqlParameter("@ReaderFlags", SqlDbType.SmallInt);
           // ReaderFlags sent on update is the configured ReaderFlagOverRide OR'd with the object's
-          // flags, so override bits are always set and cannot be cleared from here. Create sends
-          // the override alone and ignores ReaderFlags. A non-numeric config value makes
+          // flags, so override bits are always set and cannot be cleared from here. Create combines
+          // them the same way. A non-numeric config value makes
           // Convert.ToInt32 throw.
           SqlParamHelper.SetInt(parameter, Convert.ToInt32(ConfigValue.ReadValue("ReaderFlagOverRide", "0")) | this.ReaderFlags);
           command.Parameters.Add(parameter);
