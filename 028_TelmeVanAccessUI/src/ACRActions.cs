@@ -426,9 +426,9 @@ namespace TelmeVan.AccessUI
 		{
 			try
 			{
-				// Starts as true, so if ValidateValues throws, the error is handled and the
-				// command is still sent with the current values.
-				bool isValid = true;
+				// Starts as false, so if ValidateValues throws, the error is handled and the
+				// command is not sent.
+				bool isValid = false;
 				try
 				{
 					isValid = _ActionMomentaryUnlock.ValidateValues();
@@ -460,9 +460,8 @@ namespace TelmeVan.AccessUI
 		{
 			try
 			{
-				// Same as the unlock handler: a throwing ValidateValues does not block the LED
-				// command.
-				bool isValid = true;
+				// Same as the unlock handler: a throwing ValidateValues blocks the LED command.
+				bool isValid = false;
 				try
 				{
 					isValid = _ActionTemporaryLed.ValidateValues();
