@@ -219,7 +219,7 @@ namespace TelmeVan.AccessUI
 		{
 			try
 			{
-				bool allValuesValid = true;
+				bool allValuesValid = false;
 
 				try
 				{
