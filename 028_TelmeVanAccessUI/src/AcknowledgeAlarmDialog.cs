@@ -230,13 +230,13 @@ namespace TelmeVan.AccessUI
                 }
                 else
                 {
-                    ClearAlarm(Thread.CurrentPrincipal, transRecord);
+                    ClearAlarm(curPrincipal, transRecord);
                     alarmCleared = true;
                 }
             }
             else
             {
-                ClearAlarm(Thread.CurrentPrincipal, transRecord);
+                ClearAlarm(curPrincipal, transRecord);
                 alarmCleared = true;
             }
 
