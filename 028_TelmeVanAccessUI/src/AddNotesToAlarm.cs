@@ -249,6 +249,7 @@ namespace TelmeVan.AccessUI
                         DirectoryEntry de = _membershipProvider.AuthenticateActiveDirectoryUser(_txtUsername.Text, password);
                         if (de != null)
                         {
+                            guidUser = new Guid(de.NativeGuid);
                             SysUser sysUser = _membershipProvider.GetSystemUser(guidUser);
                             
                             IDIdentity idIdentity = AppContext.One.Settings.KeystoneAuthMethod.Equals(AuthenticationType.Hybrid.ToString("f"))
