@@ -238,9 +238,9 @@ namespace TelmeVan.AccessUI
 			  isEditMode = false;
         using (PremisysDataContext database = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 				{
-					// The author field is passed directly, not through Author, so an author that
-					// was never set is sent as an empty Guid rather than the current user.
-					database.ID_AlarmAckPriorityLevelCreateUpdate(_nAlarmAckPriorityID, _nPriorityLevelID, _nPriorityFlags, _guidAuthorUserID, _SoundFile);
+					// The author is passed through Author, so an author that was never set is
+					// sent as the current user.
+					database.ID_AlarmAckPriorityLevelCreateUpdate(_nAlarmAckPriorityID, _nPriorityLevelID, _nPriorityFlags, Author, _SoundFile);
 				}
 
 				// Parent must be an AccessBOCollection, or the cast throws and the exception is
