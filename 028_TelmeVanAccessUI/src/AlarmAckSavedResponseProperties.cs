@@ -66,7 +66,7 @@ namespace TelmeVan.AccessUI
                 
                 base.LoadControls();
 
-                Name = _alarmAckSavedResponse.Name;
+                _TextBoxName.Text = _alarmAckSavedResponse.Name;
                 _TextBoxDescription.Text = _alarmAckSavedResponse.Description;
                 SourceType = _alarmAckSavedResponse.SourceType;
                 TransactionType = _alarmAckSavedResponse.TransactionType;
