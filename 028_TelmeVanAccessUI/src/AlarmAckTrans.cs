@@ -1008,7 +1008,7 @@ namespace TelmeVan.AccessUI
 
             UnAcknowledgeAlarmCount(out alarmsRequiringAttention, out alarmsNotAcknowledged);
 
-            if (alarmsNotAcknowledged > 0 && CheckSecurityRight(RoleName.AppComesForward))
+            if (alarmsRequiringAttention > 0 && CheckSecurityRight(RoleName.AppComesForward))
             {
                 if (ParentForm.WindowState == FormWindowState.Minimized)
                 {
