@@ -45,7 +45,7 @@ namespace TelmeVan.AccessUI
          var gway = new Gateway((int) base.Node_ID);
          var gatewayLinkLimit = Gateway.GetGatewayLinkLimit();
 
-         if(!gway.UserHasComponentPermission(AccessPermissionType.Delete))
+         if(!gway.UserHasComponentPermission(AccessPermissionType.View))
          {
             string strMsg = string.Format(ResUI.BleLockCollection_AddChild_This_gateway_is_linked_to_doors_you_do_not_have_permission_to_view___0_Please_contact_your_Security_Administrator_, "\n\n");
             MessageBox.Show(strMsg, TelmeVan.Access.Common.ResUI.Permission_Error, MessageBoxButtons.OK, MessageBoxIcon.Error);
