@@ -1409,11 +1409,13 @@ namespace TelmeVan.AccessUI
                     else
                     {
                         this.SelectTabInError();
+                        return;
                     }
                 }
                 else
                 {
                     this.DialogResult = DialogResult.Yes;
+                    return;
                 }
             }
             else
@@ -1424,6 +1426,7 @@ namespace TelmeVan.AccessUI
 
             if (this._createRightLink)
             {
+                this._createRightLink = false;
                 short rightCabinetNodeId = Cabinet.GetNextCabinetNodeId();
                 this.CreateAdditionalCabinet(rightCabinetNodeId, true);
                 Cabinet.UpdateCabinetLink(this._cabinet.FrontLatchId, rightCabinetNodeId);
@@ -1431,6 +1434,7 @@ namespace TelmeVan.AccessUI
 
             if (this._createLeftLink)
             {
+                this._createLeftLink = false;
                 short leftCbinetNodeId = Cabinet.GetNextCabinetNodeId();
                 this.CreateAdditionalCabinet(leftCbinetNodeId, false);
                 Cabinet.UpdateCabinetLink(this._cabinet.BackLatchId, leftCbinetNodeId);
@@ -2725,6 +2729,7 @@ namespace TelmeVan.AccessUI
             catch (Exception e)
             {
                 Console.WriteLine(e);
+                throw;
             }
         }
 
@@ -2825,6 +2830,7 @@ namespace TelmeVan.AccessUI
             catch (Exception e)
             {
                 Console.WriteLine(e);
+                throw;
             }
         }
 
