@@ -169,9 +169,9 @@ namespace TelmeVan.AccessUI
 
                     // The loop searches for the remembered row. If it is not found, the selection
                     // falls back to index 0, the no selection entry.
-                    for (int i = 0; i < table.Table.Rows.Count; i++)
+                    for (int i = 0; i < table.Count; i++)
                     {
-                        var item = table.Table.Rows[i].ItemArray;
+                        var item = table[i].Row.ItemArray;
                         if ((int) item[0] == (int) previousReader.ItemArray[0]
                             && (int) item[1] == (int) previousReader.ItemArray[1]
                             && (int) item[2] == (int) previousReader.ItemArray[2]
@@ -288,9 +288,9 @@ namespace TelmeVan.AccessUI
                         return;
                     }
 
-                    for (int i = 0; i < table.Table.Rows.Count; i++)
+                    for (int i = 0; i < table.Count; i++)
                     {
-                        var item = table.Table.Rows[i].ItemArray;
+                        var item = table[i].Row.ItemArray;
                         if ((int)item[0] == (int)previousRelay.ItemArray[0]
                             && (int)item[1] == (int)previousRelay.ItemArray[1]
                             && (int)item[2] == (int)previousRelay.ItemArray[2]
@@ -334,8 +334,11 @@ namespace TelmeVan.AccessUI
                     // Only the first controller's result keeps its leading row. Later results drop
                     // theirs before merging, so the merged set has exactly one such row at index
                     // 0.
-                    readerOnScp.Tables[0].Rows.RemoveAt(0);
-                    allReaders.Merge(readerOnScp);
+                    if (readerOnScp != null)
+                    {
+                        readerOnScp.Tables[0].Rows.RemoveAt(0);
+                        allReaders.Merge(readerOnScp);
+                    }
                 }
                 else
                 {
