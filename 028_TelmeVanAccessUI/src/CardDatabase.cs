@@ -588,8 +588,8 @@ namespace TelmeVan.AccessUI
                     SqlParamHelper.SetInt(Parameter, m_NumberOfUserLevels);
                     Cmd.Parameters.Add(Parameter);
 
-                    // In Update this parameter is declared as Bit, while in Create it is SmallInt.
-                    Parameter = new SqlParameter("@StoreUseLimit", SqlDbType.Bit);
+                    // Declared as SmallInt, the same as in Create.
+                    Parameter = new SqlParameter("@StoreUseLimit", SqlDbType.SmallInt);
                     SqlParamHelper.SetInt(Parameter, m_StoreUseLimit);
                     Cmd.Parameters.Add(Parameter);
 
