@@ -196,9 +196,9 @@ namespace TelmeVan.AccessUI.Collections.Global
 			// The reply callback does nothing; results come back as hardware status events.
 			asi.StatusRequestMonitorPoint(scp, firstIndex, 100, r => { return; });
 
-			// The loop is skipped when max is at most firstIndex plus 100, so that index never
-			// gets a request of its own.
-			while (max > firstIndex + 100)
+			// Another block is requested while max lies beyond the current block's last index,
+			// which is firstIndex plus 99.
+			while (max >= firstIndex + 100)
 			{
 				firstIndex += 100;
 				asi.StatusRequestMonitorPoint(scp, firstIndex, 100, r => { return; });
