@@ -45,6 +45,7 @@ namespace TelmeVan.AccessUI.Collections.Global
 
         protected override void IssueInitialStatusRequest(short controllerId, FilterSpecData data)
         {
+            _mapControllerIdToFilterSpecData[controllerId] = data;
             // Each door is requested one at a time with a count of 1, not as a range.
             foreach (short mercuryId in data.MercuryIndices)
             {
