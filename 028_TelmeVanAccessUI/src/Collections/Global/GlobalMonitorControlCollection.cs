@@ -167,7 +167,6 @@ namespace TelmeVan.AccessUI.Collections.Global
                                 {
                                     child.AccessObjectLink = LinkNodeManager.CreateAccessObject(child);
                                 }
-                                child.AccessObjectLink.AddControlListViewItem(listView);
                                 _groupsToSubscribeTo.Add((StatusableGlobalGroup)child.AccessObjectLink);
                             }
                         }
