@@ -119,9 +119,9 @@ namespace TelmeVan.AccessUI.Commands
                             mapPropertiesDialog.MapId = _parent.Map != null ? _parent.Map.MapId : -1;
                             var returnValue = mapPropertiesDialog.ShowDialog();
                             // The map is only switched when the user confirms and picks a
-                            // different map id. This comparison reads _parent.Map.MapId directly,
-                            // unlike the null-checked read above it.
-                            if(returnValue == DialogResult.OK && mapPropertiesDialog.MapId != _parent.Map.MapId)
+                            // different map id, or any map when none is loaded. This comparison
+                            // checks _parent.Map for null, like the read above it.
+                            if(returnValue == DialogResult.OK && (_parent.Map == null || mapPropertiesDialog.MapId != _parent.Map.MapId))
                                 _parent.SwitchMap(mapPropertiesDialog.MapId);
                         }
 
