@@ -285,10 +285,13 @@ namespace TelmeVan.AccessUI
                         {
                             tree = _treeViewNdeHardware;
                         }
-                        // DoRecursion must find the node in the selected tab's tree. The
-                        // collection path has no null check here.
+                        // A collection missing from the selected tab's tree only skips the
+                        // rename.
                         var currentNode = DoRecursion(tree.Nodes, linkNode);
-                        currentNode.Text = collection.Name;
+                        if (currentNode != null)
+                        {
+                            currentNode.Text = collection.Name;
+                        }
                         RefreshListView(tree);
                     }
                 }
@@ -1436,9 +1439,7 @@ namespace TelmeVan.AccessUI
                         siotype == SIOType.Relay)
                     {
                         items.Add(sio);
-                        // Stops at the first matching SIO. At most one protected item is pulled
-                        // out, even if the collection holds several of these types.
-                        break;
+                        // Every matching SIO is pulled out.
                     }
                 }
             }
@@ -3974,7 +3975,10 @@ namespace TelmeVan.AccessUI
 
             // The flag is always cleared, even if the user declines, so the same change does not
             // prompt twice.
-            accessObject.DownloadRequired = false;
+            if (accessObject != null)
+            {
+                accessObject.DownloadRequired = false;
+            }
         }
 
         /// <summary>
