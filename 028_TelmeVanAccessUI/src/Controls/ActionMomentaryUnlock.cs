@@ -151,15 +151,15 @@ namespace TelmeVan.AccessUI.Controls
 
         /// <summary>
         /// AssociatedOutput and SingleFloor selections give one entry. Any other floor type expands
-        /// to every SingleFloor item. No selection gives an empty list. The cast assumes
-        /// ElevatorGroupFloor items, so a DataRowView selection would fail here.
+        /// to every SingleFloor item. No selection gives an empty list. A selection that is not an
+        /// ElevatorGroupFloor, such as a DataRowView, also gives an empty list.
         /// </summary>
         public List<ElevatorGroupFloor> ElevatorFloors
         {
             get
             {
                 List<ElevatorGroupFloor> floors = new List<ElevatorGroupFloor>();
-                if (this._ComboBoxFloors.SelectedItem != null)
+                if (this._ComboBoxFloors.SelectedItem is ElevatorGroupFloor)
                 {
                     ElevatorGroupFloor elevatorOutput = (ElevatorGroupFloor)this._ComboBoxFloors.SelectedItem;
                     if (elevatorOutput.FloorCommand == ElevatorGroupFloor.FloorType.AssociatedOutput
