@@ -79,6 +79,7 @@ namespace TelmeVan.AccessUI.CustomCommand
             {
                 var scp_id = floorGroup.Key.Value;
                 bool success;
+                elAccessLevelTimeZones.Clear();
                 
                 foreach (var x in floorGroup)
                 {
@@ -94,7 +95,8 @@ namespace TelmeVan.AccessUI.CustomCommand
                 }
 
                 // Send updated data to panel
-                success = Asi.DownloadElevatorAccessLevelConfig(scp_id, floorGroup.First().ElevAccessLevel_ID).HasSuccesses;
+                success = floorGroup.Select(x => x.ElevAccessLevel_ID).Distinct().ToList()
+                    .Select(id => Asi.DownloadElevatorAccessLevelConfig(scp_id, id).HasSuccesses).ToList().All(s => s);
                 
                 if (success)
                 {
@@ -105,8 +107,7 @@ namespace TelmeVan.AccessUI.CustomCommand
                 }
                 else
                 {
-                    // On failure, every recorded entry is rolled back, including entries for
-                    // controllers that already succeeded.
+                    // On failure, the entries recorded for this controller are rolled back.
                     elAccessLevelTimeZones.ForEach(x => ElevAccessLevelTimeZone.SetTimeZone(x.Item1, x.Item2, x.Item3.Value, x.Item4));
                     failedFloors.AddRange(floorGroup);
                 }
