@@ -85,9 +85,9 @@ namespace TelmeVan.AccessUI.CustomCommand
                     ElevAccessLevelTimeZone.SetTimeZone(elevAccessLevelId, (short)(elevatorFloor.myFloor - 1), electionTimezone.Value, times);
                 }
 
-                // Only the first floor's access level is downloaded, even though every floor in
-                // the batch was changed.
-                bool success = Asi.DownloadElevatorAccessLevelConfig(scpId, group.First().ElevAccessLevel_ID).HasSuccesses;
+                // Every access level changed in the batch is downloaded to the controller.
+                bool success = modiftList.Select(x => x.Item1).Distinct().ToList()
+                    .Select(id => Asi.DownloadElevatorAccessLevelConfig(scpId, id).HasSuccesses).ToList().All(ok => ok);
                 if (success)
                 {
                     Asi.DownloadTimezones(scpId, times);
