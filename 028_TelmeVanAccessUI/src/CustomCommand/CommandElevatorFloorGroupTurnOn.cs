@@ -79,9 +79,9 @@ namespace TelmeVan.AccessUI.CustomCommand
                     ElevAccessLevelTimeZone.SetTimeZone(elevAccessLevelId, (short)(elevatorFloor.myFloor - 1), electionTimezone.Value, times);
                 }
 
-                // Success is judged only on the download of the first floor's access level in the
-                // batch.
-                bool success = Asi.DownloadElevatorAccessLevelConfig(scpId, group.First().ElevAccessLevel_ID).HasSuccesses;
+                // Success requires the download of every access level changed in the batch.
+                var downloadResults = modiftList.Select(x => x.Item1).Distinct().Select(id => Asi.DownloadElevatorAccessLevelConfig(scpId, id).HasSuccesses).ToList();
+                bool success = downloadResults.All(x => x);
                 if (success)
                 {
                     Asi.DownloadTimezones(scpId, times);
