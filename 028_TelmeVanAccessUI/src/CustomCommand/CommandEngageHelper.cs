@@ -30,7 +30,7 @@ namespace TelmeVan.AccessUI.CustomCommand
 		public static ActionAPIClient GetActionApiClient()
 		{
 			var client = new ActionAPIClient(ActionApiEndpoint, new EndpointAddress(new Uri(ActionApiUrl()), EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT")));
-			client.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = X509CertificateValidationMode.None;
+			client.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = X509CertificateValidationMode.PeerOrChainTrust;
 			return client;
 		}
     }
