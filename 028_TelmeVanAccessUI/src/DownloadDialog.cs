@@ -682,6 +682,8 @@ namespace TelmeVan.AccessUI
       // Open the file dialog to retrieve the filename to save to
       if (openFileDialog1.ShowDialog() == DialogResult.OK && openFileDialog1.FileName.Length > 0)
       {
+        if (downloadLogResults.Document != null && downloadLogResults.Document.Body != null)
+          _rtxtDownloadLog.Text = downloadLogResults.Document.Body.InnerText;
         // The last three characters of the chosen name decide the format, case-insensitively:
         // "log.rtf" or "LOG.RTF" is written as rich text, anything else (including "log.txt" or a
         // name with no extension) as plain text. A name shorter than three characters would make
