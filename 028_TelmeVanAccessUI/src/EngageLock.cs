@@ -409,7 +409,7 @@ namespace TelmeVan.AccessUI
                 }
 
                 // NDE Lock does not save namespaceId at this time so setting it here
-                if (NdeSiteId == -1 && NameSpaceID == (int)NDEReaders.NdeLockAssociation)
+                if (NdeSiteId <= 0 && NameSpaceID == (int)NDEReaders.NdeLockAssociation)
                 {
                     var node  = Cache.GetNode(Node_ID);
 
@@ -426,11 +426,10 @@ namespace TelmeVan.AccessUI
                         this.DeviceType = (EngageDeviceType)result.Model.Value;
                 }
 
-                // AddRange appends to the existing lists rather than replacing them. Calling Read
-                // twice on one instance duplicates the ids, and UpdateLinkedNdeHolidays would then
-                // insert duplicate rows.
-                this.HolidayNodeIds.AddRange(EngageLock.Cache.GetHolidays(this.Node_ID).Select(s => s.Event_ID));
-                this.AutoUnlockTimezoneIds.AddRange(EngageLock.Cache.GetTimeZones(this.Node_ID).Select(s => s.Event_ID));
+                // The lists are replaced rather than appended to, so calling Read twice on one
+                // instance does not duplicate the ids.
+                this.HolidayNodeIds = EngageLock.Cache.GetHolidays(this.Node_ID).Select(s => s.Event_ID).ToList();
+                this.AutoUnlockTimezoneIds = EngageLock.Cache.GetTimeZones(this.Node_ID).Select(s => s.Event_ID).ToList();
                 this.AccessGroupTimeZoneDictionary = EngageLock.Cache.GetAccessGroupAssignments(this.Node_ID);
                 this.Model = EngageModelHelper.GetModel(NameSpaceID, DeviceId);
                 ModelType = EngageModelHelper.GetModelType(NameSpaceID, DeviceId);
