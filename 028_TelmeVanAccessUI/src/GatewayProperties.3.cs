@@ -36,9 +36,9 @@ namespace TelmeVan.AccessUI
 			_labelSerialNumberOfGateway.Text = gatewayInfo.gatewayParameters.mainSn != null ? ((string)gatewayInfo.gatewayParameters.mainSn).ToUpper() : UnknownDeviceInfoString;
 
 			_labelDeviceNameOfGateway.Text = gatewayInfo.gatewayParameters.deviceName ?? UnknownDeviceInfoString;
-			// Unlike the other fields, fwVer is not checked above, so the null check covers only
-			// main.
-			_labelSoftwareVersionOfGateway.Text = gatewayInfo.fwVer.main ?? UnknownDeviceInfoString;
+			// Unlike the other fields, fwVer is not checked above, so it is checked here along
+			// with main.
+			_labelSoftwareVersionOfGateway.Text = gatewayInfo.fwVer != null ? gatewayInfo.fwVer.main ?? UnknownDeviceInfoString : UnknownDeviceInfoString;
 			_labelHardwareVersionOfGateway.Text = gatewayInfo.gatewayParameters.hwVer ?? UnknownDeviceInfoString;
 			// mfgDt is turned into a string first so FormatDateString receives text whatever JSON
 			// type the value was.
