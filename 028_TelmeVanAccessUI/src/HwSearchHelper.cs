@@ -189,9 +189,10 @@ namespace TelmeVan.AccessUI
         {
             get
             {
-                // The first access loads the namespace list once for the lifetime of the
-                // application. Namespaces added to the database later are not seen.
-                if (_instance == null)
+                // The first access after the application context is initialized loads the namespace
+                // list once for the lifetime of the application. Namespaces added to the database
+                // later are not seen.
+                if (_instance == null || _instance._nameSpaces == null)
                 {
                     _instance = new HwSearchHelper();
                 }
@@ -316,7 +317,7 @@ namespace TelmeVan.AccessUI
         private HwSearchHelper()
         {
             // If the application context is not initialized at first access, _nameSpaces stays
-            // null and that instance is still cached.
+            // null and that instance is replaced on a later access.
             if (AppContext.One != null && AppContext.One.IsInitialized)
             {
                 using (var dataContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
