@@ -415,14 +415,18 @@ namespace TelmeVan.AccessUI
 							}
 						}
 
-						// When the share directory is missing the file is silently not written,
-						// yet the row is still updated with DBStore false.
+						// When the share directory is missing the update fails before the row is
+						// changed, so the stored image is kept.
 						if (Directory.Exists(fileshare.Directory))
 						{
 							string path = Path.Combine(fileshare.Directory, this.FileName);
 							// Assumes IconImage is set in fileshare mode; a null image throws here
 							// and surfaces as an UpdateDataException.
 							this.IconImage.Save(path);
+						}
+						else
+						{
+							throw new DirectoryNotFoundException(fileshare.Directory);
 						}
 					}
 					dbCmd.Parameters.Add(param);
