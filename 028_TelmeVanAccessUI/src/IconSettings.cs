@@ -670,7 +670,7 @@ namespace TelmeVan.AccessUI
             _comboBoxState.DisplayMember = "Name";
             _comboBoxState.ValueMember = "Display_State_ID";
             _comboBoxState.DataSource = ds.Tables[0].DefaultView;
-            _comboBoxState.SelectedIndex = 0;
+            _comboBoxState.SelectedIndex = _comboBoxState.Items.Count > 0 ? 0 : -1;
             // Setting SelectedIndex to 0 when it is already 0 raises no SelectedIndexChanged, so
             // the state handler is called directly to make sure the picture and number follow the
             // new list.
