@@ -91,7 +91,12 @@ namespace TelmeVan.AccessUI
             private readonly SemaphoreSlim _slim = new SemaphoreSlim(0, 1);
             public T State { get; private set; }
 
-            public void Release() => _slim.Release();
+            public void Release()
+            {
+                // A reply that arrives after the wait has ended and the semaphore is disposed is ignored.
+                try { _slim.Release(); }
+                catch (ObjectDisposedException) { }
+            }
 
             public static bool ActionWithWaitForCallback(Func<ActionWithCallback<T>, T> setup, Action<T> teardown)
             {
