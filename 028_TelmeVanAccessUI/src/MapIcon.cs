@@ -501,7 +501,8 @@ namespace TelmeVan.AccessUI
                 {
                     // Rotation works on a copy scaled to Size, so the angle applies to the icon as
                     // drawn, not to the source picture's own dimensions.
-                    var rotated = ImageHelper.RotateImage(new Bitmap(img, Size), RotateAngle);
+                    using var scaled = new Bitmap(img, Size);
+                    using var rotated = ImageHelper.RotateImage(scaled, RotateAngle);
                     // When the rotated bitmap is larger than Size, this is how much it grew. For
                     // example, a 32x32 icon that comes back 46x46 has an augment of (14, 14).
                     var augment = new Point(rotated.Width - Size.Width, rotated.Height - Size.Height);
