@@ -22,7 +22,7 @@ namespace TelmeVan.AccessUI.Models
         /// Doors in these namespaces cannot be put in lockout; IsLockout always reads false for
         /// them, whatever value is assigned.
         /// </summary>
-        private readonly List<short> _lockoutUnsupportedNamespaces = new List<short>
+        private static readonly List<short> _lockoutUnsupportedNamespaces = new List<short>
         {
             NamespaceMap.Namespace.AceUnlimitedDoor,
             NamespaceMap.Namespace.EpIIDevice,
