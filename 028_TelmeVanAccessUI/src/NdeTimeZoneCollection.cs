@@ -104,7 +104,7 @@ namespace TelmeVan.AccessUI
 			{
 				using (ComponentCollectionDeletionForm form = new ComponentCollectionDeletionForm(this))
 				{
-					// This only warns. The delete still goes on even when the user lacks View or
+					// The delete is cancelled when the user lacks View or
 					// Add permission on some schedule.
 					if (this.Cast<NdeTimeZone>().Any(
 						s => (!GroupSecurity.UserHasObjectPermission(s.Node_ID, typeof(NdeTimeZone).ToString(),
@@ -115,6 +115,8 @@ namespace TelmeVan.AccessUI
 						MessageBox.Show(
 							Resources.NdeTimeZoneCollection_DeleteDialog_You_do_not_have_permission_to_delete_one_or_more_Time_Zones, Resources.Delete, MessageBoxButtons.OK,
 							MessageBoxIcon.Warning);
+						result.Result = DialogResult.Cancel;
+						return result;
 					}
 
 					// Locks tied to namespace 180 schedules; -1 is passed to the lookup as its
