@@ -293,12 +293,16 @@ namespace TelmeVan.AccessUI.Objects
             if (backReaderId != -1)
             {
                 // The back reader needs new IDs only when the front reader has used the first
-                // pair; otherwise it takes them over and registers the card format itself, since
-                // the front block never ran.
+                // pair, and then its Mercury index is taken on its own site; otherwise it takes
+                // them over. The card format is registered on the back reader's site either way.
                 if (frontReaderId != -1)
                 {
                     tempAcrId = NextAcrId();
+                    int rackScpId = _scpId;
+                    _scpId = backSiteId;
                     tempAcrMercuryIndex = NextAcrMercuryIndex();
+                    _scpId = rackScpId;
+                    AssignCardFormatToScp(backSiteId);
                 }
                 else
                 {
