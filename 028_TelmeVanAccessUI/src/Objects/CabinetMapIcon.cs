@@ -65,6 +65,11 @@ namespace TelmeVan.AccessUI.Objects
                 _cabinet.Read();
             }
 
+            if (_cabinetIconHelper == null)
+            {
+                _cabinetIconHelper = new CabinetIconHelper(_cabinet);
+            }
+
             _cabinet.ReadCabinetLinks();
 
             if (_cabinet.RightCabinetLink != null)
