@@ -1354,6 +1354,20 @@ namespace TelmeVan.AccessUI.Objects
 
                 ctx.CredentialCommands.InsertAllOnSubmit(newCmds);
 
+                // Commands loaded by Read are detached, so their stored rows take the new values here.
+                foreach (var cmd in Commands.Where(x => x.CommandId != 0))
+                {
+                    var stored = ctx.CredentialCommands.FirstOrDefault(x => x.CommandId == cmd.CommandId);
+                    if (stored == null)
+                        continue;
+                    stored.CredentialNumber = cmd.CredentialNumber;
+                    stored.CredentialAssignment = cmd.CredentialAssignment;
+                    stored.AssignmentFormat = cmd.AssignmentFormat;
+                    stored.AssignmentSiteCode = cmd.AssignmentSiteCode;
+                    stored.AssignmentIssueCode = cmd.AssignmentIssueCode;
+                    stored.CardHolder_ID = cmd.CardHolder_ID;
+                }
+
                 // Update all other commands with formatting information (if needed)
                 var otherCmds = ctx.CredentialCommands.Where(x => x.CredentialAssignment == CardNumber);
                 foreach (var cmd in otherCmds)
