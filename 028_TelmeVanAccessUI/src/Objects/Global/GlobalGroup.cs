@@ -100,6 +100,7 @@ namespace TelmeVan.AccessUI.Objects.Global
             base.Read();
             this.Id = databaseId;
             this.Points = points;
+            this.AllPoints = new List<short>();
         }
 
         /// <summary>
