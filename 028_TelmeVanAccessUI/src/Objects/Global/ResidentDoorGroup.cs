@@ -98,7 +98,7 @@ namespace TelmeVan.AccessUI.Objects.Global
             int retVal = 3;
             foreach (short deviceId in AllPoints)
             {
-                retVal = WasDataChanged(typeof(ResidentDoorGroup).ToString(), deviceId);
+                retVal = WasDataChanged(typeof(ResidentDoor).ToString(), deviceId);
                 if (retVal == 2)
                     break;
             }
