@@ -881,6 +881,9 @@ namespace TelmeVan.AccessUI.Objects.Global
                             }
                         }
 
+                        // Loaded before the delete so DeleteUnusedSCPTimeZoneEntries still sees the controllers.
+                        action.GlobalActionControllers.Load();
+
                         pdc.GlobalActions.DeleteOnSubmit(action);
                         pdc.SubmitChanges();
 
