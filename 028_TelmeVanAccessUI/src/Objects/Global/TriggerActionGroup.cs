@@ -161,13 +161,12 @@ namespace TelmeVan.AccessUI.Objects.Global
                         IsCrossController = globalActionGroup.IsCrossController,
                         ControllerId = globalActionGroup.ScpId
                     };
-                // Throws NullReferenceException on the next line if no row has this id. The cast
-                // also fails when ScpId is null.
+                // Throws NullReferenceException on the next line if no row has this id.
                 var takeValue = takeValueTemp.FirstOrDefault();
 
                 this._isCrossController = takeValue.IsCrossController;
-                // Unlike Read, a null ScpId is not mapped to -1 here.
-                this._controllerId = (Int16)takeValue.ControllerId;
+                // As in Read, a null ScpId is mapped to -1 here.
+                this._controllerId = takeValue.ControllerId.GetValueOrDefault( -1 );
             }
         }
 
