@@ -122,9 +122,9 @@ namespace TelmeVan.AccessUI.Objects.Global
                     }).First();
 
                 _isCrossController = query.IsCrossController;
-                // Throws if SCP_ID is null in the database, unlike Read, which maps null to -1;
-                // First also throws when no row has this id.
-                _controllerId = (short)query.ControllerId;
+                // A null SCP_ID maps to -1, as in Read;
+                // First still throws when no row has this id.
+                _controllerId = query.ControllerId ?? -1;
             }
         }
 
@@ -296,6 +296,10 @@ namespace TelmeVan.AccessUI.Objects.Global
                                 else if (_controllerId != -1)
                                 {
                                     changeResult.ControllersAffected.Add(_controllerId);
+                                }
+                                else if (procedure.SCP_ID != null && procedure.SCP_ID != -1)
+                                {
+                                    changeResult.ControllersAffected.Add((short)procedure.SCP_ID);
                                 }
                             }
                         }
