@@ -73,7 +73,7 @@ namespace TelmeVan.AccessUI.Objects
                     break;
 
                 // A DrillDownFloorPlan entry gets a DoorMapIcon, so it takes on door behaviour.
-                // The positional overload has no case for this type and returns null for it.
+                // The positional overload maps this type the same way.
                 case MapIconTypeEnum.DrillDownFloorPlan:
                     mapIcon = new DoorMapIcon(databaseId, parent);
                     break;
@@ -115,8 +115,8 @@ namespace TelmeVan.AccessUI.Objects
         }
 
         /// <summary>
-        /// Builds an icon with its full map placement. It has no DrillDownFloorPlan case, so that
-        /// type yields null here even though the short overload accepts it.
+        /// Builds an icon with its full map placement. DrillDownFloorPlan is mapped to a
+        /// DoorMapIcon here, as in the short overload.
         /// </summary>
         public static MapIcon CreateMapIcon(MapIconTypeEnum type, int databaseId, short mapId, short drillDownMapId, short mapIconNodeId, short mapIconNamespaceId, short mapIconSubTypeId, short mapIconScpId, short xPosition, short yPosition, int height, int width, int labelPosition, float rotateAngle, object parent)
         {
@@ -169,6 +169,10 @@ namespace TelmeVan.AccessUI.Objects
 
                 case MapIconTypeEnum.MonitorPointGroup:
                     mapIcon = new TelmeVan.AccessUI.Objects.MapIcons.MonitorPointGlobalGroupMapIcon(databaseId, mapId, drillDownMapId, mapIconNodeId, mapIconNamespaceId, mapIconSubTypeId, mapIconScpId, xPosition, yPosition, height, width, labelPosition, parent);
+                    break;
+
+                case MapIconTypeEnum.DrillDownFloorPlan:
+                    mapIcon = new DoorMapIcon(databaseId, mapId, drillDownMapId, mapIconNodeId, mapIconNamespaceId, mapIconSubTypeId, mapIconScpId, xPosition, yPosition, height, width, labelPosition, parent);
                     break;
 
                 case MapIconTypeEnum.PluginLinkIcon:
