@@ -560,7 +560,7 @@ namespace TelmeVan.AccessUI.Objects
             List<LinkNode> discoveredNodes = new List<LinkNode>();
             // Both the discovery result and Link.Children must be non-empty; an empty
             // Link.Children would throw on index 0.
-            if (discoveredDevices != null && discoveredDevices.Count > 0)
+            if (discoveredDevices != null && discoveredDevices.Count > 0 && this.Link.Children.Count > 0)
                 discoveredNodes = Refresh(this.Link.Children[0], discoveredDevices[0]);
 
             // Returns the existing children that no discovered device matched. Nodes created by
