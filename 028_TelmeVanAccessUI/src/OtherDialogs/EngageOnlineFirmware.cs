@@ -24,6 +24,7 @@ namespace TelmeVan.AccessUI.OtherDialogs
   {
     private readonly Controller _controller = new Controller();
     private readonly DispatcherTimer _timer;
+    private bool _closed;
     private readonly Dictionary<string, CheckBox> _checkboxesDictionary;
     public List<short> NodeFilter { get; set; }
 
@@ -68,6 +69,7 @@ namespace TelmeVan.AccessUI.OtherDialogs
     private void Window_Closed(object sender, System.EventArgs e)
     {
       // Stops the timer so no refresh fires after the window is gone.
+      _closed = true;
       _timer.Stop();
     }
 
@@ -95,7 +97,7 @@ namespace TelmeVan.AccessUI.OtherDialogs
     {
       var visibleGateways = await GatherAndDisplayData();
       await SendRequestsToUpdateAllData(true, getEdgeDevices, visibleGateways);
-      if (CbRefresh.IsChecked.GetValueOrDefault())
+      if (!_closed && CbRefresh.IsChecked.GetValueOrDefault())
       {
         _timer.Start();
       }
