@@ -51,12 +51,15 @@ namespace TelmeVan.AccessUI.OtherDialogs
                                                                                                    var state =
                                                                                                        (MercuryCmdManagerAsyncState) ar.AsyncState;
                                                                                                    var cmdManager = state.EndInvoke(ar);
-                                                                                                   // The error dialog is marshalled only when called
-                                                                                                   // off the UI thread; a failure reported on the UI
-                                                                                                   // thread shows nothing.
+                                                                                                   // The error dialog is marshalled when called off the
+                                                                                                   // UI thread and shown directly otherwise.
                                                                                                    if (!cmdManager.Success && InvokeRequired)
                                                                                                    {
                                                                                                        Invoke(new MethodInvoker(() => DisplayLinkError()));
+                                                                                                   }
+                                                                                                   else if (!cmdManager.Success)
+                                                                                                   {
+                                                                                                       DisplayLinkError();
                                                                                                    }
                                                                                                }
                                                                                            });
