@@ -490,12 +490,12 @@ namespace TelmeVan.AccessUI.OtherDialogs
         private bool IsUniqueIpAddress(string ipAddress, int port)
         {
             var ipAddressAndPort = $"{ipAddress}:{port}";
-            var otherIpAddresses = GetPremisysIpAddresses();
+            var otherIpAddresses = new List<string>(GetPremisysIpAddresses());
             if (_ipAddressIsSavedInDb)
             {
                 // if the ip address for the current device is already saved, need to filter it out.
                 // we can try to filter by either just the ip address or ip address and port
-                otherIpAddresses.Remove(ipAddressAndPort);
+                otherIpAddresses.Remove(_previousIpAddress);
             }
 
             return (ipAddress == _previousIpAddress || ipAddressAndPort == _previousIpAddress || !otherIpAddresses.Any(
