@@ -160,6 +160,12 @@ namespace TelmeVan.AccessUI.OtherDialogs
                         .Select(device => new DeviceUIWrapper(device)));
                 }
             }
+            catch (Exception ex)
+            {
+                AppContext.One.ExHandler.Handle(ex);
+                MessageBox.Show(Constant.ExceptionFailUIProcessing, Constant.HeaderProcessingError,
+                    MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
             finally
             {
                 _progressBar.Style = ProgressBarStyle.Continuous;
