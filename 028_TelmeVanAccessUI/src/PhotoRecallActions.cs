@@ -168,6 +168,10 @@ namespace TelmeVan.AccessUI
       // The message is written into a blank document and then read back from the html element as
       // DocumentText, so it shows before the real page loads.
       webCtrl.Url = new Uri("about:blank");
+      if (webCtrl.Document == null)
+      {
+        return;
+      }
       webCtrl.Document.Write(string.Format("<html><font size='2' face='Tahoma' color='#0000FF'><b><i>{0}</i></b></font></html>", sMessage));
 
       HtmlElementCollection html = webCtrl.Document.GetElementsByTagName("html");
@@ -176,7 +180,10 @@ namespace TelmeVan.AccessUI
       {
         displayHtml = html[0];
       }
-      webCtrl.DocumentText = displayHtml.OuterHtml;
+      if (displayHtml != null)
+      {
+        webCtrl.DocumentText = displayHtml.OuterHtml;
+      }
     }
 
     /// <summary>
