@@ -248,7 +248,17 @@ namespace TelmeVan.AccessUI
                     {
                         var retrievedPhotoRecall = retrievedPhotoRecalls.First();
 
-                        retrievedPhotoRecall = BuildObjectFromValues();
+                        // Existing child rows are removed first so rows with the same keys can be added again.
+                        photoRecallTable.PhotoRecallHardwareFilters.DeleteAllOnSubmit(retrievedPhotoRecall.PhotoRecallHardwareFilters);
+                        photoRecallTable.PhotoRecallAdditionalInfos.DeleteAllOnSubmit(retrievedPhotoRecall.PhotoRecallAdditionalInfos);
+                        photoRecallTable.PhotoRecallTransTypes.DeleteAllOnSubmit(retrievedPhotoRecall.PhotoRecallTransTypes);
+                        photoRecallTable.SubmitChanges(System.Data.Linq.ConflictMode.FailOnFirstConflict);
+
+                        retrievedPhotoRecall.Layout_ID = Layout;
+                        retrievedPhotoRecall.CardHolderFilter_ID = 0;
+                        retrievedPhotoRecall.PhotoRecallAdditionalInfos.AddRange(AdditionalInformation);
+                        retrievedPhotoRecall.PhotoRecallHardwareFilters.AddRange(HardwareFilter);
+                        retrievedPhotoRecall.PhotoRecallTransTypes.AddRange(TransactionTypesFilter);
 
                         // Stops at the first concurrency conflict instead of trying every change.
                         photoRecallTable.SubmitChanges(System.Data.Linq.ConflictMode.FailOnFirstConflict);
