@@ -11,9 +11,9 @@ namespace TelmeVan.AccessUI
     public static class PremisysCard
     {
         /// <summary>
-        /// Every nullable field of the source card is read with .Value, so a card with no
-        /// activation, deactivation, flags, issue code, vacation or use count throws instead of
-        /// converting.
+        /// An empty nullable field of the source card is read as Card.Read maps it (the default, or
+        /// NOT_SET_SHORT for issue code, vacation days and use count), so a card with no
+        /// activation, deactivation, flags, issue code, vacation or use count still converts.
         /// </summary>
         public static Card ToAccessUICard(this D.Card card)
         {
@@ -21,15 +21,15 @@ namespace TelmeVan.AccessUI
             // value.
             Card newCard = new Card(0, null, card.CardHolder_ID,card.Card_Number)
             {
-                ActivationDate = card.Activation_Time.Value,
-                DeactivationDate = card.Deactivation_Time.Value,
-                Flags = card.Flags.Value,
+                ActivationDate = card.Activation_Time.GetValueOrDefault(),
+                DeactivationDate = card.Deactivation_Time.GetValueOrDefault(),
+                Flags = card.Flags.GetValueOrDefault(),
                 IssueDate = DateTime.Now,
-                IssueCode = card.Issue_Code.Value,
+                IssueCode = card.Issue_Code ?? IDConstants.NOT_SET_SHORT,
                 PIN = card.PinNumber,
-                VacationStartDate = card.Vacation_Date.Value,
-                VacationDays = card.Vacation_Days.Value,
-                UseCount = card.Use_Count.Value
+                VacationStartDate = card.Vacation_Date.GetValueOrDefault(),
+                VacationDays = card.Vacation_Days ?? IDConstants.NOT_SET_SHORT,
+                UseCount = card.Use_Count ?? IDConstants.NOT_SET_SHORT
             };
             return newCard;
         }
