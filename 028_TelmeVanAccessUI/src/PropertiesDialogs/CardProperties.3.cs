@@ -120,7 +120,9 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
                                                                     DataSource = userLevels,
                                                                     DisplayMember = "Name",
                                                                     ValueMember = "ID",
-                                                                    Value = this._card.UserLevels[i]
+                                                                    Value = this._card.UserLevels != null && i < this._card.UserLevels.Length
+                                                                                ? this._card.UserLevels[i]
+                                                                                : (short)0
                                                                 };
 
                     DataGridViewRow gridRow = new DataGridViewRow
