@@ -396,8 +396,8 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
             }
             catch (Exception ex)
             {
-                // On failure isValid keeps its starting value of true, but DialogResult None keeps
-                // the dialog open.
+                // On failure isValid is set to false, and DialogResult None keeps the dialog open.
+                isValid = false;
                 AppContext.One.ExHandler.Handle(ex);
                 MessageBox.Show(
                     Constant.ExceptionFailValidation
