@@ -87,8 +87,10 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
 
             var fi = (IDFormInfo)State["DashBoardWindowState"];
 
-            Location = IsOnScreen(this) ? fi.Location : new Point(0, 0);
+            Location = fi.Location;
             Size = fi.Size;
+            if (!IsOnScreen(this))
+                Location = new Point(0, 0);
             WindowState = fi.WindowState == FormWindowState.Minimized ? FormWindowState.Normal : fi.WindowState;
             FormInfo.FormMiscState = fi.FormMiscState;
 
