@@ -259,7 +259,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
                     // PairedAcrId was set from the primary's Node_ID earlier.
                     this._primaryRalvariaReader.PairedAcrId = this._pairedRalvariaReader.Node_ID;
                 }
-                else // Update the secondary reader
+                else if (this._pairedRalvariaReader != null) // Update the secondary reader
                 {
                     this._pairedRalvariaReader.Name = _textBoxPairedReaderName.Text;
                     this._pairedRalvariaReader.Description = _textBoxPairedReaderDesc.Text;
