@@ -2257,9 +2257,10 @@ namespace TelmeVan.AccessUI
 						
 						if (initialize)
 						{
-							// Only the last panel's initialize result ends up in the out flag,
-							// because each call overwrites it.
-							InitializePanel(scp, out initializeDownloadHardware, out isDownloadCardsNecessary, log, force);
+							// Any panel whose initialize result asks for cards sets the out flag.
+							bool initializeDownloadCards;
+							InitializePanel(scp, out initializeDownloadHardware, out initializeDownloadCards, log, force);
+							isDownloadCardsNecessary |= initializeDownloadCards;
 						}
 
 						if (downloadHardware || initializeDownloadHardware)
