@@ -451,7 +451,7 @@ public partial class SCPProperties : PropertiesBase
 
             // When any board of type 143 is attached, addressing mode ID 0 is removed from the
             // list.
-            var hideMercuryDhcp = _controller.SCPSios.Cast<SIO>().Any(sio => sio.SIOType_ID == 143);
+            var hideMercuryDhcp = _controller.SCPSios?.Cast<SIO>().Any(sio => sio.SIOType_ID == 143) == true;
             // The handler is detached while the list is rebound, so refilling the items does not
             // trigger it. It is reattached before SelectedValue is set.
             _comboBoxAddressingMode.SelectedIndexChanged -= _comboBoxAddressingMode_SelectedIndexChanged;
