@@ -28,7 +28,9 @@ namespace TelmeVan.AccessUI
 			{
 				// Each kept transaction takes 16 units, so 1000 transactions reserve 16000. An
 				// empty box counts as zero transactions rather than failing.
-				transSize = Convert.ToInt32(_textBoxTransactionsToKeep.Text)*16;
+				int transactions;
+				if (int.TryParse(_textBoxTransactionsToKeep.Text, out transactions))
+					transSize = transactions*16;
 			}
 			_labelTransactionMemoryValue.Text = transSize.ToString();
 			
@@ -839,10 +841,11 @@ namespace TelmeVan.AccessUI
 
 						foreach (var rangeExisting in dhcpRangesExcludingCurrentSCP)
 						{
-							// An overlap is found only when one of the new range's ends lies
-							// inside an existing range.
+							// An overlap is found when one of the new range's ends lies inside an
+							// existing range, or the new range encloses an existing one.
 							if (rangeExisting.IsIpAddressInRange(range.StartAddress) ||
-							    rangeExisting.IsIpAddressInRange(range.EndAddress))
+							    rangeExisting.IsIpAddressInRange(range.EndAddress) ||
+							    range.IsIpAddressInRange(rangeExisting.StartAddress))
 							{
 								_errorProvider.SetError(_maskedTextBoxStartAddress,
 								                        ResUI.ScpIpRangeOverlapsAnotherController);
@@ -857,7 +860,8 @@ namespace TelmeVan.AccessUI
 							{
 								var existingRange = (IpAddressRange) existingRow.Tag;
 								if (existingRange.IsIpAddressInRange(range.StartAddress) ||
-								    existingRange.IsIpAddressInRange(range.EndAddress))
+								    existingRange.IsIpAddressInRange(range.EndAddress) ||
+								    range.IsIpAddressInRange(existingRange.StartAddress))
 								{
 									_errorProvider.SetError(_maskedTextBoxStartAddress,
 									                        ResUI.ScpIpRangeOverlapsRangeOnThisController);
