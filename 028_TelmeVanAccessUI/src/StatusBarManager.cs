@@ -275,6 +275,7 @@ namespace TelmeVan.AccessUI
 
         private void QueueCommand(QueuedCommandDisplayItem queueItem)
         {
+            this._commandQueue.Add(queueItem);
             RefreshCommandQueue();
         }
 
