@@ -420,7 +420,7 @@ namespace TelmeVan.AccessUI
 				_engageLock.IsFirstCardUnlock = _checkBoxFirstCardUnlock.Checked;
 				// RMRU locks use their own beeper and blink checkboxes, because the standard ones
 				// sit in group boxes that are hidden for them.
-				_engageLock.BeeperEnabled = (_engageLock is EngageRmruLock || _engageLock is LinkedEngageLockRmru) ? _checkBoxBeeperRmru.Checked : _checkBoxBeeper.Checked;
+				_engageLock.BeeperEnabled = (_engageLock is EngageRmruLock || _engageLock is LinkedEngageLockRmru || _engageLock.DeviceType == EngageDeviceType.Lro || _engageLock.DeviceType == EngageDeviceType.Br40 || _engageLock.DeviceType == EngageDeviceType.Eru) ? _checkBoxBeeperRmru.Checked : _checkBoxBeeper.Checked;
 				_engageLock.DoorHoldOpenTime = (int) _numericHeldOpenDelay.Value;
 				_engageLock.OfflineModeId = _comboBoxBatteryFailureMode.SelectedIndex;
 				_engageLock.TimeZoneRegionId = _comboBoxGmtRegion.SelectedValue.ToString();
@@ -432,7 +432,7 @@ namespace TelmeVan.AccessUI
 				_engageLock.UpdateFequency = (short)_comboBoxUpdateFrequency.SelectedValue; 
 				_engageLock.AccessGroupTimeZoneDictionary = GetAccessGroupAssignmentsFromGrid();
 				_engageLock.EngageType = (short)_comboBoxFunction.SelectedValue;
-				_engageLock.BlinkIntLed = (_engageLock is EngageRmruLock || _engageLock is LinkedEngageLockRmru) ? _checkBoxBlinkInteriorRmru.Checked : _checkBoxBlinkInterior.Checked;
+				_engageLock.BlinkIntLed = (_engageLock is EngageRmruLock || _engageLock is LinkedEngageLockRmru || _engageLock.DeviceType == EngageDeviceType.Lro || _engageLock.DeviceType == EngageDeviceType.Br40 || _engageLock.DeviceType == EngageDeviceType.Eru) ? _checkBoxBlinkInteriorRmru.Checked : _checkBoxBlinkInterior.Checked;
 				_engageLock.RapidBlink = _checkBoxPrivacyBlink.Checked;
 				_engageLock.ReaderSensitivity = (EngageReaderSensitivity) _comboReaderSensitivity.SelectedItem;
 				// The database stores the inverse of the checkbox. Checked means no alert is
