@@ -261,13 +261,16 @@ namespace TelmeVan.AccessUI
                     sqlcon.Open();
                     using (SqlDataReader reader = sqlcmd.ExecuteReader())
                     {
-                        // Only the mode comes from the time zone row. IsOverride keeps its
-                        // in-memory value. With no row, base.Read is skipped, which leaves
+                        // The mode and the override flag come from the time zone row. With no
+                        // row, base.Read is skipped, which leaves
                         // Modified_TimeStamp at its default and triggers Create in the
                         // constructors.
                         if (reader.Read())
                         {
                             _mode = reader["TimeZoneMode_ID"].GetInt();
+                            // ID_TimeZoneRead returns no override column, so the flag is read from the row.
+                            using (var db = new TelmeVan.Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+                                IsOverride = db.TimeZones.Where(tz => tz.TimeZone_ID == _timeZoneId).Select(tz => tz.IsOverride).FirstOrDefault();
 
                             //Call the base class to get data from AccessBO table
                             base.Read();
