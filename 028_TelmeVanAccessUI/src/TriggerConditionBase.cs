@@ -135,10 +135,11 @@ namespace TelmeVan.AccessUI
 		}
 
         /// <summary>
-        /// scpId is not stored; SCP_ID stays -1 until a caller sets it.
+        /// scpId is stored as SCP_ID; -1 means no controller has been set.
         /// </summary>
         public TriggerConditionBase(int scpId)
 		{
+			this._nSCPNumber = scpId;
 			// This call is required by the Windows Form Designer.
 			this.InitializeComponent();
             this._listTransactionCodes = new List<TransactionCodeDescriber>();
