@@ -200,10 +200,14 @@ namespace TelmeVan.AccessUI
         {
             try
             {
-                // The combo's value is the Node_ID column from ID_NodeRead, and it is used
-                // directly as the index into the collection. Node IDs returned by the query
-                // therefore have to match the collection's positions.
-                _UserLevel = _UserLevelCollection[Convert.ToInt32(_ComboBoxUserLevel.SelectedValue)];
+                // The combo's value is the Node_ID column from ID_NodeRead, which is the level's
+                // UserLevel_ID, so the level with that id is taken from the collection.
+                if (_ComboBoxUserLevel.SelectedIndex < 0)
+                    return;
+                int userLevelId = Convert.ToInt32(_ComboBoxUserLevel.SelectedValue);
+                foreach (UserLevel level in _UserLevelCollection)
+                    if (level.UserLevel_ID == userLevelId)
+                        _UserLevel = level;
                 // Filling the text boxes raises their TextChanged handlers. These write the same
                 // values back to the level just selected, so nothing changes.
                 LoadUserLevel();
