@@ -248,8 +248,17 @@ namespace TelmeVan.AccessUI.Utilities
                 {
                     // Validate that the assigned global AG doesn't exceed the maximum number
                     // of access levels per card per controller
-                    accessLevelsPerCardErrors.AddRange(ValidateAccessLevelsPerCard(scp.SCP_ID, 
-                        globalAccessGroup));
+                    List<ID_ValidateAccessLevelCountPerCardByScpResult> cardErrors = ValidateAccessLevelsPerCard(scp.SCP_ID, 
+                        globalAccessGroup);
+                    if (cardErrors == null)
+                    {
+                        // The query failed and the handler has already reported the error.
+                        isValid = false;
+                    }
+                    else
+                    {
+                        accessLevelsPerCardErrors.AddRange(cardErrors);
+                    }
                 }
             }
 
