@@ -65,12 +65,11 @@ namespace TelmeVan.AccessUI.Utilities
         public static int GetPluginImageIndex(PluginManager.PluginManager manager, ImageList largeImageList, 
             ImageList smallImageList, short pluginNamespaceId, short iconId, PluginDeviceStates deviceState)
         {
-            // The key leaves out iconId, so the first icon cached for a plugin and state is reused
-            // for any later iconId.
-            const string imageKey = "Plugin_{0}_State_{1}";
+            // The key includes iconId, so each icon for a plugin and state is cached separately.
+            const string imageKey = "Plugin_{0}_Icon_{1}_State_{2}";
            
             int imageIndex = -1;
-            string iconImageKey = string.Format(imageKey, pluginNamespaceId, deviceState);
+            string iconImageKey = string.Format(imageKey, pluginNamespaceId, iconId, deviceState);
             if (!largeImageList.Images.ContainsKey(iconImageKey))
             {
                 Image image = manager.RetrieveIconImage(pluginNamespaceId, iconId, deviceState);
