@@ -604,7 +604,7 @@ namespace TelmeVan.AccessUI.Wizards
         private void GridViewColumnHeader_Click(object sender, RoutedEventArgs e)
         {
             // Only header clicks trigger sorting. Clicks routed from other elements are ignored.
-            if (e.OriginalSource is GridViewColumnHeader)
+            if (e.OriginalSource is GridViewColumnHeader && ((GridViewColumnHeader)e.OriginalSource).Content != null)
             {
                 ListSortDirection sortDirection = ListSortDirection.Ascending;
 
