@@ -379,10 +379,9 @@ namespace TelmeVan.AccessUI.Wizards
                 List<short> controllersFound = new List<short>();
                 bool isCrossController = false;
 
-                // The loop iterates Items, the view, so the order on screen (including any column
-                // sort) decides the stored sequence. Items hidden by the search filter are not
-                // included in the loop.
-                foreach (ActionGroupListItem item in _listViewActionGroups.Items)
+                // The loop iterates all selected action groups in sequence number order, so the
+                // search filter and any column sort do not affect what is stored.
+                foreach (ActionGroupListItem item in _allActionGroups.Where(g => g.IsSelected).OrderBy(g => g.SequenceNumber).ToList())
                 {
                     if (item.IsSelected)
                     {
@@ -590,8 +589,8 @@ namespace TelmeVan.AccessUI.Wizards
                 this._initialLoadComplete = true;
             }
             // System generated procedures can never be finished. This runs on every Loaded, so it
-            // also overrides the permission check made in the constructor.
-            this._buttonFinish.IsEnabled = !_procedure.IsSystemGenerated;
+            // repeats the permission check made in the constructor.
+            this._buttonFinish.IsEnabled = !_procedure.IsSystemGenerated && GroupSecurity.UserHasObjectPermission(this._procedure.MapGroupIdToSecurity, AccessPermissionType.Add);
         }
 
         /// <summary>
