@@ -1092,6 +1092,7 @@ namespace TelmeVan.AccessUI.Wizards
         private void _buttonFindActionGroup_Click(object sender, RoutedEventArgs e)
         {
             Node selectedItem = (_comboBoxActionGroup.SelectedItem as NodeListItem<TriggerActionGroup>)?.Node;
+            if (_actionGroups == null) return;
 
             // This uses the groups of the currently selected procedure, which are set when the
             // procedure selection changes.
