@@ -96,8 +96,8 @@ namespace TelmeVan.AccessUI.Wpf.Helper
 
         /// <summary>
         /// Loads the database action group and node whose Node_ID equals ActionGroup.ActionGroupId
-        /// and whose UI_ID is the TriggerActionGroup type name. With no match, FirstOrDefault
-        /// returns null and the next dereference throws.
+        /// and whose UI_ID is the TriggerActionGroup type name. With no match, both are set to
+        /// null.
         /// </summary>
         internal void UpdateInfoFromActionGroup()
         {
@@ -116,8 +116,8 @@ namespace TelmeVan.AccessUI.Wpf.Helper
 
                 var actionGroup = query.FirstOrDefault();
 
-                DatabaseActionGroup = actionGroup.ActionGroup;
-                DatabaseNode = actionGroup.Node;
+                DatabaseActionGroup = actionGroup != null ? actionGroup.ActionGroup : null;
+                DatabaseNode = actionGroup != null ? actionGroup.Node : null;
             }
         }
     }
