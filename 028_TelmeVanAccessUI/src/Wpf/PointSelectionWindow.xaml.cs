@@ -129,7 +129,7 @@ namespace TelmeVan.AccessUI.Wpf
                 string sortBy = string.Empty;
                 // Headers are matched by their localized content. Only the Name column sorts; any
                 // other header is ignored.
-                if (columnHeader.Content.ToString() == Properties.Resources.Name)
+                if (columnHeader.Content?.ToString() == Properties.Resources.Name)
                 {
                     sortBy = "Node.Name";
                 }
