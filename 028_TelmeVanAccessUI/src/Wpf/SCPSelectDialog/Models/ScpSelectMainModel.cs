@@ -366,7 +366,8 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
             EventClient.UnsubscribeToBunchCommandsEvents();
             EventClient.BunchCommandsEventReceived -= EventClient_BunchCommandsEventReceived;
 
-            CurrentDownloadStatus = DownloadStatuses.Success;
+            if (CurrentDownloadStatus != DownloadStatuses.Failed)
+                CurrentDownloadStatus = DownloadStatuses.Success;
             progressBar.IsCompleted = true;
             progressBar.IsVisible = false;
         }
@@ -389,9 +390,11 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 
         private void DownloadTimeOutTimer_Elapsed(object sender, ElapsedEventArgs e)
         {
-            // Runs on a thread-pool thread from System.Timers.Timer. It releases the waiting
-            // download as if it had finished, so the loop goes on to the next panel with no
-            // failure entry in the log.
+            // Runs on a thread-pool thread from System.Timers.Timer. It records a timed-out
+            // failure and releases the waiting download, so the loop goes on to the next panel.
+            Log.WriteFailure(Resources.OperationTimedOut);
+            Log.UpdateLog();
+            CurrentDownloadStatus = DownloadStatuses.Failed;
             _resetEventDownloadFinished.Set();
             _downloadTimeOutTimer.Stop();
         }
@@ -455,6 +458,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
                         // A Failed status is always logged as a timed-out operation, whatever the
                         // server reported as the cause.
                         Log.WriteFailure(Resources.OperationTimedOut);
+                        CurrentDownloadStatus = DownloadStatuses.Failed;
                         _resetEventDownloadFinished.Set();
                         _downloadTimeOutTimer.Stop();
                         break;
