@@ -42,7 +42,7 @@ namespace TelmeVan.APIClient
 				new EndpointAddress(new Uri(remoteAddress),
 					System.ServiceModel.EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT")));
 			_actionApiClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode =
-				X509CertificateValidationMode.None;
+				X509CertificateValidationMode.PeerOrChainTrust;
 			_actionApiClient.InnerChannel.Faulted += InnerChannel_Faulted;
 		}
 
