@@ -14,6 +14,7 @@ namespace TelmeVan.APIClient
 	{
 		private static AlarmAckService _instance;
 		private AlarmAckAPIClient _alarmAckAPIClient;
+		private bool _resubscribing;
 		public string HostAddress { get; set; }
 		public AlarmAckCallback Callback { get; set; }
 
@@ -105,7 +106,7 @@ namespace TelmeVan.APIClient
 				new EndpointAddress(new Uri(HostAddress), System.ServiceModel.EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT"))
 			);
 			_alarmAckAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode =
-				X509CertificateValidationMode.None;
+				X509CertificateValidationMode.PeerOrChainTrust;
 			_alarmAckAPIClient.InnerChannel.Faulted += (s, e) => InnerChannel_Faulted(authUserName, password);
 			_alarmAckAPIClient.Subscribe(authUserName, password);
 		}
@@ -116,6 +117,22 @@ namespace TelmeVan.APIClient
 			Trace.WriteLine("API ERROR - API Client Alarm Ack Service Faulted, Recreating");
 			_alarmAckAPIClient?.Abort();
 			Unsubscribe();
+			// A subscribe that fails faults its own new channel within the call: that fault is not retried again.
+			if (_resubscribing)
+				return;
+			_resubscribing = true;
+			try
+			{
+				Subscribe(authUserName, password);
+			}
+			catch (Exception ex)
+			{
+				Trace.WriteLine("API ERROR - API Client Alarm Ack Service resubscribe failed: " + ex.Message);
+			}
+			finally
+			{
+				_resubscribing = false;
+			}
 		}
 
 		public CommunicationState State => _alarmAckAPIClient == null ? CommunicationState.Closed : _alarmAckAPIClient.State;
