@@ -144,9 +144,9 @@ namespace TelmeVan.APIClient
 		{
 			if (_dataAPIClient != null)
 			{
-				// Acts only when the state is Closed. A client still in Created is left for WCF to
-				// open on its first call.
-				if (_dataAPIClient.State == CommunicationState.Closed)
+				// Acts only when the state is Created, the only state WCF can open. A client that is
+				// already open, closed or faulted is left as it is.
+				if (_dataAPIClient.State == CommunicationState.Created)
 				{
 					_dataAPIClient.Open();
 				}
