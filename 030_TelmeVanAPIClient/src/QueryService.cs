@@ -38,7 +38,7 @@ namespace TelmeVan.APIClient
         public void InitQueryAPIClient([Localizable(false)] string endpointConfigurationName, string remoteAddress)
         {
             this._queryAPIClient = new QueryAPIClient(endpointConfigurationName, new EndpointAddress(new Uri(remoteAddress), EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT"), Array.Empty<AddressHeader>()));
-            this._queryAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.None;
+            this._queryAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.PeerOrChainTrust;
             this._queryAPIClient.InnerChannel.Faulted += new EventHandler(this.InnerChannel_Faulted);
         }
 
