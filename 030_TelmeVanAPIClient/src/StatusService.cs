@@ -306,8 +306,8 @@ namespace TelmeVan.APIClient
                             break;
 
                         case StatusMessageType.MonitorPoint:
-                            if (node.ParentNamespaceId >= 153 &&
-                                node.ParentNamespaceId <= 161)
+                            if (statusEventArgs.Node.Any(n => n.ParentNamespaceId >= 153 &&
+                                n.ParentNamespaceId <= 161))
                             {
                                 List<StatusBase> cabinetStatusList = ProcessCabinetStatus(statusEventArgs);
                                 if (cabinetStatusList != null && cabinetStatusList.Count > 0)
@@ -315,7 +315,8 @@ namespace TelmeVan.APIClient
                                     statusList.AddRange(cabinetStatusList);
                                 }
                             }
-                            else
+                            if (statusEventArgs.Node.Any(n => !(n.ParentNamespaceId >= 153 &&
+                                n.ParentNamespaceId <= 161)))
                             {
                                 List<StatusBase> monitorPointStatusList = ProcessMonitorPointStatus(statusEventArgs);
                                 if (monitorPointStatusList != null && monitorPointStatusList.Count > 0)
@@ -326,7 +327,11 @@ namespace TelmeVan.APIClient
                             break;
 
                         case StatusMessageType.MonitorPointGroup:
-                            statusList.Add(ProcessMonitorPointGroupStatus(statusEventArgs));
+                            StatusBase mpgStatus = ProcessMonitorPointGroupStatus(statusEventArgs);
+                            if (mpgStatus != null)
+                            {
+                                statusList.Add(mpgStatus);
+                            }
                             break;
 
                         case StatusMessageType.Door:
@@ -357,6 +362,9 @@ namespace TelmeVan.APIClient
                             statusList.AddRange(ProcessTimeZoneStatus(statusEventArgs));
                             break;
                     }
+
+                    // each handler above processes every node of the message
+                    break;
                 }
             }
 
