@@ -11,7 +11,11 @@ namespace TelmeVan.APIClient
 
         public void OnTransactionEvent(TransactionDetails transaction, DateTime timestamp)
         {
-            TransactionEvent(transaction, timestamp);
+            TransactionEventHandler handler = TransactionEvent;
+            if (handler != null)
+            {
+                handler(transaction, timestamp);
+            }
         }
 
         #endregion
