@@ -55,7 +55,7 @@ namespace TelmeVan.APIClient
 				Array.Empty<AddressHeader>());
 
 			_transactionAPI = new TransactionAPIClient(instanceContext, "TransactionAPIEndpoint", endpointAddress);
-			_transactionAPI.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.None;
+			_transactionAPI.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.PeerOrChainTrust;
 
 			_transactionAPI.InnerChannel.Faulted += (s, e) => InnerChannel_Faulted(authUserName, password);
 
