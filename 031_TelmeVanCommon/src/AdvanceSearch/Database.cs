@@ -15,7 +15,7 @@ namespace TelmeVan.Common.AdvanceSearch {
         private string _connectString;
         private bool _useAliasName = true;
 
-        public Database() : this(null) { }
+        public Database() : this(AppContext.One.Settings.CardholdersDBConnStr) { }
         public Database(string connectString) {
             _connectString = connectString;
             ExtractSchema();
