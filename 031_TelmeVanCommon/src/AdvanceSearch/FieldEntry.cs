@@ -187,7 +187,7 @@ namespace TelmeVan.Common.AdvanceSearch
 					// cannot end the bracketed name early.
 					string sql = "SELECT COUNT([{0}]) FROM [{1}] WHERE [{2}] IS NOT NULL";
 
-					sql = String.Format(sql, QuoteIdentifier(Table.PrimaryKey.FieldName), QuoteIdentifier(Table.TableName), QuoteIdentifier(FieldName));
+					sql = String.Format(sql, QuoteIdentifier(Table.PrimaryKey != null ? Table.PrimaryKey.FieldName : FieldName), QuoteIdentifier(Table.TableName), QuoteIdentifier(FieldName));
 
 					using (SqlCommand comm = new SqlCommand(sql, conn))
 					{
