@@ -10,8 +10,7 @@ using VelocityAdapter.Exceptions;
 namespace VelocityDoorGroups.ControllerPanels
 {
     /// <summary>
-    /// All controllers, enumerated by ID. GetEnumerator returns this, so iteration state is shared
-    /// across loops.
+    /// All controllers, enumerated by ID. GetEnumerator resets the position and returns this.
     /// </summary>
     internal class DGControllers : System.Collections.IEnumerable, System.Collections.Generic.IEnumerator<IDGController>
     {
@@ -76,6 +75,7 @@ namespace VelocityDoorGroups.ControllerPanels
         }
         public System.Collections.IEnumerator GetEnumerator()
         {
+            Reset();
             return this;
         }
 
