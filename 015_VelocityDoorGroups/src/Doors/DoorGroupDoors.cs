@@ -10,8 +10,7 @@ using VelocityAdapter.Exceptions;
 namespace VelocityDoorGroups.Doors
 {
     /// <summary>
-    /// The collection is also its own enumerator, so GetEnumerator returns this. Two loops over one
-    /// instance share a single position, and a second pass needs Reset first.
+    /// The collection is also its own enumerator, so GetEnumerator resets it and returns this.
     /// </summary>
     internal class DoorGroupDoors : System.Collections.IEnumerable, System.Collections.Generic.IEnumerator<IDoorGroupDoor>
     {
@@ -93,6 +92,7 @@ namespace VelocityDoorGroups.Doors
 
         public System.Collections.IEnumerator GetEnumerator()
         {
+            Reset();
             return this;  // Returns itself since enumerator is an interface
         }
 
