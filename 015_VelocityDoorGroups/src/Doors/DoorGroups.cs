@@ -10,8 +10,7 @@ using VelocityAdapter.Exceptions;
 namespace VelocityDoorGroups.Doors
 {
     /// <summary>
-    /// Self-enumerating like DoorGroupDoors: GetEnumerator returns this, so all loops over an
-    /// instance share one position.
+    /// Self-enumerating like DoorGroupDoors: GetEnumerator resets it and returns this.
     /// </summary>
     internal class DoorGroups : System.Collections.IEnumerable, System.Collections.Generic.IEnumerator<IDoorGroup>
     {
@@ -152,6 +151,7 @@ namespace VelocityDoorGroups.Doors
         }
         public System.Collections.IEnumerator GetEnumerator()
         {
+            Reset();
             return this;  // Returns itself since enumerator is an interface
         }
 
