@@ -92,8 +92,8 @@ namespace VelocityDoorGroups.Readers
         /// <returns>The IEnumerator object</returns>
         public IEnumerator GetEnumerator()
         {
-            // Returning itself means all enumerations share one cursor; call Reset before reusing
-            // the collection.
+            // Returning itself means all enumerations share one cursor, so it is reset first.
+            Reset();
             return ( this);
         }
 
