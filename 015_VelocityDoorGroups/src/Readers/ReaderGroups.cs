@@ -129,8 +129,8 @@ namespace VelocityDoorGroups.Readers
         /// <returns>An <see cref="T:System.Collections.IEnumerator" /> object that can be used to iterate through the collection.</returns>
         public IEnumerator GetEnumerator()
         {
-            // The instance is its own enumerator, so every foreach shares one position; a second
-            // loop continues where the last one stopped unless Reset is called.
+            // The instance is its own enumerator; each foreach starts again from the first entry.
+            Reset();
             return this;
         }
 
