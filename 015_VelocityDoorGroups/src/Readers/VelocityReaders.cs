@@ -111,8 +111,9 @@ namespace VelocityDoorGroups.Readers
         /// <returns>An <see cref="T:System.Collections.IEnumerator" /> object that can be used to iterate through the collection.</returns>
         public IEnumerator GetEnumerator()
         {
-            // The instance enumerates itself, so nested or repeated loops share one position; call
-            // Reset to start again.
+            // The instance enumerates itself, so nested loops share one position; each loop
+            // starts again from the first entry.
+            Reset();
             return this;
         }
 
