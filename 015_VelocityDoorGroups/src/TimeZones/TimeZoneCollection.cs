@@ -87,6 +87,7 @@ namespace VelocityDoorGroups.TimeZones
         /// <returns>IEnumerator object</returns>
         public IEnumerator GetEnumerator()
         {
+            Reset();
             return this;
         }
 
