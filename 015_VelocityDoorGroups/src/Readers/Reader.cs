@@ -17,8 +17,7 @@ namespace VelocityDoorGroups.Readers
         public Reader(int iReaderId, DoorUtil dFunctions)
         {
             // Loads one reader that belongs to a door. It throws VelocityException when there is
-            // no matching row, and the connection is released on both paths but not if the query
-            // throws.
+            // no matching row, and the connection is released on every path.
             VelocityAdapter.ISQLConnect qcon = dFunctions.GetConnection();
 
             SqlCommand oSqlCommand = qcon.Connection.CreateCommand();
@@ -48,28 +47,34 @@ namespace VelocityDoorGroups.Readers
             oSqlCommand.CommandText = consoleString.ToString();
             oSqlCommand.CommandType = System.Data.CommandType.Text;
 
-            SqlDataReader reader = oSqlCommand.ExecuteReader();
-            if (reader.HasRows)
+            SqlDataReader reader = null;
+            try
             {
-                // ReaderID should match at most one row; if there were several, the last one would
-                // win.
-                while (reader.Read())
+                reader = oSqlCommand.ExecuteReader();
+                if (reader.HasRows)
                 {
-                    _ReaderName = reader["Name"].ToString();
-                    _ReaderIndex = int.Parse(reader["ReaderIndex"].ToString());
-                    _ControllerID = int.Parse(reader["ControllerID"].ToString());
-                    _BelongToDoor = int.Parse(reader["BelongToDoor"].ToString());
-                    _Address = reader["Address"].ToString();
-                    _DoorName = reader["DoorName"].ToString();
+                    // ReaderID should match at most one row; if there were several, the last one would
+                    // win.
+                    while (reader.Read())
+                    {
+                        _ReaderName = reader["Name"].ToString();
+                        _ReaderIndex = int.Parse(reader["ReaderIndex"].ToString());
+                        _ControllerID = int.Parse(reader["ControllerID"].ToString());
+                        _BelongToDoor = int.Parse(reader["BelongToDoor"].ToString());
+                        _Address = reader["Address"].ToString();
+                        _DoorName = reader["DoorName"].ToString();
+                    }
+                    _ReaderID = iReaderId;
+                    return;
                 }
-                reader.Close();
-                dFunctions.ReleaseConnection(qcon);
-                _ReaderID = iReaderId;
-                return;
+                throw new VelocityException("Reader ID [" + iReaderId.ToString() + "] does not exist.");
             }
-            reader.Close();
-            dFunctions.ReleaseConnection(qcon);
-            throw new VelocityException("Reader ID [" + iReaderId.ToString() + "] does not exist.");
+            finally
+            {
+                if (reader != null)
+                    reader.Close();
+                dFunctions.ReleaseConnection(qcon);
+            }
         }
 
         /// <summary>
