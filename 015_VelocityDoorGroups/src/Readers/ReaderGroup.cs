@@ -77,28 +77,34 @@ namespace VelocityDoorGroups.Readers
             oSqlCommand.CommandText = string.Format("Select * From [DoorGroups] Where [V8Only] = 1 AND [DoorGroupID] = {0}", readerGroupId);
             oSqlCommand.CommandType = System.Data.CommandType.Text;
 
-            SqlDataReader reader = oSqlCommand.ExecuteReader();
-            if (reader.HasRows)
+            SqlDataReader reader = null;
+            try
             {
-                while (reader.Read())
+                reader = oSqlCommand.ExecuteReader();
+                if (reader.HasRows)
                 {
-                    _Name = reader["DoorGroupName"].ToString();
-                    _GUID = reader["GUID"].ToString();
-                    // Boolean.Parse accepts only "True" or "False", which is what a SQL bit
-                    // converts to. A NULL value becomes an empty string and throws.
-                    _Tag = Boolean.Parse(reader["Tag"].ToString());
-                    _Alert = Boolean.Parse(reader["Alert"].ToString());
+                    while (reader.Read())
+                    {
+                        _Name = reader["DoorGroupName"].ToString();
+                        _GUID = reader["GUID"].ToString();
+                        // Boolean.Parse accepts only "True" or "False", which is what a SQL bit
+                        // converts to. A NULL value becomes an empty string and throws.
+                        _Tag = Boolean.Parse(reader["Tag"].ToString());
+                        _Alert = Boolean.Parse(reader["Alert"].ToString());
+                    }
+                    _Id = readerGroupId;
+                    _Security = dFunctions.ReaderGroupComponent;
+                    return;
                 }
-                reader.Close();
-                _Id = readerGroupId;
-                _Security = dFunctions.ReaderGroupComponent;
-                dFunctions.ReleaseConnection(qcon);
-                return;
+                // Unlike Reader, this throws a plain Exception rather than VelocityException.
+                throw new Exception("Reader Group [" + readerGroupId.ToString() + "] does not exist.");
             }
-            reader.Close();
-            dFunctions.ReleaseConnection(qcon);
-            // Unlike Reader, this throws a plain Exception rather than VelocityException.
-            throw new Exception("Reader Group [" + readerGroupId.ToString() + "] does not exist.");
+            finally
+            {
+                if (reader != null)
+                    reader.Close();
+                dFunctions.ReleaseConnection(qcon);
+            }
         }
 
     }
