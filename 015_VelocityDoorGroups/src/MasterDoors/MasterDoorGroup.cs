@@ -81,31 +81,36 @@ namespace VelocityDoorGroups.MasterDoors
             SqlCommand command = cn.Connection.CreateCommand();
             command.CommandType = System.Data.CommandType.Text;
             command.CommandText = "Select * From [MasterDoorGroups] Where [MasterDoorGroupID] = " + iMasterDoorGroupId.ToString();
-            SqlDataReader reader = command.ExecuteReader();
-
-            // The connection is released on both the found path and the not-found path before
-            // returning or throwing.
-            if (reader.HasRows)
+            SqlDataReader reader = null;
+            try
             {
-                while (reader.Read())
-                {
-                    this._MasterDoorGroupName = reader["MasterDoorGroupName"].ToString();
-                    this._Tag = bool.Parse(reader["Tag"].ToString());
-                    this._Alert = bool.Parse(reader["Alert"].ToString());
-                }
-                reader.Close();
-                // Marking the group as not new makes Update take the update path and lets Delete
-                // proceed.
-                this._IsNew = false;
-                this._MasterDoorGroupID = iMasterDoorGroupId;
-                this._Security = _DoorFunctions.MasterDoorGroupComponent;
-                _DoorFunctions.ReleaseConnection(cn);  
-                return;
-            }
+                reader = command.ExecuteReader();
 
-            reader.Close();
-            _DoorFunctions.ReleaseConnection(cn);
-            throw new VelocityException("Master Door Group [" + iMasterDoorGroupId.ToString() + "] does not exist.");
+                // The connection is released on every path, also when Tag or Alert does not parse.
+                if (reader.HasRows)
+                {
+                    while (reader.Read())
+                    {
+                        this._MasterDoorGroupName = reader["MasterDoorGroupName"].ToString();
+                        this._Tag = bool.Parse(reader["Tag"].ToString());
+                        this._Alert = bool.Parse(reader["Alert"].ToString());
+                    }
+                    // Marking the group as not new makes Update take the update path and lets Delete
+                    // proceed.
+                    this._IsNew = false;
+                    this._MasterDoorGroupID = iMasterDoorGroupId;
+                    this._Security = _DoorFunctions.MasterDoorGroupComponent;
+                    return;
+                }
+
+                throw new VelocityException("Master Door Group [" + iMasterDoorGroupId.ToString() + "] does not exist.");
+            }
+            finally
+            {
+                if (reader != null)
+                    reader.Close();
+                _DoorFunctions.ReleaseConnection(cn);
+            }
         }
         #endregion
 
