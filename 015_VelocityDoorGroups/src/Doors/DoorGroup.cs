@@ -72,35 +72,41 @@ namespace VelocityDoorGroups.Doors
             ISQLConnect sqlCon = _DoorFunctions.GetConnection();
             SqlCommand command = sqlCon.Connection.CreateCommand();
             command.CommandText = "Select * From [DoorGroups] Where [DoorGroupID] = " + iDoorGroupId.ToString();
-            System.Data.SqlClient.SqlDataReader reader = command.ExecuteReader();
-
-            //If there are records then populate
-            if (reader.HasRows)
+            System.Data.SqlClient.SqlDataReader reader = null;
+            try
             {
-                while (reader.Read())
+                reader = command.ExecuteReader();
+
+                //If there are records then populate
+                if (reader.HasRows)
                 {
-                    _DoorGroupName = reader["DoorGroupName"].ToString();
-                    _Tag = bool.Parse(reader["Tag"].ToString());
-                    _Alert = bool.Parse(reader["Alert"].ToString());
+                    while (reader.Read())
+                    {
+                        _DoorGroupName = reader["DoorGroupName"].ToString();
+                        _Tag = bool.Parse(reader["Tag"].ToString());
+                        _Alert = bool.Parse(reader["Alert"].ToString());
+                    }
+
+                    // The reader is closed before ConstructBeforeAccessZone reuses the same
+                    // connection.
+                    reader.Close();
+
+                    _IsNew = false;
+                    _DoorGroupID = iDoorGroupId;
+                    _Security = _DoorFunctions.DoorGroupComponent;
+
+                    ConstructBeforeAccessZone(command);
                 }
-
-                // The reader is closed before ConstructBeforeAccessZone reuses the same
-                // connection.
-                reader.Close();
-
-                _IsNew = false;
-                _DoorGroupID = iDoorGroupId;
-                _Security = _DoorFunctions.DoorGroupComponent;
-
-                ConstructBeforeAccessZone(command);
-
-                _DoorFunctions.ReleaseConnection(sqlCon);
+                else
+                {
+                    throw new VelocityException("Door Group [" + iDoorGroupId.ToString() + "] does not exist.");
+                }
             }
-            else
+            finally
             {
-                reader.Close();
+                if (reader != null)
+                    reader.Close();
                 _DoorFunctions.ReleaseConnection(sqlCon);
-                throw new VelocityException("Door Group [" + iDoorGroupId.ToString() + "] does not exist.");
             }
         }
         #endregion
