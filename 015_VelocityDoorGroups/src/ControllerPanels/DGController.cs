@@ -40,30 +40,45 @@ namespace VelocityDoorGroups.ControllerPanels
             ISQLConnect isqConn = dFunctions.GetConnection();
             SqlCommand sqlCmd = isqConn.Connection.CreateCommand();
             sqlCmd.CommandText = "Select * From [Controllers] Where [Controller_ID] = " + iControllerID.ToString();
-            SqlDataReader sqlDReader = sqlCmd.ExecuteReader();
-
-            if (sqlDReader.HasRows)
+            SqlDataReader sqlDReader = null;
+            try
             {
-                while (sqlDReader.Read())
+                sqlDReader = sqlCmd.ExecuteReader();
+
+                if (sqlDReader.HasRows)
                 {
-                    //Set properties to values
-                    this._Name = sqlDReader["Controller_Name"].ToString();
-                    this._Address = sqlDReader["Address"].ToString();
+                    while (sqlDReader.Read())
+                    {
+                        //Set properties to values
+                        this._Name = sqlDReader["Controller_Name"].ToString();
+                        this._Address = sqlDReader["Address"].ToString();
+                    }
+
+                    sqlDReader.Close();
+                    dFunctions.ReleaseConnection(isqConn);
+
+                    this._ControllerID = iControllerID;
+                    // Readers are loaded only after the controller row is confirmed and the connection
+                    // is released. ReaderCollection opens its own connection.
+                    this._Readers = new ReaderCollection(iControllerID, dFunctions);
                 }
-
-                sqlDReader.Close();
-                dFunctions.ReleaseConnection(isqConn);
-
-                this._ControllerID = iControllerID;
-                // Readers are loaded only after the controller row is confirmed and the connection
-                // is released. ReaderCollection opens its own connection.
-                this._Readers = new ReaderCollection(iControllerID, dFunctions);
+                else
+                {
+                    sqlDReader.Close();
+                    dFunctions.ReleaseConnection(isqConn);
+                    throw new VelocityException("Controller [" + iControllerID.ToString() + "] does not exist.");
+                }
             }
-            else
+            catch
             {
-                sqlDReader.Close();
-                dFunctions.ReleaseConnection(isqConn);
-                throw new VelocityException("Controller [" + iControllerID.ToString() + "] does not exist.");
+                // Release only if the branches above have not already done so.
+                if (sqlDReader == null || !sqlDReader.IsClosed)
+                {
+                    if (sqlDReader != null)
+                        sqlDReader.Close();
+                    dFunctions.ReleaseConnection(isqConn);
+                }
+                throw;
             }
         }
 
