@@ -921,7 +921,7 @@ namespace TelmeVan.APIClient
                 instanceContext,
                 "StatusAPIEndpoint",
                 new System.ServiceModel.EndpointAddress(new Uri(this.HostAddress), System.ServiceModel.EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT")));
-            _statusAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.None;
+            _statusAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.PeerOrChainTrust;
             _statusAPIClient.InnerChannel.Faulted += (s, e) => { InnerChannel_Faulted(authUserName, password); };
             _statusAPIClient.Subscribe(authUserName, password);
         }
