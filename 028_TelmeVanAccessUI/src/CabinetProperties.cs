@@ -1409,6 +1409,7 @@ namespace TelmeVan.AccessUI
                     else
                     {
                         this.SelectTabInError();
+                        this.DialogResult = DialogResult.None;
                         return;
                     }
                 }
