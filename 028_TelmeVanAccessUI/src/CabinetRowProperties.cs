@@ -710,6 +710,7 @@ namespace TelmeVan.AccessUI
             if (!ValidateCabinetCount())
             {
                 SelectTabInError();
+                DialogResult = DialogResult.None;
                 return;
             }
 
@@ -732,6 +733,7 @@ namespace TelmeVan.AccessUI
             else
             {
                 SelectTabInError();
+                DialogResult = DialogResult.None;
             }
         }
 
