@@ -309,6 +309,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
                     else
                     {
                         SelectTabInError();
+                        DialogResult = DialogResult.None;
                     }
                 }
                 else
