@@ -1539,7 +1539,7 @@ namespace TelmeVan.AccessUI.Objects
 
             asi.StatusRequestMonitorPoint((short)ScpId, (short)minMercuryIndex, (short)100, ar => { });
 
-            while (maxMercuryIndex > minMercuryIndex + 100)
+            while (maxMercuryIndex >= minMercuryIndex + 100)
             {
                 minMercuryIndex += 100;
                 asi.StatusRequestMonitorPoint((short)ScpId, (short)minMercuryIndex, (short)100, ar => { });
