@@ -121,7 +121,7 @@ namespace TelmeVan.AccessUI
 
         public void SwitchMap(int mapId)
         {
-            Map.ReleaseMapImage();
+            Map?.ReleaseMapImage();
             Map = new Map(mapId);
             InitializeNewForm(true);
             MonitorTransMapLoad(this, EventArgs.Empty);
