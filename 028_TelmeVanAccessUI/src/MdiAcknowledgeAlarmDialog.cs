@@ -599,15 +599,14 @@ namespace TelmeVan.AccessUI
                 }
                 else
                 {
-                    // Unlike acknowledge, the clear is recorded under the logged-in user even when
-                    // a different user authenticated.
-                    ClearAlarm(Thread.CurrentPrincipal, transRecord);
+                    // The clear is recorded under the user who authenticated for it.
+                    ClearAlarm(curPrincipal, transRecord);
                     fisAlarmCleared = true;
                 }
             }
             else
             {
-                ClearAlarm(Thread.CurrentPrincipal, transRecord);
+                ClearAlarm(curPrincipal, transRecord);
                 fisAlarmCleared = true;
             }
 
