@@ -235,12 +235,13 @@ namespace TelmeVan.AccessUI.Objects
                 StateIcon = 140 ; // elevator
                 statusModeText = STATUS_OFFLINE ;
             }
-            else if ( bStatus3 || bStatus12 )
+            else if ( bStatus1 || bStatus10 )
             {
                 StateIcon = 137 ;
                 statusModeText = STATUS_FAULT ;
             }
-            else if ( bStatus4 || bStatus13 || ( bStatus21 && !bStatus19 ) ||
+            else if ( bStatus3 || bStatus12 ||
+                      bStatus4 || bStatus13 || ( bStatus21 && !bStatus19 ) ||
                       ( bStatus22 && !bStatus20 ) || bStatus24 )
             {
                 StateIcon = 136 ;
