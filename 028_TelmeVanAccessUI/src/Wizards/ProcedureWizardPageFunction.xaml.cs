@@ -803,11 +803,11 @@ namespace TelmeVan.AccessUI.Wizards
                 string sortColumn = string.Empty;
                 // The column is identified by its localized header text, which is mapped to a
                 // property path on the list item.
-                if (columnHeader.Content.ToString() == TelmeVan.AccessUI.Properties.Resources.Controller)
+                if (columnHeader.Content?.ToString() == TelmeVan.AccessUI.Properties.Resources.Controller)
                 {
                     sortColumn = "Controller";
                 }
-                else if (columnHeader.Content.ToString() == TelmeVan.AccessUI.Properties.Resources.Name)
+                else if (columnHeader.Content?.ToString() == TelmeVan.AccessUI.Properties.Resources.Name)
                 {
                     sortColumn = "DatabaseNode.Name";
                 }
