@@ -460,11 +460,11 @@ namespace TelmeVan.AccessUI.Wizards
                 string sortByStr = string.Empty;
                 // The column is identified by its localized header text, so the header content
                 // must stay equal to these resource strings.
-                if (headerClicked.Content.ToString() == Properties.Resources.Name)
+                if (headerClicked.Content?.ToString() == Properties.Resources.Name)
                 {
                     sortByStr = "DatabaseNode.Name";
                 }
-                else if (headerClicked.Content.ToString() == Properties.Resources.DescriptionLabel2)
+                else if (headerClicked.Content?.ToString() == Properties.Resources.DescriptionLabel2)
                 {
                     sortByStr = "DatabaseNode.Description";
                 }
