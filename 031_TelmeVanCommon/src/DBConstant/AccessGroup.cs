@@ -14,8 +14,8 @@ namespace TelmeVan.Common.DBConstant
         public const string SPReadAccessGroup = "ID_AccessGroupRead";
         public const string SPUpdateAccessGroup = "ID_AccessGroupUpdate";
         public const string SPDeleteAccessGroup = "ID_AccessGroupDelete";
-        public const string SPLookupAssignedAccessGroup = "ID_AccessGroupAvailableLookup";
-        public const string SPLookupAvailableAccessGroup = "ID_AccessGroupAssignedLookup";
+        public const string SPLookupAssignedAccessGroup = "ID_AccessGroupAssignedLookup";
+        public const string SPLookupAvailableAccessGroup = "ID_AccessGroupAvailableLookup";
         public const string SPValidateAccessGroup = "ID_CardAccessGroupRetrieveValidationInfo";
         public const string SPParamAccessGroupId = "@AccessGroup_ID";
         public const string SPParamSiteId = "@SITE_ID";
