@@ -26,9 +26,9 @@ namespace TelmeVan.Common.DBConstant
         /// <summary>
         /// Flags pack the card state: active is bit 1 and anti-passback times 2 adds bit 2. The
         /// NULL branch, read with SQL precedence, ends as active | 4, because the NULL
-        /// anti-passback term drops out. Example: active 1, anti-passback 1 gives 1 + 2 = 3.
+        /// anti-passback term is left out. Example: active 1, anti-passback 1 gives 1 + 2 = 3.
         /// </summary>
-        public const string InsertMissingCardEntriesInPremiSysCard = "Use PremiSys INSERT INTO Card (CardHolder_ID,Card_Number,Activation_Time,Deactivation_Time,PinNumber,Flags)SELECT CardHolder_ID,Card_Number,CASE ISDATE(DES_Activation)WHEN 1 Then CAST(DES_Activation AS DateTime) ELSE NULL END,CASE ISDATE(DES_Deactivation)WHEN 1 Then CAST(DES_Deactivation AS DateTime) ELSE NULL END,CASE WHEN (DES_PinNum > 0) Then DES_PinNum ELSE NULL END,CASE WHEN (DES_AntiPass IS NULL ) Then CAST(DES_CardActive as int)*1 | 4 + cast(DES_AntiPass as int) * 2 ELSE CAST(DES_CardActive as int)*1 + cast(DES_AntiPass as int) * 2 END FROM Cardholders.dbo.Cardholder_Card WHERE CardHolder_ID NOT IN (Select Cardholder_ID FROM Card)";
+        public const string InsertMissingCardEntriesInPremiSysCard = "Use PremiSys INSERT INTO Card (CardHolder_ID,Card_Number,Activation_Time,Deactivation_Time,PinNumber,Flags)SELECT CardHolder_ID,Card_Number,CASE ISDATE(DES_Activation)WHEN 1 Then CAST(DES_Activation AS DateTime) ELSE NULL END,CASE ISDATE(DES_Deactivation)WHEN 1 Then CAST(DES_Deactivation AS DateTime) ELSE NULL END,CASE WHEN (DES_PinNum > 0) Then DES_PinNum ELSE NULL END,CASE WHEN (DES_AntiPass IS NULL ) Then CAST(DES_CardActive as int)*1 | 4 ELSE CAST(DES_CardActive as int)*1 + cast(DES_AntiPass as int) * 2 END FROM Cardholders.dbo.Cardholder_Card WHERE CardHolder_ID NOT IN (Select Cardholder_ID FROM Card)";
         /// <summary>
         /// Dates that fail ISDATE become NULL, and PINs of 0 or less become NULL. DES_CardActive is
         /// then cleared, so cards already done are left out of any later run.
