@@ -30,7 +30,7 @@ namespace TelmeVan.Common.DBConstant
         public const string ColumnFileName = "FileName";
         public const string ColumnFullPath = "FullPath";
         public const string ColumnIconImage = "IconImage";
-        public const string ColumnThumbnail = "@Thumbnail";
+        public const string ColumnThumbnail = "Thumbnail";
         public const string ColumnDBStore = "DBStore";
     }
 }
