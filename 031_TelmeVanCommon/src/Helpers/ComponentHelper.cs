@@ -238,12 +238,13 @@ namespace TelmeVan.Common.Helpers
             {
                 if (!string.Equals(objProperty.PropertyType.Name, propValue.GetType().Name, StringComparison.OrdinalIgnoreCase))
                 {
-                    if (objProperty.PropertyType.IsEnum)
+                    Type targetType = Nullable.GetUnderlyingType(objProperty.PropertyType) ?? objProperty.PropertyType;
+                    if (targetType.IsEnum)
                     {
                         if (propValue is string)
                         {
                             // A string is parsed as an enum member name.
-                            propValue = Enum.Parse(objProperty.PropertyType, (string) propValue);
+                            propValue = Enum.Parse(targetType, (string) propValue);
                         }
                         else
                         {
@@ -251,11 +252,11 @@ namespace TelmeVan.Common.Helpers
                             {
                                 // Decimal values are narrowed to int before being mapped to the
                                 // enum.
-                                propValue = Enum.ToObject(objProperty.PropertyType, Convert.ToInt32(propValue));
+                                propValue = Enum.ToObject(targetType, Convert.ToInt32(propValue));
                             }
                             else
                             {
-                                propValue = Enum.ToObject(objProperty.PropertyType, propValue);
+                                propValue = Enum.ToObject(targetType, propValue);
                             }
                         }
                     }
@@ -263,7 +264,7 @@ namespace TelmeVan.Common.Helpers
                     {
                         // The conversion uses the current UI culture, so text such as numbers and
                         // dates is read in that culture's format.
-                        propValue = Convert.ChangeType(propValue,objProperty.PropertyType, CultureInfo.CurrentUICulture);
+                        propValue = Convert.ChangeType(propValue, targetType, CultureInfo.CurrentUICulture);
                     }
                 }
                 objProperty.SetValue(obj,propValue,null);
