@@ -520,12 +520,12 @@ namespace TelmeVan.Common.JournalHandlers
 				case TelmeVan.Common.Enums.Command.Replace:
 				{
 					// Replace is journalled as two entries: a Block of the card being assigned,
-					// then an Add of the card being programmed onto itself. Both pass a null
-					// userId, so LogCardChange throws if userName is also null.
-					CardJournalHandler.JournalCredentialCommand(userName, null, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, cardBeingAssignedCardNumber, cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command.Block, doorOrGroupName, modDate, db);
+					// then an Add of the card being programmed onto itself. Both pass the
+					// caller's userName and userId.
+					CardJournalHandler.JournalCredentialCommand(userName, userId, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, cardBeingAssignedCardNumber, cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command.Block, doorOrGroupName, modDate, db);
 					// Here the assigned number and holder are the programmed card's own values, so
 					// this entry names the programmed card as the one added.
-					CardJournalHandler.JournalCredentialCommand(userName, null, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, TelmeVan.Common.Enums.Command.Add, doorOrGroupName, modDate, db);
+					CardJournalHandler.JournalCredentialCommand(userName, userId, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, cardBeingProgrammedCardNumber, cardBeingProgrammedCardHolderId, TelmeVan.Common.Enums.Command.Add, doorOrGroupName, modDate, db);
 					return;
 				}
 				default:
