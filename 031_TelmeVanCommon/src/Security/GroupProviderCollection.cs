@@ -12,7 +12,7 @@ namespace TelmeVan.Common.Security
         public new GroupProvider this[string name]
         {
             // An unknown name yields null from the base lookup, and the cast passes null through.
-            get { return (IDGroupProvider) base[name]; }
+            get { return (GroupProvider) base[name]; }
         }
         [Localizable(false)]
         public override void Add(ProviderBase provider)
