@@ -56,9 +56,11 @@ namespace TelmeVan.Common.Security
             {
                 GroupFilterCardholder groupFilter = new GroupFilterCardholder();
                 groupFilter.Group_ID = groupId;
-                groupFilter.CardholderFilter_ID = dataContext.CardholderFilters
-                    .Where(filters => filters.Name == cardholderFilter).FirstOrDefault()
-                    .CardholderFilter_ID;
+                var storedFilter = dataContext.CardholderFilters
+                    .Where(filters => filters.Name == cardholderFilter).FirstOrDefault();
+                if (storedFilter == null)
+                    continue;
+                groupFilter.CardholderFilter_ID = storedFilter.CardholderFilter_ID;
                 dataContext.GroupFilterCardholders.InsertOnSubmit(groupFilter);
             }
 
@@ -298,9 +300,15 @@ namespace TelmeVan.Common.Security
             }
         }
 
+        private static string SystemDbConnectionString()
+        {
+            IAppContext context = AppContext.One.Settings != null ? (IAppContext)AppContext.One : WebAppContext.One;
+            return context.Settings.SystemDBConnStr;
+        }
+
         private static bool IsUserSecurityAdministrator(string username)
         {
-            using (PremisysDataContext datacontext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext datacontext = new PremisysDataContext(SystemDbConnectionString()))
             {
                 var guidAssignedSecurityGroups =
                     from su in datacontext.SysUsers
@@ -324,7 +332,7 @@ namespace TelmeVan.Common.Security
         private static List<ID_UserNamespacePermissionResult> IdUserNamespacePermissionResult(string typeFullNamespace,
             string username)
         {
-            using (PremisysDataContext datacontext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
+            using (PremisysDataContext datacontext = new PremisysDataContext(SystemDbConnectionString()))
             {
                 return datacontext.ID_UserNamespacePermission(username, typeFullNamespace).ToList();
             }
