@@ -199,7 +199,16 @@ namespace MilestonePlugin.Models
         public static bool Validate(XElement serverConfiguration, out string errorMessage)
         {
             errorMessage = string.Empty;
-            var model = Parse(serverConfiguration);
+            CameraModel model;
+            try
+            {
+                model = Parse(serverConfiguration);
+            }
+            catch (Exception ex)
+            {
+                errorMessage = ex.Message;
+                return false;
+            }
 
             return !(model == null);
         }
