@@ -121,8 +121,9 @@ namespace MilestonePlugin.UI.ViewModels
 
         public void GotoPreset(int presetId)
         {
-            // BackgroundWorker throws InvalidOperationException if this is called while the
-            // previous move is still running.
+            // A call while the previous move is still running is ignored.
+            if (_selectPresetWorker.IsBusy)
+                return;
             _selectPresetWorker.RunWorkerAsync(presetId);
         }
 
