@@ -3,6 +3,7 @@ using System.Linq;
 using System.Xml.Linq;
 using MilestonePlugin.Actions;
 using MilestonePlugin.Models;
+using MilestonePlugin.UI.ViewModels;
 using TelmeVan.PluginManager;
 using VideoOS.Platform;
 using Xunit;
@@ -44,6 +45,17 @@ namespace MilestonePlugin.Tests
             Assert.Equal(new[] { "Lobby", "Parking" }, cameras.Children.Select(c => c.Name));
             Assert.Equal(new[] { LobbyId.ToString(), ParkingId.ToString() }, cameras.Children.Select(c => (string)c.Configuration.Element("deviceid")));
             Assert.Equal(new[] { true, false }, cameras.Children.Select(c => (bool)c.Configuration.Element("isPtz")));
+        }
+
+        [Fact]
+        public void Stored_server_configuration_that_does_not_parse_opens_as_a_new_server()
+        {
+            var stored = ServerXml();
+            stored.Root.Element("port").Value = "";
+
+            var viewModel = new ServerConfigViewModel(stored);
+
+            Assert.Equal(new[] { null, "17221" }, new[] { viewModel.HostOrIP, viewModel.Port });
         }
 
         [Fact]

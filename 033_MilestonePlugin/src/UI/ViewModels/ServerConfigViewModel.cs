@@ -36,9 +36,12 @@ namespace MilestonePlugin.UI.ViewModels
             if (serverConfig != null)
             {
                 string errMessage;
-                // If parsing fails the result is ignored, and _model may be null, which the
-                // property getters do not check.
+                // If parsing fails, a new configuration is used so the property getters have a model.
                 ServerModel.TryParse(serverConfig.Root, out _model, out errMessage);
+                if (_model == null)
+                {
+                    _model = new ServerModel(true);
+                }
             }
             else
             {
