@@ -130,8 +130,8 @@ namespace MilestonePlugin.UI.ViewModels
 
         void VideoControlViewModelPropertyChanged(Object sender, System.ComponentModel.PropertyChangedEventArgs e)
         {
-            // Only a notification named exactly "IsPTZEnabled" is relayed.
-            if (e.PropertyName == "IsPTZEnabled")
+            // Only a notification named exactly "IsPtzEnabled" is relayed.
+            if (e.PropertyName == "IsPtzEnabled")
             {
                 OnPropertyChanged("IsPTZEnabled");
             }

@@ -49,8 +49,8 @@ namespace MilestonePlugin.UI.ViewModels
             set
             {
                 _cameraModel.IsPtzEnabled = value;
-                // The event name differs in case from the property name IsPtzEnabled.
-                OnPropertyChanged("IsPTZEnabled");
+                // The event name matches the property name IsPtzEnabled.
+                OnPropertyChanged("IsPtzEnabled");
             }
         }
 
@@ -259,7 +259,7 @@ namespace MilestonePlugin.UI.ViewModels
                     _videoStrategy.Play();
                 }
                 else
-                { _progressMessage = "Not Connected."; }
+                { ProgressMessage = "Not Connected."; }
             }
             else
             {
