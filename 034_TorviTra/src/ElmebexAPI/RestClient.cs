@@ -155,6 +155,10 @@ namespace TorviTra.ElmebexApi
                 using (var response = error.Response)
                 {
                     var httpResponse = (HttpWebResponse) response;
+                    if (httpResponse == null)
+                    {
+                        return (default(HttpStatusCode), null);
+                    }
                     using (var responseStream = httpResponse.GetResponseStream())
                     {
                         string result = null;
