@@ -164,7 +164,15 @@ namespace TorviTra.Models
     public static bool Validate(XElement serverConfiguration, out string errorMessage)
     {
       errorMessage = string.Empty;
-      return Parse(serverConfiguration) != null;
+      try
+      {
+        return Parse(serverConfiguration) != null;
+      }
+      catch (Exception ex)
+      {
+        errorMessage = ex.Message;
+        return false;
+      }
     }
 
     #endregion
