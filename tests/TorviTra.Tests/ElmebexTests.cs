@@ -28,12 +28,18 @@ namespace TorviTra.Tests
 
         public ElmebexFixture()
         {
+            Server = new ElmebexServer.ElmebexServer(FreePort(), new Dictionary<string, string> { { "alice", "secret" } });
+            Server.Start();
+        }
+
+        /// <summary>A loopback port that nothing listens on.</summary>
+        public static int FreePort()
+        {
             var probe = new TcpListener(IPAddress.Loopback, 0);
             probe.Start();
             int port = ((IPEndPoint)probe.LocalEndpoint).Port;
             probe.Stop();
-            Server = new ElmebexServer.ElmebexServer(port, new Dictionary<string, string> { { "alice", "secret" } });
-            Server.Start();
+            return port;
         }
 
         public XDocument ServerXml(string password) => new ServerModel
@@ -133,6 +139,19 @@ namespace TorviTra.Tests
 
             Assert.Equal("2", _fixture.Server.Cameras[0].CurrentPresetId);
             Assert.Null(_fixture.Camera("cam-2").Presets);
+        }
+
+        [Fact]
+        public void Go_to_preset_on_an_unreachable_server_reports_that_the_camera_did_not_move()
+        {
+            CameraModel camera = _fixture.Camera("cam-1");
+            XElement server = camera.Server.ToXmlElement();
+            server.Element(ServerModel.XmlPort).Value = ElmebexFixture.FreePort().ToString();
+            camera.Server = ServerModel.Parse(server);
+
+            // as the plug-in's go-to-preset action runs it
+            using (var ptz = new CameraPtz(camera))
+                Assert.False(ptz.GotoPreset("1"));
         }
 
         [Fact]

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -140,9 +141,9 @@ namespace TorviTra.RestClient
       var queryParams = new NameValueCollection
       {
         { "command", "ContinuousMovePtzCommand" },
-        { "xSpeed", xSpeed.ToString("F1") },
-        { "ySpeed", ySpeed.ToString("F1") },
-        { "zSpeed", zSpeed.ToString("F1") },
+        { "xSpeed", xSpeed.ToString("F1", CultureInfo.InvariantCulture) },
+        { "ySpeed", ySpeed.ToString("F1", CultureInfo.InvariantCulture) },
+        { "zSpeed", zSpeed.ToString("F1", CultureInfo.InvariantCulture) },
         { "cameraId", cameraId }
       };
 
@@ -198,18 +199,18 @@ namespace TorviTra.RestClient
         request.Headers.Add("Authorization", "Bearer " + _token);
       }
 
-      if (content != null)
-      {
-        using (var writer = new StreamWriter(request.GetRequestStream()))
-        {
-          var serializer = new JavaScriptSerializer();
-          var serializedContent = serializer.Serialize(content);
-          writer.Write(serializedContent);
-        }
-      }
-
       try
       {
+        if (content != null)
+        {
+          using (var writer = new StreamWriter(request.GetRequestStream()))
+          {
+            var serializer = new JavaScriptSerializer();
+            var serializedContent = serializer.Serialize(content);
+            writer.Write(serializedContent);
+          }
+        }
+
         using (var response = (HttpWebResponse) request.GetResponse())
         using (var responseStream = response.GetResponseStream())
         {
@@ -230,7 +231,7 @@ namespace TorviTra.RestClient
       {
         using (var response = exception.Response)
         {
-          return new Result<T>(((HttpWebResponse)response).StatusCode);
+          return new Result<T>((response as HttpWebResponse)?.StatusCode ?? HttpStatusCode.ServiceUnavailable);
         }
       }
     }
