@@ -5,6 +5,7 @@ using PluginSupport.Commands;
 using System;
 using System.Diagnostics;
 using System.Threading;
+using System.Threading.Tasks;
 using System.Windows.Input;
 
 namespace TorviTra.UI.Commands
@@ -26,6 +27,10 @@ namespace TorviTra.UI.Commands
         /// on one thread.
         /// </summary>
         private bool _isCameraMoving;
+        /// <summary>
+        /// Chains the camera move and stop calls so each one runs only after the previous one ends.
+        /// </summary>
+        private Task _moveTask = Task.FromResult(0);
 
         public LiveVideoCameraCommands(VideoControlViewModel viewModel)
         {
@@ -82,7 +87,7 @@ namespace TorviTra.UI.Commands
                 {
                     _isCameraMoving = true;
 
-                    ThreadPool.QueueUserWorkItem(MoveThread, direction);
+                    _moveTask = _moveTask.ContinueWith(_ => MoveThread(direction), TaskScheduler.Default);
                 }
             }
             catch (Exception ex)
@@ -99,7 +104,7 @@ namespace TorviTra.UI.Commands
                 if (!_viewModel.IsDisposed && IsPtzEnabled && _isCameraMoving)
                 {
                     _isCameraMoving = false;
-                   ThreadPool.QueueUserWorkItem(StopMoveThread);
+                   _moveTask = _moveTask.ContinueWith(_ => StopMoveThread(null), TaskScheduler.Default);
                 }
             }
             catch (Exception ex)
