@@ -142,6 +142,21 @@ namespace TorviTra.Tests
         }
 
         [Fact]
+        public void Preset_screens_show_the_stored_preset_and_ignore_a_second_go_while_one_runs()
+        {
+            var config = new GotoPresetConfigViewModel(GotoPresetAction.CreateFromXml(GotoPresetAction.GeneratePresetActionXml("2")), _fixture.Camera("cam-1").ToXmlDocument());
+            Assert.Equal("2", config.SelectedPreset.Id);
+
+            CameraModel camera = _fixture.Camera("cam-1");
+            var presets = new GotoPresetViewModel(new VideoControlViewModel(camera) { PtzWrapper = new CameraPtz(camera) });
+            presets.GotoPresetCommand.Execute("1");
+            presets.GotoPresetCommand.Execute("1");
+            WaitFor(() => _fixture.Server.Cameras[0].CurrentPresetId == "1");
+
+            Assert.Equal("1", _fixture.Server.Cameras[0].CurrentPresetId);
+        }
+
+        [Fact]
         public void Go_to_preset_on_an_unreachable_server_reports_that_the_camera_did_not_move()
         {
             CameraModel camera = _fixture.Camera("cam-1");

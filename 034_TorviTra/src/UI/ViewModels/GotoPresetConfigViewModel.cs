@@ -111,7 +111,12 @@ namespace TorviTra.UI.ViewModels
             // A stored action's preset id wins over the first preset picked above, since it is
             // assigned afterwards.
             if (action!=null)
+            {
                 PresetId = action.PresetId;
+                var storedPreset = _presets?.Find(p => p.Id == action.PresetId);
+                if (storedPreset != null)
+                    SelectedPreset = storedPreset;
+            }
         }
 
 
