@@ -101,10 +101,12 @@ namespace TorviTra.UI.ViewModels
 
         /// <summary>
         /// The worker runs one job at a time; calling again while a request is still in flight
-        /// makes RunWorkerAsync throw.
+        /// is ignored.
         /// </summary>
         public void GotoPreset(string presetId)
         {
+            if (_selectPresetWorker.IsBusy)
+                return;
             _selectPresetWorker.RunWorkerAsync(presetId);
         }
 
