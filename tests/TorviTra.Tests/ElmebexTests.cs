@@ -114,6 +114,17 @@ namespace TorviTra.Tests
         }
 
         [Fact]
+        public void Server_settings_that_fail_to_parse_open_as_a_new_server()
+        {
+            XDocument stored = _fixture.ServerXml("secret");
+            stored.Root.Element(ServerModel.XmlEnableTls).Remove();
+
+            var viewModel = new ServerConfigViewModel(stored);
+
+            Assert.Equal(new ServerModel(true).Port, viewModel.Port);
+        }
+
+        [Fact]
         public void Session_that_the_server_dropped_is_replaced_by_a_new_login()
         {
             CameraModel camera = _fixture.Camera("cam-1");

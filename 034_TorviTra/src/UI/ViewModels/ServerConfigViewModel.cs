@@ -35,11 +35,10 @@ namespace TorviTra.UI.ViewModels
 
         public ServerConfigViewModel(XDocument serverConfig)
         {
-            // If parsing fails the model may be left null, and every property getter here would
-            // then throw.
+            // If parsing fails the model may be left null, so a new model is used instead.
             if (serverConfig != null)
                 ServerModel.TryParse(serverConfig.Root, out _model, out _);
-            else
+            if (_model == null)
                 _model = new ServerModel(true);
 
 
