@@ -307,9 +307,9 @@ namespace TorviTra.UI.ViewModels
             }
             else
             {
-                // Writes the field directly, so no PropertyChanged is raised and a bound view
-                // keeps showing the old message.
-                _progressMessage = "Not Connected.";
+                // Goes through the property, so PropertyChanged is raised and a bound view
+                // shows the new message.
+                ProgressMessage = "Not Connected.";
             }           
             ElmebexVideo.Log.Info("Finish VideoControlViewModel.PlayVideo(IntPtr handle).");
         }
