@@ -62,6 +62,15 @@ namespace Solrovia.GMS_API.AccessControl
 		}
 
 		/// <summary>
+		/// Hash code consistent with Equals, built from site and reader IDs.
+		/// </summary>
+		/// <returns>a hash code for this reader</returns>
+		public override int GetHashCode()
+		{
+			return unchecked((m_SiteId * 31) + m_ReaderId);
+		}
+
+		/// <summary>
 		/// Overrides default equality operator to make on-the-fly comparison on right side argument null convenient.
 		/// </summary>
 		/// <param name="x"></param>
