@@ -87,7 +87,7 @@ namespace Solrovia.GMS_API
 				//if name not null, then it is the case when we compare objects, where IDs are undefined yet (for example, 
 				//in Card Info tab user will work with names, not IDs)
 				//
-				return x.Name != "" && y.Name != "" && x.Name.ToUpper() == y.Name.ToUpper(); 
+				return !string.IsNullOrEmpty(x.Name) && !string.IsNullOrEmpty(y.Name) && x.Name.ToUpper() == y.Name.ToUpper(); 
 
 			// Once either ID is defined, only IDs count and names are ignored. For example, (5,
 			// "A") equals (5, "B"), but (5, "A") does not equal (-1, "A").

@@ -68,6 +68,15 @@ namespace Solrovia.GMS_API.Tests
 		}
 
 		[Fact]
+		public void NamedIDsWithoutIDsCompareByName()
+		{
+			NamedID cleared = new NamedID(NamedIDType.eUserType, 4, "Staff");
+			cleared.ID = NamedID.UNDEFINED_ID;
+			Assert.False(cleared == new NamedID(NamedIDType.eUserType, NamedID.UNDEFINED_ID, "Staff"));
+			Assert.True(new NamedID(NamedIDType.eUserType, NamedID.UNDEFINED_ID, "staff") == new NamedID(NamedIDType.eUserType, NamedID.UNDEFINED_ID, "STAFF"));
+		}
+
+		[Fact]
 		public void SystemParametersAreReadFromTheEncodedHeaderFile()
 		{
 			GmsSystemParameters parameters = new GmsSystemParameters { Flags1 = 0x0203, logFlags = 8, logAttempts = 3, lockupTime = 5 };
