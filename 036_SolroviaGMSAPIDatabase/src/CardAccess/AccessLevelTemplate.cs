@@ -72,13 +72,14 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 catch (Exception ex)
                 {
                     GmsAppDatabaseTrace.trace(ex.ToString());
+                    foundAccess = false;
                 }
                 finally
                 {
                     conn.Close();
                 }
-                // foundAccess is set on the first row read, so an exception after that still
-                // returns a partly filled set.
+                // foundAccess is set on the first row read and cleared on any exception, so a
+                // partly filled set is never returned.
                 return foundAccess ? bulkAccess : null;
             }
         }
