@@ -84,9 +84,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 // below to work.
                 sb.AppendFormat("select c.cardnumber, c.gagno, c.fagno from cardaccessinfo c where CardNumber in (select top {0} CardNumber from cardaccessinfo c ", accessInfoCache_size);
                 if (bOrderForward)
-                    sb.AppendFormat("where c.cardnumber >= '{0}' group by cardnumber)", cardNumber);
+                    sb.AppendFormat("where c.cardnumber >= '{0}' group by cardnumber order by 1)", cardNumber);
                 else
                     sb.AppendFormat("where c.cardnumber <= '{0}' group by cardnumber order by 1 desc)", cardNumber);
+                sb.Append(" order by c.cardnumber");
 
 
                 using (SqlConnection conn = Connection.GetConnection())
@@ -261,7 +262,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                         int ii = 0;
                         while (reader.Read())
                         {
-                            // Access is created only when there is at least one permanent row.
+                            // Access is created here when there is at least one permanent row.
                             if (ii == 0) cardinfo.Access = new ReadersAndFloorsAccess();
                             cardinfo.Access.SetGagPassport(ii, new Passport(int.Parse(reader.GetValue(0).ToString()), reader.GetValue(1).ToString()));
                             cardinfo.Access.SetFagPassport(ii, new Passport(int.Parse(reader.GetValue(2).ToString()), reader.GetValue(3).ToString()));
@@ -278,9 +279,9 @@ namespace Solrovia.GMS_API.Database.CardAccess
                         ii = 0;
                         while (reader.Read())
                         {
-                            // This reuses Access from the permanent query, so a card with only
-                            // temporary rows would find Access null here. The error would be
-                            // traced and the whole result would become null.
+                            // This reuses Access from the permanent query, or creates it when
+                            // the card has only temporary rows.
+                            if (cardinfo.Access == null) cardinfo.Access = new ReadersAndFloorsAccess();
                             cardinfo.Access.SetTempGagPassport(ii, new Passport(int.Parse(reader.GetValue(0).ToString()), reader.GetValue(1).ToString()));
                             cardinfo.Access.SetTempFagPassport(ii, new Passport(int.Parse(reader.GetValue(2).ToString()), reader.GetValue(3).ToString()));
                             // A NULL start or end day maps to 0 here, unlike in GetCardAccessInfo,
