@@ -515,7 +515,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             //number of rows returned by query is based on number of records in the joined tables used in query
             //if Access Level filtering is on we replicate each card's record according to number of access items assigned to each card
             if (bForceAccessLevelFiltering)
-                query.Append("SELECT COUNT(*) FROM (SELECT CardAccessInfo.CardNumber FROM ") ;
+                query.Append("SELECT COUNT(*) FROM (SELECT cardinfo.CardNumber FROM ") ;
             else
                 query.Append("SELECT COUNT(*) FROM ") ;
 
@@ -556,7 +556,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 query.Append( where_string );
 
                 if (bForceAccessLevelFiltering)
-                    query.Append(" GROUP BY CardAccessInfo.CardNumber ) AS ListOfCards");
+                    query.Append(" GROUP BY cardinfo.CardNumber ) AS ListOfCards");
             }
 
             int n;
