@@ -229,8 +229,8 @@ namespace Solrovia.GMS_API.Database.CardAccess
         }
 
         /// <summary>
-        /// The rows are ordered by name (column 1), not by grgno. A group whose rows are not next
-        /// to each other is split into several GRG objects.
+        /// The rows are ordered by grgno (column 2), so the rows of each group are next to each
+        /// other and form one GRG object.
         /// </summary>
         public static ArrayList GetListOfGRGs(int sGrgNo, int howMany)
         {
@@ -244,7 +244,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.Append(" inner join globalreadergroupcfg s on g.grgno = s.grgno ");
 
                     stringBuilder.AppendFormat("where g.grgno >= 0x{0} ", (object)sGrgNo.ToString("x08"));
-                    stringBuilder.Append("order by 1");
+                    stringBuilder.Append("order by 2");
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
                     int num1 = 0;
