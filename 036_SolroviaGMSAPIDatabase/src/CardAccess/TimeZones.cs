@@ -55,30 +55,34 @@ namespace Solrovia.GMS_API.Database.CardAccess
 			try
 			{
 				SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(CommandType.Text,"select Timezones, Timezones2, Timezones3, groupname from tzonegroup where GroupNo = "+timezoneId);
+				try
+				{
+					// The result of Read is ignored. With no matching row, GetBytes throws and the
+					// catch returns null.
+					sqlDataReader.Read();
 
-				// The result of Read is ignored. With no matching row, GetBytes throws and the
-				// catch returns null.
-				sqlDataReader.Read();
+					// get the Timezone byte data 
+					int arraySize = 44;
+					Byte[] time1 = new Byte[arraySize];
+					Byte[] time2 = new Byte[arraySize];
+					Byte[] time3 = new Byte[arraySize];
 
-				// get the Timezone byte data 
-				int arraySize = 44;
-				Byte[] time1 = new Byte[arraySize];
-				Byte[] time2 = new Byte[arraySize];
-				Byte[] time3 = new Byte[arraySize];
-
-				// All three blobs must supply a full 44 bytes. A shorter one leaves the time zone
-				// unbuilt.
-				if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
-					sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
-					sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
-				{	
-					// build the timezone
-					timezone = new Timezone(time1,time2,time3);
-					timezone.Name = Convert.ToString(sqlDataReader[3]);	
+					// All three blobs must supply a full 44 bytes. A shorter one leaves the time zone
+					// unbuilt.
+					if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
+						sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
+						sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
+					{	
+						// build the timezone
+						timezone = new Timezone(time1,time2,time3);
+						timezone.Name = Convert.ToString(sqlDataReader[3]);	
+					}
 				}
-
-				//close the connection
-				sqlDataReader.Close();
+				finally
+				{
+					//close the connection
+					sqlDataReader.Close();
+				}
 			}
 			catch
 			{
@@ -99,25 +103,29 @@ namespace Solrovia.GMS_API.Database.CardAccess
 			try
 			{
 				SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(CommandType.Text,"select Timezones, Timezones2, Timezones3 from tzonegroup where GroupName = '"+(timezoneName ?? String.Empty).Replace("'", "''")+"'");
+				try
+				{
+					sqlDataReader.Read();
 
-				sqlDataReader.Read();
+					// get the Timezone byte data 
+					int arraySize = 44;
+					Byte[] time1 = new Byte[arraySize];
+					Byte[] time2 = new Byte[arraySize];
+					Byte[] time3 = new Byte[arraySize];
 
-				// get the Timezone byte data 
-				int arraySize = 44;
-				Byte[] time1 = new Byte[arraySize];
-				Byte[] time2 = new Byte[arraySize];
-				Byte[] time3 = new Byte[arraySize];
-
-				if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
-					sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
-					sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
-				{	
-					// build the time zone
-					timezone = new Timezone(time1,time2,time3);
+					if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
+						sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
+						sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
+					{	
+						// build the time zone
+						timezone = new Timezone(time1,time2,time3);
+					}
 				}
-
-				//close the connection
-				sqlDataReader.Close();
+				finally
+				{
+					//close the connection
+					sqlDataReader.Close();
+				}
 			}
 			catch
 			{
