@@ -135,7 +135,7 @@ namespace Solrovia.GMS_API.Database
 
                         if (!string.IsNullOrEmpty(temp["SQL SSL"]) && temp["SQL SSL"].ToUpper()=="YES")
                         {
-                            activeConnectionString += ";Encrypt=Yes;TrustServerCertificate=Yes";
+                            activeConnectionString += ";Encrypt=Yes;TrustServerCertificate=No";
                         }
                     }
 
@@ -149,7 +149,7 @@ namespace Solrovia.GMS_API.Database
             catch (Exception)
             {
                 System.Diagnostics.Trace.WriteLine("Exception in GetConnection. Step=" + step);
-                return null;
+                throw;
             }
         }
 
