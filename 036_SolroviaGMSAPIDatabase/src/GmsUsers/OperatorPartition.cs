@@ -187,6 +187,7 @@ namespace Solrovia.GMS_API.Database.GmsUsers
 				catch( Exception e )
 				{
 					Trace.WriteLine( "Exception in GetOperatorPartitioningConfig, " + e );
+					bret = false;
 				}
 				finally
 				{
