@@ -77,6 +77,13 @@ namespace Solrovia.GMS_API.Tests
 		}
 
 		[Fact]
+		public void KeyHoldersOfAPartitionedOperatorAreLimitedToItsSites()
+		{
+			Partitioning.PartitioningInfo sites = new Partitioning.PartitioningInfo(new short[] { 10, 20 }, null, null, null, null, "North");
+			Assert.Equal(" ((RtuNo between 10 and 20) )", Database.KeyHolders.KeyHolderSearch.CreateWhereClauseForSiteRangePartitioning(sites));
+		}
+
+		[Fact]
 		public void SystemParametersAreReadFromTheEncodedHeaderFile()
 		{
 			GmsSystemParameters parameters = new GmsSystemParameters { Flags1 = 0x0203, logFlags = 8, logAttempts = 3, lockupTime = 5 };

@@ -199,9 +199,9 @@ namespace Solrovia.GMS_API.Database.KeyHolders
 				//maintain all site cummulatively in SQL query
 				for(int namedIdx=0; namedIdx<PartngInfo.SiteRanges.Length; namedIdx++)
 				{
-					tmpStrBuilder.Append("(RtuNo between 0x"	+
+					tmpStrBuilder.Append("(RtuNo between "	+
 										 (PartngInfo.SiteRanges[namedIdx].start.ToString()) + 
-											" and 0x" + (PartngInfo.SiteRanges[namedIdx].end.ToString()) + ") OR");
+											" and " + (PartngInfo.SiteRanges[namedIdx].end.ToString()) + ") OR");
 				}
 				tmpStrBuilder.Remove(tmpStrBuilder.Length-3, 3);
 				tmpStrBuilder.Append(" )");
