@@ -192,7 +192,7 @@ namespace Solrovia.GMS_API.Database
 
 						if ( obj != null )
 						{
-							id += Int32.Parse( obj.ToString() ) + 1;
+							id += Int32.Parse( obj.ToString() );
 						}
 					}
 				}
