@@ -28,7 +28,7 @@ namespace Solrovia.GMS_API.Database
 				sqlConnectionStr.Append("sa;");
 			sqlConnectionStr.AppendFormat("password={0};", password);
 			sqlConnectionStr.AppendFormat("Initial Catalog={0};", databasename);
-			sqlConnectionStr.Append("Trusted_Connection=yes;");
+			sqlConnectionStr.Append("Trusted_Connection=no;");
 			sqlConnectionStr.Append("Connect Timeout=60;");
 
 			Connection.SetConnection(sqlConnectionStr.ToString());
