@@ -125,8 +125,8 @@ namespace Solrovia.Gms.EventDispatching
 
         public void CombineWithOtherFilter(ALMMSG_FilterData otherFilterData)
         {
-            // Merging widens this filter; a null set on either side is not treated as "pass all"
-            // here, so a set that is null in this filter takes the other's array by reference.
+            // Merging widens this filter; a null set on either side means "pass all", so the
+            // merged set is null whenever either filter's set is null.
             if (otherFilterData == null)
             {
                 return;
@@ -141,8 +141,12 @@ namespace Solrovia.Gms.EventDispatching
                 }
                 else
                 {
-                    m_priority = otherFilterData.m_priority;
+                    m_priority = null;
                 }
+            }
+            else
+            {
+                m_priority = null;
             }
             if (otherFilterData.m_sites != null)
             {
@@ -152,8 +156,12 @@ namespace Solrovia.Gms.EventDispatching
                 }
                 else
                 {
-                    m_sites = otherFilterData.m_sites;
+                    m_sites = null;
                 }
+            }
+            else
+            {
+                m_sites = null;
             }
             if (otherFilterData.m_functionCodes != null)
             {
@@ -163,8 +171,12 @@ namespace Solrovia.Gms.EventDispatching
                 }
                 else
                 {
-                    m_functionCodes = otherFilterData.m_functionCodes;
+                    m_functionCodes = null;
                 }
+            }
+            else
+            {
+                m_functionCodes = null;
             }
         }
 

@@ -75,6 +75,8 @@ public class EventDispatchingTests
 
         var combined = new OperatorInactionedEventFilterData(new[] { new Range(1, 2) }, null, null);
         combined.CombineWithOtherFilter(new OperatorInactionedEventFilterData(new[] { new Range(3, 4) }, new[] { new Range(7, 7) }, null));
-        Assert.Equal("[1,4][7,7][]", combined.ToSerializedString());
+        Assert.Equal("[1,4][][]", combined.ToSerializedString()); // a null (pass-all) set stays pass-all
+        combined.CombineWithOtherFilter(new OperatorInactionedEventFilterData(null, null, null));
+        Assert.Equal("[][][]", combined.ToSerializedString());
     }
 }
