@@ -166,16 +166,27 @@ namespace Solrovia.Gms.EventReceiving
 			}
 
 
+			MessageQueueException lost = null;
 			try
 			{				
 				for(nCounter =0; nCounter <  NumMessageQueues; nCounter++)
 				{
 					if (_eventsQueue[nCounter] != null)
 					{
-						if (_eventsQueue[nCounter].CanWrite == true)
+						try
 						{
-							_eventsQueue[nCounter].Send(b);
-						}							
+							if (_eventsQueue[nCounter].CanWrite == true)
+							{
+								_eventsQueue[nCounter].Send(b);
+							}
+						}
+						catch(MessageQueueException MqE)
+						{
+							lost = MqE;
+#if TRACE
+							System.Diagnostics.Trace.WriteLine(MqE.Message);
+#endif
+						}
 					}					
 				}
 			}
@@ -185,6 +196,8 @@ namespace Solrovia.Gms.EventReceiving
 				System.Diagnostics.Trace.WriteLine(MqE.Message);
 #endif
 			}
+			if (lost != null)
+				throw lost;
 		}
 		#endregion Method -> SendEvent
 
