@@ -141,9 +141,11 @@ namespace MilestonePlugin.UI.ViewModels
 
             if (action != null)
             {
-                // Only the action's PresetId is copied. SelectedPreset still points at the first
-                // preset.
+                // The stored preset, found by its position, is selected in place of the first one.
                 PresetId = action.PresetId;
+                var storedPreset = _presets?.Find(p => p.Index == action.PresetId);
+                if (storedPreset != null)
+                    SelectedPreset = storedPreset;
             }
         }
 
