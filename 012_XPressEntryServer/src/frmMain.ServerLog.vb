@@ -39,8 +39,8 @@ Partial Public Class frmMain
 #Region "Active Server Log"
 
     Private Sub txtSearch_KeyDown(sender As Object, e As KeyEventArgs)
-        ' 13 is the Enter key, so the search runs on Enter rather than on every keystroke.
-        If e.KeyValue = 13 Then
+        ' The search runs on Enter rather than on every keystroke.
+        If e.KeyValue = Keys.Enter Then
             RefreshServerLog()
             dgvServerLog.ClearSelection()
         End If
