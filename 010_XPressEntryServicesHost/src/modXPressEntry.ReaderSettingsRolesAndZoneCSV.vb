@@ -266,8 +266,7 @@ GoNull:
         ' before that space, or Left gets a negative length and throws.
         Dim iLoc As Integer = InStrRev(sText, "(", , CompareMethod.Text)
         If iLoc = 0 Then Return sText
-        Dim sRetVal As String = Left(sText, iLoc - 2)
-        Return sRetVal
+        Return Left(sText, iLoc - 2)
     End Function
 
     Public Function BuildOccupantsCSVString(ByVal sZoneID As String) As String
