@@ -8,7 +8,8 @@ Imports Ralvaria.Utilities.Logging
 
 ' What the plug-in's pieces call and none of them holds: the software events it queues (XML, in
 ' table software_event_queue or MSMQ), the SDK loader, the start of its event listener, the
-' adapters that join the sync pieces (.11/.12) to the mappers (.5/.6) and small helpers.
+' adapters that join the async syncs (EntityCacheAndAsyncSyncs, UpdateSingleTableAsync) to the
+' mappers (CustomEventsBadgesAndGroupMembers, EntityMappers) and small helpers.
 
 ''' <summary>A software event of Security Center: the entity it is about.</summary>
 <XmlInclude(GetType(SerializableEntitySWEvent)), XmlInclude(GetType(SerializableAccessLevelEntitySWEvent)), XmlInclude(GetType(SerializableActivitySWEvent))>
