@@ -1,4 +1,4 @@
-// Extension methods that the files of TelmeVan call and the first commit lacks.
+// Extension methods that the files of TelmeVan call: SQL connection, text, size and image helpers.
 using System.Data;
 using System.Data.SqlClient;
 using System.Drawing;

@@ -1,5 +1,5 @@
 // The columns, look-ups and stored procedures of the PremiSys database that the access layer
-// (027) reads and no file of this part held, mapped the way the rest of this model is.
+// (027) reads, mapped the way the rest of this model is.
 using System;
 using System.Data.Linq;
 using System.Data.Linq.Mapping;

@@ -1,5 +1,5 @@
-// The look-ups and stored procedures of the PremiSys database that the access UI (028) calls and
-// no file of this part held, mapped the way the rest of this model is.
+// The look-ups and stored procedures of the PremiSys database that the access UI (028) calls,
+// mapped the way the rest of this model is.
 using System;
 using System.Collections.Generic;
 using System.Data.Linq;

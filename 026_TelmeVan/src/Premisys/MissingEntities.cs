@@ -1,5 +1,5 @@
-// Entities of the PremiSys database that the files of TelmeVan use but that the first commit
-// does not hold: plain LINQ to SQL classes (one property a column) with the members their callers use.
+// Entities of the PremiSys database that the files of TelmeVan use: plain LINQ to SQL classes
+// (one property a column) with the members their callers use.
 using System;
 using System.Data.Linq;
 using System.Data.Linq.Mapping;

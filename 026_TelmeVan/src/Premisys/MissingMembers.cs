@@ -1,4 +1,4 @@
-// Members that the files of TelmeVan call on the Premisys entities and that the first commit lacks.
+// Members that the files of TelmeVan call on the Premisys entities.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -1,4 +1,4 @@
-// The services-side types that the files of TelmeVan use and the first commit lacks: the URL and
+// The services-side types that the files of TelmeVan use: the URL and
 // settings interfaces, the director that finds services URLs in the metadata, the availability
 // states and events of a services client, and the helpers ServicesClientBase relies on.
 using System;
