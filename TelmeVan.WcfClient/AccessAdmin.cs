@@ -1,6 +1,6 @@
 namespace TelmeVan.WcfClient.AccessAdmin
 {
-    // 028 (SCPProperties.4.cs) names these two types of the access administration contract only in its using
+    // 028's SCPProperties names these two types of the access administration contract only in its using
     // aliases; no member of them is read.
 
     /// <summary>The authentication templates of a Mercury controller.</summary>
