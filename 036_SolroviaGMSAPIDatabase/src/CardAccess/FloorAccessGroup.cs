@@ -39,7 +39,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
       try
       {
         StringBuilder stringBuilder = new StringBuilder();
-        stringBuilder.AppendFormat("SELECT FloorList1, FloorList2, FloorList3, FloorList4 FROM FLOORGROUP WHERE SiteNo={0} AND GroupNo={1}", (object) siteno, (object) floorgroup);
+        stringBuilder.AppendFormat("SELECT FloorList1, FloorList2, FloorList3, FloorList4 FROM FLOORGROUP WHERE SiteNo={0} AND GroupNo={1}", siteno, floorgroup);
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         if (sqlDataReader.Read())
         {
@@ -64,13 +64,13 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 int floorno = index1 * 32 + index2 + 1;
                 string floorName = string.Empty;
                 StringBuilder stringBuilder2 = new StringBuilder();
-                stringBuilder2.AppendFormat("SELECT NAME FROM FLOOR WHERE SiteNo = {0} AND FloorNo = {1}", (object) siteno, (object) floorno);
+                stringBuilder2.AppendFormat("SELECT NAME FROM FLOOR WHERE SiteNo = {0} AND FloorNo = {1}", siteno, floorno);
                 sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder2.ToString());
                 // A set bit with no FLOOR row is still listed, with an empty name.
                 if (sqlDataReader.Read())
                   floorName = sqlDataReader.GetString(0);
                 sqlDataReader.Close();
-                arrayList.Add((object)new Passport(floorno, floorName));
+                arrayList.Add(new Passport(floorno, floorName));
               }
             }
           }
@@ -98,7 +98,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
   {
     string str = string.Empty;
     StringBuilder stringBuilder = new StringBuilder();
-    stringBuilder.AppendFormat("select Name from flooraccesslevel where siteno={0} and falno={1}", (object) siteno, (object) falid);
+    stringBuilder.AppendFormat("select Name from flooraccesslevel where siteno={0} and falno={1}", siteno, falid);
     try
     {
       object obj = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
@@ -130,10 +130,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
         stringBuilder.Append("left outer join tzonegroup t on g.tzonegroup = t.groupno ");
         // The unqualified falno column is read from flooraccesslevelcfg, because it is the only
         // joined table that has one.
-        stringBuilder.AppendFormat("where g.siteno = {0} and falno={1}", (object) siteno, (object) fal_id);
+        stringBuilder.AppendFormat("where g.siteno = {0} and falno={1}", siteno, fal_id);
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         while (sqlDataReader.Read())
-          arrayList.Add((object) new FloorGroupAndTimeZone(new SiteEntityPassport(siteno, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(2).ToString()), new Passport(int.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(3).ToString())));
+          arrayList.Add(new FloorGroupAndTimeZone(new SiteEntityPassport(siteno, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(2).ToString()), new Passport(int.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(3).ToString())));
         sqlDataReader.Close();
       }
       catch (Exception ex)
@@ -160,10 +160,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
       try
       {
         stringBuilder.Append("select falno, Name from flooraccesslevel");
-        stringBuilder.AppendFormat(" where siteno={0}", (object) siteID);
+        stringBuilder.AppendFormat(" where siteno={0}", siteID);
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         while (sqlDataReader.Read())
-          arrayList1.Add((object) new FAL(siteID, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(1).ToString()));
+          arrayList1.Add(new FAL(siteID, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(1).ToString()));
         sqlDataReader.Close();
       }
       catch (Exception ex)
@@ -192,7 +192,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         string sqlString = "select distinct siteno from flooraccesslevel order by 1";
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, sqlString);
         while (sqlDataReader.Read())
-          arrayList.Add((object) sqlDataReader.GetInt16(0));
+          arrayList.Add(sqlDataReader.GetInt16(0));
         sqlDataReader.Close();
       }
       finally
@@ -210,7 +210,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
   {
     string str = string.Empty;
     StringBuilder stringBuilder = new StringBuilder();
-    stringBuilder.AppendFormat("select Name from fat where fatno={0}", (object) fagid);
+    stringBuilder.AppendFormat("select Name from fat where fatno={0}", fagid);
     try
     {
       object obj = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
@@ -232,7 +232,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
   {
     int num = 0;
     StringBuilder stringBuilder = new StringBuilder();
-    stringBuilder.AppendFormat("select FatNo from fat where Name like '{0}'", (object) (fagName ?? string.Empty).Replace("'", "''"));
+    stringBuilder.AppendFormat("select FatNo from fat where Name like '{0}'", (fagName ?? string.Empty).Replace("'", "''"));
     try
     {
       num = (int) SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
@@ -257,7 +257,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         string sqlString = "Select name from FAT order by 1";
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(CommandType.Text, sqlString.ToString());
         while (sqlDataReader.Read())
-          arrayList.Add((object) sqlDataReader.GetValue(0).ToString());
+          arrayList.Add(sqlDataReader.GetValue(0).ToString());
         sqlDataReader.Close();
       }
       catch
@@ -295,7 +295,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             }
             else
             {
-              arrayList.Add((object) (ushort) num);
+              arrayList.Add((ushort) num);
             }
           }
           catch
@@ -329,10 +329,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
     {
       stringBuilder.Append("select f.* from flooraccesslevel f inner join fatcfg g ");
       stringBuilder.Append("on f.siteno = g.siteno and f.falno=g.falno ");
-      stringBuilder.AppendFormat("where g.fatno={0} order by f.siteno", (object) fagid);
+      stringBuilder.AppendFormat("where g.fatno={0} order by f.siteno", fagid);
       SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
       while (sqlDataReader.Read())
-        arrayList.Add((object) new FAL(short.Parse(sqlDataReader.GetValue(0).ToString()), (int) short.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(2).ToString()));
+        arrayList.Add(new FAL(short.Parse(sqlDataReader.GetValue(0).ToString()), short.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(2).ToString()));
       sqlDataReader.Close();
     }
     // Each FAL is stored in a SiteEntityPassport array, which requires FAL to derive from
@@ -353,10 +353,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
     stringBuilder.Append("select f.* from flooraccesslevel f inner join fatcfg g ");
     stringBuilder.Append("on f.siteno = g.siteno and f.falno=g.falno ");
     stringBuilder.Append("inner join fat t on t.fatno = g.fatno ");
-    stringBuilder.AppendFormat("where t.Name like '{0}'", (object) (fagName ?? string.Empty).Replace("'", "''"));
+    stringBuilder.AppendFormat("where t.Name like '{0}'", (fagName ?? string.Empty).Replace("'", "''"));
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         while (sqlDataReader.Read())
-            arrayList.Add((object)new FAL(short.Parse(sqlDataReader.GetValue(0).ToString()), (int)short.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(2).ToString()));
+            arrayList.Add(new FAL(short.Parse(sqlDataReader.GetValue(0).ToString()), short.Parse(sqlDataReader.GetValue(1).ToString()), sqlDataReader.GetValue(2).ToString()));
             sqlDataReader.Close();
         }
     return (SiteEntityPassport[]) arrayList.ToArray(typeof (SiteEntityPassport));
@@ -376,7 +376,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(CommandType.Text, sql);
 
         while (sqlDataReader.Read())
-          arrayList.Add((object) sqlDataReader.GetInt32(0));
+          arrayList.Add(sqlDataReader.GetInt32(0));
 
         sqlDataReader.Close();
       }

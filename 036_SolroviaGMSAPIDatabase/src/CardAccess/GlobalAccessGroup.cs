@@ -74,13 +74,13 @@ namespace Solrovia.GMS_API.Database.CardAccess
             {
                 gag.Name = GetGAGNameById(id);
                 if (gag.Name == null || gag.Name == string.Empty)
-                    gag = (GAG)null;
+                    gag = null;
                 else
                     gag.GrgPassports = GetGRGPassportsByGagId(id);
             }
             catch
             {
-                gag = (GAG)null;
+                gag = null;
             }
             finally
             {
@@ -100,7 +100,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 string cmdText = "select distinct g.GrgNo, g.Name from GlobalReaderGroup g inner join globalaccessgroupcfg a on g.grgno=a.grgno where gagno=" + gagno.ToString() + " order by 1";
                 IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, cmdText);
                 while (readerAsIdataReader.Read())
-                    arrayList.Add((object)new Passport(readerAsIdataReader.GetInt32(0), readerAsIdataReader.GetValue(1).ToString()));
+                    arrayList.Add(new Passport(readerAsIdataReader.GetInt32(0), readerAsIdataReader.GetValue(1).ToString()));
                 readerAsIdataReader.Close();
             }
             finally
@@ -151,19 +151,19 @@ namespace Solrovia.GMS_API.Database.CardAccess
         try
         {
             if (howMany != 0)
-                stringBuilder.AppendFormat("Select top {0} gagno, name from globalaccessgroup ", (object)howMany.ToString());
+                stringBuilder.AppendFormat("Select top {0} gagno, name from globalaccessgroup ", howMany.ToString());
             else
                 stringBuilder.Append("Select gagno, name from globalAccessGroup ");
 
             if (sGagNo != 0)
-                stringBuilder.AppendFormat("where gagno >= {0} ", (object)sGagNo.ToString());
+                stringBuilder.AppendFormat("where gagno >= {0} ", sGagNo.ToString());
 
             stringBuilder.Append("order by 1");
 
             IDataReader reader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
 
             while (reader.Read())
-                arrayList.Add((object)new Passport((int)reader.GetValue(0), reader.GetValue(1).ToString()));
+                arrayList.Add(new Passport((int)reader.GetValue(0), reader.GetValue(1).ToString()));
 
             reader.Close();
         }
@@ -189,7 +189,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         {
             IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, cmdText);
             while (readerAsIdataReader.Read())
-                arrayList.Add((object)readerAsIdataReader.GetInt32(0));
+                arrayList.Add(readerAsIdataReader.GetInt32(0));
             readerAsIdataReader.Close();
         }
         catch (Exception ex)
@@ -219,23 +219,23 @@ namespace Solrovia.GMS_API.Database.CardAccess
           IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, cmdText);
           // num1 starts at 0, so a row with GagNo 0 would be added to a null gag and throw.
           int num1 = 0;
-          GAG gag = (GAG) null;
+          GAG gag = null;
           while (readerAsIdataReader.Read())
           {
             int num2 = readerAsIdataReader.GetInt32(0);
             if (num2 != num1)
             {
               num1 = num2;
-              if (gag != (GAG) null)
-                arrayList.Add((object) gag);
+              if (gag != null)
+                arrayList.Add(gag);
               gag = new GAG();
               gag.ID = num2;
             }
-            gag.GrgPassports.Add((object) new GRG(readerAsIdataReader.GetInt32(1), ""));
+            gag.GrgPassports.Add(new GRG(readerAsIdataReader.GetInt32(1), ""));
           }
           // Adds the last group, since the loop only adds a group once the next one begins.
-          if (gag != (GAG) null)
-            arrayList.Add((object) gag);
+          if (gag != null)
+            arrayList.Add(gag);
           readerAsIdataReader.Close();
         }
         catch (Exception ex)

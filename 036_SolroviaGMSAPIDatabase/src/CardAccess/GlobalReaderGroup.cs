@@ -56,7 +56,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             try
             {
                 StringBuilder stringBuilder = new StringBuilder();
-                stringBuilder.AppendFormat("select top 1 grgno from GlobalReaderGroup where name like '{0}'", (object)(name ?? string.Empty).Replace("'", "''"));
+                stringBuilder.AppendFormat("select top 1 grgno from GlobalReaderGroup where name like '{0}'", (name ?? string.Empty).Replace("'", "''"));
                 num = (int)SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
             }
             catch
@@ -79,13 +79,13 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 grg.Name = grgName;
                 // Empty-named groups are treated as missing, the same as in GetGAG.
                 if (!found || grg.Name == null || grg.Name == string.Empty)
-                    grg = (GRG)null;
+                    grg = null;
                 else
                     grg.ReaderAccess = GlobalReaderGroup.GetReaderAccessById(id);
             }
             catch
             {
-                grg = (GRG)null;
+                grg = null;
             }
             finally
             {
@@ -120,7 +120,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     while (reader.Read())
                     {
                         CardReaderAndTimezone obj = new CardReaderAndTimezone(reader.GetInt16(0), reader.GetByte(1), reader.GetByte(2), reader.GetValue(3).ToString(), reader.GetValue(4).ToString());
-                        arrayList.Add((object)obj);
+                        arrayList.Add(obj);
                     }
                     reader.Close();
                 }
@@ -150,27 +150,27 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 {
                     StringBuilder stringBuilder = new StringBuilder();
                     if (howMany != 0)
-                        stringBuilder.AppendFormat("Select top {0} grgno, name from globalreadergroup ", (object)howMany.ToString());
+                        stringBuilder.AppendFormat("Select top {0} grgno, name from globalreadergroup ", howMany.ToString());
                     else
                         stringBuilder.Append("Select grgno, name from globalreadergroup ");
 
                     if (bAsc)
                     {
                         if (sGrgNo != 0)
-                            stringBuilder.AppendFormat("where grgno >= 0x{0} ", (object)sGrgNo.ToString("x08"));
+                            stringBuilder.AppendFormat("where grgno >= 0x{0} ", sGrgNo.ToString("x08"));
 
                         stringBuilder.Append("order by 1");
                     }
                     else
                     {
                         if (sGrgNo != 0)
-                            stringBuilder.AppendFormat("where grgno <= 0x{0} ", (object)sGrgNo.ToString("x08"));
+                            stringBuilder.AppendFormat("where grgno <= 0x{0} ", sGrgNo.ToString("x08"));
                         stringBuilder.Append("order by 1 desc");
                     }
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
                     while (reader.Read())
-                        arrayList.Add((object)new Passport((int)reader.GetValue(0), reader.GetValue(1).ToString()));
+                        arrayList.Add(new Passport((int)reader.GetValue(0), reader.GetValue(1).ToString()));
 
                     reader.Close();
                 }
@@ -203,7 +203,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 try
                 {
                     stringBuilder.Append("Select grgno, name from globalreadergroup ");
-                    stringBuilder.AppendFormat("where grgno between 0x{0} and 0x{1}", (object)sGrgNo.ToString("x08"), (object)eGrgNo.ToString("x08"));
+                    stringBuilder.AppendFormat("where grgno between 0x{0} and 0x{1}", sGrgNo.ToString("x08"), eGrgNo.ToString("x08"));
                     // There is no space before order, so the SQL ends in a form like "0x000000ff
                     // order by 1" written as one run of text. It still parses, because a hex
                     // literal ends at a non-hex character.
@@ -211,7 +211,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
                     while (reader.Read())
-                        arrayList.Add((object)new Passport(reader.GetInt32(0), reader.GetValue(1).ToString()));
+                        arrayList.Add(new Passport(reader.GetInt32(0), reader.GetValue(1).ToString()));
 
                     reader.Close();
                 }
@@ -243,22 +243,22 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.Append("Select g.Name, g.grgno, s.siteno, s.readerno, s.tzoneno from globalreadergroup g ");
                     stringBuilder.Append(" inner join globalreadergroupcfg s on g.grgno = s.grgno ");
 
-                    stringBuilder.AppendFormat("where g.grgno >= 0x{0} ", (object)sGrgNo.ToString("x08"));
+                    stringBuilder.AppendFormat("where g.grgno >= 0x{0} ", sGrgNo.ToString("x08"));
                     stringBuilder.Append("order by 2");
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
                     int num1 = 0;
-                    GRG grg = (GRG)null;
+                    GRG grg = null;
                     while (reader.Read())
                     {
                         int grgId = reader.GetInt32(1);
                         if (grgId != num1)
                         {
                             num1 = grgId;
-                            if (grg != (GRG)null)
+                            if (grg != null)
                             {
                                 arrayList.Add(grg);
-                                grg = (GRG)null;
+                                grg = null;
                                 // A group counts toward howMany only when the next group begins,
                                 // so the last group is added after the loop without being counted.
                                 // For example, howMany 2 with 3 groups returns all 3. A howMany of
@@ -269,11 +269,11 @@ namespace Solrovia.GMS_API.Database.CardAccess
                             }
                             grg = new GRG(grgId, reader.GetValue(0).ToString());
                         }
-                        grg.AddAccess(new CardReaderAndTimezone(reader.GetInt16(2), reader.GetByte(3), reader.GetByte(4), (string)null, (string)null));
+                        grg.AddAccess(new CardReaderAndTimezone(reader.GetInt16(2), reader.GetByte(3), reader.GetByte(4), null, null));
                     }
                     reader.Close();
-                    if (grg != (GRG)null)
-                        arrayList.Add((object)grg);
+                    if (grg != null)
+                        arrayList.Add(grg);
                 }
                 catch (Exception ex)
                 {
@@ -298,7 +298,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.Append("Select Name from globalreadergroup order by 1");
                     IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
                     while (readerAsIdataReader.Read())
-                        arrayList.Add((object)readerAsIdataReader.GetValue(0).ToString());
+                        arrayList.Add(readerAsIdataReader.GetValue(0).ToString());
                     readerAsIdataReader.Close();
                 }
                 catch (Exception ex)
@@ -322,10 +322,10 @@ namespace Solrovia.GMS_API.Database.CardAccess
         {
             ArrayList grgIds = GlobalReaderGroup.GetListOfGRGIds(sGrgNo, howMany);
             if (grgIds == null || grgIds.Count == 0)
-                return (ArrayList)null;
+                return null;
             int minGrgNo = (int)grgIds[0];
             int maxGrgNo = (int)grgIds[grgIds.Count - 1];
-            grgIds = (ArrayList)null;
+            grgIds = null;
             return GlobalReaderGroup.GetRangeOfGRGsByIds(minGrgNo, maxGrgNo);
         }
 
@@ -343,21 +343,21 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.Append(" globalreadergroup g LEFT OUTER JOIN globalreadergroupcfg cfg on g.grgno = cfg.grgno ");
                     stringBuilder.Append(" LEFT OUTER JOIN site_reader s on cfg.siteno=s.siteno and cfg.readerno=s.readerno ");
                     stringBuilder.Append(" LEFT OUTER JOIN tzonegroup t on cfg.tzoneno=t.groupno ");
-                    stringBuilder.AppendFormat(" WHERE g.grgno between 0x{0} and 0x{1}", (object)sGrgNo.ToString("x08"), (object)eGrgNo.ToString("x08"));
+                    stringBuilder.AppendFormat(" WHERE g.grgno between 0x{0} and 0x{1}", sGrgNo.ToString("x08"), eGrgNo.ToString("x08"));
                     stringBuilder.Append(" order by 1");
                     IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
                     // num1 starting at 0 means a group with ID 0 would reach AddAccess on a null
                     // grg. That NullReferenceException is swallowed by the inner catch.
                     int num1 = 0;
-                    GRG grg = (GRG)null;
+                    GRG grg = null;
                     while (readerAsIdataReader.Read())
                     {
                         int grgId = readerAsIdataReader.GetInt32(0);
                         if (grgId != num1)
                         {
                             num1 = grgId;
-                            if (grg != (GRG)null)
-                                arrayList.Add((object)grg);
+                            if (grg != null)
+                                arrayList.Add(grg);
                             grg = new GRG(grgId, "");
                         }
                         // A row that fails to map, for example a non-byte reader number, is
@@ -371,8 +371,8 @@ namespace Solrovia.GMS_API.Database.CardAccess
                         {
                         }
                     }
-                    if (grg != (GRG)null)
-                        arrayList.Add((object)grg);
+                    if (grg != null)
+                        arrayList.Add(grg);
                     readerAsIdataReader.Close();
                 }
                 catch (Exception ex)
@@ -426,18 +426,18 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 try
                 {
                     if (howMany != 0)
-                        stringBuilder.AppendFormat("Select top {0} grgno from globalreadergroup ", (object)howMany.ToString());
+                        stringBuilder.AppendFormat("Select top {0} grgno from globalreadergroup ", howMany.ToString());
                     else
                         stringBuilder.Append("Select grgno from globalreadergroup ");
 
                     if (sGrgNo != 0)
-                        stringBuilder.AppendFormat("where grgno >= 0x{0} ", (object)sGrgNo.ToString("x08"));
+                        stringBuilder.AppendFormat("where grgno >= 0x{0} ", sGrgNo.ToString("x08"));
 
                     stringBuilder.Append("order by 1");
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
                     while (reader.Read())
-                        arrayList.Add((object)reader.GetInt32(0));
+                        arrayList.Add(reader.GetInt32(0));
 
                     reader.Close();
                 }
