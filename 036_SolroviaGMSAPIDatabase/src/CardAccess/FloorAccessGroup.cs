@@ -43,29 +43,29 @@ namespace Solrovia.GMS_API.Database.CardAccess
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         if (sqlDataReader.Read())
         {
-          uint[] numArray = new uint[4];
+          uint[] floorMasks = new uint[4];
           // GetInt32 throws if a mask column is NULL. The cast to uint keeps bit 31, so a negative
           // stored value still marks floor 32 of its block.
           for (int index = 0; index < 4; ++index)
-            numArray[index] = (uint) sqlDataReader.GetInt32(index);
+            floorMasks[index] = (uint) sqlDataReader.GetInt32(index);
           // The first reader is closed before the per-floor lookups run, because they reuse the
           // same connection.
           sqlDataReader.Close();
-          for (int index1 = 0; index1 < 4; ++index1)
+          for (int maskIndex = 0; maskIndex < 4; ++maskIndex)
           {
-            for (int index2 = 0; index2 < 32; ++index2)
+            for (int bitIndex = 0; bitIndex < 32; ++bitIndex)
             {
               // The mask is widened to long before shifting, so bit 31 tests correctly and is not
               // read as a sign.
-              if (((long) (ulong) numArray[index1] & 1L << index2) != 0L)
+              if (((long) (ulong) floorMasks[maskIndex] & 1L << bitIndex) != 0L)
               {
-                // Bit index2 of mask index1 stands for floor index1*32+index2+1. For example, bit
+                // Bit bitIndex of mask maskIndex stands for floor maskIndex*32+bitIndex+1. For example, bit
                 // 0 of FloorList2 is floor 33.
-                int floorno = index1 * 32 + index2 + 1;
+                int floorno = maskIndex * 32 + bitIndex + 1;
                 string floorName = string.Empty;
-                StringBuilder stringBuilder2 = new StringBuilder();
-                stringBuilder2.AppendFormat("SELECT NAME FROM FLOOR WHERE SiteNo = {0} AND FloorNo = {1}", siteno, floorno);
-                sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder2.ToString());
+                StringBuilder floorNameQuery = new StringBuilder();
+                floorNameQuery.AppendFormat("SELECT NAME FROM FLOOR WHERE SiteNo = {0} AND FloorNo = {1}", siteno, floorno);
+                sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, floorNameQuery.ToString());
                 // A set bit with no FLOOR row is still listed, with an empty name.
                 if (sqlDataReader.Read())
                   floorName = sqlDataReader.GetString(0);
@@ -154,7 +154,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
   public static ArrayList GetListOfFalPassportsBySiteID(short siteID)
   {
     StringBuilder stringBuilder = new StringBuilder();
-    ArrayList arrayList1 = new ArrayList();
+    ArrayList arrayList = new ArrayList();
     using (SqlConnection connection = Connection.GetConnection())
     {
       try
@@ -163,7 +163,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         stringBuilder.AppendFormat(" where siteno={0}", siteID);
         SqlDataReader sqlDataReader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
         while (sqlDataReader.Read())
-          arrayList1.Add(new FAL(siteID, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(1).ToString()));
+          arrayList.Add(new FAL(siteID, int.Parse(sqlDataReader.GetValue(0).ToString()), sqlDataReader.GetValue(1).ToString()));
         sqlDataReader.Close();
       }
       catch (Exception ex)
@@ -175,7 +175,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         connection.Close();
       }
     }
-    return arrayList1;
+    return arrayList;
   }
 
   /// <summary>

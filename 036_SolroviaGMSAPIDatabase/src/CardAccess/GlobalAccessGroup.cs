@@ -217,19 +217,19 @@ namespace Solrovia.GMS_API.Database.CardAccess
         try
         {
           IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, cmdText);
-          // num1 starts at 0, so a row with GagNo 0 would be added to a null gag and throw.
-          int num1 = 0;
+          // currentGagNo starts at 0, so a row with GagNo 0 would be added to a null gag and throw.
+          int currentGagNo = 0;
           GAG gag = null;
           while (readerAsIdataReader.Read())
           {
-            int num2 = readerAsIdataReader.GetInt32(0);
-            if (num2 != num1)
+            int gagNo = readerAsIdataReader.GetInt32(0);
+            if (gagNo != currentGagNo)
             {
-              num1 = num2;
+              currentGagNo = gagNo;
               if (gag != null)
                 arrayList.Add(gag);
               gag = new GAG();
-              gag.ID = num2;
+              gag.ID = gagNo;
             }
             gag.GrgPassports.Add(new GRG(readerAsIdataReader.GetInt32(1), ""));
           }

@@ -247,14 +247,14 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.Append("order by 2");
 
                     IDataReader reader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
-                    int num1 = 0;
+                    int currentGrgId = 0;
                     GRG grg = null;
                     while (reader.Read())
                     {
                         int grgId = reader.GetInt32(1);
-                        if (grgId != num1)
+                        if (grgId != currentGrgId)
                         {
-                            num1 = grgId;
+                            currentGrgId = grgId;
                             if (grg != null)
                             {
                                 arrayList.Add(grg);
@@ -346,16 +346,16 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     stringBuilder.AppendFormat(" WHERE g.grgno between 0x{0} and 0x{1}", sGrgNo.ToString("x08"), eGrgNo.ToString("x08"));
                     stringBuilder.Append(" order by 1");
                     IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, stringBuilder.ToString());
-                    // num1 starting at 0 means a group with ID 0 would reach AddAccess on a null
+                    // currentGrgId starting at 0 means a group with ID 0 would reach AddAccess on a null
                     // grg. That NullReferenceException is swallowed by the inner catch.
-                    int num1 = 0;
+                    int currentGrgId = 0;
                     GRG grg = null;
                     while (readerAsIdataReader.Read())
                     {
                         int grgId = readerAsIdataReader.GetInt32(0);
-                        if (grgId != num1)
+                        if (grgId != currentGrgId)
                         {
-                            num1 = grgId;
+                            currentGrgId = grgId;
                             if (grg != null)
                                 arrayList.Add(grg);
                             grg = new GRG(grgId, "");
