@@ -69,9 +69,9 @@ namespace Solrovia.GMS_API.Database.CardAccess
 
 					// All three blobs must supply a full 44 bytes. A shorter one leaves the time zone
 					// unbuilt.
-					if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
-						sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
-						sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
+					if (sqlDataReader.GetBytes(0,0,time1,0,arraySize) == arraySize &&
+						sqlDataReader.GetBytes(1,0,time2,0,arraySize) == arraySize &&
+						sqlDataReader.GetBytes(2,0,time3,0,arraySize) == arraySize)
 					{	
 						// build the timezone
 						timezone = new Timezone(time1,time2,time3);
@@ -113,9 +113,9 @@ namespace Solrovia.GMS_API.Database.CardAccess
 					Byte[] time2 = new Byte[arraySize];
 					Byte[] time3 = new Byte[arraySize];
 
-					if (sqlDataReader.GetBytes(0,0,time1,0,44) == arraySize &&
-						sqlDataReader.GetBytes(1,0,time2,0,44) == arraySize &&
-						sqlDataReader.GetBytes(2,0,time3,0,44) == arraySize)
+					if (sqlDataReader.GetBytes(0,0,time1,0,arraySize) == arraySize &&
+						sqlDataReader.GetBytes(1,0,time2,0,arraySize) == arraySize &&
+						sqlDataReader.GetBytes(2,0,time3,0,arraySize) == arraySize)
 					{	
 						// build the time zone
 						timezone = new Timezone(time1,time2,time3);
