@@ -31,7 +31,7 @@ namespace SMS_API_SERVER
             // fails with a COMException if the container does not expose it.
             Guid tmpGUID = new Guid(new byte[] { 0x1F, 0xC8, 0xF2, 0x1B, 0x1C, 0x7C, 0xEA, 0x43, 0x87, 0xEF, 0x55, 0x75, 0xC5, 0xAF, 0x5B, 0x82 });
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpGUID, out pConnectionPoint);
-            this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)pConnectionPoint;
+            this.m_ConnectionPoint = pConnectionPoint;
             this.m_aEventSinkHelpers = new ArrayList();
         }
 
@@ -89,8 +89,8 @@ namespace SMS_API_SERVER
                                 // released. A later add then finds it null and calls Init to look
                                 // it up again.
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)null;
-                                this.m_aEventSinkHelpers = (ArrayList)null;
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                             }
                             // The break is required: the list has just shrunk, so continuing up to
                             // the captured count would index past its end.
@@ -145,8 +145,8 @@ namespace SMS_API_SERVER
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)null;
-                                this.m_aEventSinkHelpers = (ArrayList)null;
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                             }
                             break;
                         }
@@ -197,8 +197,8 @@ namespace SMS_API_SERVER
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)null;
-                                this.m_aEventSinkHelpers = (ArrayList)null;
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                             }
                             break;
                         }
@@ -249,8 +249,8 @@ namespace SMS_API_SERVER
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)null;
-                                this.m_aEventSinkHelpers = (ArrayList)null;
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                             }
                             break;
                         }
