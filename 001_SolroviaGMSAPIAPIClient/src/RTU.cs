@@ -62,8 +62,7 @@ namespace Solrovia.GMS_API.APIClient
         /// </summary>
         public Solrovia.GMS_API.Data.OperationResults.ePointState GetInputStatus(PointID Point)
         {
-            Solrovia.GMS_API.Data.OperationResults.ePointState status = m_rtu.GetInputStatus(Point, m_sourceOfAction);
-            return status;
+            return m_rtu.GetInputStatus(Point, m_sourceOfAction);
         }
 
         // checks for invalid license
@@ -176,8 +175,7 @@ namespace Solrovia.GMS_API.APIClient
         /// </summary>
         public Solrovia.GMS_API.Data.OperationResults.ePointState GetOutputStatus(PointID Point)
         {
-            Solrovia.GMS_API.Data.OperationResults.ePointState status = m_rtu.GetOutputStatus(Point, m_sourceOfAction);
-            return status;
+            return m_rtu.GetOutputStatus(Point, m_sourceOfAction);
         }
 
         // disolate output
@@ -364,8 +362,7 @@ namespace Solrovia.GMS_API.APIClient
         {
             // The reader state comes back as a full PointStatus rather than an ePointState. No
             // licence or permission check is made here.
-            Solrovia.GMS_API.Data.OperationResults.PointStatus status = m_rtu.GetReaderStatus(Point, m_sourceOfAction);
-            return status;
+            return m_rtu.GetReaderStatus(Point, m_sourceOfAction);
         }
 
         // issuing commands

@@ -14,8 +14,7 @@ namespace Solrovia.GMS_API.ServerEnvironment
 		/// </summary>
 		public SystemParameters GetSysParamsBlock()
 		{
-			SystemParameters systemConfig = SystemParametersReader.GetSystemParametersBlock();
-			return systemConfig;
+			return SystemParametersReader.GetSystemParametersBlock();
 		}		
 	}
 }

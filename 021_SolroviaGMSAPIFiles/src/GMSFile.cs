@@ -88,8 +88,7 @@ namespace Solrovia.GMS_API.Files
             // Builds "C" plus zero-padded fields of 10, 3 and 5 digits, e.g. code 42, issue 1,
             // facility 7 gives "C000000004200100007". Longer values are not cut, so the name
             // widens.
-            var encodedCID = "C" + cardholderID.CardID.CardCode.ToString("D10") + cardholderID.CardID.IssueNo.ToString("D3") + cardholderID.CardID.Facility.ToString("D5");
-            return encodedCID;
+            return "C" + cardholderID.CardID.CardCode.ToString("D10") + cardholderID.CardID.IssueNo.ToString("D3") + cardholderID.CardID.Facility.ToString("D5");
         }
     }
 

@@ -1038,8 +1038,7 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 		///<return>new Cardholder info with default values</return>
 		public CardholderInfo CreateNewCardholder()
 		{
-			CardholderInfo ci = new CardholderInfo();
-			return ci;
+			return new CardholderInfo();
 		}
 	#endregion	// Public method
 	}

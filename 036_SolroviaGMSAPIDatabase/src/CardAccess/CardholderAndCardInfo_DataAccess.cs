@@ -34,8 +34,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             int facility = int.Parse(encoded.Substring(12, 4), System.Globalization.NumberStyles.AllowHexSpecifier);
             // Values parsed as int are cast to the field types; for example, 8 hex digits above
             // 7FFFFFFF parse as a negative int and then wrap back when cast to uint.
-            CardUniqueID cardInfo = new CardUniqueID((uint)cardcode, (byte)issueno, (ushort)facility);
-            return cardInfo;
+            return new CardUniqueID((uint)cardcode, (byte)issueno, (ushort)facility);
 		}
 	}
 	
