@@ -83,7 +83,7 @@ namespace Solrovia.GMS_API
 			// Different types never match, even with the same ID.
 			if(x.Type != y.Type) return false;
 
-			if(x.ID == -1 &&  y.ID == -1)
+			if(x.ID == UNDEFINED_ID &&  y.ID == UNDEFINED_ID)
 				//if name not null, then it is the case when we compare objects, where IDs are undefined yet (for example, 
 				//in Card Info tab user will work with names, not IDs)
 				//

@@ -45,7 +45,7 @@ namespace Solrovia.GMS_API.ServerEnvironment.NamedIDs
 
 			// An ID of -1 means no ID is set, so a set ID takes precedence over any Name and the
 			// Name is overwritten with the looked-up value.
-			if( namedID.ID != -1 )
+			if( namedID.ID != NamedID.UNDEFINED_ID )
 			{
 				name = this.GetNameByID( namedID.Type, namedID.ID );
 				namedID.SetIDName( namedID.ID, name );
