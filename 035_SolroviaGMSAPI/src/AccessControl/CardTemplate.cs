@@ -13,7 +13,7 @@ namespace Solrovia.GMS_API.AccessControl
     [StructLayout(LayoutKind.Sequential, Pack = 1, CharSet = CharSet.Unicode)]
     public class UDFArray
     {
-        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 328)]
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = (int)ArraySizeConst.TOTAL_UDFARRAY_SIZE)]
         char[] privdata = null;
 
         public string this[int index]
@@ -28,8 +28,8 @@ namespace Solrovia.GMS_API.AccessControl
 
                 try
                 {
-                    char[] arr = new char[41];
-                    Array.Copy(privdata, index * 41, arr, 0, 41);
+                    char[] arr = new char[(int)ArraySizeConst.UDFENTRY_SIZE];
+                    Array.Copy(privdata, index * (int)ArraySizeConst.UDFENTRY_SIZE, arr, 0, (int)ArraySizeConst.UDFENTRY_SIZE);
                     temp = new string(arr);
                     // Fields are null-terminated; text after the first '\0' is dropped.
                     temp = temp.Split('\0')[0];
@@ -52,7 +52,7 @@ namespace Solrovia.GMS_API.AccessControl
     [StructLayout(LayoutKind.Sequential, Pack = 1, CharSet = CharSet.Unicode)]
     public class UDF8Array
     {
-        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 168)]
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = (int)ArraySizeConst.TOTAL_UDF8ARRAY_SIZE)]
         char[] privdata = null;
 
         public string this[int index]
@@ -67,8 +67,8 @@ namespace Solrovia.GMS_API.AccessControl
 
                 try
                 {
-                    char[] arr = new char[21];
-                    Array.Copy(privdata, index * 21, arr, 0, 21);
+                    char[] arr = new char[(int)ArraySizeConst.UDFENTRY2_SIZE];
+                    Array.Copy(privdata, index * (int)ArraySizeConst.UDFENTRY2_SIZE, arr, 0, (int)ArraySizeConst.UDFENTRY2_SIZE);
                     temp = new string(arr);
                     temp = temp.Split('\0')[0];
                 }
