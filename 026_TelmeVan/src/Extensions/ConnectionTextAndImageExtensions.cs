@@ -8,7 +8,7 @@ using Leadtools.Codecs;
 
 namespace TelmeVan.Extensions
 {
-    public static class MissingExtensions
+    public static class ConnectionTextAndImageExtensions
     {
         /// <summary>Opens the connection when it is not open; true when it is open afterwards.</summary>
         public static bool ConfirmConnection(this SqlConnection connection)
