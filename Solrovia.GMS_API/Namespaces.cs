@@ -1,5 +1,5 @@
 // Namespaces that the parts import but whose types no part holds or needs: declared here so each
-// "using" line of the first commit resolves. The aliases let GMS_Gate reach the AccessCard
+// of their "using" lines resolves. The aliases let GMS_Gate reach the AccessCard
 // namespace by its short name, and settle GRG and FAG, which WEB_2_GMS_XSD names too.
 global using AccessCard = Solrovia.GMS_API.AccessControl.AccessCard;
 global using GRG = Solrovia.GMS_API.AccessControl.ReaderAccess.GRG;
