@@ -535,15 +535,15 @@ namespace VelocityDoorGroups.MasterDoors
 
             if (i < iBeforeMAZ)
             {
-                UpdateUserCredentialsInMDG(command, ModifyMethod.UPDATE, oAfterMAZ.ControllerID, (int)oAfterMAZ.MasterAccessZoneIndex);
+                UpdateUserCredentialsInMDG(command, ModifyMethod.UPDATE, oAfterMAZ.ControllerID, oAfterMAZ.MasterAccessZoneIndex);
 
-                UpdateFunctionGroups(command, ModifyMethod.UPDATE, oAfterMAZ.ControllerID, (int)oAfterMAZ.MasterAccessZoneIndex);
+                UpdateFunctionGroups(command, ModifyMethod.UPDATE, oAfterMAZ.ControllerID, oAfterMAZ.MasterAccessZoneIndex);
             }
             else
             {
-                UpdateUserCredentialsInMDG(command, ModifyMethod.ADD, oAfterMAZ.ControllerID, (int)oAfterMAZ.MasterAccessZoneIndex);
+                UpdateUserCredentialsInMDG(command, ModifyMethod.ADD, oAfterMAZ.ControllerID, oAfterMAZ.MasterAccessZoneIndex);
 
-                UpdateFunctionGroups(command, ModifyMethod.ADD, oAfterMAZ.ControllerID, (int)oAfterMAZ.MasterAccessZoneIndex);
+                UpdateFunctionGroups(command, ModifyMethod.ADD, oAfterMAZ.ControllerID, oAfterMAZ.MasterAccessZoneIndex);
 
                 UpdateUserCredentialsInFG(command, ModifyMethod.ADD, oAfterMAZ.ControllerID);
             }
@@ -973,9 +973,9 @@ namespace VelocityDoorGroups.MasterDoors
             {
                 // Credentials are removed first, then function group extensions, then credentials
                 // reached through function groups.
-                UpdateUserCredentialsInMDG(command, ModifyMethod.DELETE, oBeforeMAZ.ControllerID, (int)oBeforeMAZ.MasterAccessZoneIndex);
+                UpdateUserCredentialsInMDG(command, ModifyMethod.DELETE, oBeforeMAZ.ControllerID, oBeforeMAZ.MasterAccessZoneIndex);
 
-                UpdateFunctionGroups(command, ModifyMethod.DELETE, oBeforeMAZ.ControllerID, (int)oBeforeMAZ.MasterAccessZoneIndex);
+                UpdateFunctionGroups(command, ModifyMethod.DELETE, oBeforeMAZ.ControllerID, oBeforeMAZ.MasterAccessZoneIndex);
 
                 UpdateUserCredentialsInFG(command, ModifyMethod.DELETE, oBeforeMAZ.ControllerID);
             }
