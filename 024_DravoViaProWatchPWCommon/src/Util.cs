@@ -450,8 +450,7 @@ namespace DravoVia.ProWatch.PWCommon
         /// </summary>
         public static string CleanSQLData(string sqlinput)
         {
-            string cleanstr = sqlinput.Replace("'", "''");
-            return cleanstr;
+            return sqlinput.Replace("'", "''");
         }
 
 
