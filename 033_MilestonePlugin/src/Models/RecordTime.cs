@@ -105,8 +105,7 @@ namespace MilestonePlugin.Models
         // Serialize
         public XElement ToXml()
         {
-            var recordTime = new XElement(ElementName, Value);
-            return recordTime;
+            return new XElement(ElementName, Value);
         }
 
         public override string ToString()

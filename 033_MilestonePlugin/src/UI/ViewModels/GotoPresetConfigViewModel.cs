@@ -155,8 +155,7 @@ namespace MilestonePlugin.UI.ViewModels
             {
                 // Only PresetId goes into the action XML. Neither SelectedPreset nor Index is
                 // written.
-                XDocument document = GotoPresetAction.GeneratePresetActionXml(PresetId);
-                return document;
+                return GotoPresetAction.GeneratePresetActionXml(PresetId);
             }
         }
 
