@@ -106,8 +106,7 @@ namespace TorviTra.Models
         // Serialize
         public XElement ToXml()
         {
-            var recordTime = new XElement(ElementName, Value);
-            return recordTime;
+            return new XElement(ElementName, Value);
         }
 
         public override string ToString()
