@@ -771,8 +771,7 @@ namespace TelmeVan.AccessUI
 
 			// Four bytes make an IPv4 address. The IPAddress constructor throws on a byte count it
 			// does not accept.
-			var address = new IPAddress(addressBytes);
-			return address;
+			return new IPAddress(addressBytes);
 		}
 
 		#endregion

@@ -273,8 +273,7 @@ public partial class CardProperties : Form
                         select new { node, acr };
 
             // ToDictionary throws ArgumentException if two readers share a DoorId.
-            var doorDictionary = doors.ToDictionary(door => door.acr.DoorId.Value, door => door.node.Name);
-            return doorDictionary;
+            return doors.ToDictionary(door => door.acr.DoorId.Value, door => door.node.Name);
         }
     }
 
@@ -289,8 +288,7 @@ public partial class CardProperties : Form
 
             // This is keyed by ResidentDoorGroupNoTourId, which must be unique or ToDictionary
             // throws.
-            var groupDictionary = groups.ToDictionary(x => x.Id, x => x.Name);
-            return groupDictionary;
+            return groups.ToDictionary(x => x.Id, x => x.Name);
         }
     }
 
