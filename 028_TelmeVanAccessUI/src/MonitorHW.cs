@@ -57,7 +57,7 @@ namespace TelmeVan.AccessUI
         protected override void HandleListViewItemDoubleClicked(object sender, EventArgs e)
         {
             var linkNode = _listViewItems.SelectedItems.Count == 1 ? _listViewItems.SelectedItems[0].Tag as LinkNode : null;
-            AccessBO accessBo = linkNode?.AccessObjectLink as AccessBO;
+            AccessBO accessBo = linkNode?.AccessObjectLink;
             if (accessBo == null)
             {
                 base.HandleListViewItemDoubleClicked(sender, e);

@@ -59,7 +59,7 @@ namespace TelmeVan.AccessUI.Actions.Global
         {
             using (var dac = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
-                return ElevatorGroupFloor.GetElevatorGroupFloorList(dac, (short)_elevatorGroup.Node_ID, true, _allFloorsText);
+                return ElevatorGroupFloor.GetElevatorGroupFloorList(dac, _elevatorGroup.Node_ID, true, _allFloorsText);
             }
         }
 

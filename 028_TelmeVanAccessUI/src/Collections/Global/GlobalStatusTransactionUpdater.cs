@@ -186,7 +186,7 @@ namespace TelmeVan.AccessUI.Collections.Global
                 var map = new Dictionary<StatusReportType, List<short>> { { reportType, ids } };
                 group.ProcessRolledUpStatus(_statusCacheManager, controllerId, map);
 
-                GlobalIconUpdated?.Invoke((short)group.Node_ID, offline,
+                GlobalIconUpdated?.Invoke(group.Node_ID, offline,
                     TelmeVan.Premisys.GlobalGroup.GetIconStatusID(group.RolledUpStatus(), (short)group.ReportType),
                     group.RolledUpHint());
             }

@@ -113,7 +113,7 @@ namespace TelmeVan.AccessUI.Objects.Global
         internal static Access.Common.DownloadStatus.DownloadChangeResult Delete(LinkNode linkNode)
         {
             var result = new Access.Common.DownloadStatus.DownloadChangeResult();
-            result.ControllersAffected.AddRange(AccessGroup.Controllers(linkNode.Id).Select(scp => (short)scp.SCP_ID));
+            result.ControllersAffected.AddRange(AccessGroup.Controllers(linkNode.Id).Select(scp => scp.SCP_ID));
             if (result.ControllersAffected.Count > 0)
             {
                 result.ChangeType = Access.Common.DownloadStatus.DownloadChangeType.DownloadRequired;

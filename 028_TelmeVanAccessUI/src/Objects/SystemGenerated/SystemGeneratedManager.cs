@@ -89,7 +89,7 @@ namespace TelmeVan.AccessUI.Objects.SystemGenerated
 		{
 			using (var dataContext = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 			{
-				DeleteOwnedObjects(dataContext, typeof(Door), (short)door.Node_ID, null);
+				DeleteOwnedObjects(dataContext, typeof(Door), door.Node_ID, null);
 				dataContext.SubmitChanges();
 			}
 		}
