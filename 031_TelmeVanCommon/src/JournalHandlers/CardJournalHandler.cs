@@ -85,11 +85,11 @@ namespace TelmeVan.Common.JournalHandlers
 		public void JournalChanges(string userName, Guid? userId, List<string> finalGroups, List<string> finalDoors, string finalNdeFunction, int? finalNdeSiteCode, bool finalActiveState, bool newCardholder, bool isPremisysId, bool isNdeLicensed, PremisysDataContext db = null)
 		{
 			DateTime now = DateTime.Now;
-			bool flag = false;
+			bool ownsContext = false;
 			if (db == null)
 			{
 				db = CardJournalHandler.GetDataContext();
-				flag = true;
+				ownsContext = true;
 			}
 			// An entry is logged only when the active state flips; an unchanged state writes
 			// nothing.
@@ -135,12 +135,12 @@ namespace TelmeVan.Common.JournalHandlers
 					}
 					else if (this._initialNdeSiteCode.HasValue)
 					{
-						int? hasValue = this._initialNdeSiteCode;
-						int? nullable = finalNdeSiteCode;
+						int? initialCode = this._initialNdeSiteCode;
+						int? finalCode = finalNdeSiteCode;
 						// This is lifted int? equality spelled out: the values differ, or only one
 						// side has a value. Both sides are known to have a value here, so only a
 						// changed code is logged.
-						if (!(hasValue.GetValueOrDefault() == nullable.GetValueOrDefault() & hasValue.HasValue == nullable.HasValue))
+						if (!(initialCode.GetValueOrDefault() == finalCode.GetValueOrDefault() & initialCode.HasValue == finalCode.HasValue))
 						{
 							CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, string.Format("{0} '{1}' {2} '{3}'", new object[] { Resources.ChangedNdeSiteCodeFrom, this._initialNdeSiteCode, Resources.To, finalNdeSiteCode }), new DateTime?(now), db);
 						}
@@ -151,41 +151,41 @@ namespace TelmeVan.Common.JournalHandlers
 				finalGroups = finalGroups ?? new List<string>();
 				// Additions and removals are found with list Contains. A name listed twice in the
 				// final list gives two "added" entries.
-				foreach (string str in
+				foreach (string addedGroup in
 					from f in finalGroups
 					where !this._initialGroupAssignments.Contains(f)
 					select f)
 				{
-					CardJournalHandler.JournalAccessGroupAdd(userName, userId, new long?(this._cardholderId), this._cardNumber, str, new DateTime?(now), db);
+					CardJournalHandler.JournalAccessGroupAdd(userName, userId, new long?(this._cardholderId), this._cardNumber, addedGroup, new DateTime?(now), db);
 				}
-				foreach (string str1 in
+				foreach (string removedGroup in
 					from i in this._initialGroupAssignments
 					where !finalGroups.Contains(i)
 					select i)
 				{
-					CardJournalHandler.JournalAccessGroupRemove(userName, userId, new long?(this._cardholderId), this._cardNumber, str1, new DateTime?(now), db);
+					CardJournalHandler.JournalAccessGroupRemove(userName, userId, new long?(this._cardholderId), this._cardNumber, removedGroup, new DateTime?(now), db);
 				}
 				finalDoors = finalDoors ?? new List<string>();
-				foreach (string str2 in
+				foreach (string addedDoor in
 					from f in finalDoors
 					where !this._initialAcrAssignments.Contains(f)
 					select f)
 				{
 					// Door details are looked up by name on the shared context. A name that is not
 					// found is logged as Unknown by the assignment helpers.
-					AcrDetails details = AcrDetails.GetDetails(str2, db);
+					AcrDetails details = AcrDetails.GetDetails(addedDoor, db);
 					CardJournalHandler.JournalAcrAssignmentAdd(userName, userId, new long?(this._cardholderId), this._cardNumber, details, new DateTime?(now), db);
 				}
-				foreach (string str3 in
+				foreach (string removedDoor in
 					from i in this._initialAcrAssignments
 					where !finalDoors.Contains(i)
 					select i)
 				{
-					AcrDetails acrDetail = AcrDetails.GetDetails(str3, db);
+					AcrDetails acrDetail = AcrDetails.GetDetails(removedDoor, db);
 					CardJournalHandler.JournalAcrAssignmentRemove(userName, userId, new long?(this._cardholderId), this._cardNumber, acrDetail, new DateTime?(now), db);
 				}
 			}
-			if (flag)
+			if (ownsContext)
 			{
 				db.Dispose();
 			}
@@ -201,14 +201,14 @@ namespace TelmeVan.Common.JournalHandlers
 			{
 				throw new ArgumentNullException("The LogCardChange method requires either a userId or userName parameter be supplied");
 			}
-			bool flag = false;
+			bool ownsContext = false;
 			if (db == null)
 			{
 				db = CardJournalHandler.GetDataContext();
-				flag = true;
+				ownsContext = true;
 			}
 			db.ID_CardJournalEntryCreate(new long?(cardNumber), cardholderId, userId, userName, modDate, changeDetail);
-			if (flag)
+			if (ownsContext)
 			{
 				db.Dispose();
 			}
@@ -242,17 +242,17 @@ namespace TelmeVan.Common.JournalHandlers
 
 		private static string GetAccessGroupName(short accessGroupId, PremisysDataContext db)
 		{
-			bool flag = false;
+			bool ownsContext = false;
 			if (db == null)
 			{
 				db = CardJournalHandler.GetDataContext();
-				flag = true;
+				ownsContext = true;
 			}
 			// Access group names are taken from Nodes in namespace 115. SingleOrDefault throws if
 			// more than one node matches.
 			Node node = db.Nodes.SingleOrDefault<Node>((Node n) => n.NameSpace_ID == 115 && n.Node_ID == accessGroupId);
 			string name = (node == null ? Resources.UnknownAccessGroup : node.Name);
-			if (flag)
+			if (ownsContext)
 			{
 				db.Dispose();
 			}
@@ -300,14 +300,14 @@ namespace TelmeVan.Common.JournalHandlers
 
 		private static AcrDetails GetAcrDetails(short acrId, PremisysDataContext db)
 		{
-			bool flag = false;
+			bool ownsContext = false;
 			if (db == null)
 			{
 				db = CardJournalHandler.GetDataContext();
-				flag = true;
+				ownsContext = true;
 			}
 			AcrDetails details = AcrDetails.GetDetails(acrId, db);
-			if (flag)
+			if (ownsContext)
 			{
 				db.Dispose();
 			}
@@ -316,16 +316,16 @@ namespace TelmeVan.Common.JournalHandlers
 
 		public static void JournalCardAdd(string userName, Guid? userId, long? cardholderId, long cardNumber, bool enabled, bool newCardholder, DateTime? modDate = null, PremisysDataContext db = null)
 		{
-			string str = Resources.AddedCard;
+			string changeDetail = Resources.AddedCard;
 			if (newCardholder)
 			{
-				str = string.Format("{0} ({1})", str, Resources.NewCardholder);
+				changeDetail = string.Format("{0} ({1})", changeDetail, Resources.NewCardholder);
 			}
 			if (!modDate.HasValue)
 			{
 				modDate = new DateTime?(DateTime.Now);
 			}
-			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, str, modDate, db);
+			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, changeDetail, modDate, db);
 			CardJournalHandler.JournalCardActivation(userName, userId, cardholderId, cardNumber, enabled, modDate, db);
 		}
 
@@ -424,18 +424,18 @@ namespace TelmeVan.Common.JournalHandlers
 
 		public static void JournalCardDelete(string userName, Guid? userId, long? cardholderId, long cardNumber, CardJournalHandler.CardDeleteSource deleteSource, DateTime? modDate = null, PremisysDataContext db = null)
 		{
-			string str = Resources.DeletedCard;
+			string changeDetail = Resources.DeletedCard;
 			if (deleteSource == CardJournalHandler.CardDeleteSource.DeleteCardholder)
 			{
-				str = Resources.DeletedCardholder;
+				changeDetail = Resources.DeletedCardholder;
 			}
-			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, str, modDate, db);
+			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, changeDetail, modDate, db);
 		}
 
 		public static void JournalCardActivation(string userName, Guid? userId, long? cardholderId, long cardNumber, bool active, DateTime? modDate = null, PremisysDataContext db = null)
 		{
-			string str = (active ? Resources.CardActivated : Resources.CardDeactivated);
-			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, str, modDate, db);
+			string changeDetail = (active ? Resources.CardActivated : Resources.CardDeactivated);
+			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, changeDetail, modDate, db);
 		}
 
 		/// <summary>
@@ -444,11 +444,11 @@ namespace TelmeVan.Common.JournalHandlers
 		/// </summary>
 		public static void JournalCredentialCommand(string userName, Guid? userId, CredentialCommand command, DateTime? modDate = null, PremisysDataContext db = null)
 		{
-			bool flag = false;
+			bool ownsContext = false;
 			if (db == null)
 			{
 				db = CardJournalHandler.GetDataContext();
-				flag = true;
+				ownsContext = true;
 			}
 			string residentDoorOrResidentDoorGroupName = CardJournalHandler.GetResidentDoorOrResidentDoorGroupName(command, db);
 			// Finds the holder of the card being assigned. This is passed on as the holder of the
@@ -472,7 +472,7 @@ namespace TelmeVan.Common.JournalHandlers
 					break;
 				}
 			}
-			if (flag)
+			if (ownsContext)
 			{
 				db.Dispose();
 			}
