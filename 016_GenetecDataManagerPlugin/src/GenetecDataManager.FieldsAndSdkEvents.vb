@@ -416,15 +416,13 @@ Partial Public Class GenetecDataManager
         Dim sError As String = ""
         If lCardholders.Count > 0 Then
             For Each gClass As Guid In lCardholders
-                Dim obj1 As New GenetecMSMQEvent(New SerializableEntitySWEvent(gClass, bAddOrUpdate), LISTS.USERDATA_AND_BADGES, bAddOrUpdate)
-                lGenetecObjects.Add(obj1)
+                lGenetecObjects.Add(New GenetecMSMQEvent(New SerializableEntitySWEvent(gClass, bAddOrUpdate), LISTS.USERDATA_AND_BADGES, bAddOrUpdate))
             Next
         End If
 
         If lCardholderCard.Count > 0 Then
             For Each gClass As Guid In lCardholderCard
-                Dim obj1 As New GenetecMSMQEvent(New SerializableEntitySWEvent(gClass, bAddOrUpdate), LISTS.BADGEKEYPADS, bAddOrUpdate)
-                lGenetecObjects.Add(obj1)
+                lGenetecObjects.Add(New GenetecMSMQEvent(New SerializableEntitySWEvent(gClass, bAddOrUpdate), LISTS.BADGEKEYPADS, bAddOrUpdate))
             Next
         End If
 
@@ -432,8 +430,7 @@ Partial Public Class GenetecDataManager
             For Each gClass As Guid In lAccessRules
                 ' Each access-rule message carries the cardholder and credential GUIDs from the
                 ' same batch, so the rule can be processed together with them.
-                Dim obj1 As New GenetecMSMQEvent(New SerializableAccessLevelEntitySWEvent(gClass, bAddOrUpdate, lCardholders, lCardholderCard), LISTS.GROUPS, bAddOrUpdate)
-                lGenetecObjects.Add(obj1)
+                lGenetecObjects.Add(New GenetecMSMQEvent(New SerializableAccessLevelEntitySWEvent(gClass, bAddOrUpdate, lCardholders, lCardholderCard), LISTS.GROUPS, bAddOrUpdate))
             Next
         End If
 
