@@ -96,19 +96,19 @@ namespace Solrovia.GMS_API.Database.CardAccess
   /// </summary>
   public static string GetFalNameById(short siteno, int falid)
   {
-    string str = string.Empty;
+    string name = string.Empty;
     StringBuilder stringBuilder = new StringBuilder();
     stringBuilder.AppendFormat("select Name from flooraccesslevel where siteno={0} and falno={1}", siteno, falid);
     try
     {
-      object obj = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
-      if (obj != null)
-        str = obj.ToString();
+      object scalar = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
+      if (scalar != null)
+        name = scalar.ToString();
     }
     catch
     {
     }
-    return str;
+    return name;
   }
 
   /// <summary>
@@ -208,19 +208,19 @@ namespace Solrovia.GMS_API.Database.CardAccess
   /// </summary>
   public static string GetFagNameById(int fagid)
   {
-    string str = string.Empty;
+    string name = string.Empty;
     StringBuilder stringBuilder = new StringBuilder();
     stringBuilder.AppendFormat("select Name from fat where fatno={0}", fagid);
     try
     {
-      object obj = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
-      if (obj != null)
-        str = obj.ToString();
+      object scalar = SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
+      if (scalar != null)
+        name = scalar.ToString();
     }
     catch
     {
     }
-    return str;
+    return name;
   }
 
   /// <summary>
@@ -230,17 +230,17 @@ namespace Solrovia.GMS_API.Database.CardAccess
   /// </summary>
   public static int GetFagIdByName(string fagName)
   {
-    int num = 0;
+    int fagId = 0;
     StringBuilder stringBuilder = new StringBuilder();
     stringBuilder.AppendFormat("select FatNo from fat where Name like '{0}'", (fagName ?? string.Empty).Replace("'", "''"));
     try
     {
-      num = (int) SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
+      fagId = (int) SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
     }
     catch
     {
     }
-    return num;
+    return fagId;
   }
 
   /// <summary>
@@ -288,14 +288,14 @@ namespace Solrovia.GMS_API.Database.CardAccess
         {
           try
           {
-            uint num = uint.Parse(sqlDataReader.GetValue(0).ToString());
-            if (num > (uint) ushort.MaxValue)
+            uint fagNo = uint.Parse(sqlDataReader.GetValue(0).ToString());
+            if (fagNo > (uint) ushort.MaxValue)
             {
               Trace.WriteLine("a FagNo is greater then UInt16.Max");
             }
             else
             {
-              arrayList.Add((ushort) num);
+              arrayList.Add((ushort) fagNo);
             }
           }
           catch

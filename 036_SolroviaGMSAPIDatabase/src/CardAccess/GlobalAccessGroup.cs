@@ -48,11 +48,11 @@ namespace Solrovia.GMS_API.Database.CardAccess
         /// </summary>
         public static int GetGAGIdByName(string gag_name)
         {
-            int num = 0;
+            int gagId = 0;
             try
             {
                 string cmdText = "select gagno from GlobalAccessGroup where name like '" + gag_name.Replace("'", "''") + "'";
-                num = (int)SqlDataAccess.ExecuteScalar(CommandType.Text, cmdText);
+                gagId = (int)SqlDataAccess.ExecuteScalar(CommandType.Text, cmdText);
             }
             catch
             {
@@ -60,7 +60,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             finally
             {
             }
-            return num;
+            return gagId;
         }
 
         /// <summary>

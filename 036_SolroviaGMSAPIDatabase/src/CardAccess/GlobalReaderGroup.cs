@@ -25,7 +25,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
         /// </summary>
         public static bool GetGRGNameById(int grgno, ref string name)
         {
-            bool flag = false;
+            bool found = false;
             try
             {
                 string cmdText = "select Name from GlobalReaderGroup where grgno=" + grgno.ToString();
@@ -33,7 +33,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 if (readerAsIdataReader.Read())
                 {
                     name = readerAsIdataReader.GetString(0);
-                    flag = true;
+                    found = true;
                 }
                 readerAsIdataReader.Close();
             }
@@ -43,7 +43,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
             finally
             {
             }
-            return flag;
+            return found;
         }
 
         /// <summary>
@@ -52,21 +52,21 @@ namespace Solrovia.GMS_API.Database.CardAccess
         /// </summary>
         public static int GetGRGIdByName(string name)
         {
-            int num;
+            int grgId;
             try
             {
                 StringBuilder stringBuilder = new StringBuilder();
                 stringBuilder.AppendFormat("select top 1 grgno from GlobalReaderGroup where name like '{0}'", (name ?? string.Empty).Replace("'", "''"));
-                num = (int)SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
+                grgId = (int)SqlDataAccess.ExecuteScalar(CommandType.Text, stringBuilder.ToString());
             }
             catch
             {
-                num = -1;
+                grgId = -1;
             }
             finally
             {
             }
-            return num;
+            return grgId;
         }
 
         public static GRG GetGRG(int id)
@@ -119,8 +119,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                     IDataReader reader = SqlDataAccess.ExecuteReader(connection, CommandType.Text, stringBuilder.ToString());
                     while (reader.Read())
                     {
-                        CardReaderAndTimezone obj = new CardReaderAndTimezone(reader.GetInt16(0), reader.GetByte(1), reader.GetByte(2), reader.GetValue(3).ToString(), reader.GetValue(4).ToString());
-                        arrayList.Add(obj);
+                        arrayList.Add(new CardReaderAndTimezone(reader.GetInt16(0), reader.GetByte(1), reader.GetByte(2), reader.GetValue(3).ToString(), reader.GetValue(4).ToString()));
                     }
                     reader.Close();
                 }
@@ -393,13 +392,13 @@ namespace Solrovia.GMS_API.Database.CardAccess
         /// </summary>
         public static int GetRangeOfGRGIDs(ref int minID, ref int maxID)
         {
-            int num = 0;
+            int count = 0;
             string cmdText = "select MIN(GrgNo),MAX(GrgNo),COUNT(grgno) from GlobalReaderGroup";
             IDataReader readerAsIdataReader = SqlDataAccess.ExecuteReader(CommandType.Text, cmdText);
             if (readerAsIdataReader.Read())
             {
-                num = readerAsIdataReader.GetInt32(2);
-                if (num == 0)
+                count = readerAsIdataReader.GetInt32(2);
+                if (count == 0)
                 {
                     minID = maxID = 0;
                 }
@@ -410,7 +409,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
                 }
             }
             readerAsIdataReader.Close();
-            return num;
+            return count;
         }
 
         /// <summary>
