@@ -654,7 +654,7 @@ namespace TelmeVan.AccessUI
         /// <param name="node">The node.</param>
         private void ProcessItemsForDelete(object tag, object node)
         {
-            bool flag = false;
+            bool downloadRequired = false;
             var scpIdsForDownload = new List<int>();
             try
             {
@@ -845,10 +845,10 @@ namespace TelmeVan.AccessUI
 		                            {
 		                                single.DownloadRequired = false;
 		                            }
-		                            // Same capture-then-clear pattern as for collections. flag
+		                            // Same capture-then-clear pattern as for collections. downloadRequired
 		                            // carries the need for a download past the reset, so
 		                            // PromptForDownload runs after the tree work is done.
-		                            flag = single.DownloadRequired;
+		                            downloadRequired = single.DownloadRequired;
 		                            single.DownloadRequired = false;
 	                            } else
 	                            {
@@ -1087,7 +1087,7 @@ namespace TelmeVan.AccessUI
                                     // Captures the collection's DownloadRequired before clearing
                                     // it. The prompt at the end of the method then fires only
                                     // once, even when several list items are deleted in a loop.
-                                    flag = collection.DownloadRequired;
+                                    downloadRequired = collection.DownloadRequired;
                                     collection.DownloadRequired = false;
                                 }
                                 else if (itemsToKeep != null && itemsToKeep.Count > 0)
@@ -1121,7 +1121,7 @@ namespace TelmeVan.AccessUI
                     // delete may be null. It also gets whichever SCP id list was built above,
                     // which may be empty; an empty list makes the prompt fall back to downloading
                     // by link node.
-                    if (flag)
+                    if (downloadRequired)
                     {
                         PromptForDownload(linkNode.AccessObjectLink, linkNode, scpIdsForDownload);
                     }

@@ -75,18 +75,18 @@ namespace TelmeVan.AccessUI.Wpf
         /// <returns>True if valid.</returns>
         private bool IsValid()
         {
-            bool flag = true;
+            bool valid = true;
             // A name made only of whitespace counts as empty.
-            flag &= _textBoxName.Text.Trim() != string.Empty;
-            if (!flag)
+            valid &= _textBoxName.Text.Trim() != string.Empty;
+            if (!valid)
             {
                 MessageBox.Show(Access.Common.ResUI.Please_enter_a_name_, Access.Common.ResUI.Validation_Error, MessageBoxButton.OK, MessageBoxImage.Hand);
-                return flag;
+                return valid;
             }
             string error = string.Empty;
             // The plugin manager may leave error empty. A generic message is shown in that case.
-            flag &= PluginManager.PluginManager.Instance.IsDeviceControlConfigurationValid(_plugin.Link.UiId, ref error);
-            if (!flag)
+            valid &= PluginManager.PluginManager.Instance.IsDeviceControlConfigurationValid(_plugin.Link.UiId, ref error);
+            if (!valid)
             {
                 if (string.IsNullOrEmpty(error))
                 {
@@ -94,7 +94,7 @@ namespace TelmeVan.AccessUI.Wpf
                 }
                 MessageBox.Show(error, Access.Common.ResUI.Validation_Error, MessageBoxButton.OK, MessageBoxImage.Hand);
             }
-            return flag;
+            return valid;
         }
 
         private void LoadItems()
