@@ -180,7 +180,7 @@ namespace TelmeVan.Premisys
         [Column] public string ComputerName { get; set; }
         [Column] public bool IsRedundant { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.Channel; } }
-        public override short Id { get { return (short)Channel_ID; } }
+        public override short Id { get { return Channel_ID; } }
     }
 
     [Table(Name = "dbo.ConfigValues")]
@@ -199,7 +199,7 @@ namespace TelmeVan.Premisys
         [Column] public short? Mercury_ControlPoint_Index { get; set; }
         [Column] public short? DefaultPulse { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.ControlPoint; } }
-        public override short Id { get { return (short)ControlPoint_ID; } }
+        public override short Id { get { return ControlPoint_ID; } }
     }
 
     [Table(Name = "dbo.DhcpRange")]
@@ -376,7 +376,7 @@ namespace TelmeVan.Premisys
         [Column] public short? Entry_Delay { get; set; }
         [Column] public short? Exit_Delay { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.MonitorPoint; } }
-        public override short Id { get { return (short)MonitorPoint_ID; } }
+        public override short Id { get { return MonitorPoint_ID; } }
     }
 
     [Table(Name = "dbo.NdeDbMessage")]
@@ -438,7 +438,7 @@ namespace TelmeVan.Premisys
         [Column] public bool? OSDP_Tracing { get; set; }
         [Column] public short? CardDataFormatFlags { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.Reader; } }
-        public override short Id { get { return (short)Reader_ID; } }
+        public override short Id { get { return Reader_ID; } }
     }
 
     [Table(Name = "dbo.ReaderCardDataFormatFlag")]
@@ -589,7 +589,7 @@ namespace TelmeVan.Premisys
         [Column] public short? OutputCnt { get; set; }
         [Column] public short? ReaderCnt { get; set; }
         public override short NamespaceId { get { return TelmeVan.NameSpaceIdEnum.SIO; } }
-        public override short Id { get { return (short)SIO_ID; } }
+        public override short Id { get { return SIO_ID; } }
     }
 
     [Table(Name = "dbo.SIOIpAssignment")]

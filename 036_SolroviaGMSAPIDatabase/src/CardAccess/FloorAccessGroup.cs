@@ -289,7 +289,7 @@ namespace Solrovia.GMS_API.Database.CardAccess
           try
           {
             uint fagNo = uint.Parse(sqlDataReader.GetValue(0).ToString());
-            if (fagNo > (uint) ushort.MaxValue)
+            if (fagNo > ushort.MaxValue)
             {
               Trace.WriteLine("a FagNo is greater then UInt16.Max");
             }
