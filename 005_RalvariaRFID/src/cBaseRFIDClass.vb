@@ -12,11 +12,11 @@ Public Class cBaseRFIDClass
     Private m_iSecondsToKeepTagsInField As Integer = 15
     Private m_oSecondsToKeepTagsInFieldLock As New Object
     Public Sub InitializeBaseClass()
+        m_cdTagsInField = New ConcurrentDictionary(Of String, RFIDTagWithCount)
+
         Dim thRemoveTagsInFieldLoop As New Thread(AddressOf RemoveTagsInFieldLoop)
         thRemoveTagsInFieldLoop.IsBackground = True
         thRemoveTagsInFieldLoop.Start()
-
-        m_cdTagsInField = New ConcurrentDictionary(Of String, RFIDTagWithCount)
     End Sub
 
 #Region "RelayActuated Event"
@@ -36,8 +36,8 @@ Public Class cBaseRFIDClass
                 Dim tagInfo = New RFIDTagWithCount(tag.TagNo, tag.TimeStamp)
                 ' Merging keeps the earliest first-seen time, the latest last-seen time and a
                 ' running count of sightings.
-                If m_cdTagsInField.ContainsKey(tagInfo.sTagNo) Then
-                    Dim tagCount As RFIDTagWithCount = m_cdTagsInField.Item(tagInfo.sTagNo)
+                Dim tagCount As RFIDTagWithCount = Nothing
+                If m_cdTagsInField.TryGetValue(tagInfo.sTagNo, tagCount) Then
                     tagCount.iTimesSeenCount += 1
                     If tagCount.FirstSeenTimeStamp > tagInfo.FirstSeenTimeStamp Then
                         tagCount.FirstSeenTimeStamp = tagInfo.FirstSeenTimeStamp
@@ -192,12 +192,12 @@ Public Class cBaseRFIDClass
 
             ' If the reader comes back before the timer fires, the pending alert is cancelled and
             ' never raised.
-            If m_AlertTimer IsNot Nothing Then
-                SyncLock m_oAlertTimerLock
+            SyncLock m_oAlertTimerLock
+                If m_AlertTimer IsNot Nothing Then
                     m_AlertTimer.Dispose()
                     m_AlertTimer = Nothing
-                End SyncLock
-            End If
+                End If
+            End SyncLock
         End If
     End Sub
 
