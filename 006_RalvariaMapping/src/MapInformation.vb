@@ -197,6 +197,7 @@ Public Class MapInformation
                 Return
             End Try
 
+            If imageToSet IsNot Nothing AndAlso imageToSet IsNot srcImage Then imageToSet.Dispose()
             imageToSet = Nothing
             imageToSet = newBMP
             Dim newGFX As Graphics = Graphics.FromImage(newBMP)
@@ -263,6 +264,7 @@ Public Class MapInformation
 
         Dim bMap As Bitmap = Nothing
         Dim zoomedBitmap As Image = Nothing
+        Dim oldImage As Image = Nothing
 
         Dim scrollXValue As Integer
         Dim scrollYValue As Integer
@@ -274,9 +276,7 @@ Public Class MapInformation
 
         Try
 
-            If thisMap.Image IsNot Nothing Then
-                thisMap.Image.Dispose()
-            End If
+            oldImage = thisMap.Image
 
             ' Exactly 100 draws on the original image. Any other value needs a zoomed image, and
             ' without one the method returns without drawing.
@@ -293,13 +293,13 @@ Public Class MapInformation
             End If
             If bMap Is Nothing Then Throw New Exception("Invalid Map Image")
 
-            thisMap.Image = bMap
-
             'Save current scroll
             scrollXValue = thisPanel.HorizontalScroll.Value
             scrollYValue = thisPanel.VerticalScroll.Value
             scrollXMax = thisPanel.HorizontalScroll.Maximum
             scrollYMax = thisPanel.VerticalScroll.Maximum
+
+            thisMap.Image = bMap
 
 
             Using g As Graphics = Graphics.FromImage(bMap)
@@ -335,7 +335,9 @@ Public Class MapInformation
                                 If newPoint.X <> 0 AndAlso
                                    newPoint.Y <> 0 Then
                                     'Draw
-                                    g.FillEllipse(New SolidBrush(modMapUtils.m_mapRefPointColors(rpKeyValue.Key)), newPoint.X - dotHalf, newPoint.Y - dotHalf, dotDiameter, dotDiameter)
+                                    Using refBrush As New SolidBrush(modMapUtils.m_mapRefPointColors(rpKeyValue.Key))
+                                        g.FillEllipse(refBrush, newPoint.X - dotHalf, newPoint.Y - dotHalf, dotDiameter, dotDiameter)
+                                    End Using
 
                                 End If
 
@@ -388,6 +390,8 @@ Public Class MapInformation
                         Dim rectTextArea As New RectangleF(rectName.X + 5, rectName.Y, rectName.Width - 10, rectName.Height)
                         Dim fontAdjusted = MapUtils.GetAdjustedFont(g, mpr.Name(), mpr.nameFont, rectTextArea.Size, 8)
                         g.DrawString(mpr.Name(), fontAdjusted, textBrush, rectTextArea, strFormat)
+                        textBrush.Dispose()
+                        If fontAdjusted IsNot mpr.nameFont Then fontAdjusted.Dispose()
 
                         'Count
                         Dim rectCount As New RectangleF(mpr.rectangle.X, mpr.rectangle.Y + (iH / 2), iW, (iH / 2))
@@ -404,6 +408,8 @@ Public Class MapInformation
                         strFormat.Alignment = mpr.countTextAllignment
                         Dim rectTextAreaCount As New RectangleF(rectCount.X + 5, rectCount.Y, rectCount.Width - 10, rectCount.Height)
                         g.DrawString(mpr.count.ToString(), mpr.countFont, countTextBrush, rectTextAreaCount, strFormat)
+                        countTextBrush.Dispose()
+                        strFormat.Dispose()
 
                         ' Add the new rectangle position to the list of existing positions
                         existingRectangles.Add(mpr.rectangle)
@@ -427,7 +433,9 @@ Public Class MapInformation
                         If newPointPointName.X <> 0 AndAlso
                            newPointPointName.Y <> 0 Then
                             'Draw
-                            g.FillEllipse(New SolidBrush(pn.nameBgColor), newPointPointName.X - dotHalfPointName, newPointPointName.Y - dotHalfPointName, pn.diameter, pn.diameter)
+                            Using pnBrush As New SolidBrush(pn.nameBgColor)
+                                g.FillEllipse(pnBrush, newPointPointName.X - dotHalfPointName, newPointPointName.Y - dotHalfPointName, pn.diameter, pn.diameter)
+                            End Using
 
                         End If
 
@@ -440,6 +448,8 @@ Public Class MapInformation
                         ' The label starts dotHalf px right of and above the point, and dotHalf is
                         ' still 10 here. Changing dotDiameter before this loop moves every label.
                         g.DrawString(pn.Name(), fontAdjusted, textBrush, newPointPointName.X + dotHalf, newPointPointName.Y - dotHalf)
+                        textBrush.Dispose()
+                        strFormat.Dispose()
 
                         existingPointNames.Add(pn)
 
@@ -460,28 +470,30 @@ Public Class MapInformation
                     If newPoint.X <> 0 AndAlso
                        newPoint.Y <> 0 Then
                         'Draw
-                        g.FillEllipse(New SolidBrush(Color.Orange), newPoint.X - dotHalf, newPoint.Y - dotHalf, dotDiameter, dotDiameter)
+                        Using orangeBrush As New SolidBrush(Color.Orange)
+                            g.FillEllipse(orangeBrush, newPoint.X - dotHalf, newPoint.Y - dotHalf, dotDiameter, dotDiameter)
+                        End Using
 
                     End If
 
                 End If
 
-                'Compensation of any change in max after drawing
-                If thisPanel.HorizontalScroll.Maximum <> scrollXMax Then
-                    ' Keeps the same relative scroll position when the range changes. For example,
-                    ' value 300 with the maximum going from 1000 to 1500 becomes 450.
-                    scrollXValue = scrollXValue * (thisPanel.HorizontalScroll.Maximum / scrollXMax)
-                End If
-                thisPanel.HorizontalScroll.Value = scrollXValue
-
-                If thisPanel.VerticalScroll.Maximum <> scrollYMax Then
-                    scrollYValue = scrollYValue * (thisPanel.VerticalScroll.Maximum / scrollYMax)
-                End If
-                thisPanel.VerticalScroll.Value = scrollYValue
-
             End Using
 
             thisMap.Image = bMap
+
+            'Compensation of any change in max after drawing
+            If thisPanel.HorizontalScroll.Maximum <> scrollXMax AndAlso scrollXMax <> 0 Then
+                ' Keeps the same relative scroll position when the range changes. For example,
+                ' value 300 with the maximum going from 1000 to 1500 becomes 450.
+                scrollXValue = scrollXValue * (thisPanel.HorizontalScroll.Maximum / scrollXMax)
+            End If
+            thisPanel.HorizontalScroll.Value = scrollXValue
+
+            If thisPanel.VerticalScroll.Maximum <> scrollYMax AndAlso scrollYMax <> 0 Then
+                scrollYValue = scrollYValue * (thisPanel.VerticalScroll.Maximum / scrollYMax)
+            End If
+            thisPanel.VerticalScroll.Value = scrollYValue
 
             thisPanel.Invalidate()
 
@@ -498,6 +510,7 @@ Public Class MapInformation
         Finally
 
             If zoomedBitmap IsNot Nothing Then zoomedBitmap.Dispose()
+            If oldImage IsNot Nothing AndAlso oldImage IsNot thisMap.Image Then oldImage.Dispose()
 
         End Try
 
@@ -643,7 +656,9 @@ Public Class MapUtils
         Dim textSize As SizeF = g.MeasureString(text, testFont)
         While (textSize.Width > layoutArea.Width OrElse textSize.Height > layoutArea.Height) AndAlso testFont.Size > minFontSize
             Dim newFontSize As Single = testFont.Size - 0.5F
-            testFont = New Font(testFont.FontFamily, newFontSize, testFont.Style)
+            Dim nextFont As New Font(testFont.FontFamily, newFontSize, testFont.Style)
+            If testFont IsNot font Then testFont.Dispose()
+            testFont = nextFont
             textSize = g.MeasureString(text, testFont)
         End While
 
