@@ -12,7 +12,7 @@ Partial Public Module modXpressEntry
     Public Function StoreImageInDB(bImageData As Byte(), iEmpID As Integer, ByRef iPictureID As Integer, Optional bIgnoreSize As Boolean = False, Optional ByRef sErr As String = "", Optional conn As DbConnection = Nothing, Optional trans As DbTransaction = Nothing) As Boolean
         Const METHOD_NAME = NameOf(StoreImageInDB)
         ' True when the caller supplied a connection; in that case the Finally block leaves the
-        ' connection and command open for the caller.
+        ' connection open for the caller.
         Dim bOpenedHere As Boolean = conn IsNot Nothing
         Dim da As DbDataAdapter = Nothing
         Dim cmdInsert As DbCommand = Nothing
@@ -66,7 +66,11 @@ Partial Public Module modXpressEntry
             sErr = $"Error saving image to database: {ex.Message}"
             AddToAppSpecificDatabaseLog(GetExceptionText(ex))
         Finally
-            If Not bOpenedHere Then CloseCmdAndConn(cmdInsert, conn)
+            If Not bOpenedHere Then
+                CloseCmdAndConn(cmdInsert, conn)
+            ElseIf cmdInsert IsNot Nothing Then
+                cmdInsert.Dispose()
+            End If
             If da IsNot Nothing Then da.Dispose() : da = Nothing
         End Try
         Return bReturn
@@ -196,6 +200,7 @@ Partial Public Module modXpressEntry
         Private m_sConnString As String = ""
         Private m_sConnType As String = ""
         Public Sub Close()
+            bExit = True
             Finalize()
             If m_dvBadgePrinting IsNot Nothing Then m_dvBadgePrinting = Nothing
         End Sub
@@ -229,7 +234,9 @@ Partial Public Module modXpressEntry
             AddToAppSpecificDatabaseLog("Setting Badge Layout", Logging.LOG_TYPE.INFO, Logging.LOG_SOURCE.PRINTER)
         End Sub
         Public Sub RunPrint(sBadgeQuery As String)
-            lstPrintJobs.Add(sBadgeQuery)
+            SyncLock lstPrintJobs
+                lstPrintJobs.Add(sBadgeQuery)
+            End SyncLock
             AddToAppSpecificDatabaseLog("Running Print on DataRow", Logging.LOG_TYPE.INFO, Logging.LOG_SOURCE.PRINTER)
         End Sub
         Private Sub RunPrintLoop(o As Object)
@@ -252,9 +259,16 @@ Partial Public Module modXpressEntry
             End Try
             Do While True
                 ' Jobs are taken oldest first, one per pass, with a 300 ms pause between passes.
-                If lstPrintJobs.Count > 0 Then
-                    Dim sBadgeQuery = lstPrintJobs(0)
-                    lstPrintJobs.RemoveAt(0)
+                Dim sBadgeQuery As String = ""
+                Dim bHaveJob As Boolean = False
+                SyncLock lstPrintJobs
+                    If lstPrintJobs.Count > 0 Then
+                        sBadgeQuery = lstPrintJobs(0)
+                        lstPrintJobs.RemoveAt(0)
+                        bHaveJob = True
+                    End If
+                End SyncLock
+                If bHaveJob Then
                     ' Up to three attempts are made. Only an exception sets bError and triggers a
                     ' retry. An empty query, no rows, or a failed query ends the job after one
                     ' attempt.
@@ -273,6 +287,7 @@ Partial Public Module modXpressEntry
 
                                         ' Only the first row the query returns is printed.
                                         Dim drData As XPressBadge.VM.DataRowSelect = dvData.DefaultView(0).Row
+                                        If m_bmpToPrint IsNot Nothing Then m_bmpToPrint.Dispose()
                                         m_bmpToPrint = m_dvBadgePrinting.ToBitmap(drData, True, g_Settings.BadgePrintResolution)
                                         Dim pdDoc As New Printing.PrintDocument
                                         AddHandler pdDoc.PrintPage, AddressOf PrintThisPage
