@@ -449,6 +449,7 @@ Partial Public Class cXPERFID
                 AddToAppSpecificDatabaseLog(sErr, Ralvaria.Utilities.Logging.LOG_TYPE.ERR, Ralvaria.Utilities.Logging.LOG_SOURCE.RFID)
             End Try
             If lsDataForAppsManifest.Count > 0 Then RaiseLogDownloaded(lsDataForAppsManifest)
+            If lsDataForUserLastZone.Count > 0 Then RaiseUserLastZoneChanged(lsDataForUserLastZone)
             If dtAdded.Count > 0 Then RaiseServerLogEvent(dtAdded)
         End If
 
@@ -610,10 +611,10 @@ Partial Public Class cXPERFID
         ' The latest activity for this user inside the window is compared with this scan's door
         ' and zones, and an identical one rejects the scan. For example, with a 5 second setting
         ' and a scan at 12:00:10, only activities after 12:00:05 are looked at. The window is
-        ' built from ra.TimeStamp before that value is converted to UTC below.
+        ' built from ra.TimeStamp converted to UTC, matching the stored timestamps.
         If modXpressEntry.g_Settings.RFIDMinSecondsBetweenActivities > 0 Then
             'check for any activity for this user same zones with slightly differnt tag no-s within how many seconds? to the door we're reading from
-            Dim dtPriorActivity As DataTable = Ralvaria.DatabaseSync.modDatabase.GetDataTableBySQL("SELECT zone_start_id, zone_end_id, door_id FROM badge_activities WHERE user_id = " & iUserID & " AND timestamp > DATETIME('" & ra.TimeStamp.ToString("yyyy-MM-dd HH:mm:ss") & "', '-" & modXpressEntry.g_Settings.RFIDMinSecondsBetweenActivities & " Seconds') ORDER BY id desc LIMIT 1 ", sErr:=sErr)
+            Dim dtPriorActivity As DataTable = Ralvaria.DatabaseSync.modDatabase.GetDataTableBySQL("SELECT zone_start_id, zone_end_id, door_id FROM badge_activities WHERE user_id = " & iUserID & " AND timestamp > DATETIME('" & ra.TimeStamp.ToUniversalTime.ToString("yyyy-MM-dd HH:mm:ss") & "', '-" & modXpressEntry.g_Settings.RFIDMinSecondsBetweenActivities & " Seconds') ORDER BY id desc LIMIT 1 ", sErr:=sErr)
             If dtPriorActivity IsNot Nothing AndAlso dtPriorActivity.Rows.Count > 0 Then
                 If Ralvaria.Utilities.modGeneral.NullToInteger(dtPriorActivity.Rows(0)("zone_start_id")) = iFromZone And Ralvaria.Utilities.modGeneral.NullToInteger(dtPriorActivity.Rows(0)("zone_end_id")) = iToZone And Ralvaria.Utilities.modGeneral.NullToInteger(dtPriorActivity.Rows(0)("door_id")) = iDoor Then
                     sErr = "Tag: " & sTagNo & " Direction Determined but returned nothing because the latest recent activity was the same the same direction."
@@ -862,12 +863,14 @@ Partial Public Class cXPERFID
                     End If
                 End If
             Next
-            ' Listeners are told about the activities before the commit runs.
-            If ActivitiesToAdd.Count > 0 Then RaiseLogDownloaded(ActivitiesToAdd)
+            ' Listeners are told about the activities after the commit runs.
             If currTrans IsNot Nothing Then currTrans.Commit()
         Catch ex As Exception
             If currTrans IsNot Nothing Then currTrans.Rollback()
+            ActivitiesToAdd.Clear()
+            bSuccess = False
             sError &= vbNewLine & "Handled Exception: " & ex.Message
+            AddToAppSpecificDatabaseLog(sError, Ralvaria.Utilities.Logging.LOG_TYPE.ERR, Ralvaria.Utilities.Logging.LOG_SOURCE.RFID)
         Finally
             If currTrans IsNot Nothing Then
                 currTrans.Dispose()
@@ -883,6 +886,7 @@ Partial Public Class cXPERFID
             End If
         End Try
 
+        If ActivitiesToAdd.Count > 0 Then RaiseLogDownloaded(ActivitiesToAdd)
         Return bSuccess
     End Function
 
@@ -1009,7 +1013,7 @@ Partial Public Class cXPERFID
             values.Add(Ralvaria.DatabaseSync.modDatabase.UtcNowForDBInsert)
             sColumns.Add("rfid_reader_id")
             values.Add(iRFIDReaderId)
-            bDoUpdate = Ralvaria.DatabaseSync.modDatabase.InsertRecord(sColumns, values, "freedom_memory", Ralvaria.DatabaseSync.modDatabase.g_sConn, 0, , , "", True)
+            bDoUpdate = Ralvaria.DatabaseSync.modDatabase.InsertRecord(sColumns, values, "freedom_memory", Ralvaria.DatabaseSync.modDatabase.g_sConn, 0, , , sErr, True)
         End If
 
         If bDoUpdate = False Then
