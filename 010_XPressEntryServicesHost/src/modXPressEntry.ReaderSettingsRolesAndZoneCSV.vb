@@ -61,12 +61,13 @@ Partial Public Module modXpressEntry
         ' An empty result or "-1" means the reader has no profile set, and the "Default" profile
         ' is used instead.
         Dim iProfileID As String = modDatabase.GetFieldFromID(iReaderID, "readers", "profile_id", "", conn, trans)
-        Dim dr As DataRowCollection
+        Dim dr As DataRowCollection = Nothing
 
         If iProfileID <> "-1" AndAlso iProfileID <> "" Then
             'Try Reader Profile specified for reader (could be default if not set or failed to retrieve)
             dr = modDatabase.GetDataRows("reader_profiles", "id", iProfileID, conn, trans)
-        Else
+        End If
+        If dr Is Nothing OrElse dr.Count = 0 Then
             'If no profile specified or the profile hasn't been found (ie it's been deleted), try the default profile.
             dr = modDatabase.GetDataRows("reader_profiles", "name", "Default", conn, trans)
         End If
@@ -168,18 +169,18 @@ Partial Public Module modXpressEntry
                     colArguments += argumentsToBatchFile(i)
                 Next
             End If
-            Dim oProc As New Process()
-            oProc = Process.Start(batchFileName, colArguments)
-            ' Polls every 500 ms and blocks the caller until the process ends. There is no
-            ' timeout.
-            Do Until oProc.HasExited
-                oProc.WaitForExit(500)
-            Loop
+            Using oProc As Process = Process.Start(batchFileName, colArguments)
+                ' Polls every 500 ms and blocks the caller until the process ends. There is no
+                ' timeout.
+                Do Until oProc.HasExited
+                    oProc.WaitForExit(500)
+                Loop
 
-            If oProc.HasExited Then
-                ' really awful command line tools related to SSP-KU program does not return error 
-                ' codes to OS  so we just have to trust it worked
-            End If
+                If oProc.HasExited Then
+                    ' really awful command line tools related to SSP-KU program does not return error 
+                    ' codes to OS  so we just have to trust it worked
+                End If
+            End Using
             ExecuteBatchFile = True
         Catch ex As Exception
             ExecuteBatchFile = False
@@ -271,7 +272,7 @@ GoNull:
 
     Public Function BuildOccupantsCSVString(ByVal sZoneID As String) As String
         Dim sOutputString As String = ""
-        Dim sSelect As String = "zones.zone_outside <> 1"
+        Dim sSelect As String = "zones.zone_outside <> 1 AND user_occupancy.deleted_at IS NULL"
         ' "all_equipment" and "" both mean every zone and are normalised to "-1" for the later
         ' filtering.
         If sZoneID = "all_equipment" OrElse sZoneID = "" Then sZoneID = "-1"
