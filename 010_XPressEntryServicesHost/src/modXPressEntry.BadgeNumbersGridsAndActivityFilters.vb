@@ -88,6 +88,16 @@ Public Module modXpressEntry
         itempBadgeInt = -1
         Dim iRandNo As New Random
 
+        'If every number that can be drawn is already in use, no badge number can be generated.
+        Dim iTop As Integer = Math.Max(g_Settings.AutoGenerateMax, g_Settings.AutoGenerateMin + 1)
+        Dim hsDrawable As New HashSet(Of Integer)
+        For Each iNo As Integer In lstBadgeNums
+            If iNo >= g_Settings.AutoGenerateMin AndAlso iNo < iTop Then hsDrawable.Add(iNo)
+        Next
+        If hsDrawable.Count >= iTop - g_Settings.AutoGenerateMin Then
+            Return sNextBadge
+        End If
+
         While itempBadgeInt < 0
             ' Random.Next leaves out its upper bound, so AutoGenerateMax itself is never drawn.
             ' The loop ends only when a number not already in lstBadgeNums comes up.
@@ -120,7 +130,7 @@ Public Module modXpressEntry
             drs = modDatabase.GetDataRowsBySQL("SELECT CAST(badge_no AS INTEGER) as badge_no from badges where (ISNUMERIC(badge_no) = 1) AND badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC LIMIT 1", conn, trans, "", -1)
         Else
             'Non SQL Server: SQLite...etc
-            drs = modDatabase.GetDataRowsBySQL("SELECT CAST(badge_no AS INTEGER) as badge_no from badges where badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC LIMIT 1", conn, trans, "", -1)
+            drs = modDatabase.GetDataRowsBySQL("SELECT badge_no from badges where badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC LIMIT 1", conn, trans, "", -1)
 
         End If
 
@@ -306,7 +316,8 @@ Public Module modXpressEntry
             sql = ";WITH results AS(" &
                     "SELECT rowNo=ROW_NUMBER() OVER(" & sOrderBy & ")," & sFields &
                     " FROM " & sTable & " " & sWhere & ")" &
-                    " SELECT * from results WHERE rowNo BETWEEN " & iOffset + 1 & " AND " & iOffset + iLimit
+                    If(iLimit > 0, " SELECT * from results WHERE rowNo BETWEEN " & iOffset + 1 & " AND " & iOffset + iLimit,
+                       " SELECT * from results WHERE rowNo > " & iOffset)
 
         Else
             'Not SQLServer or just don't have paging.
@@ -425,7 +436,11 @@ Public Module modXpressEntry
                         g.FillRectangle(Brushes.White, New Rectangle(0, 0, ils.ImageSize.Width, ils.ImageSize.Height))
                         g.DrawImage(bmpScaled, iptHalf)
                         ils.Images.Add(iEmpID.ToString, bmpNew)
+                        g.Dispose()
+                        bmpScaled.Dispose()
                     End If
+                    bmp.Dispose()
+                    ms.Dispose()
 
                 End While
 
@@ -442,8 +457,10 @@ Public Module modXpressEntry
         Catch ex As Exception
 
         Finally
-            ' The reader and connection are closed only when this function opened the connection.
+            ' The reader is always closed; the command and connection are closed only when this
+            ' function opened the connection.
             ' Exceptions are swallowed, and the key falls back to the blank face.
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             If bCloseConnInFunction Then CloseCmdAndConn(cmd, conn)
 
         End Try
@@ -645,9 +662,15 @@ Public Module modXpressEntry
                 sFilterText = Replace(sFilterText, "\", "\\")
             End If
             sFilterText = Replace(sFilterText, "'", "''")
+            Dim sFullName As String = "(first_name || ' ' || last_name)"
+            If modDatabase.g_iConnType = modDatabase.DB_TYPES.MySQL Then
+                sFullName = "CONCAT(first_name, ' ', last_name)"
+            ElseIf modDatabase.g_iConnType = modDatabase.DB_TYPES.SQLServer Then
+                sFullName = "(first_name + ' ' + last_name)"
+            End If
             ' The returned clause has no WHERE keyword. It refers to users, user_occupancy, zones
             ' and companies, so the calling query must join those tables.
-            sWhere &= " And ((first_name + ' ' + last_name) LIKE '%" & sFilterText & "%' OR last_name Like '" & sFilterText & "%' OR first_name Like '" & sFilterText & "%' OR companies.name Like '%" & sFilterText & "%' OR zones.name Like '%" & sFilterText & "%') "
+            sWhere &= " And (" & sFullName & " LIKE '%" & sFilterText & "%' OR last_name Like '" & sFilterText & "%' OR first_name Like '" & sFilterText & "%' OR companies.name Like '%" & sFilterText & "%' OR zones.name Like '%" & sFilterText & "%') "
         End If
 
         Return sWhere
@@ -668,7 +691,7 @@ Public Module modXpressEntry
             ' matches names typed without it.
             sSQLFilter = "((CONCAT(first_name, if(mi='' or mi IS NULL,' ', CONCAT(' ', mi, ' ')),last_name)) LIKE '%" & sFilterText & "%' OR (CONCAT(first_name,' ',last_name)) LIKE '%" & sFilterText & "%' OR last_name Like '%" & sFilterText & "%' OR c.name Like '%" & sFilterText & "%' OR  door.name Like '%" & sFilterText & "%' OR reader.name Like '%" & sFilterText & "%' OR z1.name Like '%" & sFilterText & "%' OR end_zone.name Like '%" & sFilterText & "%') "
         Else
-            sSQLFilter = "((first_name  || ' ' || CASE WHEN (IFNULL(mi,'')='') THEN ' ' ELSE (' ' || mi) END || last_name) LIKE '%" & sFilterText & "%' OR ((first_name || ' ' || last_name)) LIKE '%" & sFilterText & "%' OR last_name Like '%" & sFilterText & "%' OR c.name Like '%" & sFilterText & "%' OR  door.name Like '%" & sFilterText & "%' OR reader.name Like '%" & sFilterText & "%' OR z1.name Like '%" & sFilterText & "%' OR end_zone.name Like '%" & sFilterText & "%') "
+            sSQLFilter = "((first_name || CASE WHEN (IFNULL(mi,'')='') THEN ' ' ELSE (' ' || mi || ' ') END || last_name) LIKE '%" & sFilterText & "%' OR ((first_name || ' ' || last_name)) LIKE '%" & sFilterText & "%' OR last_name Like '%" & sFilterText & "%' OR c.name Like '%" & sFilterText & "%' OR  door.name Like '%" & sFilterText & "%' OR reader.name Like '%" & sFilterText & "%' OR z1.name Like '%" & sFilterText & "%' OR end_zone.name Like '%" & sFilterText & "%') "
 
         End If
         Return sSQLFilter
