@@ -62,7 +62,7 @@ Partial Public Module modXpressEntry
         ofs = Nothing
     End Function
 
-    Public Declare Function SHGetSpecialFolderLocation Lib "Shell32.dll" (ByVal hwndOwner As Long, ByVal nFolder As Long, pidl As ItemIDList) As Long
+    Public Declare Function SHGetSpecialFolderLocation Lib "Shell32.dll" (ByVal hwndOwner As Long, ByVal nFolder As Long, ByRef pidl As ItemIDList) As Long
     Public Declare Function SHGetPathFromIDList Lib "Shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As Long, ByVal pszPath As String) As Long
 
     Public Const MAX_PATH As Integer = 260
@@ -234,14 +234,14 @@ Partial Public Module modXpressEntry
              "badge_out.deleted_at IS NULL AND " &
              "(badge_out.door_id = " & iDoor & " OR " &
              "badge_in.door_id = " & iDoor & ") AND " &
-             "((DATE(badge_out.timestamp) >= str_to_date('" & dtyest.ToString & "','%m/%d/%Y %h:%i:%s %p')) OR " &
-             "(DATE(badge_in.timestamp) >= str_to_date('" & dtyest.ToString & "','%m/%d/%Y %h:%i:%s %p'))) ORDER BY if(badge_out.timestamp IS NULL,badge_in.timestamp,badge_out.timestamp) DESC")
+             "((badge_out.timestamp >= str_to_date('" & dtyest.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','%Y-%m-%d %H:%i:%s')) OR " &
+             "(badge_in.timestamp >= str_to_date('" & dtyest.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','%Y-%m-%d %H:%i:%s'))) ORDER BY if(badge_out.timestamp IS NULL,badge_in.timestamp,badge_out.timestamp) DESC")
 
       ElseIf modDatabase.g_iConnType = DB_TYPES.SQLite_DB Then
 
          ' SQLite shows In and Out converted to local time, and the cutoff is passed as sortable
          ' text so DATETIME compares it correctly.
-         GenerateManwayActivitySQL = ("SELECT substr(first_name, 1, 1) || '.' || last_name AS 'Name',strftime('%H:%M', badge_in.timestamp,'localtime') AS 'In',strftime('%H:%M', badge_out.timestamp,'localtime') AS 'Out', strftime('%H:%m', (badge_out.timestamp - badge_in.timestamp)) AS 'Span' " &
+         GenerateManwayActivitySQL = ("SELECT substr(first_name, 1, 1) || '.' || last_name AS 'Name',strftime('%H:%M', badge_in.timestamp,'localtime') AS 'In',strftime('%H:%M', badge_out.timestamp,'localtime') AS 'Out', strftime('%H:%M', (strftime('%s', badge_out.timestamp) - strftime('%s', badge_in.timestamp)), 'unixepoch') AS 'Span' " &
              "FROM badge_activities badge_in " &
              "LEFT JOIN badge_activities badge_out " &
              "ON        (badge_in.user_id = badge_out.user_id AND " &
@@ -337,6 +337,9 @@ Partial Public Module modXpressEntry
         Catch exp As Exception
 
         Finally
+            If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then
+                rdr.Close()
+            End If
             If retVal = False Then
                 CloseCmdAndConn(cmd, conn)
             End If
