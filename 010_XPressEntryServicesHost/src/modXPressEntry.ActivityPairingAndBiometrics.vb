@@ -44,6 +44,7 @@ Partial Public Module modXpressEntry
         End If
 
 
+        bReturn = True
         Dim sSQL As String = ""
         ' Candidates are the same user's other granted, undeleted activities that end in a
         ' different zone. The self join brings in the timestamp of the activity each candidate is
@@ -86,8 +87,8 @@ Partial Public Module modXpressEntry
             ' partner at or after this exit is replaced, so the entry points at the nearest
             ' following exit.
             If iActToCheck <> -1 Then
-                Dim paired_timestamp As String = NullToString(dr(0).Item("paired_timestamp"), "")
-                If paired_timestamp < sTimeStamp Then
+                Dim paired_timestamp As Object = dr(0).Item("paired_timestamp")
+                If paired_timestamp Is Nothing OrElse paired_timestamp Is DBNull.Value OrElse CDate(paired_timestamp) < dtTimeStamp Then
                     retpID = -1
                 Else
                     retpID = dr(0).Item("id")
@@ -187,6 +188,7 @@ Done:
         Dim sSql As String = ""
         'updating the last_form_field_response with unix tiemstamp in user table, this is to sync the record
         Dim sSQLupd As String = ""
+        Dim bNewConn As Boolean = False
         Try
             ' One timestamp serves the response row and the user's updated_at, so both carry the
             ' same time.
@@ -205,7 +207,6 @@ Done:
 
             ' When the caller passes no connection, one is opened here on the main connection
             ' string.
-            Dim bNewConn As Boolean = False
             If conn Is Nothing Then
                 bNewConn = True
                 conn = NewDBConnection(g_sConn, CType(-1, DB_TYPES))
@@ -237,14 +238,15 @@ Done:
                 SaveActivityFormFieldResponse = False
             End If
 
-            If bNewConn Then
+        Catch ex As Exception
+            SaveActivityFormFieldResponse = False
+            sErr &= vbCrLf & "SaveActivityFormFieldResponse Activity : " & ex.Message & " : " & sSql
+        Finally
+            If bNewConn AndAlso conn IsNot Nothing Then
                 conn.Close()
                 conn.Dispose()
                 conn = Nothing
             End If
-        Catch ex As Exception
-            SaveActivityFormFieldResponse = False
-            sErr &= vbCrLf & "SaveActivityFormFieldResponse Activity : " & ex.Message & " : " & sSql
         End Try
 
     End Function
