@@ -68,9 +68,10 @@ Partial Public Module modXpressEntry
             cmd.Parameters("@created_at").Value = HelperFunctions.UtcNowForDBInsert()
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            ' The exception is not rethrown, so the caller cannot tell a failed save from a
-            ' successful one.
+            ' The exception is rethrown after the message, so the caller can tell a failed save
+            ' from a successful one.
             MsgBox("Error saving fingerprint to database: " & ex.Message)
+            Throw
         Finally
             If Not bContinueUsingSameDBconnection Then
                 CloseCmdAndConn(cmd, conn)
@@ -267,8 +268,8 @@ Partial Public Module modXpressEntry
             Dim conn As DbConnection = NewDBConnection(g_sConn)
             Try
                 conn.Open()
-                ' The cutoff is built from the service's local clock and sent as a literal.
-                cmd = NewDbCommand("DELETE from server_logs WHERE created_at < DATEADD(day, -" & iAge & ", '" & Format(DateTime.Now, "yyyy-MM-dd HH:mm:ss.FFF") & "')", conn)
+                ' The cutoff is built from the service's UTC clock and sent as a literal.
+                cmd = NewDbCommand("DELETE from server_logs WHERE created_at < DATEADD(day, -" & iAge & ", '" & Format(DateTime.UtcNow, "yyyy-MM-dd HH:mm:ss.FFF") & "')", conn)
                 ' The timeout is 600 seconds because a single DELETE over a large log table can
                 ' run long.
                 cmd.CommandTimeout = 600
@@ -405,12 +406,8 @@ Partial Public Module modXpressEntry
             End If
             fieldz.Add("updated_at")
             data.Add(HelperFunctions.UtcNowForDBInsert())
-            fieldz.Add("created_at")
-            data.Add(HelperFunctions.UtcNowForDBInsert())
-            ' Because created_at and deleted_at are in this field list, the update branch also
-            ' resets an existing reader's created_at and brings a soft-deleted reader back.
-            fieldz.Add("deleted_at")
-            data.Add(DBNull.Value)
+            ' created_at and deleted_at are set only on insert, so an existing reader keeps its
+            ' created_at and its deleted state.
 
             ' Only the id decides between update and insert. The guid is not looked up here.
             If dr.Count > 0 Then
@@ -441,6 +438,10 @@ Partial Public Module modXpressEntry
                 ' The profile is set only on insert, so an existing reader keeps its profile.
                 fieldz.Add("profile_id")
                 data.Add(iProfileID)
+                fieldz.Add("created_at")
+                data.Add(HelperFunctions.UtcNowForDBInsert())
+                fieldz.Add("deleted_at")
+                data.Add(DBNull.Value)
 
                 If InsertRecord(
                     fieldz,
