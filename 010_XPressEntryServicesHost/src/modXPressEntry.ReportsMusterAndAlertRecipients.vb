@@ -373,10 +373,10 @@ Partial Public Module modXpressEntry
             ' cutoff is truncated to whole seconds.
             sSQL = "SELECT TOP " & iRecordLimit & " ma.id as ba_id, ma.badge_no, pictures.tiny as tiny, " &
                    "u.id, " &
-                   "last_name  || ', ' || first_name || " &
+                   "last_name  + ', ' + first_name + " &
                    "CASE " &
                    "WHEN (mi='' or mi IS NULL) THEN '' " &
-                   "WHEN mi != '' THEN ' ' || mi " &
+                   "WHEN mi != '' THEN ' ' + mi " &
                    "END " &
                    "AS '" + g_Settings.NCUser + "', " &
                    "readers.name as Reader, " &
@@ -486,7 +486,7 @@ Partial Public Module modXpressEntry
 
 
         ' Without a list to fill, the query still runs but nothing is collected.
-        Dim sSQLPhoneNums As String = "SELECT email, id FROM logins WHERE email is not null AND (TRIM(email) <> '') AND (deleted_at IS NULL) AND " & sAlertCheck
+        Dim sSQLPhoneNums As String = "SELECT email, id FROM logins WHERE email is not null AND (TRIM(email) <> '') AND (deleted_at IS NULL)" & If(sAlertCheck = "", "", " AND " & sAlertCheck)
 
         Dim dtGetAdminNumbers As DataTable = Nothing
 
