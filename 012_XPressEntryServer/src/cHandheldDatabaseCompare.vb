@@ -130,7 +130,7 @@ Public Class cHandheldDatabaseCompare
                         ' Only the server count leaves out soft-deleted rows. A negative result
                         ' from either side is reported as a query error.
                         Dim iServerCount As Integer = modDatabase.ExecuteScalarQuery(sSelectCount & sSelectCountWhere, sConx, conSQLServer, Nothing, "")
-                        Dim iHandheldCount As Integer = modDatabase.ExecuteScalarQuery(sSelectCount, sConxHandheld, conDB, Nothing, "")
+                        Dim iHandheldCount As Integer = modDatabase.ExecuteScalarQuery("SELECT COUNT(id) from " & sTble, sConxHandheld, conDB, Nothing, "")
                         If iServerCount < 0 Then
                             RaiseCompareEvent("Count", "", "", "SQL ERROR on Count of " & sTble & " " & sConx, COMPARE_RESULT.BAD)
                         ElseIf iHandheldCount < 0 Then
