@@ -94,6 +94,8 @@ Partial Public Class frmMain
 
                 SearchActivityHistory()
             Catch ex As Exception
+                AddToAppSpecificDatabaseLog("contextMenuItemRestore_Click: " & ex.Message)
+                MsgBox("contextMenuItemRestore_Click: " & ex.Message)
             End Try
 
 
@@ -193,6 +195,8 @@ Partial Public Class frmMain
                 ' image index 0 and the first filter view is selected.
                 FillFilteredActivity(userRowNode, IIf(userRowNode.ImageIndex = 0, cboFilterView.SelectedIndex = 0, False), My.Settings._filter_activity_max_records)
             Catch ex As Exception
+                AddToAppSpecificDatabaseLog("contextMenuItemFlipDirection_Click: " & ex.Message)
+                MsgBox("contextMenuItemFlipDirection_Click: " & ex.Message)
             End Try
         End If
     End Sub
