@@ -56,7 +56,7 @@ Partial Public Class frmMain
                        " AS '" & SqlEscape(g_Settings.NCUser) & "', " &
                        "badge_in.badge_no as 'Badge #'," &
                        "users.employee_no as 'Employee #', " &
-                       "CASE WHEN badge_in.company <> '' THEN companies.name ELSE badge_in.company END AS Company, " &
+                       "CASE WHEN badge_in.company <> '' THEN badge_in.company ELSE companies.name END AS Company, " &
                        "badge_in.timestamp AS 'Time Entered'," &
                        "badge_out.timestamp AS 'Time Exited', " &
                        "readers.name as 'Reader'," &
@@ -108,9 +108,9 @@ Partial Public Class frmMain
                       "badge_out.timestamp as 'Time Exited', " &
                       "readers.name as 'Reader'," &
                       "zone_in.name AS '" & SqlEscape(g_Settings.NCZone) & "', " &
-                      "CAST((DATEDIFF(DAY, badge_in.timestamp, badge_out.timestamp)) AS VARCHAR) + ' Days ' + " &
-                      "Right('0' + CAST((DATEDIFF(HOUR, badge_in.timestamp, badge_out.timestamp)) % 24 AS VARCHAR), 2) + ':' + " &
-                      "Right('0' + CAST((DATEDIFF(MINUTE, badge_in.timestamp, badge_out.timestamp)) % 60 as VARCHAR), 2) + ':' +  " &
+                      "CAST((DATEDIFF(SECOND, badge_in.timestamp, badge_out.timestamp) / 86400) AS VARCHAR) + ' Days ' + " &
+                      "Right('0' + CAST((DATEDIFF(SECOND, badge_in.timestamp, badge_out.timestamp) / 3600) % 24 AS VARCHAR), 2) + ':' + " &
+                      "Right('0' + CAST((DATEDIFF(SECOND, badge_in.timestamp, badge_out.timestamp) / 60) % 60 as VARCHAR), 2) + ':' +  " &
                       "Right('0' + CAST(DATEDIFF(SECOND, badge_in.timestamp, badge_out.timestamp) % 60 AS VARCHAR), 2) as 'Time Inside', " &
                       "door_in.name AS '" & SqlEscape(g_Settings.NCDoor) & " Entered', " &
                       "door_out.name AS '" & SqlEscape(g_Settings.NCDoor) & " Exited' " &
@@ -226,6 +226,7 @@ Partial Public Class frmMain
                     ' Strips the trailing comma left by the loop.
                     sBadges = sBadges.Trim(CChar(","))
                 End If
+                If sBadges = "" Then sBadges = "NULL"
                 sWhere = sWhere & "AND badge_in.badge_no IN(" & sBadges & ") "
             End If
             ' The type is taken from either activity row, not from the badges table as in the
@@ -346,6 +347,7 @@ Partial Public Class frmMain
                     Next
                     sBadges = sBadges.Trim(CChar(","))
                 End If
+                If sBadges = "" Then sBadges = "NULL"
                 sWhere = sWhere & "AND ba.badge_no IN(" & sBadges & ") "
             End If
             If chkAHBadgeTypes.Checked And cboAHBadgeTypes.SelectedItem IsNot Nothing Then
