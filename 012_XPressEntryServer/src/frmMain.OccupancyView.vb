@@ -70,8 +70,13 @@ Partial Public Class frmMain
         End If
 
         Dim sLimit As String = ""
-        If Not String.IsNullOrEmpty(iLimit) Then
-            sLimit = " LIMIT " & iLimit & " "
+        Dim sTopRows As String = ""
+        If iLimit > 0 Then
+            If dbType = DB_TYPES.DB_SQLSERVER Then
+                sTopRows = " TOP " & iLimit & " "
+            Else
+                sLimit = " LIMIT " & iLimit & " "
+            End If
         End If
         Dim sBadgeNoField As String = ""
         ' Both forms pick the newest non-deleted badge activity per user; a user with none gets a
@@ -83,7 +88,7 @@ Partial Public Class frmMain
         End If
         ' INNER JOIN keeps only users with an occupancy row; the LEFT JOINs keep users with no
         ' zone or company, leaving those columns null. Newest entries come first.
-        Dim sSQL As String = "SELECT users.id, users.id as user_id," & sBadgeNoField & modDatabase.GetSQLForFullName() & " as name, current_zone_timestamp, last_seen_timestamp, zones.name as current_zone, " &
+        Dim sSQL As String = "SELECT " & sTopRows & "users.id, users.id as user_id," & sBadgeNoField & modDatabase.GetSQLForFullName() & " as name, current_zone_timestamp, last_seen_timestamp, zones.name as current_zone, " &
              " companies.name as company_name " &
              "  from users " &
              " INNER JOIN user_occupancy on user_occupancy.id=users.id " &
