@@ -90,11 +90,11 @@ Partial Public Class frmMain
                 If s.ToLower().Contains("readonly_enabled") Then
                     g_bReadOnly = True
                 ElseIf s.ToLower().Contains("sqlite_journal_mode=") Then
-                    g_sSQLiteDBJournalMode = s.Replace("sqlite_journal_mode=", "")
+                    g_sSQLiteDBJournalMode = Strings.Replace(s, "sqlite_journal_mode=", "", 1, -1, CompareMethod.Text)
                 ElseIf s.ToLower().Contains("sqlite_locking_mode=") Then
-                    g_sSQLiteDBLockingMode = s.Replace("sqlite_locking_mode=", "")
+                    g_sSQLiteDBLockingMode = Strings.Replace(s, "sqlite_locking_mode=", "", 1, -1, CompareMethod.Text)
                 ElseIf s.ToLower().Contains("sqlite_synchronous=") Then
-                    g_sSQLiteDBSynchronousMode = s.Replace("sqlite_synchronous=", "")
+                    g_sSQLiteDBSynchronousMode = Strings.Replace(s, "sqlite_synchronous=", "", 1, -1, CompareMethod.Text)
                 End If
 
                 ' Unlike the other switches, this one must begin the argument.
@@ -175,11 +175,11 @@ Partial Public Class frmMain
         End If
 
         Dim bIniExists As Boolean
+        Dim bDBLocFail As Boolean = False
         ' This repeats until the INI gives a database location. Each pass opens the database tool,
         ' and cancelling it closes the form.
         Do
 
-            Dim bDBLocFail As Boolean = False
 
             MakeSplashVisible(True)
             UpdateSplashStatus(GetLocalizedResource("frmMain_650_Loading_INI_Settings"))
@@ -238,7 +238,7 @@ Partial Public Class frmMain
         If My.Settings.FirstTimeAppRun Then
             MakeSplashVisible(False)
 
-            If Not bIniExists Then
+            If bDBLocFail Then
 
                 Dim dmag_Choice As MsgBoxResult = MsgBox(GetLocalizedResource("frmMain_751_Will_you_being_viewing_Entry_and_Exit_activities_with_XPressEntry"), MsgBoxStyle.YesNo, GetLocalizedResource("frmMain_742_1_Setup_XPressEntry"))
                 Dim dmag_Choice2 As MsgBoxResult = MsgBox(GetLocalizedResource("frmMain_752_Will_you_being_viewing_Muster_activities_with_XPressEntry"), MsgBoxStyle.YesNo, GetLocalizedResource("frmMain_742_1_Setup_XPressEntry"))
