@@ -187,6 +187,10 @@ Partial Public Class frmMain
                         bResult = True
                     End If
                 Catch ex As Exception
+                    bResult = False
+                    sResultMessage = "Error accessing database: " & ex.Message
+                    AddToAppSpecificDatabaseLog(GetExceptionText(ex, 25), Ralvaria.Utilities.Logging.LOG_TYPE.ltError)
+                    MsgBox(sResultMessage, MsgBoxStyle.OkOnly)
                 End Try
 
                 ' With no admin yet, the edit tab opens so the first admin can be added. The flag
