@@ -76,9 +76,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub AddHandheldWizardToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        If g_frmHandheldSetupWizard Is Nothing Then g_frmHandheldSetupWizard = New frmHandheldSetupWizard
-        frmHandheldSetupWizard.Show()
-        frmHandheldSetupWizard.BringToFront()
+        If g_frmHandheldSetupWizard Is Nothing OrElse g_frmHandheldSetupWizard.IsDisposed Then g_frmHandheldSetupWizard = New frmHandheldSetupWizard
+        g_frmHandheldSetupWizard.Show()
+        g_frmHandheldSetupWizard.BringToFront()
     End Sub
 
     Private Sub tscboLanguage_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -131,7 +131,8 @@ Partial Public Class frmMain
         Dim pasteString As String = ""
         Dim result As DialogResult = DialogResult.OK
 
-        ' The typed text is appended to strTest before it is parsed, so the input needs no prefix.
+        ' strTest is "0x" and the bit count 26 in hex, the form that cWiegandBadgeInput reads; the
+        ' typed card bits are appended to it before it is parsed, so the input needs no prefix.
         Dim strReply As String = strTest & frmInputBox.ShowInputForm(defaultText, bPasteOption, bCopyOption, pasteString, result, 312, 127, 0, 8)
 
         MessageBox.Show(New cWiegandBadgeInput(cWiegandBadgeInput.DATA_SOURCE.OTHER, strReply, 26, 0, g_aWF).ToString)
