@@ -91,7 +91,11 @@ Partial Public Class frmMain
 
             ' current_user_id is null when the reader has no open activity row, and that row then
             ' skips the reader in AddDoorNodesToZoneNode.
-            sWhere = $"readers.*, (SELECT user_id FROM reader_activities WHERE reader_id=readers.id AND logged_out_at IS NULL LIMIT 1) as current_user_id, (SELECT ra.updated_at FROM reader_activities ra WHERE ra.reader_id=readers.id AND logged_out_at IS NULL ORDER BY logged_out_at Desc LIMIT 1) AS last_checked_in_at, reader_profiles.*, {strLoggedInFullName}"
+            If g_iConnType = DB_TYPES.SQLSERVER Then
+                sWhere = $"readers.*, (SELECT TOP 1 user_id FROM reader_activities WHERE reader_id=readers.id AND logged_out_at IS NULL) as current_user_id, (SELECT TOP 1 ra.updated_at FROM reader_activities ra WHERE ra.reader_id=readers.id AND logged_out_at IS NULL ORDER BY logged_out_at Desc) AS last_checked_in_at, reader_profiles.*, {strLoggedInFullName}"
+            Else
+                sWhere = $"readers.*, (SELECT user_id FROM reader_activities WHERE reader_id=readers.id AND logged_out_at IS NULL LIMIT 1) as current_user_id, (SELECT ra.updated_at FROM reader_activities ra WHERE ra.reader_id=readers.id AND logged_out_at IS NULL ORDER BY logged_out_at Desc LIMIT 1) AS last_checked_in_at, reader_profiles.*, {strLoggedInFullName}"
+            End If
 
 
             sReaderSQL = $"SELECT {sWhere} FROM readers  " &
@@ -481,6 +485,9 @@ Partial Public Class frmMain
             MsgBox(GetLocalizedResource("frmMain_3928_Failed_to_retrieve_activity_history_from_database_") & ex.Message)
         Finally
             dgv.Visible = True
+            If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then
+                rdr.Close()
+            End If
             If bConnCleanup AndAlso conn IsNot Nothing Then
                 If conn.State = ConnectionState.Open Then
                     conn.Close()
