@@ -144,6 +144,7 @@ Partial Public Class frmMain
                 'First clear and format the listbox
                 lsv.BeginUpdate()
                 lsv.SuspendLayout()
+                Try
 
                 For Each row As DataRow In dt.Rows
                     If row("id") IsNot DBNull.Value Then
@@ -184,8 +185,10 @@ Partial Public Class frmMain
                     End If
                 Next
 
+                Finally
                 lsv.EndUpdate()
                 lsv.ResumeLayout()
+                End Try
             End If
 
             If lsv.Items.Count > 0 Then
@@ -373,10 +376,10 @@ Partial Public Class frmMain
             txtMsgType.Text = ConvertMessageTypeToString(eMessageType)
             txtMsgContent.Text = dgvMessages.SelectedRows.Item(0).DataBoundItem("content").ToString
             Dim dtTimestamp As Date = dgvMessages.SelectedRows.Item(0).DataBoundItem("timestamp")
-            txtMsgDate.Text = dtTimestamp.ToLocalTime.ToString
+            txtMsgDate.Text = If(g_iConnType = DB_TYPES.SQLite, dtTimestamp, dtTimestamp.ToLocalTime).ToString
             txtMsgDoor.Text = dgvMessages.SelectedRows.Item(0).DataBoundItem("door").ToString
             txtMsgHandheld.Text = dgvMessages.SelectedRows.Item(0).DataBoundItem("reader").ToString
-            txtMsgName.Text = dgvMessages.SelectedRows.Item(0).DataBoundItem("reader").ToString
+            txtMsgName.Text = dgvMessages.SelectedRows.Item(0).DataBoundItem(If(g_iConnType = DB_TYPES.SQLite, "user_name", "FullName")).ToString
 
             For index = 0 To dgvMessages.SelectedRows.Count - 1
                 If Not (dgvMessages.SelectedRows.Item(index).DataBoundItem("acknowledged") = True) Then
@@ -385,7 +388,7 @@ Partial Public Class frmMain
                     ExecuteNonQuery(sSql, "", Nothing, Nothing, 0)
 
                     ' Changing the bold back to normal
-                    dgvMessages.SelectedRows.Item(index).DefaultCellStyle.Font = New Font(dgvMessages.DefaultCellStyle.Font, FontStyle.Regular)
+                    dgvMessages.SelectedRows.Item(index).DefaultCellStyle.Font = dgvMessages.DefaultCellStyle.Font
                     dgvMessages.SelectedRows.Item(index).DataBoundItem("acknowledged") = True
                 End If
             Next
@@ -440,7 +443,7 @@ Partial Public Class frmMain
                        "LEFT JOIN users u ON m.user_id=u.id" &
                        prefilter & " ORDER BY timestamp DESC"
             ElseIf g_iConnType = DB_TYPES.SQLServer Then
-                sSQL = "SELECT " & sCaseStatement & " *, last_name || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END AS FullName," &
+                sSQL = "SELECT " & sCaseStatement & " *, last_name + ', ' + first_name + CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' + mi END AS FullName," &
                        "r.name as 'Reader', d.name as 'Door', timestamp, acknowledged FROM messages m LEFT JOIN readers r ON m.reader_id=r.id LEFT JOIN doors d ON m.door_id=d.id " &
                        "LEFT JOIN users u ON m.user_id=u.id" &
                        prefilter & " ORDER BY m.timestamp DESC"
@@ -452,6 +455,7 @@ Partial Public Class frmMain
             dgvMessages.DataSource = GetDataTableBySQL(sSQL, conn, Nothing, "")
 
         Catch ex As Exception
+            AddToAppSpecificDatabaseLog(GetExceptionText(ex, 25), LOG_TYPE.Error, LOG_SOURCE.Server)
         End Try
 
     End Sub
