@@ -336,6 +336,10 @@ Partial Public Class frmMain
             ' "ARGS=<arguments>". For example, file 12 with /passive gives
             ' "ROUTE=/files/file_id=12" and "ARGS=/passive". A file must be chosen in
             ' cboMessageFileName.
+            If cboMessageFileName.SelectedItem Is Nothing Then
+                MsgBox("A file must be selected.", MsgBoxStyle.Exclamation, GetLocalizedResource("frmMain_10126_1_Warning"))
+                Exit Sub
+            End If
             sCannedMessage = "ROUTE=" & "/files/file_id=" & cboMessageFileName.SelectedItem.ID & vbCrLf & "ARGS=" & txtAdditionArguments.Text
         ElseIf ePCAppCTMessageType = XPE_CONTROL_MESSAGES.RESEND_BADGE_ACTIVITIES Then
             ' Each picker's date part, taken at midnight, is compared with the current time. Any
@@ -412,6 +416,7 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             AddToAppSpecificDatabaseLog(GetLocalizedResource("frmMain_10175_Error_Saving_Message_") & GetExceptionText(ex, 25), Ralvaria.Utilities.Logging.LOG_TYPE.L_WARNING, CType(0, Ralvaria.Utilities.Logging.LOG_SOURCE))
+            MsgBox(GetLocalizedResource("frmMain_10175_Error_Saving_Message_") & ex.Message, MsgBoxStyle.Exclamation, GetLocalizedResource("frmMain_10126_1_Warning"))
         Finally
 
             If Not oTran Is Nothing Then
@@ -431,8 +436,7 @@ Partial Public Class frmMain
             End If
         End Try
 
-        ' The message list is reloaded even after a failed save, because the Catch block only logs
-        ' the error.
+        ' The message list is reloaded even after a failed save.
         LoadMessagesTab()
         XPE_UpdateCachedVersionsResponse()
 
@@ -494,18 +498,24 @@ Partial Public Class frmMain
             For Each drObject As DataGridViewRow In dgvMessages.SelectedRows
                 Dim iMessageID As Integer = CInt(drObject.DataBoundItem("id"))
                 sMessageIDs = sMessageIDs & iMessageID & ","
-
-                dgvMessages.Rows.Remove(drObject)
             Next
 
             sMessageIDs = sMessageIDs.TrimEnd(",")
 
-            ' The messages are removed from the grid first and then deleted from the database in
-            ' one statement.
+            ' The messages are deleted from the database in one statement and then removed from
+            ' the grid.
             Dim sSql As String = "DELETE FROM messages WHERE id IN (" & sMessageIDs & ")"
             Dim serror As String = ""
 
             modDatabase.ExecuteNonQuery(sSql, serror, Nothing, Nothing, 0)
+
+            If serror = "" Then
+                For Each drObject As DataGridViewRow In dgvMessages.SelectedRows
+                    dgvMessages.Rows.Remove(drObject)
+                Next
+            Else
+                MsgBox(serror)
+            End If
 
             UpdateMessagesAlert()
 
@@ -578,23 +588,32 @@ Partial Public Class frmMain
 
     Public Function GetMsiInfo(ByVal msiPath As String, ByVal info As String) As String
         Dim version As String = String.Empty
+        Dim installer As WindowsInstaller.Installer = Nothing
+        Dim database As WindowsInstaller.Database = Nothing
+        Dim view As WindowsInstaller.View = Nothing
+        Dim record As WindowsInstaller.Record = Nothing
         Try
             ' Windows Installer is created through its COM ProgID. Mode 0 opens the package
             ' read-only.
             Dim WindowsInstaller As Type = Type.GetTypeFromProgID("WindowsInstaller.Installer")
-            Dim installer As WindowsInstaller.Installer = Activator.CreateInstance(WindowsInstaller)
-            Dim database As WindowsInstaller.Database = installer.OpenDatabase(msiPath, 0)
+            installer = Activator.CreateInstance(WindowsInstaller)
+            database = installer.OpenDatabase(msiPath, 0)
             ' info is placed between single quotes, so it must be a plain property name such as
             ' ProductVersion.
             Dim property_Renamed As String = String.Format("SELECT Value FROM Property WHERE Property='{0}'", info)
-            Dim view As WindowsInstaller.View = database.OpenView(property_Renamed)
+            view = database.OpenView(property_Renamed)
             view.Execute(Nothing)
-            Dim record As WindowsInstaller.Record = view.Fetch()
+            record = view.Fetch()
             If record IsNot Nothing Then
                 ' Record fields are 1-based, so field 1 is the Value column selected above.
                 version = record.StringData(1)
             End If
         Catch ex As Exception
+        Finally
+            If record IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(record)
+            If view IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(view)
+            If database IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(database)
+            If installer IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(installer)
         End Try
         ' Any failure, such as a missing installer, an unreadable package or an absent property,
         ' returns an empty string.
