@@ -149,7 +149,7 @@ Partial Public Class frmMain
     ''' Makes the live link rows in sTable for muster site iInsertedID match the ListBox items.
     ''' Links not in the list are soft-deleted and missing ones are inserted.
     ''' </summary>
-    Private Function SaveRelatedMusterSiteData(ByVal iInsertedID As Integer, ByVal sTable As String, ByVal lbSelected As ListBox, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByVal sErr As String, ByVal sFieldName As String)
+    Private Function SaveRelatedMusterSiteData(ByVal iInsertedID As Integer, ByVal sTable As String, ByVal lbSelected As ListBox, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByRef sErr As String, ByVal sFieldName As String)
         Dim sSQL As String
         Dim sEntryFilter As String = ""
 
@@ -228,6 +228,8 @@ Partial Public Class frmMain
             Try
                 SearchActivityHistory()
             Catch ex As Exception
+                AddToAppSpecificDatabaseLog("Error searching Activity History: " & GetExceptionText(ex, 25), LOG_TYPE.LOG_ERROR, LOG_SOURCE.LOG_SERVER)
+                MsgBox("Error searching Activity History: " & ex.Message)
             Finally
                 bProcessing = False
             End Try
@@ -501,11 +503,13 @@ Partial Public Class frmMain
                     sQuery = "SELECT * from badge_activities where id = " & iPairedActivityID
                     sErr = ""
                     Dim drPaired As DataRowCollection = modDatabase.GetDataRowsBySQL(sQuery, Nothing, Nothing, sErr, -1)
-                    iIDZoneToReprocess = NullToInteger(drPaired(0)("zone_end_id"), -1)
-                    iIDUser = NullToInteger(drPaired(0)("user_id"), -1)
-                    bGranted = NullToBoolean(drPaired(0)("entry_granted"))
-                    sErr = ""
-                    ProcessBadgeActivityPairing(iPairedActivityID, iIDUser, iIDZoneToReprocess, bGranted, Nothing, Nothing, sErr)
+                    If Not drPaired Is Nothing AndAlso drPaired.Count > 0 Then
+                        iIDZoneToReprocess = NullToInteger(drPaired(0)("zone_end_id"), -1)
+                        iIDUser = NullToInteger(drPaired(0)("user_id"), -1)
+                        bGranted = NullToBoolean(drPaired(0)("entry_granted"))
+                        sErr = ""
+                        ProcessBadgeActivityPairing(iPairedActivityID, iIDUser, iIDZoneToReprocess, bGranted, Nothing, Nothing, sErr)
+                    End If
                 End If
 
                 lblAHRecordCount.Text = GetLocalizedResource("frmMain_8831_Record_Count_") & dgvActHistory.Rows.Count
@@ -516,6 +520,8 @@ Partial Public Class frmMain
 
                 SearchActivityHistory()
             Catch ex As Exception
+                AddToAppSpecificDatabaseLog("Error deleting activity record " & iIDToDelete & ": " & GetExceptionText(ex, 25), LOG_TYPE.LOG_ERROR, LOG_SOURCE.LOG_SERVER)
+                MsgBox("Error deleting activity record " & iIDToDelete & ": " & ex.Message)
             End Try
 
 
