@@ -347,13 +347,16 @@ Partial Public Class frmMain
             tsServiceStatus.ToolTipText = ""
 
             Select Case oState
-                ' EXIT is shown the same as running locally, in green.
-                Case SERVICE_STATES.RUNNING_LOCAL, SERVICE_STATES.EXIT
+                Case SERVICE_STATES.RUNNING_LOCAL
                     tsServiceStatus.ForeColor = Color.DarkGreen
                     tsServiceStatus.Text = GetLocalizedResource("frmMain_15973_Service_Running_Locally")
                 Case SERVICE_STATES.RUNNING_REMOTE
                     tsServiceStatus.ForeColor = Color.Blue
                     tsServiceStatus.Text = GetLocalizedResource("frmMain_15976_Service_Running_on_") & My.Settings.SynchronizerMachineName
+                ' EXIT is shown in red, like an error, since the service is no longer running.
+                Case SERVICE_STATES.EXIT
+                    tsServiceStatus.ForeColor = Color.Red
+                    tsServiceStatus.Text = GetLocalizedResource("frmMain_15979_Service_Error")
                 Case SERVICE_STATES.ERROR
                     tsServiceStatus.ForeColor = Color.Red
                     tsServiceStatus.Text = GetLocalizedResource("frmMain_15979_Service_Error")
