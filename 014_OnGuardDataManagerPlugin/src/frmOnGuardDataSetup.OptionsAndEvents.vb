@@ -53,6 +53,7 @@ Partial Public Class frmOnGuardDataSetup
 
   Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
     BuildOptionsHashTable()
+    If Not Me.m_htOptions.ContainsKey("subscription_description") Then Exit Sub
     Me.DialogResult = System.Windows.Forms.DialogResult.OK
   End Sub
 
@@ -234,10 +235,9 @@ Partial Public Class frmOnGuardDataSetup
   End Sub
 
   ''' <summary>
-  ''' Runs only when the namespace text changes, so a remote name edit shows in the label at the
-  ''' next rebuild.
+  ''' Runs when the remote name or namespace text changes, so the label stays current.
   ''' </summary>
-  Private Sub txtRemoteName_TextChanged(sender As Object, e As EventArgs) Handles txtNamespace.TextChanged
+  Private Sub txtRemoteName_TextChanged(sender As Object, e As EventArgs) Handles txtRemoteName.TextChanged, txtNamespace.TextChanged
     Me.BuildNamespaceString()
   End Sub
 
@@ -288,16 +288,16 @@ Partial Public Class frmOnGuardDataSetup
   End Sub
 
   ''' <summary>
-  ''' Sleeps 200 ms on the UI thread. Update then paints the highlight before the colour and font
-  ''' are put back.
+  ''' Update paints the highlight, then it sleeps 200 ms on the UI thread before the colour and
+  ''' font are put back.
   ''' </summary>
   Private Sub ReportStatus(ByVal sStatus As String)
     Dim cOrig = lblStatus.BackColor
     lblStatus.Text = Now.ToLongTimeString() & " : " & sStatus
     lblStatus.BackColor = Color.Cyan
     lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Bold)
-    Thread.Sleep(200)
     Me.Update()
+    Thread.Sleep(200)
     lblStatus.BackColor = cOrig
     lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Regular)
   End Sub
@@ -423,7 +423,9 @@ Partial Public Class frmOnGuardDataSetup
   ''' up empty.
   ''' </summary>
   Private Sub FillComboWithLocalColumns(ByRef cbo As ComboBox, sTableName As String)
-    Dim dt As DataTable = Me.GetLocalTableStructure(sTableName)
+    Dim conn As System.Data.Common.DbConnection = Nothing
+    Dim dt As DataTable = Me.GetLocalTableStructure(sTableName, conn)
+    If conn IsNot Nothing Then conn.Dispose()
     If dt IsNot Nothing Then
       cbo.Items.Clear()
       For Each col As DataColumn In dt.Columns
@@ -481,6 +483,8 @@ Partial Public Class frmOnGuardDataSetup
       dtRet.Load(dtr)
     Catch ex As Exception
 
+    Finally
+      If dtr IsNot Nothing Then dtr.Dispose()
     End Try
 
 
