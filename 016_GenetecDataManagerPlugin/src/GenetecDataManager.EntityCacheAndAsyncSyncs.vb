@@ -61,6 +61,8 @@ Partial Public Class GenetecDataManager
             bSuccess = False
             m_bLoadingEntities = False
             sMessage = "Exception in caching entities: " & sEx
+            RemoveHandler _sdk.EntitiesAdded, AddressOf EntitiesAddedEventHandler
+            AddHandler _sdk.EntitiesAdded, AddressOf EntitiesAddedEventHandler
         End Try
 
         If (bSuccess = True) Then
