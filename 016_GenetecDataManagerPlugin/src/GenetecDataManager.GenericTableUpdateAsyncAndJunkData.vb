@@ -144,7 +144,7 @@ Begin:
                         bd = GenetecMapUser(ch, customFieldService)
 
                         If ch IsNot Nothing Then
-                            ' Errors while reading the picture or access rules are ignored. The
+                            ' Errors while reading the picture or access rules are logged and skipped. The
                             ' cardholder record itself is still queued at 208.
                             Try
                                 If ch.Picture IsNot Nothing Then
@@ -190,7 +190,8 @@ Begin:
 
 
                                 End If
-                            Catch
+                            Catch exDetail As Exception
+                                RaiseLoggedEvent("Error reading picture or access rules for cardholder " & dr(0).ToString & ": " & GetExceptionText(exDetail, 25), LOG_TYPE.ERR)
                             End Try
                         End If
 
@@ -267,7 +268,6 @@ Begin:
                             lstPendingAccessGroupsUsers.Clear()
                         End If
                     End If
-                    iDownloaded += 1
                 Next
 
                 If lstPendingUpdate.Count > 0 Then
@@ -285,6 +285,8 @@ Begin:
                 End If
 
 
+            Else
+                Throw New Exception("Genetec " & tEntityType.ToString & " query for page " & query.Page & " was not successful.")
             End If
             If _done = False Then
                 GoTo Begin
@@ -369,10 +371,9 @@ Begin:
         Dim bSuccess As Boolean = True
         ' Will take the total count and break it into batches of 50 if necessary
         Dim batchSize As Integer = 50
-        ' "/" divides as floating point and the Integer assignment rounds (to even at .5), and one
-        ' batch is always added. So 120 gives 2.4+1 → 3 batches (150 cardholders), 125 gives 3.5 →
-        ' 4, and 0 still gives one batch of 50.
-        Dim pagecount As Integer = count / batchSize + 1
+        ' The count is divided by the batch size and rounded up. So 100 gives 2 batches, 120 gives
+        ' 3 batches (150 cardholders), and 0 gives no batches.
+        Dim pagecount As Integer = CInt(Math.Ceiling(count / batchSize))
         Dim ran As New Random()
         Dim i As Integer = 0
         Dim picture As Bitmap
@@ -426,13 +427,17 @@ Begin:
                     i += 1
                 Catch ex As Exception
                     fails += 1
-                    RaiseLoggedEvent("Junk data batch error #" & fails & " of 30", LOG_TYPE.DEBUG)
+                    RaiseLoggedEvent("Junk data batch error #" & fails & " of 30: " & GetExceptionText(ex, 25), LOG_TYPE.DEBUG)
                 End Try
             Loop
+
+            If fails >= 30 Then bSuccess = False
 
 
         Catch ex As Exception
             bSuccess = False
+        Finally
+            If picture IsNot Nothing Then picture.Dispose()
         End Try
 
 
