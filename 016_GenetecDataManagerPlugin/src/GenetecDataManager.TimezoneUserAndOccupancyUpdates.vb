@@ -47,9 +47,11 @@ Partial Public Class GenetecDataManager
                         Continue For
                     End Try
                 Next oRow
+            Else
+                bIsMappingOK = False
             End If
 
-            ' Deletions are reported only when every schedule mapped without an exception.
+            ' Deletions are reported only when the query succeeded and every schedule mapped without an exception.
             ' Otherwise a schedule that failed to map would be missing from lstTimezones and would
             ' look deleted.
             If bIsMappingOK Then
@@ -118,7 +120,7 @@ Partial Public Class GenetecDataManager
         Try
             If bResult Then
                 ' Steps run in order, and each runs only if every earlier step returned True. An
-                ' exception leaves bResult False without logging and without setting sErr.
+                ' exception leaves bResult False, is logged and is put into sErr.
                 bResult = UpdateGenericGenetecTable(EntityType.AccessRule,
                                        "groups",
                                        Function(c) GenetecMapGroup(c),
@@ -152,9 +154,10 @@ Partial Public Class GenetecDataManager
                                 AddressOf RaiseDoorsRemoved)
             End If
             ' Getting all the time zones and timezone intervals
-            UpdateTimezonesAndTimezoneIntervals(sErr)
-            ' This runs whether or not the timezone step above succeeded, because that step's
-            ' result is not assigned to bResult.
+            If Not UpdateTimezonesAndTimezoneIntervals(sErr) Then
+                bResult = False
+            End If
+            ' This runs only if the timezone step above and every earlier step succeeded.
             If bResult Then
                 bResult = UpdateGenericGenetecTable(EntityType.AccessRule,
                                        "groups_readers",
@@ -180,6 +183,8 @@ Partial Public Class GenetecDataManager
 
         Catch ex As Exception
             bResult = False
+            sErr = GetExceptionText(ex, 25)
+            RaiseLoggedEvent("Error : " & sErr, LOG_TYPE.LOG_ERROR)
         End Try
 
         Return bResult
@@ -240,8 +245,8 @@ Partial Public Class GenetecDataManager
             RaiseLoggedEvent("Query Done for All Users:  " & Now.ToLongTimeString(), LOG_TYPE.LOG_DEBUG_DETAIL)
 
             Dim lstUsers As New List(Of System.Guid)
-            ' A timed-out or failed query, or null Data, is only logged. bResult stays True, so
-            ' only an exception makes this return False and sets sErr.
+            ' Null Data is only logged and bResult stays True. A timed-out or failed query makes
+            ' this return False. Only an exception sets sErr.
             If oQueryResult.Success Then
 
                 If oQueryResult.Data Is Nothing Then
@@ -256,8 +261,10 @@ Partial Public Class GenetecDataManager
                 End If
             ElseIf oQueryResult.TimedOut Then
                 RaiseLoggedEvent("Error Looking Up Users. " & "Result Timed out", LOG_TYPE.LOG_ERROR)
+                bResult = False
             Else
                 RaiseLoggedEvent("Error Looking Up Users:" & oQueryResult.Error.ToString() & " Severity: " & oQueryResult.ErrorSeverity.ToString(), LOG_TYPE.LOG_ERROR)
+                bResult = False
             End If
         Catch ex As Exception
             bResult = False
@@ -332,6 +339,7 @@ Partial Public Class GenetecDataManager
                 Next dr
             End If
 
+            Dim dtQueryStart As Date = Date.UtcNow
             doorActivityQuery.TimeRange.SetTimeRange(dtSince)
 
             ' Execute the query.
@@ -388,8 +396,8 @@ Partial Public Class GenetecDataManager
                         If myConn IsNot Nothing Then
                             If myConn.State <> ConnectionState.Closed Then
                                 myConn.Close()
-                                myConn.Dispose()
                             End If
+                            myConn.Dispose()
                             myConn = Nothing
                         End If
                     End Try
@@ -403,10 +411,10 @@ Partial Public Class GenetecDataManager
                             RaiseUsersLastZoneUpdated(lstActivity, False)
                         End If
 
-                        If dtSince > m_dtLastActivitySync Then
+                        If dtQueryStart > m_dtLastActivitySync Then
 
                             'set new time for next query
-                            m_dtLastActivitySync = dtSince
+                            m_dtLastActivitySync = dtQueryStart
                             RaiseTableStateChangedFromDataManager("last_activity_sync", m_dtLastActivitySync)
                         End If
                     End If
