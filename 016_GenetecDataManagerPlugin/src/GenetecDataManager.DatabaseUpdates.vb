@@ -149,7 +149,16 @@ Partial Public Class GenetecDataManager
 
                     sUserExternalID = ""
 
+                    If bIsSoftwareEvent Then
+                        lstGroupsUsers_Inner.Clear()
+                        lstGroupsUsersRemoved.Clear()
+                    End If
+                    Dim iInnerStart As Integer = lstGroupsUsers_Inner.Count
+                    Dim bOwnTrans As Boolean = False
+
                     Try
+
+                        If u Is Nothing Then Exit Try
 
                         ' In a scheduled run, each cardholder gets its own transaction unless the
                         ' caller supplied one. It is committed, rolled back or disposed below and
@@ -158,6 +167,7 @@ Partial Public Class GenetecDataManager
                         If Not bIsSoftwareEvent Then
                             If trans Is Nothing Then
                                 trans = conn.BeginTransaction
+                                bOwnTrans = True
                             End If
                         End If
 
@@ -220,23 +230,27 @@ Partial Public Class GenetecDataManager
                             End If
                         End If
 
-                        If Not bIsSoftwareEvent AndAlso Not trans Is Nothing Then
+                        If bOwnTrans Then
                             trans.Commit()
                         End If
 
                     Catch ex As Exception
-                        If Not bIsSoftwareEvent AndAlso Not trans Is Nothing Then
+                        bSuccess = False
+                        sError = GetExceptionText(ex, 25)
+                        RaiseLoggedEvent("Error looking up groups_users in Update Users: " & sError, LOG_TYPE.ERROR)
+                        If bOwnTrans Then
                             trans.Rollback()
                         End If
                     Finally
-                        If Not bIsSoftwareEvent AndAlso Not trans Is Nothing Then
+                        If bOwnTrans Then
                             trans.Dispose()
                             trans = Nothing
                         End If
                     End Try
 
-                    If lstGroupsUsers_Inner.Count > 0 Then
-                        For Each gu As GroupUserData In lstGroupsUsers_Inner
+                    If Not bIsSoftwareEvent AndAlso u IsNot Nothing AndAlso lstGroupsUsers_Inner.Count > iInnerStart Then
+                        For i As Integer = iInnerStart To lstGroupsUsers_Inner.Count - 1
+                            Dim gu As GroupUserData = CType(lstGroupsUsers_Inner(i), GroupUserData)
                             u.lstDependencies.Add(New BaseDataDependency("user_id", gu, ""))
                         Next
                     End If
