@@ -77,7 +77,7 @@ Partial Public Class GenetecDataManager
         Dim lstData As New List(Of DoorData)
         For Each drRow As DataRow In dr
             ' Doors with an empty name are left out.
-            If Not NullToString(drRow("name"), -1) = "" Then
+            If Not NullToString(drRow("name"), "") = "" Then
                 lstData.Add(New Ralvaria.Models.DoorData(drRow))
             End If
         Next
@@ -214,7 +214,7 @@ Partial Public Class GenetecDataManager
                         CType(u, BaseData).lstDependencies.Add(d)
                     End If
                 End If
-                If Not bLinked Then dt.user_id = g_dbConn.GetIDFromField(dt.external_data, "users", "external_id", 1, False, conn, trans, False)
+                If Not bLinked Then dt.user_id = g_dbConn.GetIDFromField(dt.external_data, "users", "external_id", -1, False, conn, trans, False)
 
                 ' An empty invalid string means the badge is valid. It requires both an active
                 ' credential and an active cardholder.
