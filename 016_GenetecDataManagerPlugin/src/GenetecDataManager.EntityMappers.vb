@@ -314,10 +314,10 @@ Partial Public Class GenetecDataManager
                     ' before doors.
                     If ds.AccessPointSide = AccessPointSide.West Or ds.AccessPointSide = AccessPointSide.Front Then
                         doorData.external_data = ds.Guid.ToString()
-                        doorData.external_entry_reader_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & sideGUID.ToString(), "readers", "external_id", 1, conn:=conn, trans:=trans)
+                        doorData.external_entry_reader_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & sideGUID.ToString(), "readers", "external_id", -1, conn:=conn, trans:=trans)
                     ElseIf ds.AccessPointSide = AccessPointSide.East Or ds.AccessPointSide = AccessPointSide.Back Then
                         doorData.paired_external_data = ds.Device.ToString()
-                        doorData.external_exit_reader_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & sideGUID.ToString(), "readers", "external_id", 1, conn:=conn, trans:=trans)
+                        doorData.external_exit_reader_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & sideGUID.ToString(), "readers", "external_id", -1, conn:=conn, trans:=trans)
 
                     End If
                 Next
@@ -377,7 +377,7 @@ Partial Public Class GenetecDataManager
                                         'Check if it is a property field value 
                                         Dim p = c.GetType().GetProperty(fieldname)
                                         If p IsNot Nothing Then
-                                            udftext = p.GetValue(c, Reflection.BindingFlags.GetProperty, Nothing, Nothing, Nothing).ToString()
+                                            udftext = Convert.ToString(p.GetValue(c, Reflection.BindingFlags.GetProperty, Nothing, Nothing, Nothing))
                                         ElseIf cfs2 IsNot Nothing Then
                                             udftext = cfs2.GetValue(fieldname, c.Guid)
                                         End If
