@@ -55,6 +55,7 @@ Partial Public Class GenetecDataManager
                     Dim dt As DataTable = g_dbConn.GetDataTableBySQL(sSql, Nothing, Nothing, "")
                     If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                         For Each dr As DataRow In dt.Rows
+                            sErr = ""
                             Dim obj As Object = Nothing
                             Try
                                 Dim iType As modDataManagerEnums.LISTS = NullToInteger(dr("type"), -1)
@@ -81,7 +82,7 @@ Partial Public Class GenetecDataManager
                                     htSuccessIDs(NullToInteger(dr("id"), -1)) = lBaseData
                                     RaiseSoftwareEventRecords(lBaseData)
                                 Else
-                                    Dim iRetryCount As Integer = NullToInteger(dr("retry_count"), -1)
+                                    Dim iRetryCount As Integer = NullToInteger(dr("retry_count"), 0)
                                     Dim kvEvent = New KeyValuePair(Of Integer, String)(iRetryCount + 1, sErr)
                                     htFailedIDs(NullToInteger(dr("id"), -1)) = kvEvent
                                 End If
