@@ -326,6 +326,7 @@ Partial Public Class GenetecDataManager
 
         UnregisterEventHandlers()
         AddHandler _sdk.EntitiesRemoved, AddressOf EntitiesRemovedEventHandler
+        AddHandler _sdk.EntitiesAdded, AddressOf EntitiesAddedEventHandler
         AddHandler _sdk.EntitiesInvalidated, AddressOf EntitiesInvalidatedEventHandler
         AddHandler _sdk.EventReceived, AddressOf EventReceivedHandler
 
