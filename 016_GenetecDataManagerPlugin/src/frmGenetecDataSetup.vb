@@ -201,6 +201,14 @@ Public Class frmGenetecDataSetup
 				m_htCustomFields = New Hashtable()
 			End If
 
+			If m_htCustomFields IsNot Nothing Then
+				If _testDM IsNot Nothing Then
+					ctlCustomFields1.LoadDictionaryOfCustomFields(m_htCustomFields, _testDM.GetTableDataFields(modDataManagerEnums.LISTS.PERSONNEL_UDF), Nothing, Nothing)
+				Else
+					ctlCustomFields1.LoadDictionaryOfCustomFields(m_htCustomFields, Nothing, Nothing, Nothing)
+				End If
+			End If
+
 			If m_htOptions.ContainsKey("update_cardholder_occupancy") Then
 				chkUpdateCardholderOccupancy.Checked = CType(m_htOptions("update_cardholder_occupancy"), Boolean)
 			Else
@@ -292,8 +300,8 @@ Public Class frmGenetecDataSetup
 		' Update forces the cyan, bold state to paint before it is reverted. The sleep blocks the
 		' UI thread for 200 ms.
 		lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Bold)
-		System.Threading.Thread.Sleep(200)
 		Me.Update()
+		System.Threading.Thread.Sleep(200)
 		lblStatus.BackColor = color
 		lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Regular)
 	End Sub
@@ -465,13 +473,11 @@ Public Class frmGenetecDataSetup
 		End If
 
 		If bDoUpdate Then
-			' _testDM must already be set here, since CreateOrLoadTestConnect only runs after this
-			' status check, which therefore uses the previous settings.
+			' CreateOrLoadTestConnect runs before this status check, so it uses the current settings.
+			CreateOrLoadTestConnect()
 			Dim bSDKConnect As Boolean = _testDM.GetStatus(sStatus)
 
 			If bSDKConnect Then
-
-				CreateOrLoadTestConnect()
 
 				If chkEnableRIO.Checked Then
 					If Not _testDM.RIOGetAuth(sStatus, True) Then
