@@ -25,6 +25,7 @@ Partial Module modDatabaseXPE
             ' The connection and transaction passed in are replaced. This step opens its own
             ' connection from g_sConn and commits or rolls back on its own. The same holds for the
             ' other steps that call NewDBConnection.
+            trans = Nothing
             conn = NewDBConnection(g_sConn)
             conn.Open()
             trans = conn.BeginTransaction
@@ -192,10 +193,12 @@ Partial Module modDatabaseXPE
             sErr = ex.Message
         Finally
             ' Every insert in this step is committed or undone together.
-            If bsuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bsuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then
@@ -342,12 +345,13 @@ Partial Module modDatabaseXPE
             Next
 
             ' last_event and last_activity are listed more than once, and last_activity also
-            ' appears in aTimestamps. These keys are passed again, with the CStr form last.
+            ' appears in aTimestamps. Keys that also appear in aTimestamps are skipped here, so
+            ' their formatted value is kept.
             Dim aOthers() As String = New String() {"last_event", "journal_database_number", "journal_database_port_1", "journal_database_port_2", "last_event_id", "server", "domain", "redundant_server", "redundant_domain", "active_session_keys_array", "last_external", "dm_last_activity",
                                              "last_event", "last_activity", "last_activity", "last_log_id"}
 
             For Each sKey As String In aOthers
-                If htDM.ContainsKey(sKey) Then
+                If htDM.ContainsKey(sKey) AndAlso Array.IndexOf(aTimestamps, sKey) < 0 Then
                     SaveDataManagerTableStatus(sKey, CStr(htDM(sKey)), Guid.Empty, conn, trans, sErr)
                 End If
             Next
@@ -377,22 +381,25 @@ Partial Module modDatabaseXPE
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 For Each row As DataRow In dt.Rows
                     ' For example, "(1,2,3)" becomes "1", "2" and "3", giving one row each. Spaces
-                    ' are kept, so "(1, 2)" yields " 2". An empty or null zone_list still splits
-                    ' into one empty string, so one row is inserted for it.
+                    ' are trimmed, so "(1, 2)" yields "2". Empty entries, as from an empty or null
+                    ' zone_list, are skipped.
                     Dim zones() As String = NullToString(row("zone_list"), "").Trim("("c).Trim(")"c).Split(","c)
                     For Each zone As String In zones
+                        If String.IsNullOrWhiteSpace(zone) Then Continue For
                         Dim fieldnames As New List(Of String)
                         Dim fieldData As New List(Of Object)
                         fieldnames.Add("muster_site_id")
                         fieldData.Add(NullToInteger(row("id")))
                         fieldnames.Add("zone_id")
-                        fieldData.Add(zone)
+                        fieldData.Add(zone.Trim())
                         fieldnames.Add("created_at")
                         fieldData.Add(UtcNowForDBInsert)
                         fieldnames.Add("updated_at")
                         fieldData.Add(UtcNowForDBInsert)
                         Dim Insert_plugin_id As Integer = -1
-                        InsertRecord(fieldnames, fieldData, "muster_sites_monitored_zones", g_sConn, 0, conn, trans, sErr, False, Insert_plugin_id)
+                        If Not InsertRecord(fieldnames, fieldData, "muster_sites_monitored_zones", g_sConn, 0, conn, trans, sErr, False, Insert_plugin_id) Then
+                            Throw New Exception("Failed to insert muster_sites_monitored_zones: " & sErr)
+                        End If
                     Next
                 Next
             End If
@@ -418,7 +425,9 @@ Partial Module modDatabaseXPE
                     fieldnames.Add("updated_at")
                     fieldData.Add(UtcNowForDBInsert)
                     Dim Insert_plugin_id As Integer = -1
-                    InsertRecord(fieldnames, fieldData, "muster_sites_muster_to_zones", g_sConn, 0, conn, trans, sErr, False, Insert_plugin_id)
+                    If Not InsertRecord(fieldnames, fieldData, "muster_sites_muster_to_zones", g_sConn, 0, conn, trans, sErr, False, Insert_plugin_id) Then
+                        Throw New Exception("Failed to insert muster_sites_muster_to_zones: " & sErr)
+                    End If
                 Next
             End If
 
@@ -469,7 +478,8 @@ Partial Module modDatabaseXPE
                 sSQL = "INSERT INTO muster_sites(id, external_id, external_data, name, admin_emails, updated_at, deleted_at, created_at) 
                               SELECT id, external_id, external_data, name, admin_emails, updated_at, deleted_at, created_at FROM mustering_groups"
 
-                If ExecuteNonQuery(sSQL, sErr, conn, trans) > -1 Then
+                bSuccess = ExecuteNonQuery(sSQL, sErr, conn, trans) > -1
+                If bSuccess Then
 
                     'need to turn identity insert off after adding records
                     sSQL = "SET IDENTITY_INSERT muster_sites OFF"
@@ -551,7 +561,7 @@ Partial Module modDatabaseXPE
             ' Each CREATE FUNCTION is sent on its own because SQL Server requires it to be the
             ' only statement in its batch.
             If bUdfParseUrl Then
-                ' For example, with Data '&a=1&b=22' and Param 'b', PatIndex finds 'b=' at 6, so
+                ' For example, with Data '&a=1&b=22' and Param 'b', PatIndex finds '&b=' at 6 in '&'+Data, so
                 ' the value starts at 8. There is no '&' after it, so the length is LEN('&22')-1 =
                 ' 2 and the function returns '22'. When the parameter is not found it returns
                 ' NULL.
@@ -564,7 +574,7 @@ CREATE FUNCTION dbo.udf_parseUrl(@Data nvarchar(3072), @Param nvarchar(50))
 RETURNS nvarchar(3072)
 AS
 BEGIN 
-DECLARE @PatIndex int = PatIndex('%'+@param+'=%', @Data)
+DECLARE @PatIndex int = PatIndex('%[&?]'+@param+'=%', '&'+@Data)
 if @PatIndex <= 0
 	return NULL
 DECLARE @ParamIndex int = (select @PatIndex+LEN(@param)+1)

@@ -26,7 +26,9 @@ Public Class DatabaseTests
 
     ''' <summary>
     ''' An old database at version 100 is migrated up to the current version;
-    ''' the users' ten custom-field columns that migration 227 turns into udfs are added by hand.
+    ''' the users' ten custom-field columns that migration 227 turns into udfs, the roles'
+    ''' columns that migration 214 copies into client_settings and the mustering_groups table
+    ''' that migrations 278 and 280 move into muster_sites are added by hand.
     ''' </summary>
     <Fact>
     Public Sub CreateDatabaseTables_MigratesAnOlderDatabaseToTheCurrentVersion()
@@ -35,6 +37,10 @@ Public Class DatabaseTests
         For i = 1 To 10
             ExecuteNonQuery("ALTER TABLE users ADD user_field_data_" & i & " VARCHAR(255)")
         Next
+        For Each sColumn In {"startup_page INTEGER", "activity_columns TEXT", "enabled_pages TEXT", "layout_locked BOOLEAN NOT NULL DEFAULT 0", "enabled_reports TEXT"}
+            ExecuteNonQuery("ALTER TABLE roles ADD " & sColumn)
+        Next
+        ExecuteNonQuery("CREATE TABLE mustering_groups (id INTEGER PRIMARY KEY, external_id VARCHAR(255), external_data VARCHAR(255), name VARCHAR(255), admin_emails TEXT, zone_list TEXT, zone_end_id INTEGER, updated_at TICKS, deleted_at TICKS, created_at TICKS)")
         Dim sErr As String = ""
         Assert.Equal(1, ExecuteNonQuery("INSERT INTO pictures (tiny) VALUES (@tiny)", New List(Of DbParameter) From {NewDbParameter("@tiny", Data.DbType.Binary, New Byte() {1, 2, 3})}, sErr))
         Assert.True(CreateDatabaseTables(sErr, Nothing, False), sErr)
