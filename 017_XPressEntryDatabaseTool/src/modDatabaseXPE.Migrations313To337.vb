@@ -46,6 +46,7 @@ Partial Module modDatabaseXPE
     Dim sFailedReaderProfiles As String = ""
     For Each dr As DataRow In dt.Rows
       Dim p As New ReaderProfileData(dr)
+      bRet = True
       Dim sSerialized As String = p.SerializedJsonSettings
       ' A row is written only when the re-serialized settings differ from what is stored.
       If sSerialized <> NullToString(dr("json_settings"), "") Then
@@ -53,7 +54,7 @@ Partial Module modDatabaseXPE
         bRet = ExecuteNonQuery(sSQL,
                New List(Of DbParameter) From {
               NewDbParameter("json_settings", DbType.String, sSerialized, g_iConnType),
-        NewDbParameter("id", DbType.Int32, p.id, g_iConnType)}, sErr, conn) >= 0
+        NewDbParameter("id", DbType.Int32, p.id, g_iConnType)}, sErr, conn, trans) >= 0
       End If
       ' A profile whose settings serialize to blank is reported as failed even when no update ran.
       If Not bRet OrElse String.IsNullOrWhiteSpace(sSerialized) Then
@@ -218,7 +219,7 @@ Partial Module modDatabaseXPE
           Dim dt2 As DataTable = GetDataTableBySQL("SELECT TOP 0 * FROM " & sTableName, conn, trans, sErr)
           If dt2 IsNot Nothing Then
             Dim sSQL As String
-            If dt2.Columns.Contains("application_id") Then
+            If bRet AndAlso dt2.Columns.Contains("application_id") Then
               ' SQL Server will not drop a column that still has a default constraint bound to it,
               ' so the constraint is removed first.
               bRet = RemoveColumnConstraints(sTableName, "application_id", conn, trans, sErr)
@@ -277,11 +278,12 @@ Partial Module modDatabaseXPE
   Private Function RunMigration335(ByVal conn As DbConnection,
                                 ByVal trans As DbTransaction,
                                 ByRef sErr As String) As Boolean
-    Dim bRet As Boolean = True, bAlertsOnPanic As Boolean = False
+    Dim bRet As Boolean = True, bAlertsOnPanic As Boolean = False, bOwnConn As Boolean = False
     Try
       'Create logins, user_profiles and logins_ntids tables
 
       If conn Is Nothing Then
+        bOwnConn = True
         conn = NewDBConnection(g_sConn, DB_TYPES.UNKNOWN)
         conn.Open()
         trans = conn.BeginTransaction
@@ -440,18 +442,18 @@ Partial Module modDatabaseXPE
       bRet = False
       sErr = ex.Message
     Finally
-      If trans IsNot Nothing Then
+      If bOwnConn AndAlso trans IsNot Nothing Then
         If bRet Then
           trans.Commit()
         Else
           trans.Rollback()
         End If
       End If
-      If trans IsNot Nothing Then
+      If bOwnConn AndAlso trans IsNot Nothing Then
         trans.Dispose()
         trans = Nothing
       End If
-      If conn IsNot Nothing Then
+      If bOwnConn AndAlso conn IsNot Nothing Then
         If conn.State = ConnectionState.Open Then
           conn.Close()
         End If
