@@ -48,7 +48,7 @@ Partial Module modDatabaseXPE
                     If sFieldType.StartsWith("BOOLEAN") Then
                         'run sql to update to set null to 0
                         Dim sSQL = "UPDATE " & sTable & " SET " & sFieldName & "=0 WHERE " & sFieldName & " IS NULL "
-                        ExecuteNonQuery(sSQL, sErr, conn)
+                        If ExecuteNonQuery(sSQL, sErr, conn) < 0 Then Return False
                     End If
                 Next
             Next
@@ -314,6 +314,8 @@ Partial Module modDatabaseXPE
 
                 Catch ex As Exception
                     'most of the time we get a corrupt image error. its handled above
+                    AddToAppSpecificDatabaseLog(GetExceptionText(ex), LOG_TYPE.LOG_ERROR)
+                    Continue For
                 End Try
                 iCount = iCount + 1
             Next
@@ -374,7 +376,7 @@ Partial Module modDatabaseXPE
                 End If
             Else
                 If Not String.IsNullOrEmpty(ntid) AndAlso Not String.IsNullOrEmpty(sid) Then
-                    If ntid.ToLower = sUserName.ToLower AndAlso sid.ToLower = sPassword.ToLower Then
+                    If ntid.ToLower = sUserName.ToLower AndAlso sid.ToLower = sPassword.ToLower AndAlso IsCurrentWindowsSid(sid) Then
                         If g_Settings IsNot Nothing Then
                             Return New LoggedInUserRoleData(dr, g_Settings.PasswordExpirationDays)
                         Else
@@ -389,6 +391,16 @@ Partial Module modDatabaseXPE
             End If
         End If
         Return Nothing
+    End Function
+    Private Function IsCurrentWindowsSid(sSid As String) As Boolean
+        Using wi As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
+            Try
+                Return wi IsNot Nothing AndAlso wi.User IsNot Nothing AndAlso String.Equals(wi.User.Value, sSid, StringComparison.OrdinalIgnoreCase)
+            Catch ex As NotImplementedException
+                ' The runtime has no SID (Mono), so no account matches.
+                Return False
+            End Try
+        End Using
     End Function
     Public Function VerifyPass(sInput As String, sSalt As String, sCryptedPass As String, eMethod As eXPEEncryptionMethod) As Boolean
         Dim bValid As Boolean = False
