@@ -296,10 +296,10 @@ Partial Module modDatabaseXPE
 
 
                             'create the badge_activity_collater view
-                            If g_iConnType = DB_TYPES.SQLITE Then
+                            If g_iConnType = DB_TYPES.SQLITE OrElse g_iConnType = DB_TYPES.MYSQL Then
                                 UpdateSplashStatus(GetLocalizedResource("modDatabaseXPE_1156_Creating_View_for_Badge_Activities"))
                                 'See if the view needs deleted and recreated
-                                Dim sCurrentSchema As String = modDatabase.GetTableSchema("badge_activity_collater", Conn)
+                                Dim sCurrentSchema As String = If(g_iConnType = DB_TYPES.SQLITE, modDatabase.GetTableSchema("badge_activity_collater", Conn), "")
                                 ' The view is dropped only when its stored text differs from the
                                 ' generated text up to the character before the last ')'. When
                                 ' GetTableSchema gives an empty string, no drop happens and CREATE
