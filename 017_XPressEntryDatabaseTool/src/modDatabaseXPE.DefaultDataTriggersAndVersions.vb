@@ -157,16 +157,15 @@ Partial Module modDatabaseXPE
                 AddToAppSpecificDatabaseLog(sErr, LOG_TYPE.ERR)
             End If
 
-            ' Comparisons with <> are never true when either side is NULL, so the first UPDATE
-            ' skips rows where the old or new picture is NULL. A picture appearing for the first
-            ' time is handled by the INSERT instead. users.picture_id is always re-pointed
-            ' afterwards.
+            ' The first UPDATE skips a NULL new picture, so clearing the picture keeps the old row.
+            ' A picture with no row yet is handled by the INSERT instead. users.picture_id is
+            ' always re-pointed afterwards.
             sQry = "CREATE TRIGGER IF NOT EXISTS external_users_update_picture AFTER UPDATE of picture ON external_users " & _
             " BEGIN " & _
-            " UPDATE pictures set picture=NEW.picture,thumbnails_created=0,thumbnail=NULL, tiny=NULL, picture_size=0 WHERE NEW.picture <> OLD.picture and NEW.id = pictures.external_id; " & _
+            " UPDATE pictures set picture=NEW.picture,thumbnails_created=0,thumbnail=NULL, tiny=NULL, picture_size=0 WHERE NEW.picture IS NOT NULL AND NEW.picture IS NOT OLD.picture and NEW.id = pictures.external_id; " & _
             " INSERT INTO pictures (external_id, picture, thumbnails_created, updated_at, created_at) " & _
             "         SELECT NEW.id, NEW.picture, 0, NOW(),NOW() " & _
-            "  WHERE NEW.picture IS NOT NULL AND OLD.picture IS NULL; " & _
+            "  WHERE NEW.picture IS NOT NULL AND OLD.picture IS NULL AND NOT EXISTS(SELECT id from pictures where pictures.external_id=NEW.id); " & _
             " UPDATE users set updated_at=NOW(),picture_id=(select id from pictures where pictures.external_id=NEW.id) where users.external_id=NEW.id; " & _
             " END;"
             iexists = ExecuteNonQuery(sQry, sErr, conn, trans)
@@ -181,7 +180,7 @@ Partial Module modDatabaseXPE
             sQry =
                 "CREATE TRIGGER IF NOT EXISTS external_users_update_company AFTER UPDATE of company_name ON external_users " & _
             " BEGIN " & _
-            " INSERT INTO companies (name, updated_at, created_at) SELECT NEW.company_name, NOW(), NOW() WHERE NEW.company_name IS NOT NULL AND NEW.company_name <> '' AND NEW.company_name <> OLD.company_name AND NOT EXISTS (select id from companies where name=NEW.company_name and deleted_at IS NULL); " & _
+            " INSERT INTO companies (name, updated_at, created_at) SELECT NEW.company_name, NOW(), NOW() WHERE NEW.company_name IS NOT NULL AND NEW.company_name <> '' AND NEW.company_name IS NOT OLD.company_name AND NOT EXISTS (select id from companies where name=NEW.company_name and deleted_at IS NULL); " & _
             " UPDATE users set updated_at=NOW(),company_id=(select id from companies where companies.name=NEW.company_name LIMIT 1) where users.external_id=NEW.id; " & _
             " END;"
             iexists = ExecuteNonQuery(sQry, sErr, conn, trans)
@@ -193,7 +192,7 @@ Partial Module modDatabaseXPE
             sQry =
                 "CREATE TRIGGER IF NOT EXISTS external_users_update_role AFTER UPDATE of user_type ON external_users " & _
             " BEGIN " & _
-            " UPDATE users set updated_at=NOW(),role_id=(select id from roles where roles.name=NEW.user_type LIMIT 1) where users.external_id=NEW.id AND NEW.user_type <> OLD.user_type; " & _
+            " UPDATE users set updated_at=NOW(),role_id=(select id from roles where roles.name=NEW.user_type LIMIT 1) where users.external_id=NEW.id AND NEW.user_type IS NOT OLD.user_type; " & _
             " END;"
             iexists = ExecuteNonQuery(sQry, sErr, conn, trans)
             If iexists < 0 Then
@@ -204,7 +203,7 @@ Partial Module modDatabaseXPE
             sQry =
                 "CREATE TRIGGER IF NOT EXISTS external_users_update_user_names AFTER UPDATE of first_name,last_name ON external_users " & _
             " BEGIN " & _
-            " UPDATE users set updated_at=NOW(),deleted_at=NULL,first_name=NEW.first_name,last_name=NEW.last_name where users.external_id=NEW.id AND (NEW.first_name <> OLD.first_name OR NEW.last_name <> OLD.last_name ); " & _
+            " UPDATE users set updated_at=NOW(),deleted_at=NULL,first_name=NEW.first_name,last_name=NEW.last_name where users.external_id=NEW.id AND (NEW.first_name IS NOT OLD.first_name OR NEW.last_name IS NOT OLD.last_name ); " & _
             " END;"
             iexists = ExecuteNonQuery(sQry, sErr, conn, trans)
             If iexists < 0 Then
@@ -214,12 +213,12 @@ Partial Module modDatabaseXPE
             'CREATE TRIGGER EXTERNAL USERS REPLICATOR INSERT 
             sQry = "CREATE TRIGGER IF NOT EXISTS external_users_update_badge AFTER UPDATE of raw_card_scan,watch_list ON external_users " & _
                 " BEGIN " & _
-                " UPDATE badges set updated_at=NOW(),deleted_at=NOW() where badges.external_id=OLD.raw_card_scan AND NEW.raw_card_scan <> OLD.raw_card_scan; " & _
+                " UPDATE badges set updated_at=NOW(),deleted_at=NOW() where badges.external_id=OLD.raw_card_scan AND NEW.raw_card_scan IS NOT OLD.raw_card_scan; " & _
                 " UPDATE badges set user_id=(select id from users where users.external_id=NEW.id LIMIT 1),updated_at=NOW(), deleted_at=NULL,invalid=(CASE WHEN NEW.watch_list <> 0 THEN 'on Watch List' ELSE '' END) WHERE badges.external_id=NEW.raw_card_scan AND ((NEW.raw_card_scan <> OLD.raw_card_scan) OR (NEW.watch_list <> OLD.watch_list)); " & _
                 " " & _
                 " INSERT INTO BADGES (external_id, badge_no, user_id,invalid, updated_at, deleted_at,raw_badge_data,expiration_date)  " & _
                 "    SELECT   " & _
-                "     NEW.raw_card_scan,NEW.raw_card_scan,(select id from users where users.external_id=NEW.id LIMIT 1),CASE WHEN NEW.watch_list <> 0 THEN 'on Watch List' ELSE '' END,NOW(),NULL, NEW.raw_card_scan, NEW.expiration_date      WHERE NOT EXISTS (select id from badges where badges.external_id=NEW.raw_card_scan) AND (NEW.raw_card_scan <> OLD.raw_card_scan OR OLD.raw_card_scan IS NULL); " & _
+                "     NEW.raw_card_scan,NEW.raw_card_scan,(select id from users where users.external_id=NEW.id LIMIT 1),CASE WHEN NEW.watch_list <> 0 THEN 'on Watch List' ELSE '' END,NOW(),NULL, NEW.raw_card_scan, NEW.expiration_date      WHERE NEW.raw_card_scan IS NOT NULL AND NOT EXISTS (select id from badges where badges.external_id=NEW.raw_card_scan) AND (NEW.raw_card_scan <> OLD.raw_card_scan OR OLD.raw_card_scan IS NULL); " & _
                 " END;"
             iexists = ExecuteNonQuery(sQry, sErr, conn, trans)
             If iexists < 0 Then
