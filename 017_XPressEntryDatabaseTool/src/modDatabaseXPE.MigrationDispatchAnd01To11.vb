@@ -373,19 +373,20 @@ Partial Module modDatabaseXPE
                 MsgBox(sErr)
             End If
         Catch ex As Exception
-            ' trans is Nothing in this step, so the rollback is never reached and the exception is
-            ' only shown.
+            ' trans is Nothing in this step, so the rollback is never reached; the exception is
+            ' shown and the step fails.
             If Not conn Is Nothing AndAlso conn.State = ConnectionState.Open AndAlso Not trans Is Nothing Then
                 trans.Rollback()
             End If
             MsgBox(ex.Message)
+            Return False
         Finally
             If Not conn Is Nothing AndAlso conn.State = ConnectionState.Open Then
                 conn.Close()
             End If
         End Try
-        ' This line is reached after a shown error too, so the step is recorded even when the
-        ' insert failed or an exception was caught.
+        ' This line is reached after a shown insert error too, so the step is recorded even when
+        ' the insert failed.
         Return True
 
     End Function
@@ -452,8 +453,8 @@ Partial Module modDatabaseXPE
     End Function
     ''' <summary>
     ''' Fills empty reader profile defaults. Only empty strings match, so NULL values stay NULL.
-    ''' Like step 5, it opens and closes its own connection and returns True even after an error is
-    ''' shown, so the step is recorded.
+    ''' Like step 5, it opens and closes its own connection and returns True even after a failed
+    ''' update is shown, so the step is recorded.
     ''' </summary>
     Private Function RunMigration11(ByVal conn As DbConnection, ByVal trans As DbTransaction, ByRef sErr As String) As Boolean
         UpdateSplashStatus(GetLocalizedResource("modDatabaseXPE_2150_Running_Migration") & " 11")
@@ -475,11 +476,12 @@ Partial Module modDatabaseXPE
                 MsgBox(sErr)
             End If
         Catch ex As Exception
-            ' trans is Nothing here, so only the message is shown.
+            ' trans is Nothing here, so no rollback runs; the message is shown and the step fails.
             If Not conn Is Nothing AndAlso conn.State = ConnectionState.Open AndAlso Not trans Is Nothing Then
                 trans.Rollback()
             End If
             MsgBox(ex.Message)
+            fResult = False
         Finally
             If Not conn Is Nothing AndAlso conn.State = ConnectionState.Open Then
                 conn.Close()
