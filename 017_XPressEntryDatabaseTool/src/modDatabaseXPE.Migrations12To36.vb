@@ -78,7 +78,9 @@ Partial Module modDatabaseXPE
                 ' nothing after it is not valid SQL.
                 If strOutSql <> "" Then
 
-                    modDatabase.ExecuteNonQuery(strSql & strOutSql, sErr, conn, trans, 0)
+                    If modDatabase.ExecuteNonQuery(strSql & strOutSql, sErr, conn, trans, 0) < 0 Then
+                        MsgBox(sErr)
+                    End If
 
                 End If
             Next
@@ -145,7 +147,7 @@ Partial Module modDatabaseXPE
 
         Catch ex As Exception
 
-            If Not conn Is Nothing AndAlso conn.State = ConnectionState.Open Then
+            If Not conn Is Nothing AndAlso Not trans Is Nothing AndAlso trans.Connection Is conn AndAlso conn.State = ConnectionState.Open Then
 
                 'We are in a transaction, and it failed. Roll it back.
                 trans.Rollback()
@@ -300,10 +302,6 @@ Partial Module modDatabaseXPE
 			If iChanged < 0 Then
 				MsgBox(sErr)
 			End If
-
-            If iChanged < 0 Then
-                MsgBox(sErr)
-            End If
 
 		Catch ex As Exception
 
