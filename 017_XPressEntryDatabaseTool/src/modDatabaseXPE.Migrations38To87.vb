@@ -6,7 +6,7 @@ Imports Ralvaria.Utilities
 Partial Module modDatabaseXPE
     ''' <summary>
     ''' Each migration step opens its own connection and transaction, reports progress on the splash
-    ''' screen, and returns False only when a required table is missing.
+    ''' screen, and returns False when a required table is missing or the step fails.
     ''' </summary>
     Private Function RunMigration38(conn As DbConnection, trans As DbTransaction, ByRef sErr As String) As Boolean
         UpdateSplashStatus(GetLocalizedResource("modDatabaseXPE_2150_Running_Migration") & " 38")
@@ -20,6 +20,7 @@ Partial Module modDatabaseXPE
         Catch ex As Exception
             ' The rollback path sets trans to Nothing, so the Finally block commits only when no
             ' exception was thrown.
+            sErr = ex.Message
             If trans IsNot Nothing Then
                 trans.Rollback()
                 trans.Dispose()
@@ -30,6 +31,7 @@ Partial Module modDatabaseXPE
                 conn.Dispose()
                 conn = Nothing
             End If
+            Return False
         Finally
             If trans IsNot Nothing Then
                 trans.Commit()
@@ -84,11 +86,13 @@ Partial Module modDatabaseXPE
             cmd.Prepare()
             cmd.ExecuteNonQuery()
         Catch ex As Exception
+            sErr = ex.Message
             If trans IsNot Nothing Then
                 trans.Rollback()
                 trans.Dispose()
                 trans = Nothing
             End If
+            Return False
         Finally
             ' The Finally block still commits the open transaction after this early return, but
             ' nothing has been written yet.
@@ -117,11 +121,13 @@ Partial Module modDatabaseXPE
             trans = conn.BeginTransaction
             modDatabase.CreateTableIfNecessary("users", sErr, conn, trans)
         Catch ex As Exception
+            sErr = ex.Message
             If trans IsNot Nothing Then
                 trans.Rollback()
                 trans.Dispose()
                 trans = Nothing
             End If
+            Return False
         Finally
             If trans IsNot Nothing Then
                 trans.Commit()
@@ -246,15 +252,15 @@ Partial Module modDatabaseXPE
     Private Function RunMigration59(conn As DbConnection, trans As DbTransaction, ByRef sErr As String) As Boolean
         'HASP Update - Badge_activities - Add missing user_names
         UpdateSplashStatus(GetLocalizedResource("modDatabaseXPE_2150_Running_Migration") & " 59")
-        If modDatabase.GetTableSchema("zones") = "" Then
+        If modDatabase.GetTableSchema("badge_activities") = "" Then
             Return False
         End If
         Dim sSQL As String = ""
         modDatabase.CreateTableIfNecessary("badge_activities", sSQL)
-        ' Every row is recomputed, not only the empty ones. A user_id with no matching user, or a
+        ' Only rows with an empty user_name are filled in. A user_id with no matching user, or a
         ' NULL first or last name, yields NULL because SQLite's || returns NULL when either side
         ' is NULL.
-        sSQL = "UPDATE badge_activities set user_name =(select first_name || ' ' || last_name from users where users.id=badge_activities.user_id)"
+        sSQL = "UPDATE badge_activities set user_name =(select first_name || ' ' || last_name from users where users.id=badge_activities.user_id) WHERE user_name IS NULL OR user_name=''"
         Dim sErrLocal As String = ""
         modDatabase.ExecuteNonQuery(sSQL, sErrLocal)
         Return True
@@ -288,9 +294,6 @@ Partial Module modDatabaseXPE
             ' reader. Readers with other guids are not changed here.
             Dim sSQL As String = "UPDATE readers set server_reader=1 WHERE deleted_at IS NULL and guid='" & Replace(sGuid, "'", "''") & "'"
             Dim iResult As Integer = modDatabase.ExecuteNonQuery(sSQL, sErr, conn)
-            If iResult < 0 Then
-                MsgBox(sErr)
-            End If
             If iResult < 0 Then
                 MsgBox(sErr)
             End If
@@ -362,9 +365,6 @@ Partial Module modDatabaseXPE
             If iResult < 0 Then
                 MsgBox(sErr)
             End If
-            If iResult < 0 Then
-                MsgBox(sErr)
-            End If
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
@@ -391,10 +391,11 @@ Partial Module modDatabaseXPE
                 Return True
             End If
             ' The copy must come before the DROP below, which removes the only other copy of the
-            ' attachment rows. The DROP runs regardless of the copy's result.
+            ' attachment rows. The DROP is skipped when the copy fails.
             Dim sSQL As String = "Create table activity_attachments as SELECT * from attachments"
             If modDatabase.ExecuteNonQuery(sSQL, sErr, conn) < 0 Then
                 MsgBox("Error during creation of activity_attachments: " & vbCrLf & sErr)
+                Return False
             End If
             sSQL = "DROP TABLE attachments"
             If modDatabase.ExecuteNonQuery(sSQL, sErr, conn) < 0 Then
