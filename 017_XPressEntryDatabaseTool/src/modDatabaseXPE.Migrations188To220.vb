@@ -64,6 +64,8 @@ Partial Module modDatabaseXPE
                 End If
             End If
         Catch ex As Exception
+            bResult = False
+            sErr = GetExceptionText(ex)
         End Try
         Return bResult
     End Function
@@ -175,7 +177,10 @@ Partial Module modDatabaseXPE
                         ElseIf g_iConnType = DB_TYPES.SQLITE3 Then
                             sInsert = "INSERT INTO badge_invalid_statuses (name,created_at,updated_at) VALUES(@name,NOW(),NOW());"
                         End If
-                        ExecuteNonQuery(sInsert, params, sErr, conn, trans)
+                        If ExecuteNonQuery(sInsert, params, sErr, conn, trans) < 0 Then
+                            bResults = False
+                            Exit For
+                        End If
                     Next
                 End If
             End If
@@ -291,7 +296,7 @@ Partial Module modDatabaseXPE
             bResult = ExecuteNonQuery(sql, sErr, conn, trans) >= 0
             If bResult Then
                 Dim sInsert As String = "INSERT INTO client_settings (name,startup_page,activity_columns,enabled_pages,layout_locked,enabled_reports,created_at,updated_at) SELECT name,startup_page,activity_columns,enabled_pages,layout_locked,enabled_reports,NOW(),NOW() FROM roles where deleted_at IS NULL"
-                ExecuteNonQuery(sInsert, sErr, conn, trans)
+                bResult = ExecuteNonQuery(sInsert, sErr, conn, trans) >= 0
             End If
             If bResult Then
                 bResult = CreateTableIfNecessary("roles", sErr, conn, trans)
@@ -304,6 +309,7 @@ Partial Module modDatabaseXPE
             End If
         Catch ex As Exception
             bResult = False
+            sErr = GetExceptionText(ex)
         Finally
             ' Any step that left bResult False, including an exception, rolls back the whole step,
             ' including the delete.
