@@ -105,6 +105,22 @@ Public Class MapInformationTests
     End Sub
 
     <Fact>
+    Public Sub UpdateMap_AfterZoomingInKeepsTheSameSpotOfTheMapInView()
+        Dim map As New MapInformation()
+        map.SetOriginalImage(WhiteMap(1600, 1000))
+        Dim pic As New PictureBox With {.SizeMode = PictureBoxSizeMode.AutoSize}
+        Dim pnl As New CustomPanel With {.Size = New Size(800, 600), .AutoScroll = True}
+        pnl.Controls.Add(pic)
+        pnl.CreateControl()
+        map.UpdateMap(pnl, pic, 100)
+        pnl.HorizontalScroll.Value = 400
+        ' Twice the size, so 400 of 1600 pixels becomes 800 of 3200.
+        map.ZoomImage(200)
+        map.UpdateMap(pnl, pic, 200)
+        Assert.Equal(800, pnl.HorizontalScroll.Value)
+    End Sub
+
+    <Fact>
     Public Sub Labels_ShowTheNamesOfTheZonesReadersAndDoors()
         Dim zoneLabel As New MapZoneRect(New PointF(10, 10), New MapViewObjectData With {.RecordData = New ZoneData With {.name = "Lobby"}}, 4)
         Assert.Equal("Lobby", zoneLabel.Name())
