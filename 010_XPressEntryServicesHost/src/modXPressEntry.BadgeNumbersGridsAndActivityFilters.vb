@@ -644,7 +644,7 @@ Public Module modXpressEntry
         ' An empty list, or one holding -1, means every zone except outside zones. A specific list
         ' filters on current_zone_id and does not apply the zone_outside test.
         If lstZoneIDs Is Nothing OrElse lstZoneIDs.Count = 0 OrElse lstZoneIDs.Contains(-1) Then
-            sWhere = "users.deleted_at IS NULL AND zones.zone_outside = 0"
+            sWhere = "users.deleted_at IS NULL AND user_occupancy.deleted_at IS NULL AND zones.zone_outside = 0"
         Else
             Dim sZones As String = ""
             For Each iZone As Integer In lstZoneIDs
@@ -652,7 +652,7 @@ Public Module modXpressEntry
                 sZones &= iZone & ","
             Next
             sZones = sZones.TrimEnd(",")
-            sWhere = "users.deleted_at Is NULL And user_occupancy.current_zone_id IN " & " (" & sZones & ")"
+            sWhere = "users.deleted_at Is NULL And user_occupancy.deleted_at IS NULL And user_occupancy.current_zone_id IN " & " (" & sZones & ")"
         End If
 
         If Not String.IsNullOrWhiteSpace(sFilterText) Then
