@@ -104,6 +104,18 @@ Public Class ServicesHostTests
         Assert.Equal("Can not find reader id: 9999", sErr)
     End Sub
 
+    ''' <summary>The occupancy view's search, in the query the server window runs it in.</summary>
+    <Fact>
+    Public Sub Occupants_AreFoundByFullNameAndNotListedOnceTheirOccupancyIsDeleted()
+        SaveEntry(m_iOutsideID, m_iBuildingID, DateTime.UtcNow)
+        Dim sSQL = "SELECT users.id FROM users INNER JOIN user_occupancy ON user_occupancy.id = users.id LEFT JOIN zones ON user_occupancy.current_zone_id = zones.id " &
+                   "LEFT JOIN companies ON companies.id = users.company_id WHERE "
+        Assert.Equal(1, GetDataRowsBySQL(sSQL & GetFilteredActWhereStatement(Nothing, "Pat Lee")).Count)
+        ExecuteNonQuery("UPDATE user_occupancy SET deleted_at = @p0 WHERE id = @p1", Params(DateTime.UtcNow.ToString("s"), m_iUserID), "")
+        Assert.Equal(0, GetDataRowsBySQL(sSQL & GetFilteredActWhereStatement(New List(Of Integer) From {m_iBuildingID}, "")).Count)
+        Assert.DoesNotContain("Pat Lee", BuildOccupantsCSVString(CStr(m_iBuildingID)))
+    End Sub
+
     <Fact>
     Public Sub StoreImageInDB_KeepsThePictureAndItsThumbnails()
         Dim by As Byte()
