@@ -117,6 +117,15 @@ Public Class ServicesHostTests
     End Sub
 
     <Fact>
+    Public Sub GetReaderSetting_TakesTheDefaultProfileOnceTheReadersProfileIsGone()
+        Dim iProfile = Insert("reader_profiles", "name", "Night shift", "inactivity_time", 5)
+        Dim iReader = Insert("readers", "name", "Desk", "profile_id", iProfile)
+        ExecuteNonQuery("DELETE FROM reader_profiles WHERE id = @p0", Params(iProfile), "")
+        ExecuteNonQuery("UPDATE reader_profiles SET inactivity_time = 20 WHERE name = 'Default'", Nothing, "")
+        Assert.Equal(20L, CLng(GetReaderSetting(iReader, "inactivity_time")))
+    End Sub
+
+    <Fact>
     Public Sub StoreImageInDB_KeepsThePictureAndItsThumbnails()
         Dim by As Byte()
         Using bmp As New Drawing.Bitmap(400, 300), ms As New IO.MemoryStream()
