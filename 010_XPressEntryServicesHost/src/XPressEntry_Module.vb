@@ -13,12 +13,12 @@ Partial Public Module modXpressEntry
         Const METHOD_NAME = NameOf(StoreImageInDB)
         ' True when the caller supplied a connection; in that case the Finally block leaves the
         ' connection open for the caller.
-        Dim bOpenedHere As Boolean = conn IsNot Nothing
+        Dim bCallersConn As Boolean = conn IsNot Nothing
         Dim da As DbDataAdapter = Nothing
         Dim cmdInsert As DbCommand = Nothing
         Dim bReturn As Boolean = False
         Try
-            If Not bOpenedHere Then conn = NewDBConnection(g_sConn) : conn.Open()
+            If Not bCallersConn Then conn = NewDBConnection(g_sConn) : conn.Open()
             Dim sQuery As String = "SELECT pictures.id, picture, thumbnail, tiny, users.id as user_id FROM pictures JOIN users on users.picture_id = pictures.id WHERE users.id=" & iEmpID
             Dim sQueryCheck As String = "SELECT pictures.id FROM pictures JOIN users on users.picture_id = pictures.id WHERE users.id=" & iEmpID
 
@@ -66,7 +66,7 @@ Partial Public Module modXpressEntry
             sErr = $"Error saving image to database: {ex.Message}"
             AddToAppSpecificDatabaseLog(GetExceptionText(ex))
         Finally
-            If Not bOpenedHere Then
+            If Not bCallersConn Then
                 CloseCmdAndConn(cmdInsert, conn)
             ElseIf cmdInsert IsNot Nothing Then
                 cmdInsert.Dispose()
