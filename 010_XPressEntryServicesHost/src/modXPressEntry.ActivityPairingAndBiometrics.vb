@@ -157,11 +157,8 @@ Partial Public Module modXpressEntry
                     "  AND " &
                     "paired_activity_id IS NOT NULL and '" & sTimeStamp & "' < (select timestamp from badge_activities bap where bap.id = badge_activities.paired_activity_id) "
                 retpID = ExecuteNonQuery(sCmd, sErr, conn, trans, 0)
-                If retpID <= 0 Then
-                End If
             End If
         End If
-        bReturn = bReturn
 Done:
         Return bReturn
     End Function
