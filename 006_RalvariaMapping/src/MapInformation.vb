@@ -198,7 +198,6 @@ Public Class MapInformation
             End Try
 
             If imageToSet IsNot Nothing AndAlso imageToSet IsNot srcImage Then imageToSet.Dispose()
-            imageToSet = Nothing
             imageToSet = newBMP
             Dim newGFX As Graphics = Graphics.FromImage(newBMP)
             newGFX.SmoothingMode = SmoothingMode.HighQuality
