@@ -87,8 +87,8 @@ Partial Public Class GenetecDataManager
         If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Area, "zones", AddressOf MapZoneData, Nothing, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseZonesUpdated, AddressOf RaiseZonesRemoved)
         If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.Door, "doors", Nothing, AddressOf MapDoorData, Nothing, Nothing, Nothing, Nothing, AddressOf RaiseDoorsUpdated, AddressOf RaiseDoorsRemoved)
 
-        ' Runs whether or not the earlier tables succeeded.
-        UpdateTimezonesAndTimezoneIntervals(sError)
+        ' Runs whether or not the earlier tables succeeded; its failure fails the sync.
+        If Not UpdateTimezonesAndTimezoneIntervals(sError) Then bResult = False
 
         ' Runs after both the groups and readers tables.
         If (bResult = True) Then bResult = Await UpdateGenericTableAsync(EntityType.AccessRule, "groups_readers", Nothing, Nothing, Nothing, AddressOf MapGroupReaderData, Nothing, Nothing, AddressOf RaiseGroupsReadersUpdated, AddressOf RaiseGroupsReadersRemoved)
