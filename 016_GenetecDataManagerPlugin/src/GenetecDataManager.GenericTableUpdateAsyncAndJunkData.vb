@@ -179,7 +179,7 @@ Begin:
                                         ' The group is found by the same prefix plus rule Guid,
                                         ' through the open transaction. It resolves only if the
                                         ' groups table already holds that rule.
-                                        gu.group_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & crGUID.ToString, "groups", "external_id", 1, False, conn, trans, False)
+                                        gu.group_id = g_dbConn.GetIDFromField(GetExternalIDPrefix() & crGUID.ToString, "groups", "external_id", -1, False, conn, trans, False)
 
                                         bd.lstDependencies.Add(New BaseDataDependency("user_id", gu, ""))
                                         lstPendingAccessGroupsUsers.Add(gu)
