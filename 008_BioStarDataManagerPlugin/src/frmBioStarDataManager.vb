@@ -220,12 +220,10 @@ Public Class frmBioStarDataManager
         lblStatus.BackColor = Color.Cyan
         lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Bold)
 
-        ' The sleep runs on the UI thread, so the form is unresponsive for 200 ms on every status
-        ' report.
-        Threading.Thread.Sleep(200)
-        ' Update paints the highlighted style now; the restore below only shows on the next
-        ' repaint.
+        ' Update paints the highlighted style now; the sleep, on the UI thread, keeps it shown for
+        ' 200 ms before the restore below.
         Update()
+        Threading.Thread.Sleep(200)
 
         lblStatus.BackColor = bc
         lblStatus.Font = New Font(lblStatus.Font.FontFamily, lblStatus.Font.Size, FontStyle.Regular)
