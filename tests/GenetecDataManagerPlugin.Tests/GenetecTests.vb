@@ -336,4 +336,32 @@ Public Class GenetecTests
         Assert.Equal("sc2.example|xpe|500", String.Join("|", ht("server_ip"), ht("login"), ht("page_size")))
     End Sub
 
+    <Fact>
+    Public Sub SettingsDialog_OKWithoutLoadingTheUDFs_KeepsTheStoredCustomFieldMappings()
+        Dim dm = NewDataManager(Settings("secret", "customFields", New Hashtable From {{"Department", "Department (UDF3)"}}))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                Dim frm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmGenetecDataSetup")
+                If frm Is Nothing Then Return
+                timer.Stop()
+                CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick()
+            End Sub
+        timer.Start()
+        Assert.Equal(DialogResult.OK, dm.ShowSettingsForm())
+        Dim ht = CType(GetType(cBaseDataManager).GetField("m_htSettings", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dm), Hashtable)
+        Assert.Equal("Department (UDF3)", CType(ht("customFields"), Hashtable)("Department"))
+    End Sub
+
+    <Fact>
+    Public Sub SingleTableSync_AfterTheSessionEnded_FailsInsteadOfAskingForThePageForever()
+        Dim dm = NewDataManager(Settings())
+        Dim sErr = ""
+        Assert.True(dm.GetStatus(sErr), sErr)
+        CType(dm, Object).sdkLogOff()
+        Dim sync = Threading.Tasks.Task.Run(Function() dm.UpdateSingleTable(Nothing, LISTS.groups, False, sErr))
+        Assert.True(sync.Wait(TimeSpan.FromSeconds(20)), "the sync is still running")
+        Assert.False(sync.Result)
+    End Sub
+
 End Class
