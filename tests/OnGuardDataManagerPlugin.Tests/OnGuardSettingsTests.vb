@@ -176,6 +176,24 @@ Public Class OnGuardSettingsTests
     End Sub
 
     <Fact>
+    Public Sub OK_WithASubscriptionDescriptionNotNamingXPressEntry_KeepsTheDialogOpenUntilItIsCorrected()
+        Dim ht = Settings("subscription_description", "Site XPressEntry sync")
+        Dim dm = LoadPlugin(DATAMANAGER_TYPE.ONGUARD, ht, m_db)
+        Dim rc = ShowSettings(dm, m_lstMessages,
+            Sub(f)
+                Ctl(Of TextBox)(f, "txtSubName").Text = "Site sync"
+                Click(f, "btnOK")
+            End Sub,
+            Sub(f)
+                Ctl(Of TextBox)(f, "txtSubName").Text = "North XPressEntry sync"
+                Click(f, "btnOK")
+            End Sub)
+        Assert.Equal("Subscription Description must contain XPressEntry in name", m_lstMessages.Single())
+        Assert.Equal(DialogResult.OK, rc)
+        Assert.Equal("North XPressEntry sync", ht("subscription_description"))
+    End Sub
+
+    <Fact>
     Public Sub CreateLogicalSourceAndDevices_MakesTheSourceAndOneDevicePerReader_AndNoneTwice()
         For Each sName In {"Gate A", "Gate B"}
             m_db.ExecuteScalarQuery("INSERT INTO readers (name) VALUES ('" & sName & "')")
