@@ -557,6 +557,7 @@ Public Class frmGenetecDataSetup
 #End Region
 
 	Private Sub btnLoadUDFs_Click(sender As Object, e As EventArgs) Handles btnLoadUDFs.Click
+		If _testDM Is Nothing Then CreateOrLoadTestConnect()
 		LoadUDFs()
 	End Sub
 End Class
