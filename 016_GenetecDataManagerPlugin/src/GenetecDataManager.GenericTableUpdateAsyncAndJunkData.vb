@@ -145,7 +145,7 @@ Begin:
 
                         If ch IsNot Nothing Then
                             ' Errors while reading the picture or access rules are logged and skipped. The
-                            ' cardholder record itself is still queued at 208.
+                            ' cardholder record itself is still queued below.
                             Try
                                 If ch.Picture IsNot Nothing Then
                                     Dim pic As New PictureData
@@ -173,7 +173,7 @@ Begin:
                                     For Each crGUID As Guid In ch.AccessRules
                                         ' The key joins the access rule Guid and the cardholder
                                         ' Guid with "_", e.g. prefix & "ruleGuid_cardholderGuid".
-                                        ' It must be built the same way at 163 so the delete
+                                        ' It must be built the same way for the delete list below, so the delete
                                         ' comparison matches.
                                         Dim gu As New GroupUserData With {.external_id = GetExternalIDPrefix() & crGUID.ToString & "_" & ch.Guid.ToString}
                                         ' The group is found by the same prefix plus rule Guid,
@@ -214,7 +214,7 @@ Begin:
 
                     ElseIf mapJoinTableFromSingleRecord IsNot Nothing Then
                         ' Join rows are queued directly and bd stays Nothing, so the per-record
-                        ' add at 208 is skipped for this branch.
+                        ' add below is skipped for this branch.
                         Dim lstData As List(Of BaseData)
                         lstData = CType(mapJoinTableFromSingleRecord.Invoke(ent, conn, trans), List(Of BaseData))
                         If lstData IsNot Nothing AndAlso lstData.Count > 0 Then
@@ -318,7 +318,7 @@ Begin:
             End If
 
             ' The commit comes after all deletes are raised. Any exception before this point rolls
-            ' back at 288.
+            ' back in the Catch below.
             If trans IsNot Nothing Then trans.Commit()
 
 
