@@ -180,7 +180,6 @@ Partial Public Class frmOnGuardDataSetup
     Me.m_htOptions("filter_active_cardholders_days") = Me.nudFilterExpiredDateDays.Value
     Me.m_htOptions("check_heartbeat") = Me.chkCheckHeartbeat.Checked
     Me.m_htOptions("enable_record_deletion") = Me.chkDeleteRecords.Checked
-    Me.m_htOptions("enable_record_deletion") = Me.chkDeleteRecords.Checked
     Me.m_htOptions("request_timeout") = Me.nudTimeout.Value
 
     Me.m_htOptions("enable_vehicle_mappings") = Me.chkEnableVehiclesFromBadgeTypes.Checked
