@@ -41,12 +41,16 @@ Public Class DatabaseTests
             ExecuteNonQuery("ALTER TABLE roles ADD " & sColumn)
         Next
         ExecuteNonQuery("CREATE TABLE mustering_groups (id INTEGER PRIMARY KEY, external_id VARCHAR(255), external_data VARCHAR(255), name VARCHAR(255), admin_emails TEXT, zone_list TEXT, zone_end_id INTEGER, updated_at TICKS, deleted_at TICKS, created_at TICKS)")
+        ExecuteNonQuery("INSERT INTO mustering_groups (name, zone_list, zone_end_id) VALUES ('Plant', '(1, 2)', 3), ('Yard', '', 3)")
         Dim sErr As String = ""
         Assert.Equal(1, ExecuteNonQuery("INSERT INTO pictures (tiny) VALUES (@tiny)", New List(Of DbParameter) From {NewDbParameter("@tiny", Data.DbType.Binary, New Byte() {1, 2, 3})}, sErr))
         Assert.True(CreateDatabaseTables(sErr, Nothing, False), sErr)
         Assert.Equal(GetMaxDBVersion(), g_Settings.DBVersion)
         Assert.Equal(10L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM udfs")))
         Assert.Equal(3L, CLng(ExecuteScalarQuery("SELECT tiny_size FROM pictures")))
+        ' Each listed zone of a muster group is monitored once; an empty zone list adds none.
+        Assert.Equal("1,2", CStr(ExecuteScalarQuery("SELECT group_concat(zone_id) FROM (SELECT zone_id FROM muster_sites_monitored_zones ORDER BY zone_id)")))
+        Assert.Equal(2L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM muster_sites")))
     End Sub
 
     Private Shared Sub AddLogin(sUser As String, sPassword As String, eMethod As eXPEEncryptionMethod)
