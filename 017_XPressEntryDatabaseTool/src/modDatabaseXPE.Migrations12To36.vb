@@ -402,10 +402,6 @@ Partial Module modDatabaseXPE
                 MsgBox(sErr)
             End If
 
-            If iChanged < 0 Then
-                MsgBox(sErr)
-            End If
-
         Catch ex As Exception
 
             MsgBox(ex.Message)
@@ -442,10 +438,6 @@ Partial Module modDatabaseXPE
             ' wins. Other readers' server_reader values are left as they are.
             Dim strSQL As String = "UPDATE readers set server_reader=1 WHERE id IN(SELECT id from readers where deleted_at IS NULL and name='Server Reader' ORDER BY external_id ASC LIMIT 1)"
             Dim iChanged As Integer = modDatabase.ExecuteNonQuery(strSQL, sErr, conn, Nothing, 0)
-            If iChanged < 0 Then
-                MsgBox(sErr)
-            End If
-
             If iChanged < 0 Then
                 MsgBox(sErr)
             End If
