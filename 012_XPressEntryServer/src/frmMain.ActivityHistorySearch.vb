@@ -103,7 +103,7 @@ Partial Public Class frmMain
                       " AS '" & SqlEscape(g_Settings.NCUser) & "', " &
                       "badge_in.badge_no as 'Badge #'," &
                       "users.employee_no as 'Employee #', " &
-                      "CASE WHEN badge_in.company <> '' THEN companies.name ELSE badge_in.company END AS Company, " &
+                      "CASE WHEN badge_in.company <> '' THEN badge_in.company ELSE companies.name END AS Company, " &
                       "badge_in.timestamp as 'Time Entered', " &
                       "badge_out.timestamp as 'Time Exited', " &
                       "readers.name as 'Reader'," &
