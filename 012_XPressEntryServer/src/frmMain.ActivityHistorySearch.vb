@@ -356,10 +356,14 @@ Partial Public Class frmMain
         End If
 
         sSQL = sSQL & sWhere & sOrder
-        ' "all" is compared without regard to case. Any other choice is appended as the row limit,
-        ' and a selection must exist.
+        ' "all" is compared without regard to case. Any other choice is the row limit (TOP on SQL
+        ' Server, LIMIT otherwise), and a selection must exist.
         If cboAHMaxRecords.SelectedItem.ToString.ToLower <> "all" Then
-            sSQL &= "LIMIT " & cboAHMaxRecords.SelectedItem
+            If g_iConnType = DB_TYPES.MSSQL Then
+                sSQL = "SELECT TOP " & cboAHMaxRecords.SelectedItem & sSQL.Substring("SELECT".Length)
+            Else
+                sSQL &= "LIMIT " & cboAHMaxRecords.SelectedItem
+            End If
         End If
 
         Return sSQL
