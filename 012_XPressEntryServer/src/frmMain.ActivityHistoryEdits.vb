@@ -77,10 +77,12 @@ Partial Public Class frmMain
                 ' partner to restore.
                 If iPairedActivityID <> -1 Then
                     drs = GetDataRowsBySQL("SELECT * from badge_activities where id = " & iPairedActivityID)
-                    iZoneID = NullToInteger(drs(0)("zone_end_id"), -1)
-                    iUserID = NullToInteger(drs(0)("user_id"), -1)
-                    bEntryGranted = NullToBoolean(drs(0)("entry_granted"))
-                    ProcessBadgeActivityPairing(iPairedActivityID, iUserID, iZoneID, bEntryGranted)
+                    If drs IsNot Nothing AndAlso drs.Count > 0 Then
+                        iZoneID = NullToInteger(drs(0)("zone_end_id"), -1)
+                        iUserID = NullToInteger(drs(0)("user_id"), -1)
+                        bEntryGranted = NullToBoolean(drs(0)("entry_granted"))
+                        ProcessBadgeActivityPairing(iPairedActivityID, iUserID, iZoneID, bEntryGranted)
+                    End If
                 End If
 
                 ' The count is taken from the grid's rows as they stand before the search below
@@ -167,14 +169,15 @@ Partial Public Class frmMain
                     ' paired_activity_id comes from the row read before the flip and re-pairing,
                     ' so this is the partner as it stood beforehand.
                     drs = GetDataRowsBySQL("SELECT * from badge_activities where id = " & iPairedActivityID)
+                    If drs IsNot Nothing AndAlso drs.Count > 0 Then
+                        ' iStartZoneID is reused here to hold the partner's end zone, which is the
+                        ' zone its pairing is computed from.
+                        iStartZoneID = NullToInteger(drs(0)("zone_end_id"), -1)
+                        iUserID = NullToInteger(drs(0)("user_id"), -1)
+                        bEntryGranted = NullToBoolean(drs(0)("entry_granted"))
 
-                    ' iStartZoneID is reused here to hold the partner's end zone, which is the
-                    ' zone its pairing is computed from.
-                    iStartZoneID = NullToInteger(drs(0)("zone_end_id"), -1)
-                    iUserID = NullToInteger(drs(0)("user_id"), -1)
-                    bEntryGranted = NullToBoolean(drs(0)("entry_granted"))
-
-                    ProcessBadgeActivityPairing(iPairedActivityID, iUserID, iStartZoneID, bEntryGranted)
+                        ProcessBadgeActivityPairing(iPairedActivityID, iUserID, iStartZoneID, bEntryGranted)
+                    End If
                 End If
 
                 'then flip the grid row
