@@ -162,7 +162,7 @@ Partial Public Class frmMain
     Private Sub FillMessagesFileCombo()
         ' The display text is "version : file_name". Rows with deleted_at set are left out, and
         ' the newest files come first.
-        FillComboBoxFromDB(cboMessageFileName, "SELECT version || ' : ' || file_name as file_name, id FROM download_files WHERE deleted_at IS NULL ORDER BY created_at DESC", "", True, -1, True, "file_name", Nothing, Nothing, False, False, "DO_NOT_INCLUDE", "DO_NOT_INCLUDE")
+        FillComboBoxFromDB(cboMessageFileName, "SELECT " & If(g_iConnType = DB_TYPES.SQLServer, "version + ' : ' + file_name", "version || ' : ' || file_name") & " as file_name, id FROM download_files WHERE deleted_at IS NULL ORDER BY created_at DESC", "", True, -1, True, "file_name", Nothing, Nothing, False, False, "DO_NOT_INCLUDE", "DO_NOT_INCLUDE")
     End Sub
 
     Private Sub cboMessageType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
