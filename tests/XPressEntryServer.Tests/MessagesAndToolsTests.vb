@@ -46,6 +46,9 @@ Public Class MessagesAndToolsTests
             Assert.Equal(1, rows.Count)
             Assert.Equal(CInt(XPE_CONTROL_MESSAGES.RESTART_SOFTWARE), CInt(rows(0)("message_type")))
             Assert.Equal(iReaderID, CInt(rows(0)("reader_id")))
+            ' A message of a user shows the user's name.
+            ExecuteNonQuery("UPDATE messages SET user_id = " & NewUser("Sender"))
+            frm.LoadMessagesTab()
 
             ' Marked unread from the list's menu, the message is acknowledged again when it is selected.
             Dim dgvMessages = Member(Of DataGridView)(frm, "dgvMessages")
@@ -55,6 +58,7 @@ Public Class MessagesAndToolsTests
             dgvMessages.ClearSelection()
             dgvMessages.Rows(0).Selected = True
             Assert.True(CBool(ExecuteScalarQuery("SELECT acknowledged FROM messages")))
+            Assert.Equal("Sender, Ann", Member(Of TextBox)(frm, "txtMsgName").Text)
         End Using
     End Sub
 
