@@ -101,7 +101,10 @@ Public Class MessagesAndToolsTests
                 Next
             Next
             ExecuteNonQuery("CREATE TABLE versions (id INTEGER PRIMARY KEY, name VARCHAR(255), version VARCHAR(255))", sErr, conn)
+            ' The user's zone, which the handheld keeps in users_last_zone and the server in user_occupancy.
+            Assert.True(ExecuteNonQuery("INSERT INTO users_last_zone (id) VALUES (" & iUserID & ")", sErr, conn) > 0, sErr)
         End Using
+        Assert.True(InsertRecord(New List(Of String) From {"id"}, New List(Of Object) From {iUserID}, "user_occupancy", g_sConn, 0, Nothing, Nothing, sErr), sErr)
 
         Dim lstEvents As New List(Of String())
         Dim evDone As New Threading.ManualResetEvent(False)
@@ -118,6 +121,7 @@ Public Class MessagesAndToolsTests
             Assert.True(evDone.WaitOne(60000))
             Assert.Contains(lstEvents, Function(a) a(0) = "Count" AndAlso a(3) = "users" AndAlso a(1) = "0" AndAlso a(2) <> "0" AndAlso a(4) = "BAD")
             Assert.Contains(lstEvents, Function(a) a(0) = "Count" AndAlso a(3) = "holidays" AndAlso a(4) = "GOOD")
+            Assert.Contains(lstEvents, Function(a) a(0) = "Count" AndAlso a(3) = "users_last_zone" AndAlso a(1) = "1" AndAlso a(4) = "GOOD")
             Assert.Contains(lstEvents, Function(a) a(0) = "Data" AndAlso a(3) = "users HH Row not found for id: " & iUserID AndAlso a(4) = "BAD")
 
             lstEvents.Clear()
