@@ -11,7 +11,8 @@ Namespace Ralvaria.DatabaseSync
     ''' <summary>
     ''' The data layer of the XPressEntry programs: ADO.NET objects for the configured engine
     ''' (g_sConn, g_iConnType), queries, inserts and updates, and the table and index scripts.
-    ''' SQLite connections get a NOW() function, so the programs' SQL runs there unchanged.
+    ''' SQLite connections get a NOW() function and SQL Server commands GETUTCDATE() for it, so the
+    ''' programs' SQL runs there unchanged.
     ''' </summary>
     Public Module modDatabase
 
@@ -163,7 +164,7 @@ Namespace Ralvaria.DatabaseSync
 
         Public Function NewDbCommand(sSQL As String, conn As DbConnection, Optional trans As DbTransaction = Nothing) As DbCommand
             Dim cmd As DbCommand = conn.CreateCommand()
-            cmd.CommandText = AdaptSQL(sSQL, conn)
+            cmd.CommandText = SQL_NOW(AdaptSQL(sSQL, conn), conn)
             If trans IsNot Nothing Then cmd.Transaction = trans
             Return cmd
         End Function
