@@ -314,9 +314,9 @@ Partial Public Class frmMain
             If chkUser.Checked Then
                 cboAHUsers.Items.Clear()
 
-                ' SQLite || concatenation: an empty or null mi adds nothing, otherwise a space and
+                ' || concatenation (+ on SQL Server): an empty or null mi adds nothing, otherwise a space and
                 ' the initial, e.g. "Smith, Ann" or "Smith, Ann Q".
-                Dim constAHUserNameSqlPart As String = "last_name || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END"
+                Dim constAHUserNameSqlPart As String = If(g_iConnType = DB_TYPES.SQLServer, "last_name + ', ' + first_name + CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' + mi END", "last_name || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END")
 
                 If bShowDeleted Then
                     Cmd.CommandText = "SELECT id," & constAHUserNameSqlPart + " AS name" + " FROM users ORDER BY last_name ASC, first_name ASC"

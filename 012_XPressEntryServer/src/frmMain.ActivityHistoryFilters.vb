@@ -280,7 +280,7 @@ Partial Public Class frmMain
             cboAHUsers.Items.Clear()
             ' Builds "Last, First" and adds " MI" only when mi is neither empty nor NULL. Example:
             ' Smith, John A or Smith, John.
-            Dim sNameFields As String = "last_name || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END"
+            Dim sNameFields As String = If(g_iConnType = DB_TYPES.SQLServer, "last_name + ', ' + first_name + CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' + mi END", "last_name || ', ' || first_name || CASE WHEN (mi='' or mi IS NULL) THEN '' WHEN mi != '' THEN ' ' || mi END")
             Try
                 Dim sSQL As String = ""
                 ' Deleted users are listed only when deleted records are shown. Every filter list
