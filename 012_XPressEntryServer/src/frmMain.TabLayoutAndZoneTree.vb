@@ -118,10 +118,10 @@ Partial Public Class frmMain
     Private Sub EditSelectedUserFromListViewOrDataGrid(ByVal iUserID As Object)
         ' -1 means no user is selected, so nothing happens.
         If iUserID <> -1 Then
-            Dim sQuery As String = "SELECT badge_no FROM badges " &
+            Dim sQuery As String = "SELECT " & If(g_iConnType = DB_TYPES.SQLServer, "TOP 1 ", "") & "badge_no FROM badges " &
                 " LEFT JOIN users ON (users.id = badges.user_id) " &
                 " WHERE (users.deleted_at IS NULL) AND (badges.deleted_at IS NULL) " &
-                " AND (users.id = " & iUserID & ") LIMIT 1"
+                " AND (users.id = " & iUserID & ")" & If(g_iConnType = DB_TYPES.SQLServer, "", " LIMIT 1")
 
             Dim dtBadge As New DataTable
 
