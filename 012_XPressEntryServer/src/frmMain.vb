@@ -553,7 +553,7 @@ Partial Public Class frmMain
         Try
             ' Only the newest row by timestamp gets the shutdown time. An empty table updates
             ' nothing.
-            Dim q As String = "UPDATE server_activities SET checked_in_at=NOW(),updated_at=NOW() WHERE id = (SELECT id from server_activities ORDER BY timestamp DESC LIMIT 1)"
+            Dim q As String = "UPDATE server_activities SET checked_in_at=NOW(),updated_at=NOW() WHERE id = (SELECT " & If(g_iConnType = DB_TYPES.SQLServer, "TOP 1 ", "") & "id from server_activities ORDER BY timestamp DESC" & If(g_iConnType = DB_TYPES.SQLServer, "", " LIMIT 1") & ")"
             Dim x As String = ""
             ' Errors are swallowed, so a database failure at exit does not stop the layout from
             ' being saved.
