@@ -58,18 +58,18 @@ namespace TelmeVan.Common.JournalHandlers
 		{
 			this._cardholderId = cardholderId;
 			this._cardNumber = cardNumber;
-			List<string> strs = new List<string>();
+			List<string> groupAssignments = new List<string>();
 			if (initialGroups != null && initialGroups.Any<string>())
 			{
-				strs.AddRange(initialGroups);
+				groupAssignments.AddRange(initialGroups);
 			}
-			this._initialGroupAssignments = strs;
-			List<string> strs1 = new List<string>();
+			this._initialGroupAssignments = groupAssignments;
+			List<string> acrAssignments = new List<string>();
 			if (initialDoors != null && initialDoors.Any<string>())
 			{
-				strs1.AddRange(initialDoors);
+				acrAssignments.AddRange(initialDoors);
 			}
-			this._initialAcrAssignments = strs1;
+			this._initialAcrAssignments = acrAssignments;
 			this._initialNdeFunction = initialNdeFunction;
 			// A site code of -1 is stored as null, so -1 and null compare as the same "no site
 			// code" state in JournalChanges.
@@ -453,22 +453,22 @@ namespace TelmeVan.Common.JournalHandlers
 			string residentDoorOrResidentDoorGroupName = CardJournalHandler.GetResidentDoorOrResidentDoorGroupName(command, db);
 			// Finds the holder of the card being assigned. This is passed on as the holder of the
 			// assigned card.
-			long num = Cardholder.LookupByCardNumber(command.CredentialAssignment);
+			long cardBeingAssignedCardHolderId = Cardholder.LookupByCardNumber(command.CredentialAssignment);
 			switch ((TelmeVan.Common.Enums.Command)command.Command)
 			{
 				case TelmeVan.Common.Enums.Command.Add:
 				{
-					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, num, TelmeVan.Common.Enums.Command.Add, residentDoorOrResidentDoorGroupName, modDate, db);
+					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command.Add, residentDoorOrResidentDoorGroupName, modDate, db);
 					break;
 				}
 				case TelmeVan.Common.Enums.Command.Block:
 				{
-					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, num, TelmeVan.Common.Enums.Command.Block, residentDoorOrResidentDoorGroupName, modDate, db);
+					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command.Block, residentDoorOrResidentDoorGroupName, modDate, db);
 					break;
 				}
 				case TelmeVan.Common.Enums.Command.Replace:
 				{
-					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, num, TelmeVan.Common.Enums.Command.Replace, residentDoorOrResidentDoorGroupName, modDate, db);
+					CardJournalHandler.JournalCredentialCommand(userName, userId, command.CredentialNumber, command.CardHolder_ID, command.CredentialAssignment, cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command.Replace, residentDoorOrResidentDoorGroupName, modDate, db);
 					break;
 				}
 			}
@@ -487,19 +487,19 @@ namespace TelmeVan.Common.JournalHandlers
 		{
 			if (command.AssignmentType != 1)
 			{
-				var variable = (
+				var groupNode = (
 					from x in db.Nodes
 					where (int)x.NameSpace_ID == 207
 					join @group in db.ResidentDoorGroups on x.Node_ID equals @group.ResidentDoorGroupId
 					select new { node = x, @group }).First(x => (int)x.group.ResidentDoorGroupNoTourId == (int)command.AssignmentId).node;
-				return variable.Name;
+				return groupNode.Name;
 			}
-			var variable1 = (
+			var doorNode = (
 				from x in db.Nodes
 				where (int)x.NameSpace_ID == 203
 				join acr in db.AccessControlReaders on x.Node_ID equals acr.ACR_ID
 				select new { node = x, acr }).First(x => (int)x.acr.DoorId == command.AssignmentId).node;
-			return variable1.Name;
+			return doorNode.Name;
 		}	
 			
 		private static void JournalCredentialCommand(string userName, Guid? userId, long cardBeingProgrammedCardNumber, long cardBeingProgrammedCardHolderId, long cardBeingAssignedCardNumber, long cardBeingAssignedCardHolderId, TelmeVan.Common.Enums.Command command, string doorOrGroupName, DateTime? modDate = null, PremisysDataContext db = null)
