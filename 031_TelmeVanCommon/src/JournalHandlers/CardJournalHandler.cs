@@ -95,11 +95,11 @@ namespace TelmeVan.Common.JournalHandlers
 			// nothing.
 			if (finalActiveState && !this._initialActiveState)
 			{
-				CardJournalHandler.JournalCardActivation(userName, userId, new long?(this._cardholderId), this._cardNumber, true, new DateTime?(now), db);
+				CardJournalHandler.JournalCardActivation(userName, userId, this._cardholderId, this._cardNumber, true, now, db);
 			}
 			else if (this._initialActiveState && !finalActiveState)
 			{
-				CardJournalHandler.JournalCardActivation(userName, userId, new long?(this._cardholderId), this._cardNumber, false, new DateTime?(now), db);
+				CardJournalHandler.JournalCardActivation(userName, userId, this._cardholderId, this._cardNumber, false, now, db);
 			}
 			// For a Premisys id only activation changes are journalled; NDE, group and door
 			// differences are skipped.
@@ -109,15 +109,15 @@ namespace TelmeVan.Common.JournalHandlers
 				{
 					if (this._initialNdeFunction == null && finalNdeFunction != null)
 					{
-						CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, string.Format("{0} '{1}'", Resources.SetNdeFunctionTo, finalNdeFunction), new DateTime?(now), db);
+						CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, string.Format("{0} '{1}'", Resources.SetNdeFunctionTo, finalNdeFunction), now, db);
 					}
 					else if (this._initialNdeFunction != null && finalNdeFunction == null)
 					{
-						CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, Resources.ClearedNdeFunction, new DateTime?(now), db);
+						CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, Resources.ClearedNdeFunction, now, db);
 					}
 					else if (this._initialNdeFunction != null && this._initialNdeFunction != finalNdeFunction)
 					{
-						CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, string.Format("{0} '{1}' {2} '{3}'", new object[] { Resources.ChangedNdeFunctionFrom, this._initialNdeFunction, Resources.To, finalNdeFunction }), new DateTime?(now), db);
+						CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, string.Format("{0} '{1}' {2} '{3}'", new object[] { Resources.ChangedNdeFunctionFrom, this._initialNdeFunction, Resources.To, finalNdeFunction }), now, db);
 					}
 					// -1 is mapped to null just as the constructor maps the initial code, so a -1
 					// to null change writes no entry.
@@ -127,11 +127,11 @@ namespace TelmeVan.Common.JournalHandlers
 					}
 					if (!this._initialNdeSiteCode.HasValue && finalNdeSiteCode.HasValue)
 					{
-						CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, string.Format("{0} {1}", Resources.SetNdeSiteCodeTo, finalNdeSiteCode), new DateTime?(now), db);
+						CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, string.Format("{0} {1}", Resources.SetNdeSiteCodeTo, finalNdeSiteCode), now, db);
 					}
 					else if (this._initialNdeSiteCode.HasValue && !finalNdeSiteCode.HasValue)
 					{
-						CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, Resources.CleardNdeSiteCode, new DateTime?(now), db);
+						CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, Resources.CleardNdeSiteCode, now, db);
 					}
 					else if (this._initialNdeSiteCode.HasValue)
 					{
@@ -142,7 +142,7 @@ namespace TelmeVan.Common.JournalHandlers
 						// changed code is logged.
 						if (!(initialCode.GetValueOrDefault() == finalCode.GetValueOrDefault() & initialCode.HasValue == finalCode.HasValue))
 						{
-							CardJournalHandler.LogCardChange(userName, userId, new long?(this._cardholderId), this._cardNumber, string.Format("{0} '{1}' {2} '{3}'", new object[] { Resources.ChangedNdeSiteCodeFrom, this._initialNdeSiteCode, Resources.To, finalNdeSiteCode }), new DateTime?(now), db);
+							CardJournalHandler.LogCardChange(userName, userId, this._cardholderId, this._cardNumber, string.Format("{0} '{1}' {2} '{3}'", new object[] { Resources.ChangedNdeSiteCodeFrom, this._initialNdeSiteCode, Resources.To, finalNdeSiteCode }), now, db);
 						}
 					}
 				}
@@ -156,14 +156,14 @@ namespace TelmeVan.Common.JournalHandlers
 					where !this._initialGroupAssignments.Contains(f)
 					select f)
 				{
-					CardJournalHandler.JournalAccessGroupAdd(userName, userId, new long?(this._cardholderId), this._cardNumber, addedGroup, new DateTime?(now), db);
+					CardJournalHandler.JournalAccessGroupAdd(userName, userId, this._cardholderId, this._cardNumber, addedGroup, now, db);
 				}
 				foreach (string removedGroup in
 					from i in this._initialGroupAssignments
 					where !finalGroups.Contains(i)
 					select i)
 				{
-					CardJournalHandler.JournalAccessGroupRemove(userName, userId, new long?(this._cardholderId), this._cardNumber, removedGroup, new DateTime?(now), db);
+					CardJournalHandler.JournalAccessGroupRemove(userName, userId, this._cardholderId, this._cardNumber, removedGroup, now, db);
 				}
 				finalDoors = finalDoors ?? new List<string>();
 				foreach (string addedDoor in
@@ -174,7 +174,7 @@ namespace TelmeVan.Common.JournalHandlers
 					// Door details are looked up by name on the shared context. A name that is not
 					// found is logged as Unknown by the assignment helpers.
 					AcrDetails details = AcrDetails.GetDetails(addedDoor, db);
-					CardJournalHandler.JournalAcrAssignmentAdd(userName, userId, new long?(this._cardholderId), this._cardNumber, details, new DateTime?(now), db);
+					CardJournalHandler.JournalAcrAssignmentAdd(userName, userId, this._cardholderId, this._cardNumber, details, now, db);
 				}
 				foreach (string removedDoor in
 					from i in this._initialAcrAssignments
@@ -182,7 +182,7 @@ namespace TelmeVan.Common.JournalHandlers
 					select i)
 				{
 					AcrDetails acrDetail = AcrDetails.GetDetails(removedDoor, db);
-					CardJournalHandler.JournalAcrAssignmentRemove(userName, userId, new long?(this._cardholderId), this._cardNumber, acrDetail, new DateTime?(now), db);
+					CardJournalHandler.JournalAcrAssignmentRemove(userName, userId, this._cardholderId, this._cardNumber, acrDetail, now, db);
 				}
 			}
 			if (ownsContext)
@@ -207,7 +207,7 @@ namespace TelmeVan.Common.JournalHandlers
 				db = CardJournalHandler.GetDataContext();
 				ownsContext = true;
 			}
-			db.ID_CardJournalEntryCreate(new long?(cardNumber), cardholderId, userId, userName, modDate, changeDetail);
+			db.ID_CardJournalEntryCreate(cardNumber, cardholderId, userId, userName, modDate, changeDetail);
 			if (ownsContext)
 			{
 				db.Dispose();
@@ -323,7 +323,7 @@ namespace TelmeVan.Common.JournalHandlers
 			}
 			if (!modDate.HasValue)
 			{
-				modDate = new DateTime?(DateTime.Now);
+				modDate = DateTime.Now;
 			}
 			CardJournalHandler.LogCardChange(userName, userId, cardholderId, cardNumber, changeDetail, modDate, db);
 			CardJournalHandler.JournalCardActivation(userName, userId, cardholderId, cardNumber, enabled, modDate, db);
@@ -338,7 +338,7 @@ namespace TelmeVan.Common.JournalHandlers
 		{
 			// The date is set here so that the overload called next and every entry after it get
 			// the same timestamp.
-			modDate = new DateTime?(modDate ?? DateTime.Now);
+			modDate = modDate ?? DateTime.Now;
 			CardJournalHandler.JournalCardAdd(userName, userId, cardholderId, cardNumber, enabled, newCardholder, modDate, db);
 			if (isPremisysId)
 			{
@@ -535,8 +535,8 @@ namespace TelmeVan.Common.JournalHandlers
 			}
 			// Each command writes two entries: one against the card being programmed and one
 			// against the card being assigned.
-			CardJournalHandler.LogCardChange(userName, userId, new long?(cardBeingProgrammedCardHolderId), cardBeingProgrammedCardNumber, string.Format(Resources.Card__0___1__On__2_, cardBeingAssignedCardNumber, commandText, doorOrGroupName), modDate, db);
-			CardJournalHandler.LogCardChange(userName, userId, new long?(cardBeingAssignedCardHolderId), cardBeingAssignedCardNumber, string.Format(Resources.Resident_Access__0__On__1_, commandText, doorOrGroupName), modDate, db);
+			CardJournalHandler.LogCardChange(userName, userId, cardBeingProgrammedCardHolderId, cardBeingProgrammedCardNumber, string.Format(Resources.Card__0___1__On__2_, cardBeingAssignedCardNumber, commandText, doorOrGroupName), modDate, db);
+			CardJournalHandler.LogCardChange(userName, userId, cardBeingAssignedCardHolderId, cardBeingAssignedCardNumber, string.Format(Resources.Resident_Access__0__On__1_, commandText, doorOrGroupName), modDate, db);
 		}
 	}
 }
