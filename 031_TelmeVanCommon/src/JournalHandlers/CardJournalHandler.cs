@@ -250,7 +250,7 @@ namespace TelmeVan.Common.JournalHandlers
 			}
 			// Access group names are taken from Nodes in namespace 115. SingleOrDefault throws if
 			// more than one node matches.
-			Node node = db.Nodes.SingleOrDefault<Node>((Node n) => n.NameSpace_ID == 115 && n.Node_ID == accessGroupId);
+			Node node = db.Nodes.SingleOrDefault<Node>((Node n) => n.NameSpace_ID == NameSpaceIdEnum.AccessGroupGlobal && n.Node_ID == accessGroupId);
 			string name = (node == null ? Resources.UnknownAccessGroup : node.Name);
 			if (ownsContext)
 			{
@@ -489,14 +489,14 @@ namespace TelmeVan.Common.JournalHandlers
 			{
 				var groupNode = (
 					from x in db.Nodes
-					where (int)x.NameSpace_ID == 207
+					where (int)x.NameSpace_ID == NameSpaceIdEnum.ResidentDoorGroup
 					join @group in db.ResidentDoorGroups on x.Node_ID equals @group.ResidentDoorGroupId
 					select new { node = x, @group }).First(x => (int)x.group.ResidentDoorGroupNoTourId == (int)command.AssignmentId).node;
 				return groupNode.Name;
 			}
 			var doorNode = (
 				from x in db.Nodes
-				where (int)x.NameSpace_ID == 203
+				where (int)x.NameSpace_ID == NameSpaceIdEnum.ResidentDoor
 				join acr in db.AccessControlReaders on x.Node_ID equals acr.ACR_ID
 				select new { node = x, acr }).First(x => (int)x.acr.DoorId == command.AssignmentId).node;
 			return doorNode.Name;
