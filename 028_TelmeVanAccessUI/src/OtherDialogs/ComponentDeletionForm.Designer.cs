@@ -151,15 +151,15 @@ namespace TelmeVan.AccessUI.OtherDialogs
 
 		private static void ListAllAlarmAckTriggersForDeletingController(TelmeVan.Premisys.PremisysDataContext context, SCP controller, AccessBO single, Dictionary<int, AlarmAckTrigger> mapAlarmAckTriggers)
 		{
-			string str = single.GetType().ToString();
-			if ((str == typeof(Door).ToString() || str == typeof(Elevator).ToString()))
+			string uiId = single.GetType().ToString();
+			if ((uiId == typeof(Door).ToString() || uiId == typeof(Elevator).ToString()))
 			{
-				str = typeof(ACR).ToString();
+				uiId = typeof(ACR).ToString();
 			}
 			var query =
 			from ackTriggers in context.AlarmAckTriggers
 			join sourceTypes in context.TransactionSourceTypes on ackTriggers.SourceType_ID equals sourceTypes.SourceType_ID
-			where (sourceTypes.UI_ID == str && (int?)ackTriggers.SourceItemDBID == (int?)single.Node_ID)
+			where (sourceTypes.UI_ID == uiId && (int?)ackTriggers.SourceItemDBID == (int?)single.Node_ID)
 			select ackTriggers;
 			System.Collections.Generic.IEnumerable<TelmeVan.Premisys.AlarmAckTrigger> list = (
 			from at in query.ToList()
@@ -167,12 +167,12 @@ namespace TelmeVan.AccessUI.OtherDialogs
 			select at).ToList();
 			foreach (TelmeVan.Premisys.AlarmAckTrigger alarmAckTrigger in list)
 			{
-				AlarmAckTrigger alarmAckTrigger1 = new AlarmAckTrigger(alarmAckTrigger.AlarmAckTrigger_ID);
-				if (alarmAckTrigger1.AlarmAckTriggerID == -1 || mapAlarmAckTriggers.ContainsKey(alarmAckTrigger1.AlarmAckTriggerID))
+				AlarmAckTrigger ackTrigger = new AlarmAckTrigger(alarmAckTrigger.AlarmAckTrigger_ID);
+				if (ackTrigger.AlarmAckTriggerID == -1 || mapAlarmAckTriggers.ContainsKey(ackTrigger.AlarmAckTriggerID))
 				{
 					continue;
 				}
-				mapAlarmAckTriggers.Add(alarmAckTrigger1.AlarmAckTriggerID, alarmAckTrigger1);
+				mapAlarmAckTriggers.Add(ackTrigger.AlarmAckTriggerID, ackTrigger);
 			}
 			if (single == controller)
 			{
@@ -220,11 +220,11 @@ namespace TelmeVan.AccessUI.OtherDialogs
 
 		private static void ListAllGlobalTriggersForDeletingController(TelmeVan.Premisys.PremisysDataContext context, SCP controller, AccessBO single, System.Collections.Generic.Dictionary<int, Trigger> mapGlobalTriggers)
 		{
-			string str = single.GetType().ToString();
+			string uiId = single.GetType().ToString();
 			var query =
 			from triggers in context.GlobalTriggers
 			join namespaces in context.NameSpaces on triggers.SourceNamespace_ID equals namespaces.NameSpace_ID
-			where (namespaces.UI_ID == str && (int?)triggers.SourceItem_ID == (int?)single.Node_ID)
+			where (namespaces.UI_ID == uiId && (int?)triggers.SourceItem_ID == (int?)single.Node_ID)
 			select triggers;
 			System.Collections.Generic.IEnumerable<TelmeVan.Premisys.GlobalTrigger> list = (
 			from t in query.ToList()
