@@ -1203,11 +1203,11 @@ namespace TelmeVan.AccessUI.Objects
             using (SqlConnection sqlConnection = new SqlConnection(AppContext.One.Settings.SystemDBConnStr))
             {
                 sqlConnection.Open();
-                using (SqlCommand sqlCommand2 = new SqlCommand(@"delete from PluginPointDeviceLink
+                using (SqlCommand sqlCommand = new SqlCommand(@"delete from PluginPointDeviceLink
                                                     where (NameSpace_ID = 152 or NameSpace_ID = 154) and Node_ID = @nodeId", sqlConnection))
                 {
-                    sqlCommand2.Parameters.AddWithValue("@nodeId", base.Node_ID);
-                    sqlCommand2.ExecuteNonQuery();
+                    sqlCommand.Parameters.AddWithValue("@nodeId", base.Node_ID);
+                    sqlCommand.ExecuteNonQuery();
                 }
             }
         }
