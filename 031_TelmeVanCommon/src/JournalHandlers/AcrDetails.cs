@@ -27,12 +27,12 @@ namespace TelmeVan.Common.JournalHandlers
             // row for this id.
             return (from a in db.AccessControlReaders
                     join n in db.Nodes on a.ACR_ID equals n.Node_ID
-                    where (n.NameSpace_ID == 170 ||
-                           n.NameSpace_ID == 182 ||
-                           n.NameSpace_ID == 184 ||
-                           n.NameSpace_ID == 186 ||
-                           n.NameSpace_ID == 210 ||
-                           n.NameSpace_ID == 212) &&
+                    where (n.NameSpace_ID == NameSpaceIdEnum.NdeLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedNdeLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedSchlageControl ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedLELock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedRmruLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedCteLock) &&
                           a.ACR_ID == acrId
                     select new AcrDetails(a.ACR_ID,
                                           n.Name,
@@ -49,12 +49,12 @@ namespace TelmeVan.Common.JournalHandlers
         {
             return (from a in db.AccessControlReaders
                     join n in db.Nodes on a.ACR_ID equals n.Node_ID
-                    where (n.NameSpace_ID == 170 ||
-                           n.NameSpace_ID == 182 ||
-                           n.NameSpace_ID == 184 ||
-                           n.NameSpace_ID == 186 ||
-                           n.NameSpace_ID == 210 ||
-                           n.NameSpace_ID == 212) &&
+                    where (n.NameSpace_ID == NameSpaceIdEnum.NdeLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedNdeLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedSchlageControl ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedLELock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedRmruLock ||
+                           n.NameSpace_ID == NameSpaceIdEnum.LinkedCteLock) &&
                           n.Name == acrName
                     select new AcrDetails(a.ACR_ID,
                                           n.Name,
