@@ -84,7 +84,7 @@ namespace TelmeVan.Premisys
                 // Filtering by parent node and joining happen in memory after ToList. ToDictionary
                 // throws if two points share a location under this rack.
                 var monitorPoints = context.Nodes
-                                        .Where(s => s.NameSpace_ID == 27
+                                        .Where(s => s.NameSpace_ID == NameSpaceIdEnum.MonitorPoint
                                             && s.Parent_NameSpace_ID != null
                                             && s.Parent_NameSpace_ID >= (short)RackMonoitorPointLocation.FrontDpi
                                             && s.Parent_NameSpace_ID <= (short)RackMonoitorPointLocation.BackMechanical)
@@ -98,7 +98,7 @@ namespace TelmeVan.Premisys
                 // Only floors with a floor number and readers with an SCP id are kept, so a door
                 // lacking either counts as missing.
                 var floorElevator = context.Nodes
-                                        .Where(s => s.NameSpace_ID == 129
+                                        .Where(s => s.NameSpace_ID == NameSpaceIdEnum.ElevatorFloor
                                             && s.Parent_NameSpace_ID != null
                                             && (s.Parent_NameSpace_ID == (short)RackMonoitorPointLocation.FrontDpi || s.Parent_NameSpace_ID == (short)RackMonoitorPointLocation.BackDpi))
                                         .ToList()

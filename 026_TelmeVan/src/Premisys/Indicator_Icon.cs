@@ -96,13 +96,13 @@ namespace TelmeVan.Premisys
                 Node node = db.Nodes.FirstOrDefault(s => s.NameSpace_ID == _namespaceId && s.Node_ID == indicatoriconId);
                 // ToList ends the database query, so the join runs in memory and reads the whole
                 // AccessControlReaders table.
-                var acrData = from pointnode in db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == 70).ToList()
+                var acrData = from pointnode in db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == NameSpaceIdEnum.Door).ToList()
                               join acr in db.AccessControlReaders on pointnode.Point_Node_ID equals acr.ACR_ID
                               select new { pointnode, acr };
                 // Keyed by Point_Node_ID; ToDictionary throws if two joined rows share a key.
                 Dictionary<short, AccessControlReader> acrDict = acrData.ToDictionary(acrpoint => acrpoint.pointnode.Point_Node_ID, acrpoint => acrpoint.acr);
 
-                var monitorPointData = from pointnode in db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == 27).ToList()
+                var monitorPointData = from pointnode in db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == NameSpaceIdEnum.MonitorPoint).ToList()
                                        join monitorPoint in db.MonitorPoints on pointnode.Point_Node_ID equals monitorPoint.MonitorPoint_ID
                                        select new { pointnode, monitorPoint };
                 Dictionary<short, MonitorPoint> monitorPointDict = monitorPointData.ToDictionary(mppoint => mppoint.pointnode.Point_Node_ID, mppoint => mppoint.monitorPoint);
@@ -110,10 +110,10 @@ namespace TelmeVan.Premisys
                 Dictionary<short, Node> rackDict = new Dictionary<short, Node>();
                 Dictionary<short, short> rackMPCountDict = new Dictionary<short, short>();
 
-                List<Indicator_Icon> rackIndicatorList = db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == 152).ToList();
+                List<Indicator_Icon> rackIndicatorList = db.Indicator_Icons.Where(ii => ii.II_ID == indicatoriconId && ii.NameSpace_ID == NameSpaceIdEnum.Cabinet).ToList();
                 // This is still a query, so the inner foreach runs it again for each rack
                 // indicator.
-                IQueryable<Node> rackList = db.Nodes.Where(s => s.NameSpace_ID == 152);
+                IQueryable<Node> rackList = db.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.Cabinet);
 
                 foreach (Indicator_Icon rackIndicator in rackIndicatorList)
                 {
@@ -147,12 +147,12 @@ namespace TelmeVan.Premisys
                 // Every row selected has Point_Node_ID equal to PointNodeId, so each dictionary
                 // holds at most that one key. Several rows linking it in the same namespace
                 // collapse into that one key.
-                var acrData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == 70).ToList()
+                var acrData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == NameSpaceIdEnum.Door).ToList()
                               join acr in db.AccessControlReaders on pointnode.Point_Node_ID equals acr.ACR_ID
                               select new { pointnode, acr };
                 Dictionary<short, AccessControlReader> acrDict = acrData.GroupBy(acrpoint => acrpoint.pointnode.Point_Node_ID).ToDictionary(g => g.Key, g => g.First().acr);
 
-                var monitorPointData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == 27).ToList()
+                var monitorPointData = from pointnode in db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == NameSpaceIdEnum.MonitorPoint).ToList()
                                        join monitorPoint in db.MonitorPoints on pointnode.Point_Node_ID equals monitorPoint.MonitorPoint_ID
                                        select new { pointnode, monitorPoint };
                 Dictionary<short, MonitorPoint> monitorPointDict = monitorPointData.GroupBy(mppoint => mppoint.pointnode.Point_Node_ID).ToDictionary(g => g.Key, g => g.First().monitorPoint);
@@ -160,8 +160,8 @@ namespace TelmeVan.Premisys
                 Dictionary<short, Node> rackDict = new Dictionary<short, Node>();
                 Dictionary<short, short> rackMPCountDict = new Dictionary<short, short>();
 
-                List<Indicator_Icon> rackIndicatorList = db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == 152).ToList();
-                IQueryable<Node> rackList = db.Nodes.Where(s => s.NameSpace_ID == 152);
+                List<Indicator_Icon> rackIndicatorList = db.Indicator_Icons.Where(ii => ii.Point_Node_ID == PointNodeId && ii.NameSpace_ID == NameSpaceIdEnum.Cabinet).ToList();
+                IQueryable<Node> rackList = db.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.Cabinet);
 
                 foreach (Indicator_Icon rackIndicator in rackIndicatorList)
                 {

@@ -91,7 +91,7 @@ namespace TelmeVan.Premisys
                 // matches, ControllerName stays null, whereas the Enumerate and Read paths use
                 // "Unknown Controller".
                 rtn.ControllerName = dataContext.Nodes
-                                    .Where(n => n.NameSpace_ID == 5)
+                                    .Where(n => n.NameSpace_ID == NameSpaceIdEnum.SCP)
                                     .Where(n => n.Node_ID == controllerId)
                                     .Select(n => n.Name)
                                     .FirstOrDefault();

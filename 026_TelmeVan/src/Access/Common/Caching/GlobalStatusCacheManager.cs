@@ -33,7 +33,7 @@ namespace TelmeVan.Access.Common.Caching
             var openStatuses = false;
             var hasDoorStatuses = false;
 
-            if (key.NameSpaceID == 102)
+            if (key.NameSpaceID == NameSpaceIdEnum.DoorGroup)
             {
                 var globalGroup = GlobalGroup.Read(key.NodeID, GlobalGroupType.Door);
 
@@ -209,7 +209,7 @@ namespace TelmeVan.Access.Common.Caching
 
         public static GlobalStatusObject GetRolledUpControlPointGroupStatus(GlobalStatusCacheKey key)
         {
-            if (key.NameSpaceID != 113)
+            if (key.NameSpaceID != NameSpaceIdEnum.ControlPointGlobal)
             {
                 return new GlobalStatusObject(TelmeVanResources.Unknown, string.Empty);
             }
@@ -278,7 +278,7 @@ namespace TelmeVan.Access.Common.Caching
 
         public static GlobalStatusObject GetRolledUpMonitorPointGroupStatus(GlobalStatusCacheKey key)
         {
-            if (key.NameSpaceID != 107)
+            if (key.NameSpaceID != NameSpaceIdEnum.MonitorPointGlobal)
             {
                 return new GlobalStatusObject(TelmeVanResources.Unknown, string.Empty);
             }
