@@ -1003,7 +1003,7 @@ namespace TelmeVan.Access.Common
 
             // Only in namespace 8 are system generated child link nodes kept in the tree. In every
             // other namespace all child link nodes are dropped, whatever their flag.
-            if (this.NameSpaceID == 8)
+            if (this.NameSpaceID == NameSpaceIdEnum.TimeZoneCollection)
             {
                 // since we should not remove system generated nodes from the tree either, check "IsSystemGenerated".
                 // We will not remove System generated nodes, such as BasePoints. These are not displayed
@@ -1675,7 +1675,7 @@ namespace TelmeVan.Access.Common
                     // Objects in namespace 27 whose parent namespace lies between 152 and 163
                     // inclusive are skipped before any link node is created or attached. Their
                     // Link property is therefore left as it was.
-                    if (accessObject.NameSpaceID == 27 && accessObject.ParentNameSpaceId >= 152 && accessObject.ParentNameSpaceId <= 163)
+                    if (accessObject.NameSpaceID == NameSpaceIdEnum.MonitorPoint && accessObject.ParentNameSpaceId >= 152 && accessObject.ParentNameSpaceId <= 163)
                     {
                         // This object is not shown in the tree, so it gets no link node.
                         continue;

@@ -136,8 +136,8 @@ namespace TelmeVan.Access.Common
                     // Namespace 163 always hides the IsBase check box and 152 never does. Any
                     // other type hides it for holidays, for links whose namespace is VideoCamera,
                     // and for links with no children.
-                    if (bo.NameSpaceID == 163
-                        || (bo.NameSpaceID != 152 && (bo.NameSpaceID == (short)NodeType.Holiday
+                    if (bo.NameSpaceID == NameSpaceIdEnum.IndicatorIcon
+                        || (bo.NameSpaceID != NameSpaceIdEnum.Cabinet && (bo.NameSpaceID == (short)NodeType.Holiday
                         || (bo.Link != null && bo.Link.NamespaceId == (short)NodeType.VideoCamera)
                         || (bo.Link != null && bo.Link.Children.Count == 0))))
                     {

@@ -49,8 +49,8 @@ namespace TelmeVan.Access.Eventing
       {
         // Nodes that need to be mapped are workstations (210), browsers (212), legacy gateways (182, 184, 186)
         var candidateNodes = dataContext.Nodes.Where(n =>
-          n.NameSpace_ID == 184 || n.NameSpace_ID == 182 || n.NameSpace_ID == 186 || n.NameSpace_ID == 210 ||
-          n.NameSpace_ID == 212);
+          n.NameSpace_ID == NameSpaceIdEnum.LinkedSchlageControl || n.NameSpace_ID == NameSpaceIdEnum.LinkedNdeLock || n.NameSpace_ID == NameSpaceIdEnum.LinkedLELock || n.NameSpace_ID == NameSpaceIdEnum.LinkedRmruLock ||
+          n.NameSpace_ID == NameSpaceIdEnum.LinkedCteLock);
         // Candidate nodes with no parent are left out of the map, and a duplicate
         // (namespace, node) pair would make ToDictionary throw, failing the whole load.
         return candidateNodes.Where(p => p.Parent_Node_ID.HasValue).Select(p =>
