@@ -753,7 +753,7 @@ namespace TelmeVan.AccessUI
                                     // the panel is not attached to this list's computer. The
                                     // attach check runs only when the first condition is false,
                                     // because of the short-circuiting ||.
-                                    if (link.NamespaceId == 5)
+                                    if (link.NamespaceId == NameSpaceIdEnum.SCP)
                                     {
                                         if (transaction.TransCode == 7 && ((int)transaction.TransType == 190) && (transaction.SourceType == MercurySCPTransSrcType.Controller) ||
                                             _IAsi.ASMClient.IsPanelAttached(link.Id,

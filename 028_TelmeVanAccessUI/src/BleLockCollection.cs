@@ -107,11 +107,11 @@ namespace TelmeVan.AccessUI
             // These namespace IDs must stay the same as the switch cases in AddChild and below. A
             // lock type missing from one list would be linked but never loaded, or loaded but
             // never created.
-            var q = dc.Nodes.Where(s => (s.NameSpace_ID == 182 ||
-                                         s.NameSpace_ID == 184 ||
-                                         s.NameSpace_ID == 186 ||
-                                         s.NameSpace_ID == 210 ||
-                                         s.NameSpace_ID == 212)
+            var q = dc.Nodes.Where(s => (s.NameSpace_ID == NameSpaceIdEnum.LinkedNdeLock ||
+                                         s.NameSpace_ID == NameSpaceIdEnum.LinkedSchlageControl ||
+                                         s.NameSpace_ID == NameSpaceIdEnum.LinkedLELock ||
+                                         s.NameSpace_ID == NameSpaceIdEnum.LinkedRmruLock ||
+                                         s.NameSpace_ID == NameSpaceIdEnum.LinkedCteLock)
                                         && s.Parent_Node_ID == Node_ID);
             // ToList reads every row before the loop, while the data context is still open.
             var results = q.Select(s => new { s.Node_ID, s.NameSpace_ID }).ToList();

@@ -498,7 +498,7 @@ namespace TelmeVan.AccessUI
                     dataContext.NdeGateways.DeleteAllOnSubmit
                         (dataContext.NdeGateways.Where(s => s.Gateway_ID == Node_ID));
                     dataContext.Nodes.DeleteAllOnSubmit
-                        (dataContext.Nodes.Where(s => s.NameSpace_ID == 181 && s.Node_ID == Node_ID));
+                        (dataContext.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.OnlineDoorCollection && s.Node_ID == Node_ID));
                     dataContext.SubmitChanges();
                 }
                 base.Delete();
@@ -960,7 +960,7 @@ namespace TelmeVan.AccessUI
                             engageDevice.OfflineModeId = 0;
                             engageDevice.BeeperEnabled = true;
                             engageDevice.IsFirstCardUnlock = false;
-                            engageDevice.CardDataFormatFlag = (engageDevice.NameSpaceID == 184 || engageDevice.NameSpaceID == 186) ? 32 : 1;
+                            engageDevice.CardDataFormatFlag = (engageDevice.NameSpaceID == NameSpaceIdEnum.LinkedSchlageControl || engageDevice.NameSpaceID == NameSpaceIdEnum.LinkedLELock) ? 32 : 1;
                             engageDevice.DeviceId = device.SerialNumber.ToUpper();
                             // The engage device's namespace is checked here, after construction,
                             // so the 32 versus 1 card data format follows whichever class

@@ -124,7 +124,7 @@ namespace TelmeVan.AccessUI
       {
         // Only nodes in namespace 172 whose parent is this site are read, so gateways belonging to
         // other sites stay out.
-        List<short> gatewayIds = db.Nodes.Where(s => s.NameSpace_ID == 172 && s.Parent_Node_ID == Node_ID).Select(s => s.Node_ID).ToList();
+        List<short> gatewayIds = db.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.Gateway && s.Parent_Node_ID == Node_ID).Select(s => s.Node_ID).ToList();
 
         foreach (var id in gatewayIds)
         {

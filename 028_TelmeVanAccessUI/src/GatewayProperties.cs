@@ -422,57 +422,57 @@ namespace TelmeVan.AccessUI
                                          // And validate that the current user still has permission to access this lock type
                                          (selectedInfo.NamespaceId == -1
                                           ||
-                                          (selectedInfo.NamespaceId != 170 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.NdeLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(EngageLock).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 182 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.LinkedNdeLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(LinkedEngageLockNde).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 184 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.LinkedSchlageControl ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(LinkedEngageLockSc).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 186 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.LinkedLELock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(LinkedEngageLockLe).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 183 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.UnlinkedNdeLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(UnlinkedEngageLockNde).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 185 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.UnlinkedSchlageControl ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(UnlinkedEngageLockSc).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 187 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.UnlinkedLELock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(UnlinkedEngageLockLe).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 210 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.LinkedRmruLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(LinkedEngageLockRmru).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 211 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.UnlinkedRmruLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(UnlinkedEngageLockRmru).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 212 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.LinkedCteLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(LinkedEngageLockCte).ToString(),
                                                                                  AccessPermissionType.View))
                                           &&
-                                          (selectedInfo.NamespaceId != 213 ||
+                                          (selectedInfo.NamespaceId != NameSpaceIdEnum.UnlinkedCteLock ||
                                            GroupSecurity.UserHasObjectPermission(selectedInfo.AcrId,
                                                                                  typeof(UnlinkedEngageLockCte).ToString(),
                                                                                  AccessPermissionType.View)))))

@@ -435,12 +435,12 @@ namespace TelmeVan.AccessUI
             // predicate, against the list as it stands at that moment.
             var matchingScps =
                 from qs in unfilteredResults
-                where qs.NamespaceId == 5 && ralvariaScps.Contains(qs.NodeId)
+                where qs.NamespaceId == NameSpaceIdEnum.SCP && ralvariaScps.Contains(qs.NodeId)
                 select qs;
 
             var matchingChannels =
                 from qs in unfilteredResults
-                where qs.NamespaceId == 3 && ralvariaChannels.Contains(qs.NodeId)
+                where qs.NamespaceId == NameSpaceIdEnum.Channel && ralvariaChannels.Contains(qs.NodeId)
                 select qs;
 
             // SCP rows and channel rows are removed in separate passes. The list passed in is

@@ -66,7 +66,7 @@ namespace TelmeVan.AccessUI
             {
                 // Only nodes in namespace 163 are considered, ordered by Node_ID ascending, so the
                 // last element is the highest ID in use. With no such nodes the first ID is 100.
-                results = dataContext.Nodes.Where(s => s.NameSpace_ID == 163).OrderBy(s1 => s1.Node_ID).Select(s2 => s2.Node_ID).ToList();
+                results = dataContext.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.IndicatorIcon).OrderBy(s1 => s1.Node_ID).Select(s2 => s2.Node_ID).ToList();
             }
             if (results.Count > 0)
             {

@@ -650,7 +650,7 @@ namespace TelmeVan.AccessUI
         {
             // Only nodes in namespace 5 get their object created here. Other nodes are checked
             // only if their object already exists.
-            if (linkNode.NamespaceId == 5 && linkNode.AccessObjectLink == null)
+            if (linkNode.NamespaceId == NameSpaceIdEnum.SCP && linkNode.AccessObjectLink == null)
             {
                 linkNode.AccessObjectLink = CreateAccessObject(linkNode);
             }

@@ -111,7 +111,7 @@ namespace TelmeVan.AccessUI
         // All namespace 178 nodes are read, with no parent filter, so every holiday is listed
         // whatever the site.
         List<short> holidayIds = db.Nodes.Where(
-          s => s.NameSpace_ID == 178).Select(s => s.Node_ID).
+          s => s.NameSpace_ID == NameSpaceIdEnum.NdeHoliday).Select(s => s.Node_ID).
           ToList();
 
         foreach (var id in holidayIds)

@@ -337,7 +337,7 @@ namespace TelmeVan.AccessUI
             {
                 // The permission check runs in memory after ToList, because it cannot be turned
                 // into SQL.
-                var ndeSiteNames = context.Nodes.Where(s => s.NameSpace_ID == 167).ToList().Where(s => GroupSecurity.UserHasObjectPermission((int)s.Node_ID, typeof(NdeSite).ToString(), AccessPermissionType.User)).Select(s => s.Name).ToList();
+                var ndeSiteNames = context.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.NdeSite).ToList().Where(s => GroupSecurity.UserHasObjectPermission((int)s.Node_ID, typeof(NdeSite).ToString(), AccessPermissionType.User)).Select(s => s.Name).ToList();
                 return ndeSiteNames;
             }
         }

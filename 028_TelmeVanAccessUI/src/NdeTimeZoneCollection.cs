@@ -88,7 +88,7 @@ namespace TelmeVan.AccessUI
 			using (var dataContext = new Premisys.PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 			{
 				// Reads every node in namespace 180, regardless of parent.
-				var nodes = (from s in dataContext.Nodes where (s.NameSpace_ID == 180) select s.Node_ID).ToList();
+				var nodes = (from s in dataContext.Nodes where (s.NameSpace_ID == NameSpaceIdEnum.NdeTimeZone) select s.Node_ID).ToList();
 				foreach (var node in nodes)
 				{
 					Add(new NdeTimeZone(node, this));

@@ -862,7 +862,7 @@ namespace TelmeVan.AccessUI
         {
             using ( var ctx = new PremisysDataContext( AppContext.One.Settings.SystemDBConnStr ) )
             {
-                if( ctx.Nodes.Any( s => s.NameSpace_ID == 164 && s.Parent_Node_ID == Node_ID ) )
+                if( ctx.Nodes.Any( s => s.NameSpace_ID == NameSpaceIdEnum.RalvariaReaderCollection && s.Parent_Node_ID == Node_ID ) )
                 {
                     return;
                 }

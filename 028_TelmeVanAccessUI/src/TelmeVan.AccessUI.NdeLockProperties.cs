@@ -348,11 +348,11 @@ namespace TelmeVan.AccessUI
 		{
 			// Only these namespace ids are treated as online locks. Every other lock keeps the
 			// offline layout.
-			if (_engageLock.NameSpaceID != 182 &&
-				_engageLock.NameSpaceID != 184 &&
-				_engageLock.NameSpaceID != 186 &&
-				_engageLock.NameSpaceID != 210 && 
-				_engageLock.NameSpaceID != 212)
+			if (_engageLock.NameSpaceID != NameSpaceIdEnum.LinkedNdeLock &&
+				_engageLock.NameSpaceID != NameSpaceIdEnum.LinkedSchlageControl &&
+				_engageLock.NameSpaceID != NameSpaceIdEnum.LinkedLELock &&
+				_engageLock.NameSpaceID != NameSpaceIdEnum.LinkedRmruLock && 
+				_engageLock.NameSpaceID != NameSpaceIdEnum.LinkedCteLock)
 			{
 				return; // Not an online lock
 			}
@@ -378,7 +378,7 @@ namespace TelmeVan.AccessUI
 
 			// Namespace 184 also loses the card format and holiday tabs and the battery, ADA,
 			// held-open, first-card and door-position controls.
-			if (_engageLock.NameSpaceID == 184)
+			if (_engageLock.NameSpaceID == NameSpaceIdEnum.LinkedSchlageControl)
 			{
 				_TabPageMain.Text = Resources.NdeLockProperties_ConfigureForOnlineLocks_Schlage_Control_Settings;
 
@@ -400,7 +400,7 @@ namespace TelmeVan.AccessUI
 
 		private void SetValuesForDeadbolts()
 		{
-			if (_engageLock.NameSpaceID == 184)
+			if (_engageLock.NameSpaceID == NameSpaceIdEnum.LinkedSchlageControl)
 			{
 				// This raises the designer maximum of 30 to 60 for namespace 184.
 				_numericRelockDelay.Maximum = MaxDeadboltRelockDelay;
@@ -2048,7 +2048,7 @@ namespace TelmeVan.AccessUI
 		{
 			using (var ctx = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
 			{
-				_ndeTimeZoneList = ctx.Nodes.Where(s => s.NameSpace_ID == 180)
+				_ndeTimeZoneList = ctx.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.NdeTimeZone)
 					.Select(s => new Tuple<short, string>(s.Node_ID, s.Name)).ToList()
 					.Where(s => GroupSecurity.UserHasObjectPermission(s.Item1, typeof(NdeTimeZone).ToString(), AccessPermissionType.View)).ToList();
 			}

@@ -192,7 +192,7 @@ namespace TelmeVan.AccessUI.Commands
                             // The node rows are materialised with ToList before filtering against
                             // floorNodes, so the Any over the in-memory list runs in LINQ to
                             // Objects rather than being translated to SQL.
-                            linkedRacksNodeIds = cxt.Nodes.Where(s => s.NameSpace_ID == 129 && s.Parent_NameSpace_ID != null && s.Parent_NameSpace_ID == 153).ToList()
+                            linkedRacksNodeIds = cxt.Nodes.Where(s => s.NameSpace_ID == NameSpaceIdEnum.ElevatorFloor && s.Parent_NameSpace_ID != null && s.Parent_NameSpace_ID == 153).ToList()
                                 .Where(s => floorNodes.Any(t => t == s.Node_ID)).Select(s => s.Parent_Node_ID).Distinct().ToList();
                         }
                         

@@ -172,8 +172,8 @@ namespace TelmeVan.AccessUI.CustomCommand
         /// </summary>
         public void ConfigureNdeDoorContextMenu(AccessBO door)
         {
-            var isOffline = door.NameSpaceID == 184;
-            var isRmruLock = door.NameSpaceID == 210;
+            var isOffline = door.NameSpaceID == NameSpaceIdEnum.LinkedSchlageControl;
+            var isRmruLock = door.NameSpaceID == NameSpaceIdEnum.LinkedRmruLock;
             var isRmruLocal = isRmruLock && ((EngageLock)door).Model == EngageModelHelper.EngageModel.RMRU_2_Local;
             // Must run before the unlock and lock items are added, because isRmruLock doors
             // relabel the same two items with the Dog and Undog texts. Every other configure
@@ -198,7 +198,7 @@ namespace TelmeVan.AccessUI.CustomCommand
 
             // Only NameSpaceID 212 adds the three aux items, and only after unlock and lock have
             // been added, so the aux items always appear below them.
-            if (door.NameSpaceID == 212)
+            if (door.NameSpaceID == NameSpaceIdEnum.LinkedCteLock)
             {
                 _contextMenuAuxMomentaryUnlock.Tag = CommandFactory.CreateCommand<EngageDoor.CommandEngageDoorAuxMomentaryUnlock>(_owner, door, _accessMethods);
                 _contextMenuStrip.Items.Add(_contextMenuAuxMomentaryUnlock);

@@ -260,7 +260,7 @@ namespace TelmeVan.AccessUI.OtherDialogs
 // ReSharper disable ConvertToLambdaExpression
 					from ng in db.NdeGateways
 					join n in db.Nodes on ng.Gateway_ID equals n.Node_ID
-					where n.NameSpace_ID == 172
+					where n.NameSpace_ID == NameSpaceIdEnum.Gateway
 					select new DataModel.GatewayInfo
 					{
 						NodeId = n.Node_ID,

@@ -46,7 +46,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
             using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
                 doorNodeId = dc.Nodes.Where(a => a.Name == doorName
-                                                 && a.NameSpace_ID == 70).Select(a => a.Node_ID).FirstOrDefault();
+                                                 && a.NameSpace_ID == NameSpaceIdEnum.Door).Select(a => a.Node_ID).FirstOrDefault();
             }
 
             var doorInfo = new Door(doorNodeId);
@@ -64,7 +64,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs
             using (var dc = new PremisysDataContext(AppContext.One.Settings.SystemDBConnStr))
             {
                 cabNodeId = dc.Nodes.Where(a => a.Name == doorName
-                                                 && a.NameSpace_ID == 152).Select(a => a.Node_ID).FirstOrDefault();
+                                                 && a.NameSpace_ID == NameSpaceIdEnum.Cabinet).Select(a => a.Node_ID).FirstOrDefault();
             }
 
             var cabInfo = new Objects.Cabinet(cabNodeId);

@@ -782,47 +782,47 @@ namespace TelmeVan.AccessUI.Security
                 // list, so such devices need no permission here.
                 if (device.NamespaceId != -1 && device.AcrId != -1)
                 {
-                    if ((device.NamespaceId == 170 && !GroupSecurity.UserHasObjectPermission(
+                    if ((device.NamespaceId == NameSpaceIdEnum.NdeLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(EngageLock).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 182 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.LinkedNdeLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(LinkedEngageLockNde).ToString(),
                             AccessPermissionType.View))||
-                        (device.NamespaceId == 183 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.UnlinkedNdeLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(UnlinkedEngageLockNde).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 184 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.LinkedSchlageControl && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(LinkedEngageLockSc).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 186 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.LinkedLELock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(LinkedEngageLockLe).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 185 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.UnlinkedSchlageControl && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(UnlinkedEngageLockSc).ToString(),
                             AccessPermissionType.View))||
-                        (device.NamespaceId == 187 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.UnlinkedLELock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(UnlinkedEngageLockLe).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 210 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.LinkedRmruLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(LinkedEngageLockRmru).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 211 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.UnlinkedRmruLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(UnlinkedEngageLockRmru).ToString(),
                             AccessPermissionType.View)) ||
-                        (device.NamespaceId == 212 && !GroupSecurity.UserHasObjectPermission(
+                        (device.NamespaceId == NameSpaceIdEnum.LinkedCteLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(LinkedEngageLockCte).ToString(),
                             AccessPermissionType.View)) ||
-                         (device.NamespaceId == 213 && !GroupSecurity.UserHasObjectPermission(
+                         (device.NamespaceId == NameSpaceIdEnum.UnlinkedCteLock && !GroupSecurity.UserHasObjectPermission(
                             device.AcrId,
                             typeof(UnlinkedEngageLockCte).ToString(),
                             AccessPermissionType.View)
@@ -1059,7 +1059,7 @@ namespace TelmeVan.AccessUI.Security
             foreach (Node node in nodes)
             {
                 //NameSpace id of 70 indicates a door.
-                if (node.NameSpace_ID == 70)
+                if (node.NameSpace_ID == NameSpaceIdEnum.Door)
                 {
                     permission &= GroupSecurity.UserHasObjectPermission(
                         node.Node_ID,

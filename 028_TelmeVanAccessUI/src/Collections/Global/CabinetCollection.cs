@@ -383,7 +383,7 @@ namespace TelmeVan.AccessUI.Collections.Global
 			List<LinkNode> nodes = LinkNode.GetObjects(Link);
 
 			// Only cabinet nodes are kept from the linked objects.
-			List<LinkNode> retreived = nodes.Where(m => m.NamespaceId == 152).ToList();
+			List<LinkNode> retreived = nodes.Where(m => m.NamespaceId == NameSpaceIdEnum.Cabinet).ToList();
 
 			Link.Children.AddRange(retreived);
 			retreived.ForEach(childlinknode =>

@@ -265,9 +265,9 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
         {
             if (e.ColumnIndex == _columnMode.Index && e.RowIndex >= 0)
             {
-                if (((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == 182 ||
-                    ((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == 186 ||
-                    ((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == 212)
+                if (((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == NameSpaceIdEnum.LinkedNdeLock ||
+                    ((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == NameSpaceIdEnum.LinkedLELock ||
+                    ((BuildingDoorModel) _dataGridViewDoors.Rows[e.RowIndex].DataBoundItem).NamespaceId == NameSpaceIdEnum.LinkedCteLock)
                 {
                     e.Paint(e.CellBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border | DataGridViewPaintParts.Focus | DataGridViewPaintParts.SelectionBackground);
                     e.Handled = true;

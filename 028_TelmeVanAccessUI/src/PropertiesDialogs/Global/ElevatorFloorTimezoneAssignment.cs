@@ -236,7 +236,7 @@ namespace TelmeVan.AccessUI.PropertiesDialogs.Global
                         if (floor != null)
                         {
                             var nodeInfo = db.Nodes.FirstOrDefault(s => s.Node_ID == floor.Node_ID
-                                                                     && s.NameSpace_ID == 129);
+                                                                     && s.NameSpace_ID == NameSpaceIdEnum.ElevatorFloor);
                             if(nodeInfo != null)
                             {
                                 if(isCabinetElevator)

@@ -97,7 +97,7 @@ namespace TelmeVan.AccessUI.Wpf.DeleteTimeZone
             {
                 // A node with namespace id 69 is read as a DoorCollection, and its children are
                 // not searched further. Any other node is searched recursively.
-                if (linkNode.NamespaceId == 69)
+                if (linkNode.NamespaceId == NameSpaceIdEnum.DoorCollection)
                 {
                     if (linkNode.AccessCollectionLink == null)
                     {

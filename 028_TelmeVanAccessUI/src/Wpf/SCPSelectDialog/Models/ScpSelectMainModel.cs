@@ -174,7 +174,7 @@ namespace TelmeVan.AccessUI.Wpf.SCPSelectDialog.Models
 				}
 				List<Int16> cabinetIds = (from s in dbContext.Nodes
 										  where s.Parent_NameSpace_ID > 151 && s.Parent_NameSpace_ID < 162 && s.Parent_Node_ID != null && s.Parent_Node_ID > -1
-										  where s.NameSpace_ID == 72 && acrIds.Contains(s.Node_ID)
+										  where s.NameSpace_ID == NameSpaceIdEnum.Elevator && acrIds.Contains(s.Node_ID)
 										  select s.Node_ID).Distinct().ToList();
 				List<Int16?> scpIds = acrsList.Where(a => cabinetIds.Contains(a.ACR_ID)).Select(s => s.SCP_ID).Distinct().ToList();
 				List<AccessControlReader> demoReaders =
