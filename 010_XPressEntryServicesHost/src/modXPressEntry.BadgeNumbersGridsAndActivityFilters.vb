@@ -127,7 +127,7 @@ Public Module modXpressEntry
         'Determine the last badge number that has a number in it.
         If g_iConnType = modDatabase.DB_TYPES.SQLServer Then
             'Special case for SQL Server where Badge numbers fields are defined as text but actually contain a sortable numeric sequence.
-            drs = modDatabase.GetDataRowsBySQL("SELECT badge_no from badges where (ISNUMERIC(badge_no) = 1) AND badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC LIMIT 1", conn, trans, "", -1)
+            drs = modDatabase.GetDataRowsBySQL("SELECT TOP 1 badge_no from badges where (ISNUMERIC(badge_no) = 1) AND badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC", conn, trans, "", -1)
         Else
             'Non SQL Server: SQLite...etc
             drs = modDatabase.GetDataRowsBySQL("SELECT badge_no from badges where badge_no Is Not NULL And deleted_at Is null order by CAST(badge_no AS INTEGER) DESC LIMIT 1", conn, trans, "", -1)
