@@ -272,7 +272,7 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 
 			if (falPassport.ID == 0 && falPassport.Name != "")
 			{
-				falPassport.ID = FloorAccessGroup.GetFagIdByName(falPassport.Name);
+				falPassport.ID = FloorAccessGroup.GetFalIdByName(falPassport.SiteID, falPassport.Name);
 				if (falPassport.ID == 0) return null;
 			}
 
