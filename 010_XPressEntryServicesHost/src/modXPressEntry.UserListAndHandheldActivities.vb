@@ -421,8 +421,9 @@ Partial Public Module modXpressEntry
                 Dim Params As New List(Of DbParameter)
                 Params.Add(NewDbParameter("notes", DbType.String, If(sNotes, ""), -1))
                 Params.Add(NewDbParameter("timestamp", DbType.String, sUnixTimeStamp, -1))
+                Params.Add(NewDbParameter("weight", DbType.Double, dblWeight, -1))
                 sSQL = "INSERT INTO item_activities (item_id,zone_id,user_id,timestamp,quantity,weight,notes,operator_id,item_activity_type_id,created_at,updated_at) " & _
-                       "VALUES (" & iItemID & "," & iZoneID & "," & iUserID & ",@timestamp," & iQuantity & "," & dblWeight & ",@notes," & iOperatorID & "," & iItemActivityTypeID & "," & sNow & "," & sNow & ");"
+                       "VALUES (" & iItemID & "," & iZoneID & "," & iUserID & ",@timestamp," & iQuantity & ",@weight,@notes," & iOperatorID & "," & iItemActivityTypeID & "," & sNow & "," & sNow & ");"
 
                 If ExecuteNonQuery(sSQL, Params, sErr, conn, trans) > 0 Then
                     bDataValid = True

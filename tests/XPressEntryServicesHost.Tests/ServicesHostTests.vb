@@ -90,6 +90,20 @@ Public Class ServicesHostTests
         Assert.False(CBool(Scalar("SELECT success FROM reader_activities WHERE user_id = @p0 AND badge_no = @p1", m_iUserID, "1001")))
     End Sub
 
+    ''' <summary>A handheld's item movement with a fractional weight, saved where the decimal separator is a comma; the schema has no item table, so the test makes it.</summary>
+    <Fact>
+    Public Sub SaveItemActivity_KeepsAFractionalWeightUnderACommaDecimalSeparator()
+        ExecuteNonQuery("CREATE TABLE item_activities (id INTEGER PRIMARY KEY AUTOINCREMENT, item_id INTEGER, zone_id INTEGER, user_id INTEGER, timestamp TEXT, quantity INTEGER, weight REAL, notes TEXT, operator_id INTEGER, item_activity_type_id INTEGER, created_at TEXT, updated_at TEXT)", Nothing, "")
+        Dim ciOld = Threading.Thread.CurrentThread.CurrentCulture, sErr As String = ""
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(SaveItemActivity(7, m_iBuildingID, m_iUserID, "2024-05-01 10:00:00", 3, 2.5, "", m_iUserID, 1, False, Nothing, Nothing, sErr), sErr)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciOld
+        End Try
+        Assert.Equal(2.5, CDbl(Scalar("SELECT weight FROM item_activities WHERE item_id = @p0", 7)))
+    End Sub
+
     <Fact>
     Public Sub CsvFeeds_ListZonesOccupantsAndReaderProfiles()
         SaveEntry(m_iOutsideID, m_iBuildingID, DateTime.UtcNow)
