@@ -78,7 +78,9 @@ namespace TelmeVan.AccessUI.Controls
             // The DataSource is cleared before rebinding, so items from an earlier binding do not
             // remain.
             _ComboBoxLookup.DataSource = null;
-            LookupTable.SetLookupTableToCombobox(_ComboBoxLookup, LookupTable.AreaSetCommand);
+            _ComboBoxLookup.DisplayMember = displayMember;
+            _ComboBoxLookup.ValueMember = valueMember;
+            _ComboBoxLookup.DataSource = Lookup.GetDataTableLookup(storedProcedure).DefaultView;
         }
 
         public void InitializeControl(string storedProcedure,
