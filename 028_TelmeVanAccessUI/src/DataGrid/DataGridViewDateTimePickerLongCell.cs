@@ -105,8 +105,10 @@ namespace TelmeVan.AccessUI.DataGrid
                 var ctl = DataGridView.EditingControl as DataGridViewDateTimeLongControl;                
                 if (DataGridView.Columns[ColumnIndex].Name == CELL_DEACTIVATION_DATE_COLUMN)
                 {
-                    ctl.MinDate = minDate;
+                    // The grid reuses the picker, so the maximum is widened first: a minimum above
+                    // another row's maximum would be refused.
                     ctl.MaxDate = maxDate;
+                    ctl.MinDate = minDate;
                     // A value below the minimum is raised to it. Only the minimum is checked here,
                     // because for this column only the minimum is taken from the card.
                     var value = DateTime.Parse(Value.ToString(), System.Globalization.DateTimeFormatInfo.CurrentInfo);
