@@ -183,9 +183,9 @@ namespace TelmeVan.AccessUI.PropertiesDialogs     {    public partial class Card
                   if (_card.DeactivationDate == DateTime.MinValue)
                   {
                     // With the Design product, the card's deactivation is edited through the
-                    // Design picker. The regular picker is only given a value inside the Design
-                    // picker's range and is then disabled.
-                    _dateTimePickerDeactivationDate.Value = (rightNow > _dateTimePickerDesignDeactivationDate.MinDate) ? rightNow : _dateTimePickerDesignDeactivationDate.MinDate;
+                    // Design picker. The regular picker is only given a value inside its own
+                    // range (its MinDate is the activation date set above) and is then disabled.
+                    _dateTimePickerDeactivationDate.Value = (rightNow > _dateTimePickerDeactivationDate.MinDate) ? rightNow : _dateTimePickerDeactivationDate.MinDate;
                     _dateTimePickerDeactivationDate.Enabled = false;
                   }
                   else
