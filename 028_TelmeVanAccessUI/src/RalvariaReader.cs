@@ -57,20 +57,21 @@ namespace TelmeVan.AccessUI
         }
 
         /// <summary>
-        /// Constructor for the ACR object. Sets the AccessControlReaderId,ScpId,ReaderConfiguration, PairedAcrId, ReaderId, Anti-Passback values
+        /// Constructor for the ACR object. Sets the AccessControlReaderId,ScpId,MercuryIndex,ReaderConfiguration, PairedAcrId, ReaderId, Anti-Passback values
         /// </summary>
         /// <param name="databaseId"></param>
         /// <param name="scpId"></param>
+        /// <param name="mercuryIndex"></param>
         /// <param name="readerConfigurationId"></param>
         /// <param name="pairedAcrId"></param>
         /// <param name="readerId"></param>
         /// <param name="antiPassbackAreaInId"></param>
         /// <param name="antiPassbackAreaToId"></param>
         /// <param name="parent"></param>
-        public RalvariaReader(int databaseId, int scpId,
+        public RalvariaReader(int databaseId, int scpId, int mercuryIndex,
                             int readerConfigurationId, int pairedAcrId, int readerId,
                             int antiPassbackAreaInId, int antiPassbackAreaToId, object parent)
-            : base(databaseId, scpId, databaseId, readerConfigurationId, pairedAcrId, -1,
+            : base(databaseId, scpId, mercuryIndex, readerConfigurationId, pairedAcrId, -1,
             readerId, -1, -1, -1, -1,
             -1, -1, -1, -1,
             -1, -1, -1, -1,

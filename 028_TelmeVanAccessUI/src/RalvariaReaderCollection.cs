@@ -54,8 +54,8 @@ namespace TelmeVan.AccessUI
 		}
 
 		/// <summary>
-		/// Only the ID, SCP, configuration, pairing, reader and antipassback area values reach the
-		/// reader; the strike, door, REX and mode arguments are dropped.
+		/// Only the ID, SCP, Mercury index, configuration, pairing, reader and antipassback area values
+		/// reach the reader; the strike, door, REX and mode arguments are dropped.
 		/// </summary>
 		protected override ACR CreateAcrObject(int databaseId, int scpId, int mercuryIndex, int readerConfigurationId, int pairedAcrId, int readerSioId,
 			int readerId, int strikeSioId, int strikeOutputId, int strikeMinimumTime, int strikeMaximumTime, int strikeModeId, int doorSioId, int doorInputId, int doorHoldOpenTime,
@@ -65,7 +65,7 @@ namespace TelmeVan.AccessUI
 			int readerFlags, object parent)
 		{
 			return new RalvariaReader(
-				databaseId, scpId, readerConfigurationId, pairedAcrId, readerId, antiPassbackAreaInId, antiPassbackAreaToId, parent);
+				databaseId, scpId, mercuryIndex, readerConfigurationId, pairedAcrId, readerId, antiPassbackAreaInId, antiPassbackAreaToId, parent);
 		}
 
 		/// <summary>
