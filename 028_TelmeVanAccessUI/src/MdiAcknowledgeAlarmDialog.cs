@@ -240,14 +240,9 @@ namespace TelmeVan.AccessUI
             Application.DoEvents();
 
             var message = string.Empty;
-            // The action ids are fetched once, for the plugin shown first, and kept for the life
-            // of the dialog. Later selections of other plugins reuse these ids. So message is
-            // filled by this call only on the first pass, and otherwise only by
-            // ExecuteActionClientSide.
-            if (_actionIds == null)
-            {
-                _actionIds = PluginManager.PluginManager.Instance.GetAcknowledgeAlarmActionsIds(plugin.NameSpaceID, ref message);
-            }
+            // The action ids are fetched for each plugin shown, as each plugin's namespace runs
+            // its own actions. So message is filled by this call, or by ExecuteActionClientSide.
+            _actionIds = PluginManager.PluginManager.Instance.GetAcknowledgeAlarmActionsIds(plugin.NameSpaceID, ref message);
 
             ClientActionWindow clientAction;
 
