@@ -22,6 +22,9 @@ namespace TelmeVanApiServer
 
 		[OperationContract(Action = "http://tempuri.org/IQueryAPI/StatusRequest_Door", ReplyAction = "http://tempuri.org/IQueryAPI/StatusRequest_DoorResponse")]
 		bool StatusRequest_Door(string authUserName, string password, short namespaceId, short nodeId);
+
+		[OperationContract(Action = "http://tempuri.org/IQueryAPI/StatusRequest_Controller", ReplyAction = "http://tempuri.org/IQueryAPI/StatusRequest_ControllerResponse")]
+		bool StatusRequest_Controller(string authUserName, string password, short namespaceId, short nodeId);
 	}
 
 	[ServiceContract]

@@ -3,7 +3,8 @@
 // binding Mono's WCF serves), one port each, at the paths ServiceUrlHelper builds. Users are the
 // SysUser rows of the PremiSys data context (the in-memory one here), checked with 026's
 // PasswordUtility; reads come from that context through 026/029; actions are kept, not carried
-// out; a door status request sends the door's status, as last set, to every StatusAPI subscriber.
+// out; a door or controller status request sends the node's status, as last set, to every StatusAPI
+// subscriber.
 // Run: mono TelmeVanApiServer.exe <queryPort> <actionPort> <statusPort> [user:password ...]
 using System;
 using System.Collections.Generic;
@@ -127,6 +128,11 @@ namespace TelmeVanApiServer
 				}
 			}
 			return true;
+		}
+
+		public bool StatusRequest_Controller(string authUserName, string password, short namespaceId, short nodeId)
+		{
+			return StatusRequest_Door(authUserName, password, namespaceId, nodeId);
 		}
 
 		public void ExecuteAction_MomentaryUnlock(string authUserName, string password, short nameSpaceId, short nodeId, short floorNumber, short strikeTime, short heldOpenTime, short preAlarmTime, string deviceName)

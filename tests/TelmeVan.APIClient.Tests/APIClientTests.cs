@@ -138,10 +138,21 @@ namespace TelmeVan.APIClient.Tests
         }
 
         [Fact]
-        public void ASubscriptionReceivesTheRequestedDoorStatusDecoded()
+        public void ASubscriptionReceivesTheRequestedDoorAndControllerStatusDecoded()
         {
             var door = Node(NameSpaceIdEnum.Door, 5, "Front door");
             SetDoorStatus(_server, door);
+            // The controller's transaction buffer: size, oldest, last reported, last logged; its reporting disabled.
+            var controller = Node(NameSpaceIdEnum.SCP, 4, "Panel");
+            _server.SetStatus(new StandIn.StatusEventArgs
+            {
+                MessageType = StatusMessageType.ControllerTransaction,
+                Node = new[] { controller },
+                ShortStatusAttribs = new short[] { 1 },
+                IntStatusAttribs = new[] { 1000, 3, 7, 9 },
+                StringStatusAttribs = new string[0],
+                BooleanStatusAttribs = new bool[0],
+            });
             var received = new List<StatusBase>();
             var arrived = new ManualResetEventSlim();
             StatusCallbackEventHandler handler = e => { lock (received) received.Add(e.Status); arrived.Set(); };
@@ -151,13 +162,17 @@ namespace TelmeVan.APIClient.Tests
                 StatusService.Instance.Subscribe("api", "secret");
                 Assert.True(StatusService.Instance.RequestDoorStatus("api", "secret", door));
                 Assert.True(arrived.Wait(TimeSpan.FromSeconds(20)));
+                arrived.Reset();
+                Assert.True(StatusService.Instance.RequestControllerStatus("api", "secret", controller));
+                Assert.True(arrived.Wait(TimeSpan.FromSeconds(20)));
             }
             finally
             {
                 StatusService.Instance.StatusReceived -= handler;
             }
 
-            var status = Assert.IsType<DoorStatus>(Assert.Single(received));
+            Assert.Equal(2, received.Count);
+            var status = Assert.IsType<DoorStatus>(received[0]);
             Assert.Equal((short)5, status.Id);
             Assert.Equal(NameSpaceIdEnum.Door, status.NamespaceId);
             Assert.Equal(ReaderModeType.Card, status.Mode);
@@ -168,6 +183,10 @@ namespace TelmeVan.APIClient.Tests
             Assert.Equal("LedMode2", status.LedMode);
             Assert.Equal((short)0x21, status.Flags.Value);
             Assert.True(status.AltReaderStatus.IsOffline);
+            var transactions = Assert.IsType<ControllerTransactionStatus>(received[1]);
+            Assert.Equal(NameSpaceIdEnum.SCP, transactions.NamespaceId);
+            Assert.Equal(1000, transactions.TransactionBufferSize);
+            Assert.True(transactions.IsTransactionReportingDisabled);
         }
     }
 

@@ -45,8 +45,7 @@ public sealed class ControllerTransactionStatus : StatusBase
         this.Oldest = intStatusAttributes[1];
         this.LastReported = intStatusAttributes[2];
         this.LastLogged = intStatusAttributes[3];
-        // True when the passed value is zero, so any nonzero value means reporting is not
-        // disabled.
-        this.IsTransactionReportingDisabled = disabled == 0;
+        // True when the passed value is nonzero: the controller's flag that reporting is disabled.
+        this.IsTransactionReportingDisabled = disabled != 0;
     }
 }
