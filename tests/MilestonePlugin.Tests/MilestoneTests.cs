@@ -59,6 +59,18 @@ namespace MilestonePlugin.Tests
         }
 
         [Fact]
+        public void Stored_camera_configuration_that_does_not_parse_is_refused_with_the_reason()
+        {
+            var stored = new CameraModel { Server = ServerModel.Parse(ServerXml().Root) }.ToXmlDocument();
+            stored.Root.Element(CameraModel.XML_ISPTZ).Value = "yes";
+
+            var refused = Assert.Throws<ArgumentException>(() => new CameraConfigViewModel(stored, true));
+
+            CameraModel.Validate(stored.Root, out string reason);
+            Assert.StartsWith(reason, refused.Message);
+        }
+
+        [Fact]
         public void Action_xml_of_goto_preset_and_video_clip_reads_back()
         {
             var clipTime = new DateTime(2026, 3, 1, 12, 30, 15, DateTimeKind.Utc);

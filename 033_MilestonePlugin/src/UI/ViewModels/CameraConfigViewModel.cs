@@ -22,12 +22,16 @@ namespace MilestonePlugin.UI.ViewModels
             if (cameraXml != null)
             {
                 string errormessage;
-                // Only a root that passes CameraModel.Validate is parsed. The video control view
-                // model is created in either case, with whatever _cameraModel holds.
+                // Only a root that passes CameraModel.Validate is parsed; one that fails throws with
+                // the validation's message, as no camera model can be made from it.
                 if (CameraModel.Validate(cameraXml.Root, out errormessage))
                 {
                     _cameraModel = CameraModel.Parse(cameraXml);
                     _cameraModel.IsInTrialMode = isInTrialMode;
+                }
+                else
+                {
+                    throw new ArgumentException(errormessage, "cameraXml");
                 }
                 _videoControlViewModel = new VideoControlViewModel(_cameraModel);
                 // Relays PTZ changes so that bindings on this view model refresh IsPTZEnabled.
