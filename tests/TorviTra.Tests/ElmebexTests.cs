@@ -168,6 +168,23 @@ namespace TorviTra.Tests
         }
 
         [Fact]
+        public void Go_to_preset_moves_the_camera_to_the_given_preset_not_the_selected_one()
+        {
+            CameraModel camera = _fixture.Camera("cam-1");
+            using (var ptz = new CameraPtz(camera))
+            {
+                Assert.True(ptz.GotoPreset("1"));
+                var presets = new GotoPresetViewModel(new VideoControlViewModel(camera) { PtzWrapper = ptz });
+                Assert.Equal("1", presets.SelectedPreset.Id);
+
+                presets.GotoPresetCommand.Execute("2");
+                WaitFor(() => _fixture.Server.Cameras[0].CurrentPresetId == "2");
+            }
+
+            Assert.Equal("2", _fixture.Server.Cameras[0].CurrentPresetId);
+        }
+
+        [Fact]
         public void Go_to_preset_on_an_unreachable_server_reports_that_the_camera_did_not_move()
         {
             CameraModel camera = _fixture.Camera("cam-1");

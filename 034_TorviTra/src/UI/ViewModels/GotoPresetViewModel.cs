@@ -112,9 +112,8 @@ namespace TorviTra.UI.ViewModels
 
         private void SelectPresetWorker_DoWork(object sender, DoWorkEventArgs e)
         {
-            // Moves to the currently selected PresetId; the command argument passed to the worker
-            // is not read.
-            _cameraPtz.GotoPreset(PresetId);
+            // Moves to the preset id that the command passed to the worker.
+            _cameraPtz.GotoPreset((string)e.Argument);
         }
     }
 }
