@@ -107,6 +107,13 @@ namespace VideoOS.Platform
                 _receivers.Add(new KeyValuePair<MessageIdFilter, MessageReceiver>(filter, receiver));
             return receiver;
         }
+
+        /// <summary>Removes the receiver whose handle RegisterReceiver gave.</summary>
+        public void UnRegisterReceiver(object receiver)
+        {
+            lock (_receivers)
+                _receivers.RemoveAll(r => ReferenceEquals(r.Value, receiver));
+        }
     }
 }
 

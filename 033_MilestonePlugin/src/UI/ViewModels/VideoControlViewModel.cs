@@ -282,6 +282,9 @@ namespace MilestonePlugin.UI.ViewModels
                 {
                     _replayVideoBackgroundWorker.Dispose();
                 }
+                // Replay unregisters its playback receivers.
+                if (_videoStrategy is IDisposable)
+                { ((IDisposable)_videoStrategy).Dispose(); }
             }
         }
 

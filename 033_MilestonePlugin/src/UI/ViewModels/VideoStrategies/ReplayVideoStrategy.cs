@@ -9,8 +9,11 @@ namespace MilestonePlugin.UI.ViewModels.VideoStrategies
     /// Plays recorded video between ReplayBeginTime and ReplayEndTime and sends PlayStop whenever
     /// the reported playback time leaves that window.
     /// </summary>
-    public class ReplayVideoStrategy : VideoStrategyBase
+    public class ReplayVideoStrategy : VideoStrategyBase, IDisposable
     {
+        // Handles of the playback receivers, unregistered when the video control is disposed.
+        object _playbackTimeReceiver, _playbackIndicationReceiver;
+
         public ReplayVideoStrategy(CameraModel model, VideoControlViewModel viewModel) : base(model, viewModel)
         {
         }
@@ -48,10 +51,19 @@ namespace MilestonePlugin.UI.ViewModels.VideoStrategies
             else
             {
                 ViewModel.IsVisible = true;
-                EnvironmentManager.Instance.RegisterReceiver(new MessageReceiver(PlaybackTimeChangedHandler), new MessageIdFilter("SmartClient.PlaybackCurrentTimeIndication"));
-                EnvironmentManager.Instance.RegisterReceiver(new MessageReceiver(PlaybackIndicationHandler), new MessageIdFilter("SmartClient.PlaybackIndication"));
+                _playbackTimeReceiver = EnvironmentManager.Instance.RegisterReceiver(new MessageReceiver(PlaybackTimeChangedHandler), new MessageIdFilter("SmartClient.PlaybackCurrentTimeIndication"));
+                _playbackIndicationReceiver = EnvironmentManager.Instance.RegisterReceiver(new MessageReceiver(PlaybackIndicationHandler), new MessageIdFilter("SmartClient.PlaybackIndication"));
             }
             MilestoneVideo.Log.Info("VideoStrategyBase.PlayVideoBackgroundWorker_RunWorkerCompleted. Model.DeviceID=" + Model.DeviceId);
+        }
+
+        public void Dispose()
+        {
+            if (_playbackTimeReceiver != null)
+            {
+                EnvironmentManager.Instance.UnRegisterReceiver(_playbackTimeReceiver);
+                EnvironmentManager.Instance.UnRegisterReceiver(_playbackIndicationReceiver);
+            }
         }
 
         /// <summary>
