@@ -151,11 +151,11 @@ Partial Public Class frmMain
                         ' is not advanced here.
                         dtZonesSub.RemoveAt(iZoneIndex)
                     End If
-                    If iZoneIndex >= dtZonesSub.Count - 1 Then iZoneIndex = 0
                 Else
                     ' Outside sub-zones are dropped without being placed in the tree.
                     dtZonesSub.RemoveAt(iZoneIndex)
                 End If
+                If iZoneIndex >= dtZonesSub.Count Then iZoneIndex = 0
             Loop
 
 
