@@ -128,13 +128,14 @@ namespace Solrovia.GMS_API.Web2GMS
             catch (Exception e) { }
 
             //rename file into cmdfile with a prefix name
+            int tries = 0;
             while (true)
             {
                 // The rename is the step that publishes the finished command under its final name.
-                // It is retried every 100 ms with no limit, so a move that keeps failing (missing
-                // folder, lost share) blocks the calling thread forever.
+                // It is retried every 100 ms for up to ten seconds; a move that still fails (missing
+                // folder, lost share) throws to the caller.
                 try { System.IO.File.Move(cmdFile, newCmdFilename.ToString()); break; }
-                catch (Exception e) { System.Threading.Thread.Sleep( 100 ); }
+                catch (Exception e) when (++tries < 100) { System.Threading.Thread.Sleep( 100 ); }
             }
         }
         

@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Threading.Tasks;
 using Solrovia.GMS_API.AccessControl;
 using Solrovia.GMS_API.AccessControl.AccessCard;
 using Solrovia.GMS_API.AccessControl.Cardholder;
@@ -146,6 +147,23 @@ namespace Solrovia.GMS_API.Tests
 			Assert.True(gate.SetMetrics("SiteMode", "3/1", "Night"));
 			Assert.Equal("Night", gate.GetMetrics("SiteMode", "3/1"));
 			Assert.Equal("Night", SiteOperationsManager.GetSiteMode(new SiteRef(3, 1)));
+		}
+
+		/// <summary>A command whose final file name in the share's command folder is taken by a folder.</summary>
+		private sealed class BlockedCommand : WebToGms_NoActionEventCmd
+		{
+			public BlockedCommand() : base(7, "1", 5)
+			{
+				Directory.CreateDirectory(Path.Combine(Share.PathOf("WEB_INTERFACE", "Web2GMS"), "Web2GmsCmd_7_" + m_timestamp + ".xml"));
+			}
+		}
+
+		[Fact]
+		public void ACommandFileThatCannotBeMovedIntoPlaceFailsInsteadOfRetryingForever()
+		{
+			Task write = Task.Run(() => new BlockedCommand().WriteToFile());
+			Assert.Equal(0, Task.WaitAny(new Task[] { write }, 30000));
+			Assert.IsAssignableFrom<IOException>(write.Exception.InnerException);
 		}
 
 		[Fact]
