@@ -535,9 +535,7 @@ Partial Public Module modXpressEntry
                 '   this scan has already been performed
                 Dim lstParams As New List(Of DbParameter)
                 lstParams.Add(NewDbParameter("timestamp", DbType.String, sUnixTimeStamp, -1))
-                ' This check compares the device timestamp with created_at, the column the insert
-                ' below fills with server time.
-                If DoRecordsExist("SELECT id FROM reader_activities WHERE (created_at = @timestamp) AND (user_id=" & iUserID & ") LIMIT 1", lstParams, conn, trans, "") Then
+                If DoRecordsExist("SELECT id FROM reader_activities WHERE (logged_in_at = @timestamp) AND (user_id=" & iUserID & ") LIMIT 1", lstParams, conn, trans, "") Then
                     sErr = "Duplicate entry....drop it, but return success"
                     Exit Try
 

@@ -84,9 +84,13 @@ Public Class ServicesHostTests
     End Sub
 
     <Fact>
-    Public Sub SaveInvalidLoginActivity_KeepsTheRefusedLoginWithItsBadge()
+    Public Sub SaveInvalidLoginActivity_KeepsTheRefusedLoginWithItsBadgeOnce()
         Dim sErr As String = ""
-        Assert.True(SaveInvalidLoginActivity("1001", m_iUserID, m_iReaderID, m_iDoorID, DateTime.UtcNow.ToString("yyyy-MM-dd HH:mm:ss"), Nothing, Nothing, sErr), sErr)
+        ' The reader sends the same scan, with its own timestamp, twice.
+        For i = 1 To 2
+            Assert.True(SaveInvalidLoginActivity("1001", m_iUserID, m_iReaderID, m_iDoorID, "2024-05-01 10:00:00", Nothing, Nothing, sErr), sErr)
+        Next
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM reader_activities WHERE user_id = @p0", m_iUserID)))
         Assert.False(CBool(Scalar("SELECT success FROM reader_activities WHERE user_id = @p0 AND badge_no = @p1", m_iUserID, "1001")))
     End Sub
 
