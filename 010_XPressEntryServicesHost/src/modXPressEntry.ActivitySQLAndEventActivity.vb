@@ -152,7 +152,8 @@ Partial Public Module modXpressEntry
                 " LEFT JOIN doors door ON ba.door_id=door.id " &
                 " LEFT JOIN companies c ON u.company_id=c.id " &
                 IIf(Len(sWhere) = 0, "WHERE", sWhere & "AND") & " ba.deleted_at IS NULL AND" &
-                " ba.timestamp >= CAST('" & dMoreRecentThan.ToUniversalTime.ToString("yyyy-MM-dd HH:mm:ss") & "' AS DATETIME)"
+                " ba.timestamp >= CAST('" & dMoreRecentThan.ToUniversalTime.ToString("yyyy-MM-dd HH:mm:ss") & "' AS DATETIME)" &
+                " ORDER BY ba.timestamp DESC"
         End If
 
         ' Any other connection type returns an empty string.

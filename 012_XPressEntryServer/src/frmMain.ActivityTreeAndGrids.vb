@@ -410,8 +410,7 @@ Partial Public Class frmMain
             iInitialRows = dgv.Rows.Count
             Call StoreDataGridScrollPosition(dgv)
 
-            ' The SQLite SQL sorts and limits its UNION itself; the other SQL gets ORDER BY appended.
-            cmd = NewDbCommand(GetActivitySQLForMainView(CreateWhereSQLForFilteredAct(tnSelectedNode, sFilterText), dMoreRecentThan, iRecordLimit) & If(g_iConnType = DB_TYPES.SQLITE, "", " ORDER BY ba.timestamp DESC "), conn)
+            cmd = NewDbCommand(GetActivitySQLForMainView(CreateWhereSQLForFilteredAct(tnSelectedNode, sFilterText), dMoreRecentThan, iRecordLimit), conn)
             rdr = cmd.ExecuteReader()
 
             dgv.Rows.Clear()
