@@ -272,7 +272,8 @@ namespace Solrovia.GMS_API.APIClient.AccessControl
 
 			if (falPassport.ID == 0 && falPassport.Name != "")
 			{
-				falPassport.ID = FloorAccessGroup.GetFalIdByName(falPassport.SiteID, falPassport.Name);
+				foreach (FloorAccess.FAL level in FloorAccessGroup.GetListOfFalPassportsBySiteID(falPassport.SiteID))
+					if (string.Equals(level.Name, falPassport.Name, StringComparison.OrdinalIgnoreCase)) { falPassport.ID = level.ID; break; }
 				if (falPassport.ID == 0) return null;
 			}
 

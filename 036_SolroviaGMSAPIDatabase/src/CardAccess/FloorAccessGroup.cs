@@ -112,24 +112,6 @@ namespace Solrovia.GMS_API.Database.CardAccess
   }
 
   /// <summary>
-  /// Returns the number of the site's floor access level of this name; 0 means not found or error.
-  /// </summary>
-  public static int GetFalIdByName(short siteno, string falName)
-  {
-    int falId = 0;
-    try
-    {
-      object scalar = SqlDataAccess.ExecuteScalar(CommandType.Text, "select falno from flooraccesslevel where siteno=@siteno and Name=@name", new SqlParameter("@siteno", siteno), new SqlParameter("@name", (object) falName ?? string.Empty));
-      if (scalar != null)
-        falId = Convert.ToInt32(scalar);
-    }
-    catch
-    {
-    }
-    return falId;
-  }
-
-  /// <summary>
   /// Lists the floor group and time zone pairs of one access level. The left joins keep a pair even
   /// when its group name or time-zone name is missing; the missing name then becomes an empty
   /// string.
