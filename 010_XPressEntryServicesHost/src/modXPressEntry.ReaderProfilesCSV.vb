@@ -61,8 +61,9 @@ Partial Public Module modXpressEntry
         ' and iNumRecords is 0.
         If readerProfiles IsNot Nothing Then
             ' Values are appended raw, with no quoting or escaping. Any column whose text can hold
-            ' a comma or line break must go through Base64ForReaderProfile, as the SQL, message
-            ' and JSON columns do. This header and the appends below must list the same columns in
+            ' a comma or line break must go through Base64ForReaderProfile, as the SQL,
+            ' verification message and JSON columns do, or TextForReaderProfile, as the names and
+            ' the other messages do. This header and the appends below must list the same columns in
             ' the same order. Adding, removing or moving one field in only one place shifts every
             ' later column for the reader.
             Dim sCols As String = "id,name,allow_user_set_manway,set_manway_from_tags,inactivity_time,data_update_freq,data_update_freq_dbl,startup_mode,check_wireless,check_power_status," &
@@ -99,7 +100,7 @@ Partial Public Module modXpressEntry
                 ' Every field up to deleted_at ends with a comma. A column added to the header
                 ' must be appended here at the matching position.
                 sb.Append(r("id") & ",")
-                sb.Append(r("name") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("name"), "")) & ",")
                 sb.Append(r("allow_user_set_manway") & ",")
                 sb.Append(r("set_manway_from_tags") & ",")
                 sb.Append(r("inactivity_time") & ",")
@@ -290,13 +291,13 @@ Partial Public Module modXpressEntry
                 sb.Append(FormatDoubleForReaderProfile(r("rfid_same_side_entry_check_under")) & ",")
                 sb.Append(FormatDoubleForReaderProfile(r("rfid_outside_scans_to_average_for_same_side")) & ",")
                 sb.Append(NullToInteger(r("event_duration_hours"), -1) & ",")
-                sb.Append(NullToString(r("event_error_message"), "") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("event_error_message"), "")) & ",")
                 sb.Append(NullToBoolean(r("require_scan_for_badges")) & ",")
                 sb.Append(NullToString(r("culture_code"), "") & ",")
-                sb.Append(NullToString(r("status_access_granted_entry"), "") & ",")
-                sb.Append(NullToString(r("status_access_granted_exit"), "") & ",")
-                sb.Append(NullToString(r("status_access_denied"), "") & ",")
-                sb.Append(NullToString(r("status_user_not_found"), "") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_access_granted_entry"), "")) & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_access_granted_exit"), "")) & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_access_denied"), "")) & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_user_not_found"), "")) & ",")
 
                 ' The profile's mustering_group_id is exported as muster_site_id. Null becomes -1,
                 ' and that value is concatenated into the SQL text of both queries below.
@@ -358,8 +359,8 @@ Partial Public Module modXpressEntry
                 ' query-string form, e.g. zone_end_id=3&zone_list=(4;9). The zone list uses ";"
                 ' inside the field, which keeps this field free of commas.
                 sb.Append("zone_end_id=" & sMusterZoneEndID & "&" & "zone_list=" & sMusterZoneList & ",")
-                ' The site name is written raw, not Base64-encoded.
-                sb.Append(sMusterSiteName & ",")
+                ' The site name is written as text, not Base64-encoded.
+                sb.Append(TextForReaderProfile(sMusterSiteName) & ",")
                 ' This is the id read from the profile, even when no site row was found.
                 sb.Append(iMusterSiteID & ",")
                 sb.Append(NullToBoolean(r("enable_idscan_dotnet")) & ",")
@@ -398,7 +399,7 @@ Partial Public Module modXpressEntry
                 sb.Append(NullToString(r("ocr_prefix"), "") & ",")
                 sb.Append(NullToString(r("ocr_postfix"), "") & ",")
                 sb.Append(NullToString(r("form_fields_displayed"), "") & ",")
-                sb.Append(NullToString(r("form_field_title"), "") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("form_field_title"), "")) & ",")
                 sb.Append(NullToString(r("reader_validation_sounds"), "") & ",")
                 sb.Append(NullToInteger(r("reauthentication_time"), 0) & ",")
                 sb.Append(NullToBoolean(r("activity_on_guard_log_in_out")) & ",")
@@ -428,12 +429,12 @@ Partial Public Module modXpressEntry
                 sb.Append(NullToBoolean(r("enable_validation_tts")) & ",")
                 sb.Append(NullToInteger(r("soft_anti_passback_interval"), 0) & ",")
                 sb.Append(NullToBoolean(r("soft_anti_passback_enabled")) & ",")
-                sb.Append(NullToString(r("status_anti_passback"), "") & ",")
-                sb.Append(NullToString(r("status_soft_anti_passback"), "") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_anti_passback"), "")) & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("status_soft_anti_passback"), "")) & ",")
                 sb.Append(NullToBoolean(r("enable_multi_user_temperature_scan")) & ",")
                 sb.Append(NullToBoolean(r("enable_external_devices_setup")) & ",")
                 sb.Append(NullToInteger(r("disable_form_field_prompt_hours"), -1) & ",")
-                sb.Append(NullToString(r("check_date_message"), "") & ",")
+                sb.Append(TextForReaderProfile(NullToString(r("check_date_message"), "")) & ",")
                 sb.Append(NullToString(r("check_date_field"), "") & ",")
                 sb.Append(NullToBoolean(r("prompt_form_field_once_daily")) & ",")
                 ' The json_settings column should be added to reader_profiles as of release 3.5.  If it is missing, then this is an update from

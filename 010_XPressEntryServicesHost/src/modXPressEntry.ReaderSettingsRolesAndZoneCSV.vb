@@ -43,6 +43,12 @@ Partial Public Module modXpressEntry
         End Try
     End Function
 
+    ' Free text is sent as it reads, with a comma turned into ";" and a line break into a space,
+    ' as the zone list does with zone names, so the text stays one field of its row.
+    Private Function TextForReaderProfile(ByVal sValue As String) As String
+        Return NullToString(sValue).Replace(",", ";").Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ")
+    End Function
+
     Private Function FormatDoubleForReaderProfile(ByVal obj As Object) As String
         Dim sValue As String = "0"
         Try

@@ -122,6 +122,20 @@ Public Class ServicesHostTests
         Assert.Equal("Can not find reader id: 9999", sErr)
     End Sub
 
+    ''' <summary>A profile whose messages and name hold commas and line breaks stays one row with a field for every column.</summary>
+    <Fact>
+    Public Sub ReaderProfilesCSV_KeepsEveryColumnOfAProfileWhoseTextHoldsCommas()
+        Insert("reader_profiles", "name", "Lobby, North", "updated_at", DateTime.UtcNow.ToString("s"), "event_error_message", "Closed, see the desk", "status_access_denied", "Denied." & vbCrLf & "Call security", "check_date_message", "Renew, please")
+        Dim iProfiles As Integer = 0, sErr As String = ""
+        Dim sLines = BuildReaderProfilesCSV("", iProfiles, m_iReaderID, Nothing, Nothing, sErr).ToString().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(iProfiles + 1, sLines.Length)
+        Dim sHeader = sLines(0).Split(","c).ToList()
+        Dim sRow = sLines.Single(Function(l) l.Contains("Lobby")).Split(","c)
+        Assert.Equal(sHeader.Count, sRow.Length)
+        Assert.Equal("Closed; see the desk", sRow(sHeader.IndexOf("event_error_message")))
+        Assert.Equal("Denied. Call security", sRow(sHeader.IndexOf("status_access_denied")))
+    End Sub
+
     ''' <summary>The occupancy view's search, in the query the server window runs it in.</summary>
     <Fact>
     Public Sub Occupants_AreFoundByFullNameAndNotListedOnceTheirOccupancyIsDeleted()
