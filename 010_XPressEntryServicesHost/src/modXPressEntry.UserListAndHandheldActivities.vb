@@ -153,8 +153,7 @@ Partial Public Module modXpressEntry
     End Enum
 
     Public Function CreateName(sName As String) As String
-        ' Empty input is returned unchanged. Without this check, the word loop would call
-        ' Substring on an empty word.
+        ' Empty input is returned unchanged.
         If sName.Length = 0 Then
             Return sName
         End If
@@ -172,7 +171,7 @@ Partial Public Module modXpressEntry
         sName = sName.Replace("REPLACE_DOOR", g_Settings.NCDoor)
         sName = sName.Replace("REPLACE_ZONE", g_Settings.NCZone)
         Dim sNewName As String = ""
-        Dim sWords() As String = sName.Split(" ")
+        Dim sWords() As String = sName.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         For x As Integer = 0 To sWords.Length - 1
             Dim sTmp As String = sWords(x)
             ' Each word is title-cased and the rest of it lowercased. For example, "REPLACE_USER

@@ -158,6 +158,11 @@ Public Class ServicesHostTests
     End Sub
 
     <Fact>
+    Public Sub CreateName_TitleCasesANameWithDoubleAndTrailingSpaces()
+        Assert.Equal("Muster Site List", CreateName("muster  site LIST "))
+    End Sub
+
+    <Fact>
     Public Sub StoreImageInDB_KeepsThePictureAndItsThumbnails()
         Dim by As Byte()
         Using bmp As New Drawing.Bitmap(400, 300), ms As New IO.MemoryStream()
