@@ -440,14 +440,16 @@ Partial Public Module modXpressEntry
                             xpePrintJob = p
                             If xpePrintJob IsNot Nothing Then
                                 ' A matching job that is no longer running is closed, and a new
-                                ' one is built from the current layout and page settings. That new
-                                ' job is the one that runs this print.
+                                ' one is built from the current layout and page settings and takes
+                                ' its place in the list. That new job is the one that runs this
+                                ' print.
                                 If Not xpePrintJob.bRunning Then
                                     'Clean up if not running
                                     xpePrintJob.Close()
                                     xpePrintJob = Nothing
                                     'And Create New xpePRintJob
                                     xpePrintJob = New XPEBadgePrinter(g_sConn, cDb.GetDbConnNameType(g_iConnType), AddressOf AddToAppSpecificDatabaseLog, sPrintBadgeHtml, ps)
+                                    lstBadgePrinters(lstBadgePrinters.IndexOf(p)) = xpePrintJob
                                 End If
                             End If
                             AddToAppSpecificDatabaseLog("Exiting XPEBadgePrinter Found for " & ps.PrinterSettings.PrinterName, Logging.LOG_TYPE.ltDebug, Logging.LOG_SOURCE.lsService)

@@ -162,6 +162,20 @@ Public Class ServicesHostTests
         Assert.Equal("Muster Site List", CreateName("muster  site LIST "))
     End Sub
 
+    ''' <summary>A visitor badge whose profile has no layout: its printer job stops at once, and the printers list keeps the job that the next print makes in its place.</summary>
+    <Fact>
+    Public Sub VisitorBadgePrinting_KeepsTheJobThatReplacesAStoppedOne()
+        Dim iPrinter = Insert("badge_printers", "name", "Desk", "serialized_printerinfo", "<PageSettings />")
+        ExecuteNonQuery("UPDATE doors SET printer_id = @p0 WHERE id = @p1", Params(iPrinter, m_iDoorID), "")
+        Const NON_PUBLIC = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim lstPrinters = CType(GetType(modXpressEntry).GetField("lstBadgePrinters", NON_PUBLIC).GetValue(Nothing), IEnumerable)
+        DispatchVisitorBadgePrinting(m_iBadgeID, m_iDoorID, Nothing, Nothing)
+        Threading.Thread.Sleep(1000)
+        DispatchVisitorBadgePrinting(m_iBadgeID, m_iDoorID, Nothing, Nothing)
+        Dim job = lstPrinters.Cast(Of Object)().Single()
+        Assert.False(CBool(job.GetType().GetField("bExit", NON_PUBLIC).GetValue(job)))
+    End Sub
+
     <Fact>
     Public Sub StoreImageInDB_KeepsThePictureAndItsThumbnails()
         Dim by As Byte()
