@@ -192,16 +192,17 @@ Partial Public Class frmMain
             If sWhere <> "" Then
                 sWhere &= " AND "
             End If
-            ' This format compares as text in chronological order, so a plain string comparison
+            ' created_at is stored in UTC, so the picked local time is taken to UTC first. This
+            ' format compares as text in chronological order, so a plain string comparison
             ' against created_at works. FFFFFFF drops trailing zero fractions.
-            sWhere = sWhere & " (created_at >= '" & dtpLogDateStart.Value.ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF") & "')"
+            sWhere = sWhere & " (created_at >= '" & dtpLogDateStart.Value.ToUniversalTime().ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF") & "')"
         End If
 
         If chkLogEndDate.Checked Then
             If sWhere <> "" Then
                 sWhere &= " AND "
             End If
-            sWhere = sWhere & " (created_at <= '" & dtpLogDateEnd.Value.ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF") & "')"
+            sWhere = sWhere & " (created_at <= '" & dtpLogDateEnd.Value.ToUniversalTime().ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF") & "')"
         End If
 
         'now do primary filter list for severity / Category

@@ -162,6 +162,24 @@ Public Class ActivityTests
             Assert.Equal(5, RowCount(dgvServerLog))
             Assert.Equal("entry 5", CType(dgvServerLog.Rows(0).DataBoundItem, DataRowView)("Data"))
 
+            ' On a machine five hours behind UTC, a local range around the entries (stored in UTC) finds them.
+            Environment.SetEnvironmentVariable("TZ", "Etc/GMT+5")
+            TimeZoneInfo.ClearCachedData()
+            Try
+                Member(Of DateTimePicker)(frm, "dtpLogDateStart").Value = Now.AddMinutes(-90)
+                Member(Of DateTimePicker)(frm, "dtpLogDateEnd").Value = Now.AddMinutes(-30)
+                Member(Of CheckBox)(frm, "chkLogStartDate").Checked = True
+                Member(Of CheckBox)(frm, "chkLogEndDate").Checked = True
+                Run(frm, "BindingNavigatorMoveFirstItem_Click", frm, EventArgs.Empty)
+                Assert.False(Member(Of Label)(frm, "lblNoResults").Visible)
+                Assert.Equal("entry " & iCount, CType(dgvServerLog.Rows(0).DataBoundItem, DataRowView)("Data"))
+            Finally
+                Member(Of CheckBox)(frm, "chkLogStartDate").Checked = False
+                Member(Of CheckBox)(frm, "chkLogEndDate").Checked = False
+                Environment.SetEnvironmentVariable("TZ", Nothing)
+                TimeZoneInfo.ClearCachedData()
+            End Try
+
             Member(Of TextBox)(frm, "txtSearch").Text = "it's"
             Run(frm, "btnSearchGo_Click", frm, EventArgs.Empty)
             Assert.True(Member(Of Label)(frm, "lblNoResults").Visible)
