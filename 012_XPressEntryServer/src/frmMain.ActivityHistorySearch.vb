@@ -300,11 +300,11 @@ Partial Public Class frmMain
                              "  00:00:00') AND datetime(ba.timestamp, 'localtime') <= datetime('" &
                              dtpAHTo.Value.ToString("yyyy-MM-dd") & " 23:59:59')"
                 ElseIf g_iConnType = DB_TYPES.MSSQL Then
-                    ' Both dates are converted to UTC and only the date part is kept. The bounds
-                    ' are then fixed at 00:00:00 and 23:59:59 of those dates.
-                    dNow = dtpAHFrom.Value
-                    sWhere = sWhere & " AND ba.timestamp >= '" & dNow.ToUniversalTime.ToString("yyyy-MM-dd") & " 00:00:00' AND " _
-                    & " ba.timestamp <= '" & dtpAHTo.Value.ToUniversalTime.ToString("yyyy-MM-dd") & " 23:59:59' "
+                    ' The bounds are 00:00:00 of the From date and 23:59:59 of the To date in
+                    ' local time, converted to UTC as the timestamps are stored.
+                    dNow = dtpAHFrom.Value.Date
+                    sWhere = sWhere & " AND ba.timestamp >= '" & dNow.ToUniversalTime.ToString("yyyy-MM-dd HH:mm:ss") & "' AND " _
+                    & " ba.timestamp <= '" & dtpAHTo.Value.Date.AddDays(1).AddSeconds(-1).ToUniversalTime.ToString("yyyy-MM-dd HH:mm:ss") & "' "
                 End If
             End If
             If chkCompany.Checked And cboAHCompanies.SelectedItem IsNot Nothing Then
