@@ -103,7 +103,7 @@ Partial Public Class GenetecDataManager
             Return Nothing
         End If
     End Function
-    Private Sub ProcessCustomCardFormat(ByVal sRaw As String, ByRef o As BadgeData)
+    Private Sub ProcessCustomCardFormat(ByVal sRaw As String, ByVal iBitLength As Integer, ByRef o As BadgeData)
         Dim sConvertedBin As String = HexStringToBinStr(sRaw)
 
         ' Bit positions count from the rightmost bit of the binary string. For example, a 26-bit
@@ -127,9 +127,8 @@ Partial Public Class GenetecDataManager
             ' The facility code is cleared rather than left at any value set earlier.
             o.facility_code = Nothing
         End If
-        ' This overwrites the raw_badge_data set by GenetecMapBadge, using the configured
-        ' card-number bit length instead of the format's own bit length.
-        o.raw_badge_data = "0x" & m_iCardNumBitLength.ToString("X") & sRaw.TrimStart("0")
+        ' The raw data is prefixed with the format's own (total) bit length, as GenetecMapBadge does.
+        o.raw_badge_data = "0x" & iBitLength.ToString("X") & sRaw.TrimStart("0")
     End Sub
 
     Private Function GenetecMapBadge(ByVal o2 As Object, Optional ByVal conn As DbConnection = Nothing, Optional ByVal trans As DbTransaction = Nothing, Optional ByRef currentLoopList As List(Of BaseData) = Nothing) As BadgeData
@@ -166,12 +165,12 @@ Partial Public Class GenetecDataManager
 
                 If TypeOf format Is WiegandUndecodedCredentialFormat Then
                     If m_bCustomCardFormat Then
-                        ProcessCustomCardFormat(rawdata, dt)
+                        ProcessCustomCardFormat(rawdata, bitlength, dt)
                     End If
                 ElseIf TypeOf format Is CustomCredentialFormat Then
                     If m_bCustomCardFormat Then
                         If format.IsCustomFormat Then
-                            ProcessCustomCardFormat(rawdata, dt)
+                            ProcessCustomCardFormat(rawdata, bitlength, dt)
                         End If
                     End If
                 ElseIf TypeOf format Is WiegandCredentialFormat Then

@@ -126,6 +126,16 @@ Public Class GenetecTests
     End Sub
 
     <Fact>
+    Public Sub FullSync_DecodesACustomCardFormat_AndKeepsTheFormatsBitLengthInTheRawData()
+        Dim sRaw = New WiegandStandardCredentialFormat(12, 678).RawData
+        Dim card = SecurityCenter.Add(New Credential With {.Format = New WiegandUndecodedCredentialFormat(sRaw, 26)})
+        m_kim.Credentials.Add(card.Guid)
+        Start(Settings("secret", "custom_card_format", True, "card_num_start_bit", 1, "card_num_bit_length", 16, "fc_start_bit", 17, "fc_bit_length", 8))
+        modDataManagerHost.DataManagerSync(Guid.Empty, SyncType.Full)
+        Assert.Equal("678|12|0x1A" & sRaw.TrimStart("0"c), Scalar("SELECT badge_no || '|' || facility_code || '|' || raw_badge_data FROM badges WHERE external_id = " & Ext(card)))
+    End Sub
+
+    <Fact>
     Public Sub FullSync_SavesACardholdersPictureWithItsUser_WhoThenPointsAtIt()
         m_pat.Picture = New Drawing.Bitmap(4, 4)
         Start(Settings())
