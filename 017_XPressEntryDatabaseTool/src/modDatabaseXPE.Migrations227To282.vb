@@ -235,10 +235,12 @@ Partial Module modDatabaseXPE
             bsuccess = False
             sErr = ex.Message
         Finally
-            If bsuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bsuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then
@@ -296,10 +298,12 @@ Partial Module modDatabaseXPE
             sErr = ex.Message
         Finally
 
-            If bSuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bSuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then
@@ -436,10 +440,12 @@ Partial Module modDatabaseXPE
             bSuccess = False
             sErr = ex.Message
         Finally
-            If bSuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bSuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then
@@ -501,10 +507,12 @@ Partial Module modDatabaseXPE
             bSuccess = False
             sErr = ex.Message
         Finally
-            If bSuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bSuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then
@@ -668,10 +676,12 @@ END "
             bSuccess = False
             sErr = ex.Message
         Finally
-            If bSuccess Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bSuccess Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
 
             If trans IsNot Nothing Then

@@ -53,6 +53,19 @@ Public Class DatabaseTests
         Assert.Equal(2L, CLng(ExecuteScalarQuery("SELECT COUNT(*) FROM muster_sites")))
     End Sub
 
+    ''' <summary>A step that opens its own connection and cannot open it fails with the error, as RunMigration reports it.</summary>
+    <Fact>
+    Public Sub Migration_WhoseConnectionCannotBeOpened_FailsWithItsError()
+        NewDatabase()
+        g_sConn = "Data Source=" & IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "missing.db3")
+        Dim run = GetType(XPressEntryDatabaseTool.modDatabaseXPE).GetMethod("RunMigration", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        For Each iStep In {230, 243, 278, 280, 282}
+            Dim args As Object() = {iStep, 0, ""}
+            Assert.False(CBool(run.Invoke(Nothing, args)))
+            Assert.NotEqual("", CStr(args(2)))
+        Next
+    End Sub
+
     Private Shared Sub AddLogin(sUser As String, sPassword As String, eMethod As eXPEEncryptionMethod)
         Dim sSalt = CreateSalt(eMethod, sUser)
         Dim sErr As String = ""
