@@ -59,7 +59,12 @@ namespace TelmeVan.APIClient
 
 			_transactionAPI.InnerChannel.Faulted += (s, e) => InnerChannel_Faulted(authUserName, password);
 
-			_transactionAPI.Subscribe(authUserName, password);
+			if (!_transactionAPI.Subscribe(authUserName, password))
+			{
+				_transactionAPI.Abort();
+				this.Unsubscribe();
+				throw new InvalidOperationException("The server refused the subscription");
+			}
 		}
 
 

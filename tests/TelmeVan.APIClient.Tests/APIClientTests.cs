@@ -238,4 +238,44 @@ namespace TelmeVan.APIClient.Tests
             }
         }
     }
+
+    /// <summary>A server that refuses every subscription: Subscribe answers false.</summary>
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single)]
+    public class RefusingServer : TransactionAPI.ITransactionAPI
+    {
+        public bool Subscribe(string authUserName, string password) { return false; }
+        public bool Unsubscribe() { return false; }
+        void TransactionAPI.ITransactionAPI.TransactionEvent(string authUserName, string password, long transactionId, short transactionTypeId, short sourceTypeId, short transactionCode, long cardNumber, DateTime transactionTime, DateTime gmtTime) { }
+    }
+
+    [Collection("API server")]
+    public class RefusedSubscriptionTests
+    {
+        [Fact]
+        public void ASubscriptionTheServerRefusesThrows()
+        {
+            var urls = new ServiceUrlHelper("127.0.0.1");
+            var hosts = new List<ServiceHost>();
+            var server = new RefusingServer();
+            Func<Type, Func<int, string>, string> host = (contract, url) =>
+            {
+                int port = StandIn.TelmeVanApiServer.FreePort();
+                var serviceHost = new ServiceHost(server);
+                serviceHost.AddServiceEndpoint(contract, new NetTcpBinding(SecurityMode.None), url(port));
+                serviceHost.Open();
+                hosts.Add(serviceHost);
+                return url(port);
+            };
+            TransactionService.Instance.HostAddress = host(typeof(TransactionAPI.ITransactionAPI), urls.TransactionApiUrl);
+            try
+            {
+                Assert.Throws<InvalidOperationException>(() => TransactionService.Instance.Subscribe("api", "wrong"));
+            }
+            finally
+            {
+                foreach (var serviceHost in hosts)
+                    serviceHost.Abort();
+            }
+        }
+    }
 }
