@@ -108,7 +108,12 @@ namespace TelmeVan.APIClient
 			_alarmAckAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode =
 				X509CertificateValidationMode.PeerOrChainTrust;
 			_alarmAckAPIClient.InnerChannel.Faulted += (s, e) => InnerChannel_Faulted(authUserName, password);
-			_alarmAckAPIClient.Subscribe(authUserName, password);
+			if (!_alarmAckAPIClient.Subscribe(authUserName, password))
+			{
+				_alarmAckAPIClient.Abort();
+				Unsubscribe();
+				throw new InvalidOperationException("The server refused the subscription");
+			}
 		}
 
 		[Localizable(false)]

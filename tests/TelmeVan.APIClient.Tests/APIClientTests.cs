@@ -241,11 +241,12 @@ namespace TelmeVan.APIClient.Tests
 
     /// <summary>A server that refuses every subscription: Subscribe answers false.</summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single)]
-    public class RefusingServer : TransactionAPI.ITransactionAPI
+    public class RefusingServer : TransactionAPI.ITransactionAPI, AlarmAckAPI.IAlarmAckAPI
     {
         public bool Subscribe(string authUserName, string password) { return false; }
         public bool Unsubscribe() { return false; }
         void TransactionAPI.ITransactionAPI.TransactionEvent(string authUserName, string password, long transactionId, short transactionTypeId, short sourceTypeId, short transactionCode, long cardNumber, DateTime transactionTime, DateTime gmtTime) { }
+        void AlarmAckAPI.IAlarmAckAPI.AlarmAckEvent(string authUserName, string password, AlarmAckAPI.AlarmAckEventArgs e) { }
     }
 
     [Collection("API server")]
@@ -267,9 +268,12 @@ namespace TelmeVan.APIClient.Tests
                 return url(port);
             };
             TransactionService.Instance.HostAddress = host(typeof(TransactionAPI.ITransactionAPI), urls.TransactionApiUrl);
+            AlarmAckService.Instance.HostAddress = host(typeof(AlarmAckAPI.IAlarmAckAPI), urls.AlarmAckApiUrl);
             try
             {
                 Assert.Throws<InvalidOperationException>(() => TransactionService.Instance.Subscribe("api", "wrong"));
+                Assert.Throws<InvalidOperationException>(() => AlarmAckService.Instance.Subscribe("api", "wrong"));
+                Assert.Equal(CommunicationState.Closed, AlarmAckService.Instance.State);
             }
             finally
             {
