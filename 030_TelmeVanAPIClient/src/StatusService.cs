@@ -923,7 +923,12 @@ namespace TelmeVan.APIClient
                 new System.ServiceModel.EndpointAddress(new Uri(this.HostAddress), System.ServiceModel.EndpointIdentity.CreateDnsIdentity("TELMEVAN_CERT")));
             _statusAPIClient.ClientCredentials.ServiceCertificate.Authentication.CertificateValidationMode = System.ServiceModel.Security.X509CertificateValidationMode.PeerOrChainTrust;
             _statusAPIClient.InnerChannel.Faulted += (s, e) => { InnerChannel_Faulted(authUserName, password); };
-            _statusAPIClient.Subscribe(authUserName, password);
+            if (!_statusAPIClient.Subscribe(authUserName, password))
+            {
+                _statusAPIClient.Abort();
+                this.Unsubscribe();
+                throw new System.InvalidOperationException("The server refused the subscription");
+            }
         }
 
         /// <summary>

@@ -241,12 +241,13 @@ namespace TelmeVan.APIClient.Tests
 
     /// <summary>A server that refuses every subscription: Subscribe answers false.</summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single)]
-    public class RefusingServer : TransactionAPI.ITransactionAPI, AlarmAckAPI.IAlarmAckAPI
+    public class RefusingServer : TransactionAPI.ITransactionAPI, AlarmAckAPI.IAlarmAckAPI, StatusAPI.IStatusAPI
     {
         public bool Subscribe(string authUserName, string password) { return false; }
         public bool Unsubscribe() { return false; }
         void TransactionAPI.ITransactionAPI.TransactionEvent(string authUserName, string password, long transactionId, short transactionTypeId, short sourceTypeId, short transactionCode, long cardNumber, DateTime transactionTime, DateTime gmtTime) { }
         void AlarmAckAPI.IAlarmAckAPI.AlarmAckEvent(string authUserName, string password, AlarmAckAPI.AlarmAckEventArgs e) { }
+        void StatusAPI.IStatusAPI.StatusEvent(string authUserName, string password, StatusAPI.StatusEventArgs statusEvent1) { }
     }
 
     [Collection("API server")]
@@ -269,14 +270,18 @@ namespace TelmeVan.APIClient.Tests
             };
             TransactionService.Instance.HostAddress = host(typeof(TransactionAPI.ITransactionAPI), urls.TransactionApiUrl);
             AlarmAckService.Instance.HostAddress = host(typeof(AlarmAckAPI.IAlarmAckAPI), urls.AlarmAckApiUrl);
+            StatusService.Instance.HostAddress = host(typeof(StatusAPI.IStatusAPI), urls.StatusApiUrl);
             try
             {
                 Assert.Throws<InvalidOperationException>(() => TransactionService.Instance.Subscribe("api", "wrong"));
                 Assert.Throws<InvalidOperationException>(() => AlarmAckService.Instance.Subscribe("api", "wrong"));
                 Assert.Equal(CommunicationState.Closed, AlarmAckService.Instance.State);
+                Assert.Throws<InvalidOperationException>(() => StatusService.Instance.Subscribe("api", "wrong"));
+                Assert.False(StatusService.Instance.IsConneted());
             }
             finally
             {
+                StatusService.Instance.Abort();
                 foreach (var serviceHost in hosts)
                     serviceHost.Abort();
             }
