@@ -313,10 +313,12 @@ Partial Module modDatabaseXPE
         Finally
             ' Any step that left bResult False, including an exception, rolls back the whole step,
             ' including the delete.
-            If bResult Then
-                trans.Commit()
-            Else
-                trans.Rollback()
+            If trans IsNot Nothing Then
+                If bResult Then
+                    trans.Commit()
+                Else
+                    trans.Rollback()
+                End If
             End If
             If trans IsNot Nothing Then
                 trans.Dispose()

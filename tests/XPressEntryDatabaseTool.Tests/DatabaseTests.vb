@@ -59,7 +59,7 @@ Public Class DatabaseTests
         NewDatabase()
         g_sConn = "Data Source=" & IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "missing.db3")
         Dim run = GetType(XPressEntryDatabaseTool.modDatabaseXPE).GetMethod("RunMigration", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        For Each iStep In {230, 243, 278, 280, 282}
+        For Each iStep In {214, 230, 243, 278, 280, 282}
             Dim args As Object() = {iStep, 0, ""}
             Assert.False(CBool(run.Invoke(Nothing, args)))
             Assert.NotEqual("", CStr(args(2)))
